@@ -1,0 +1,2 @@
+Partial Class KeyInputBase
+End Class

@@ -1,0 +1,13 @@
+Imports System.ComponentModel
+
+''' <summary>
+''' Description texts are separate from member names; renaming a member leaves them unchanged.
+''' </summary>
+Public Enum PrinterLanguageEnum
+    <Description("ESC/P Legacy")>
+    EscP
+    <Description("Senor")>
+    Senor
+    <Description("ESC/P Modern")>
+    EscPNew
+End Enum

@@ -1,0 +1,6 @@
+''' <summary>
+''' Yes returns DialogResult.OK, No returns Cancel; there is no close box.
+''' </summary>
+Public Class frmPopupPerformLoyaltyApp
+
+End Class

@@ -1,0 +1,129 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmPopupPostcode
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmPopupPostcode))
+        Me.lblPrompt = New System.Windows.Forms.Label()
+        Me.txtPostcode = New System.Windows.Forms.TextBox()
+        Me.butCancel = New System.Windows.Forms.Button()
+        Me.kpKeypad = New Valtatia.POS.Keypad()
+        Me.atmManager = New Valtatia.HardwareInterface.ActiveTextboxManager(Me.components)
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'lblPrompt
+        '
+        Me.lblPrompt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblPrompt.Location = New System.Drawing.Point(12, 9)
+        Me.lblPrompt.Name = "lblPrompt"
+        Me.lblPrompt.Size = New System.Drawing.Size(400, 24)
+        Me.lblPrompt.TabIndex = 0
+        Me.lblPrompt.Text = "Enter customer postcode"
+        Me.lblPrompt.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'txtPostcode
+        '
+        Me.txtPostcode.Font = New System.Drawing.Font("Microsoft Sans Serif", 24.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtPostcode.Location = New System.Drawing.Point(12, 36)
+        Me.txtPostcode.Name = "txtPostcode"
+        Me.txtPostcode.Size = New System.Drawing.Size(400, 44)
+        Me.txtPostcode.TabIndex = 1
+        '
+        'butCancel
+        '
+        Me.butCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.butCancel.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.butCancel.Location = New System.Drawing.Point(0, 407)
+        Me.butCancel.Margin = New System.Windows.Forms.Padding(0, 3, 0, 0)
+        Me.butCancel.Name = "butCancel"
+        Me.butCancel.Size = New System.Drawing.Size(400, 99)
+        Me.butCancel.TabIndex = 3
+        Me.butCancel.Text = "Cancel"
+        Me.butCancel.UseVisualStyleBackColor = True
+        '
+        'kpKeypad
+        '
+        Me.kpKeypad.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.kpKeypad.EnableDecimal = False
+        Me.kpKeypad.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.kpKeypad.Location = New System.Drawing.Point(0, 3)
+        Me.kpKeypad.Margin = New System.Windows.Forms.Padding(0, 3, 0, 3)
+        Me.kpKeypad.Name = "kpKeypad"
+        Me.kpKeypad.Size = New System.Drawing.Size(400, 398)
+        Me.kpKeypad.TabIndex = 2
+        '
+        'atmManager
+        '
+        Me.atmManager.ErrorTextboxColor = System.Drawing.Color.White
+        Me.atmManager.KeyInputControl = Me.kpKeypad
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 1
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.kpKeypad, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.butCancel, 0, 1)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(12, 86)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 2
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 80.0!))
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 20.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(400, 506)
+        Me.TableLayoutPanel1.TabIndex = 4
+        '
+        'frmPopupPostcode
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.CancelButton = Me.butCancel
+        Me.ClientSize = New System.Drawing.Size(424, 604)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Controls.Add(Me.txtPostcode)
+        Me.Controls.Add(Me.lblPrompt)
+        Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmPopupPostcode"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Enter Postcode"
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents kpKeypad As Valtatia.POS.Keypad
+    Friend WithEvents lblPrompt As Label
+    Friend WithEvents txtPostcode As TextBox
+    Friend WithEvents butCancel As Button
+    Friend WithEvents atmManager As Valtatia.HardwareInterface.ActiveTextboxManager
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+End Class

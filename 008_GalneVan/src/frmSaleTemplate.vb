@@ -1,0 +1,3 @@
+Public Class frmSaleTemplate
+
+End Class
