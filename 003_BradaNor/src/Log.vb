@@ -2,6 +2,7 @@ Imports System.Security.Cryptography
 
 
 Public Class Log
+    Inherits Valtatia.Logging.Log
 
 
     Public Shared Sub h(ByVal strModule As String, ByVal strText As String)
