@@ -32,7 +32,7 @@ Partial Public Class TareSelector
     Private m_blnTareSet As Boolean
     Private m_decTareValue As Decimal
     <ComponentModel.Browsable(False)>
-    <ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)>
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Property TareValue As Decimal
         Get
             Return m_decTareValue

@@ -105,7 +105,7 @@ Partial Public NotInheritable Class clsDbCalendar
 
   ' Query database for the first Calendar datarow.
   ' NOTE: Only the first row returned is used.
-  Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection) As _
+  Friend Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection) As _
     clsDrCalendar
 
     ' Returns the first row of the whole table. With no WHERE or ORDER BY, SQL Server does not
@@ -162,7 +162,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' NOTE: Partial field values cannot be specified, and only the first row returned is used.
   ' aspParams - array of SqlParameters with [ParameterName] and [Value] set.
   ' ' aspParams must each start with a '@'. For example, @FirstName
-  Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection, _
+  Friend Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDrCalendar
 
     ' Exact-match single-row lookup. Every condition uses "=", even for strings, so % and _ in a
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' NOTE: Wildcards and partial field values may be used, and only the first row returned is used.
   ' aspParams - array of SqlParameters with [ParameterName] and [Value] set.
   ' ' aspParams must each start with a '@'. For example, @FirstName
-  Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlClient.SqlConnection, _
+  Friend Shared Function GetDataRowLike(ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDrCalendar
 
     ' Same as GetDataRow with parameters, except String values use LIKE. A pattern such as
@@ -314,7 +314,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ''' <param name="scConnection">Database connection.</param>
   ''' <param name="intCalendarID">Database unique identifier for Calendar.</param>
   ''' <returns>DataRow object if found, or Nothing if not.</returns>
-  Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection, _
+  Friend Shared Function GetDataRow(ByVal scConnection As SqlClient.SqlConnection, _
       ByVal intCalendarID As Integer) As clsDrCalendar
     ' The ID is bound through @CalendarID, so no WHERE text is built from input in this overload.
     Using T As New modPerformance.TraceObject()
@@ -362,7 +362,7 @@ Partial Public NotInheritable Class clsDbCalendar
 
   ' Retrieve DataTable with records (all records).
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataTable( _
+  Friend Shared Function GetDataTable( _
       ByVal scConnection As SqlClient.SqlConnection) As clsDtCalendar
     ' Loads the whole table with no filter. An empty table gives an empty clsDtCalendar, never
     ' Nothing.
@@ -398,7 +398,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' specify an Order By sort SQL condition.
   ' strOrderBy = SQL Order By condition.
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataTableSort( _
+  Friend Shared Function GetDataTableSort( _
       ByVal strOrderBy As String, _
       ByVal scConnection As SqlClient.SqlConnection) As clsDtCalendar
     ' strOrderBy is appended exactly as written, so it must be a complete ORDER BY list such as
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' aspParams - array of SqlParameters with [ParameterName] and [Value] set.
   ' ' aspParams must each start with a '@'. For example, @FirstName
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataTable( _
+  Friend Shared Function GetDataTable( _
       ByVal scConnection As SqlClient.SqlConnection, _
       ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtCalendar
     ' Returns all rows matching every parameter exactly; strings get "=" as well, never LIKE.
@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' ' aspParams must each start with a '@'. For example, @FirstName
   ' strOrderBy = SQL Order By condition.
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataTableSort( _
+  Friend Shared Function GetDataTableSort( _
       ByVal strOrderBy As String, _
       ByVal scConnection As SqlClient.SqlConnection, _
       ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtCalendar
@@ -561,7 +561,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' ' aspParams must each start with a '@'. For example, @FirstName
   ' Returns:  clsDtCalendar containing records from table Calendar.
   '           Throws an exception on an error.
-  Friend Overloads Shared Function GetDataTableLike( _
+  Friend Shared Function GetDataTableLike( _
       ByVal scConnection As SqlClient.SqlConnection, _
       ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtCalendar
     ' Same filter rules as GetRecordLike, but this method uses the caller's connection and returns
@@ -630,7 +630,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' strOrderBy = SQL Order By condition.
   ' Returns:  clsDtCalendar containing records from table Calendar.
   '           Throws an exception on an error.
-  Friend Overloads Shared Function GetDataTableLikeSort( _
+  Friend Shared Function GetDataTableLikeSort( _
     ByVal strOrderBy As String, _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtCalendar
@@ -695,7 +695,7 @@ Partial Public NotInheritable Class clsDbCalendar
 
   '  ---- Retrieve a Calendar datatable with...
   ' CalendarID = supplied value.
-  Friend Overloads Shared Function GetDataTable( _
+  Friend Shared Function GetDataTable( _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal intCalendarID As Integer) As clsDtCalendar
     ' Returns a table rather than a row, so no match gives zero rows instead of Nothing.
@@ -731,7 +731,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' specify an Order By sort SQL condition.
   ' strOrderBy = SQL Order By condition.
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataTableSort( _
+  Friend Shared Function GetDataTableSort( _
       ByVal strOrderBy As String, _
       ByVal scConnection As SqlClient.SqlConnection, _
     ByVal intCalendarID As Integer) As clsDtCalendar
@@ -768,7 +768,7 @@ Partial Public NotInheritable Class clsDbCalendar
 
   ' Get a DataSet with all Calendar records.
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataSet( _
+  Friend Shared Function GetDataSet( _
       ByVal scConnection As SqlClient.SqlConnection) As clsDsCalendar
     ' Fills the Calendar table of a new typed dataset from the caller's connection. The dataset is
     ' returned to the caller, who then owns it.
@@ -806,7 +806,7 @@ Partial Public NotInheritable Class clsDbCalendar
   ' specify a Order By sort SQL condition.
   ' strOrderBy = SQL Order By condition.
   ' Throws an ApplicationException on error.
-  Friend Overloads Shared Function GetDataSetSort( _
+  Friend Shared Function GetDataSetSort( _
       ByVal strOrderBy As String, _
       ByVal scConnection As SqlClient.SqlConnection) As clsDsCalendar
     ' strOrderBy must be valid SQL after ORDER BY, and an empty value makes Fill fail. Rows are

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbConfig
             Try
                 ' Both checks run before any SQL is built or a connection is opened, so bad input
                 ' fails without a round trip.
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 CheckParameterNames(aspParams)
                 Dim strSQL As String
                 'Build basic query
@@ -108,7 +108,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal strfldConfigKey As String)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] ORDER BY " & strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 CheckParameterNames(aspParams)
                 Dim strSQL As String
                 'Build basic query
@@ -316,7 +316,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 CheckParameterNames(aspParams)
                 Dim strSQL As String
                 'Build basic query
@@ -386,7 +386,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal strfldConfigKey As String)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] ORDER BY " & strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -502,7 +502,7 @@ Partial Public NotInheritable Class clsDbConfig
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
         Using objModule As New TraceObject()
             Try
-                CheckOrderBy(strOrderBy)
+                CheckOrderBy7(strOrderBy)
                 CheckParameterNames(aspParams)
                 Dim strSQL As String
                 'Build basic query
@@ -609,7 +609,7 @@ Partial Public NotInheritable Class clsDbConfig
     ''' into the statement as is, because ORDER BY cannot be sent as a parameter. Nothing, or any
     ''' text the pattern refuses, raises ApplicationException before a connection is touched.
     ''' </summary>
-    Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
+    Private Shared Sub CheckOrderBy7(ByVal strOrderBy As String)
         If strOrderBy Is Nothing OrElse Not s_rxOrderBy.IsMatch(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
     End Sub
 

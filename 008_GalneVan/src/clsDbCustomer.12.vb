@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' Loads Customer rows that match every given parameter by equality. Each parameter's name,
     ''' without its '@', must be a Customer column. With no parameters, every row is loaded.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(dsDataSet As DataSet, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -83,7 +83,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' Same filter as Fill. strOrderBy is appended verbatim after ORDER BY, so it must be valid SQL
     ''' order text such as "[fldCustomerName] DESC". An empty string gives a syntax error.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -139,7 +139,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' String-valued parameters are matched with LIKE, all others with =. Callers put the wildcards
     ''' in the value, e.g. "Smith%". Without a wildcard, LIKE compares against the whole value.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(dsDataSet As DataSet, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(dsDataSet As DataSet, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -198,7 +198,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' Combines FillLike matching with the verbatim ORDER BY text of FillSort.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' Loads the rows whose fldCustomerID equals lngfldCustomerID. When nothing matches, no rows
     ''' are added.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, lngfldCustomerID As Long)
+    Friend Shared Sub Fill(dsDataSet As DataSet, lngfldCustomerID As Long)
         Using tr As New TraceObject
 
             Try
@@ -299,7 +299,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' Same ID filter as the Fill above, with strOrderBy appended verbatim after ORDER BY.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, lngfldCustomerID As Long)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, lngfldCustomerID As Long)
         Using tr As New TraceObject
 
             Try
@@ -341,7 +341,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' here. SqlDataAdapter.Fill opens a closed connection and closes it afterwards; an already
     ''' open connection stays open.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection)
+    Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection)
         Using tr As New TraceObject
 
             Try
@@ -372,7 +372,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' Every row over the caller's connection, sorted by the verbatim strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
         Using tr As New TraceObject
 
             Try
@@ -402,7 +402,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' Equality filter as in the first Fill, run on the caller's connection, which keeps its open
     ''' or closed state afterwards.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' Equality filter plus verbatim ORDER BY, on the caller's connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' LIKE for string values, = for the rest, on the caller's connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -551,7 +551,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' <summary>
     ''' LIKE filter plus verbatim ORDER BY, on the caller's connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
 
             Try
@@ -607,7 +607,7 @@ Partial Public NotInheritable Class clsDbCustomer
     ''' Rows with this fldCustomerID, read over the caller's connection. A closed connection is
     ''' opened and closed again by the adapter; an open one stays open.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, lngfldCustomerID As Long)
+    Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, lngfldCustomerID As Long)
         Using tr As New TraceObject
 
             Try

@@ -6,6 +6,7 @@ Imports System.Runtime.Serialization
 Imports System.Xml
 Imports System.Xml.Schema
 
+#If False Then ' the older ALLCAPS version of this class stays out (README)
 Partial Public NotInheritable Class clsDbDISCOUNTREASON
     Partial Public Class clsDtDISCOUNTREASON
         Inherits TypedTableBase(Of clsDrDISCOUNTREASON)
@@ -181,6 +182,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
     End Class
 
 End Class
+#End If
 
 Public Class clsDsDISCOUNTREASON
     Inherits DataSet

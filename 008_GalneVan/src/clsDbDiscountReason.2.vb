@@ -16,7 +16,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <param name="lngfldDiscountResonID">Value used for the WHERE clause.</param>
     ''' <param name="strfldDiscountResonDescription">Value used to set the field [fldDiscountResonDescription]</param>
     ''' <param name="blnfldDiscountResonActive">Value used to set the field [fldDiscountResonActive]</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long, ByVal strfldDiscountResonDescription As String, ByVal blnfldDiscountResonActive As Boolean)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long, ByVal strfldDiscountResonDescription As String, ByVal blnfldDiscountResonActive As Boolean)
         ' scConnection must already be open. If it has a pending transaction, SqlClient rejects
         ' this command because no Transaction is set, so use the transaction overloads in that
         ' case.
@@ -65,7 +65,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' </summary>
     ''' <param name="scConnection">An open SqlConnection object.</param>
     ''' <param name="drRow">Data row of the DiscountReason table from which values will be read.</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal drRow As clsDrDiscountReason)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal drRow As clsDrDiscountReason)
         ' Values come from the row as it currently stands, so unsaved edits to drRow are written.
         ' A DBNull field is sent to the database as NULL.
         Using objPerformanceTrace As New TraceObject()
@@ -105,7 +105,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <param name="scConnection">An open SqlConnection object.</param>
     ''' <param name="lngfldDiscountResonID">Value used for the WHERE clause.</param>
     ''' <param name="aspParams">An array of SqlParameter objects which will be used to set field values.</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
         ' Column names come from the parameter names. "@fldDiscountResonActive" becomes
         ' "[fldDiscountResonActive] = @fldDiscountResonActive", so each name must be "@" followed
         ' by an exact column name.
@@ -169,7 +169,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <param name="lngfldDiscountResonID">Value used for the WHERE clause.</param>
     ''' <param name="strfldDiscountResonDescription">Value used to set the field [fldDiscountResonDescription]</param>
     ''' <param name="blnfldDiscountResonActive">Value used to set the field [fldDiscountResonActive]</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldDiscountResonID As Long, ByVal strfldDiscountResonDescription As String, ByVal blnfldDiscountResonActive As Boolean)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldDiscountResonID As Long, ByVal strfldDiscountResonDescription As String, ByVal blnfldDiscountResonActive As Boolean)
         ' stTransaction must belong to scConnection, or SqlClient refuses to execute the command.
         ' Commit and rollback are left to the caller.
         Using objPerformanceTrace As New TraceObject()
@@ -211,7 +211,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <param name="scConnection">An open SqlConnection object.</param>
     ''' <param name="stTransaction">A SqlTransaction object in which the command should execute.</param>
     ''' <param name="drRow">Data row of the DiscountReason table from which values will be read.</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal drRow As clsDrDiscountReason)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal drRow As clsDrDiscountReason)
         ' Same as the connection-only row overload, but the command runs inside stTransaction.
         Using objPerformanceTrace As New TraceObject()
             Try
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <param name="stTransaction">A SqlTransaction object in which the command should execute.</param>
     ''' <param name="lngfldDiscountResonID">Value used for the WHERE clause.</param>
     ''' <param name="aspParams">An array of SqlParameter objects which will be used to set field values.</param>
-    Friend Shared Overloads Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldDiscountResonID As Long, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldDiscountResonID As Long, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
         ' Column names are built from parameter names as in the connection-only overload. The same
         ' rules apply: at least one parameter, no @fldDiscountResonID, and new parameter objects
         ' per call.
@@ -515,7 +515,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns all rows of the table.
     ''' </summary>
-    Friend Shared Overloads Function GetDataTable() As clsDtDiscountReason
+    Friend Shared Function GetDataTable() As clsDtDiscountReason
         ' When nothing matches, an empty table is returned, never Nothing. The caller owns the
         ' returned table.
         Using objPerformanceTrace As New TraceObject()
@@ -552,7 +552,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' Returns all rows of the table in the given order.
     ''' </summary>
     ''' <param name="strOrderBy">Column list for the ORDER BY clause.</param>
-    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String) As clsDtDiscountReason
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtDiscountReason
         Using objPerformanceTrace As New TraceObject()
             Dim dtReturn As clsDtDiscountReason
             Try
@@ -597,7 +597,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' Returns all rows matching all supplied parameters.
     ''' </summary>
     ''' <param name="aspParams">An array of SqlParameter objects used as equality criteria.</param>
-    Friend Shared Overloads Function GetDataTable(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTable(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtDiscountReason
         Using objPerformanceTrace As New TraceObject()
             Dim dtReturn As clsDtDiscountReason
             Try
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' </summary>
     ''' <param name="strOrderBy">Column list for the ORDER BY clause.</param>
     ''' <param name="aspParams">An array of SqlParameter objects used as equality criteria.</param>
-    Friend Shared Overloads Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtDiscountReason
         Using objPerformanceTrace As New TraceObject()
             Dim dtReturn As clsDtDiscountReason
             Try

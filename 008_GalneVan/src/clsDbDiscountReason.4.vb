@@ -5,7 +5,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Find records that match the criteria.
     ''' </summary>
-    Friend Shared Shadows Function GetRecordLike(ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+    Friend Shared Function GetRecordLike(ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns one record based on an open connection and parameters.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDrDiscountReason
+    Friend Shared Function GetDataRowLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDrDiscountReason
 
         Using lgr As New TraceObject
             Dim drRow As clsDrDiscountReason = Nothing
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns all records
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDtDiscountReason
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns all records sorted, based on an open connection.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDtDiscountReason
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -427,7 +427,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns multiple records based on an open connection and parameters.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns multiple records based on an open connection and parameters.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -547,7 +547,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns multiple records based on an open connection and parameters.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTableLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -612,7 +612,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns multiple records based on an open connection and parameters.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -676,7 +676,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Build the signature for the procedure "GetDataTable" based on the Primary Key.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long) As clsDtDiscountReason
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -719,7 +719,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns multiple records based on an open connection and the Primary Key.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long) As clsDtDiscountReason
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal lngfldDiscountResonID As Long) As clsDtDiscountReason
 
         Using lgr As New TraceObject
             Try
@@ -762,7 +762,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ''' <summary>
     ''' Returns a dataset.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDsDiscountReason
+    Friend Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection) As clsDsDiscountReason
 
         Using lgr As New TraceObject
             Try

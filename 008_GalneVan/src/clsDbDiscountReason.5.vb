@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	'''This does not lock the table or rows, so if you modify the result set while holding it, the database may have changed in the interim.  Wrap it in a transaction if you 
 	'''   want to avoid that.
 	'''</remarks>
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsDiscountReason
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsDiscountReason
 		' strOrderBy is placed into the SQL text as it is, not passed as a parameter. It must be a
 		' valid ORDER BY list such as "[fldDiscountResonDescription] DESC". An empty string leaves
 		' "ORDER BY" with nothing after it, and the server rejects the query.
@@ -56,7 +56,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria.
 	'''</remarks>
-	Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				' Each parameter becomes one condition. With no parameters there is no WHERE
@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria.
 	'''</remarks>
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				Dim liCtr As List(Of String) = New List(Of String)()
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria (string type parameters use LIKE instead of =).
 	'''</remarks>
-	Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				Dim liCtr As List(Of String) = New List(Of String)()
@@ -220,7 +220,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria (string type parameters use LIKE instead of =).
 	'''</remarks>
-	Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				Dim liCtr As List(Of String) = New List(Of String)()
@@ -271,7 +271,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	'''This method gets a record from the [DiscountReason] by primary key and returns it as a clsDsDiscountReason.
 	'''</summary>
 	'''<returns>A clsDsDiscountReason</returns>
-	Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
+	Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				'Create the query text
@@ -305,7 +305,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	'''This method gets a record from the [DiscountReason] by primary key and returns it as a clsDsDiscountReason.
 	'''</summary>
 	'''<returns>A clsDsDiscountReason</returns>
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
 		' This runs the same ID lookup as GetDataSet, with strOrderBy appended as raw SQL text
 		' after the WHERE clause.
 		Using tmTrace As New TraceObject()
@@ -337,7 +337,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' Gets a record from the [DiscountReason] by primary key.
 	'''</summary>
 	''' <returns>A clsDsDiscountReason</returns>
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
+	Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal lngfldDiscountResonID As Int64) As clsDsDiscountReason
 		' This runs the same query as GetDataSet by ID; only the method name in the error message
 		' differs.
 		Using tmTrace As New TraceObject()
@@ -372,7 +372,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria.
 	'''</remarks>
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetRecord(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsDiscountReason
 		' The result is a whole dataset, so every matching row is loaded, not only one.
 		Using tmTrace As New TraceObject()
 			Try
@@ -419,7 +419,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	'''This uses the provided parameters for or as the search criteria (string type parameters use LIKE instead of =).
 	'''</remarks>
-	Friend Overloads Shared Function GetRecordLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetRecordLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsDiscountReason
 		' String values use LIKE and all other values use "=", as in GetDataSetLike.
 		Using tmTrace As New TraceObject()
 			Try
@@ -556,7 +556,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' This is the LIKE form of GetDataRow. String values need their own wildcards, and it returns
 	''' the first match or Nothing.
 	''' </summary>
-	Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDbDiscountReason.clsDrDiscountReason
+	Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDbDiscountReason.clsDrDiscountReason
 		Using tmTrace As New TraceObject()
 			Dim drlt As clsDbDiscountReason.clsDrDiscountReason = Nothing
 			Try

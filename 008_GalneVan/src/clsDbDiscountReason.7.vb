@@ -7,7 +7,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' SELECT based on a primary key that returns a data set (shortcut for GetRecord()).
 	''' </summary>
 	''' <param name="lngfldDiscountResonID">Primary key field.</param>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldDiscountResonID As Long) As clsDsDiscountReason
+	Friend Shared Function GetDataSet(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldDiscountResonID As Long) As clsDsDiscountReason
 		' Kept identical to GetRecord by primary key. A change to the query or column list belongs
 		' in both. stTransaction must be the connection's pending transaction, or Nothing when the
 		' connection has none.
@@ -48,7 +48,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' Same as GetDataSet().
 	''' </summary>
 	''' <param name="lngfldDiscountResonID">Primary key field.</param>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldDiscountResonID As Long) As clsDsDiscountReason
+	Friend Shared Function GetRecord(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldDiscountResonID As Long) As clsDsDiscountReason
 		' Same query and behaviour as GetDataSet by primary key.
 		Using otiTracer As New modPerformance.TraceObject()
 			Try
@@ -80,7 +80,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	''' Example: GetRecord(scConnection, stTransaction, New SqlParameter("@fldDescription", SqlDbType.NVarChar, 100, "Search String"), New SqlParameter("@fldAmount", SqlDbType.Bit, 1, True))
 	''' </remarks>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetRecord(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using otiTracer As New modPerformance.TraceObject()
 			Try
 				Dim strSQL As String
@@ -135,7 +135,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <remarks>
 	''' Example: GetRecordLike(scConnection, stTransaction, New SqlParameter("@fldDescription", "Find this string inside description."))
 	''' </remarks>
-	Friend Overloads Shared Function GetRecordLike(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
+	Friend Shared Function GetRecordLike(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter) As clsDsDiscountReason
 		Using otiTracer As New modPerformance.TraceObject()
 			Try
 				Dim strSQL As String

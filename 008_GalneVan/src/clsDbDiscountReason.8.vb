@@ -700,7 +700,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' </summary>
 	''' <param name="lngfldDiscountResonID">Specifies row to be deleted.</param>
 	''' <remarks></remarks>
-	Friend Overloads Shared Sub Delete( _
+	Friend Shared Sub Delete( _
 	 ByVal lngfldDiscountResonID As Long)
 		' Opens its own connection from g_strConnectionString, separate from any transaction the
 		' caller holds. The delete therefore commits on its own and cannot be rolled back with the
@@ -748,7 +748,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' </summary>
 	''' <param name="aspParams">Specifies row to be deleted.</param>
 	''' <remarks></remarks>
-	Friend Overloads Shared Sub Delete( _
+	Friend Shared Sub Delete( _
 	 ByVal ParamArray aspParams() As SqlParameter)
 		Using p_TraceObject As New TraceObject
 
@@ -811,7 +811,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <param name="scConnection">Connection to be used to delete data. Must be open.</param>
 	''' <param name="lngfldDiscountResonID">Specifies row to be deleted.</param>
 	''' <remarks></remarks>
-	Friend Overloads Shared Sub Delete( _
+	Friend Shared Sub Delete( _
 	 ByVal scConnection As SqlClient.SqlConnection, _
 	 ByVal lngfldDiscountResonID As Long)
 		' Uses the caller's connection, which must be open and is left open. The command carries
@@ -851,7 +851,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' <param name="scConnection">Connection to be used to delete data. Must be open.</param>
 	''' <param name="aspParams">Specifies row(s) to be deleted.</param>
 	''' <remarks></remarks>
-	Friend Overloads Shared Sub Delete( _
+	Friend Shared Sub Delete( _
 	 ByVal scConnection As SqlClient.SqlConnection, _
 	 ByVal ParamArray aspParams() As SqlParameter)
 		' Criteria delete on the caller's open connection, which is left open. Like the key delete

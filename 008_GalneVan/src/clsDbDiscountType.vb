@@ -149,7 +149,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
 	''' <summary><p>Inserts a new row to the table in the database.</p><p>Retrieves the AutoIncrement Primary Key from database and updates the corresponding dataset record.</p></summary>
 	''' <param name="drRow">The clsDrDiscountType record to insert. This will be updated with the new AutoIncrement key from the table.</param>
-	Friend Shared Overloads Sub InsertAutoKeys(ByVal drRow As clsDbDiscountType.clsDrDiscountType)
+	Friend Shared Sub InsertAutoKeys(ByVal drRow As clsDbDiscountType.clsDrDiscountType)
 		' Inserts from the row and writes the generated key back into drRow. Any key value already
 		' in the row is not sent.
 		Using pt As New TraceObject
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
 	''' <summary>Insert a record in the table in the database.</summary>
 	''' <param name="drRow">The clsDrDiscountType record to insert.</param>
-	Friend Shared Overloads Sub InsertManualKeys(ByVal drRow As clsDbDiscountType.clsDrDiscountType)
+	Friend Shared Sub InsertManualKeys(ByVal drRow As clsDbDiscountType.clsDrDiscountType)
 		' Inserts from the row, including its key column, on a fresh connection.
 		Using pt As New TraceObject
 			Try
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 	''' <summary><p>Inserts a new row to the table in the database.</p><p>Retrieves the AutoIncrement Primary Key from database and updates the corresponding dataset record.</p></summary>
 	''' <param name="scConnection">The connection to the database to use.</param>
 	''' <param name="drRow">The clsDrDiscountType record to insert. This will be updated with the new AutoIncrement key from the table.</param>
-	Friend Shared Overloads Sub InsertAutoKeys(ByVal scConnection As SqlConnection, ByVal drRow As clsDbDiscountType.clsDrDiscountType)
+	Friend Shared Sub InsertAutoKeys(ByVal scConnection As SqlConnection, ByVal drRow As clsDbDiscountType.clsDrDiscountType)
 		' Auto-key insert from a row on the caller's connection. The generated key is written into
 		' drRow.
 		Using pt As New TraceObject
@@ -368,7 +368,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 	''' <summary>Insert a record in the table in the database.</summary>
 	''' <param name="scConnection">The connection to the database to use.</param>
 	''' <param name="drRow">The clsDrDiscountType record to insert.</param>
-	Friend Shared Overloads Sub InsertManualKeys(ByVal scConnection As SqlConnection, ByVal drRow As clsDbDiscountType.clsDrDiscountType)
+	Friend Shared Sub InsertManualKeys(ByVal scConnection As SqlConnection, ByVal drRow As clsDbDiscountType.clsDrDiscountType)
 		' Inserts the row with its own key on the caller's open connection, which is left open.
 		Using pt As New TraceObject
 			Try

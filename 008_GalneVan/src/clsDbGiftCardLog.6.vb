@@ -8,7 +8,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="scConnection">SQL connection to use.</param>
     ''' <param name="stTransaction">Transaction in scope</param>
     ''' <returns>First <see cref="clsDrGiftCardLog"/> data row found, or Nothing if no data row is found.</returns>
-    Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(scConnection As SqlConnection, _
                                                 stTransaction As SqlTransaction) As clsDrGiftCardLog
 
         Using clsTrace As New TraceObject()
@@ -73,7 +73,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="stTransaction">Transaction in scope</param>
     ''' <param name="aspParams"><see cref="SqlParameter">SqlParameter(s)</see> specifying column name(s) and column value(s) for row(s) to retrieve</param>
     ''' <returns>First <see cref="clsDrGiftCardLog"/> data row found, or Nothing if no data row is found.</returns>
-    Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(scConnection As SqlConnection, _
                                                 stTransaction As SqlTransaction, _
                                                 ParamArray aspParams() As SqlParameter) As clsDrGiftCardLog
 
@@ -154,7 +154,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="aspParams"><see cref="SqlParameter">SqlParameter(s)</see> specifying column name(s) and column value(s) for row(s) to retrieve</param>
     ''' <returns>First <see cref="clsDrGiftCardLog"/> data row found, or Nothing if no data row is found.</returns>
     ''' <remarks>Specifying LIKE within this method is implied for string values to be retrieved, so including this within the strSearchString is redundant.</remarks>
-    Friend Overloads Shared Function GetDataRowLike(scConnection As SqlConnection, stTransaction As SqlTransaction,
+    Friend Shared Function GetDataRowLike(scConnection As SqlConnection, stTransaction As SqlTransaction,
                                                     ParamArray aspParams() As SqlParameter) As clsDrGiftCardLog
 
         Using clsTrace As New TraceObject()
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="stTransaction">Transaction in scope</param>
     ''' <param name="guidGiftCardLogID">Primary key [GiftCardLogID] of the row to retrieve.</param>
     ''' <returns>First <see cref="clsDrGiftCardLog"/> data row found, or Nothing if no data row is found.</returns>
-    Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(scConnection As SqlConnection, _
                                                 stTransaction As SqlTransaction, _
                                                 guidGiftCardLogID As Guid) As clsDrGiftCardLog
 
@@ -281,7 +281,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection,
+    Friend Shared Function GetDataTable(scConnection As SqlConnection,
                                                   stTransaction As SqlTransaction) As clsDtGiftCardLog
 
         ' dt is assigned only inside the Try. Every failure path throws, so Return only ever
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableSort(strOrderBy As String,
+    Friend Shared Function GetDataTableSort(strOrderBy As String,
                                                       scConnection As SqlConnection,
                                                       stTransaction As SqlTransaction) As clsDtGiftCardLog
 
@@ -380,7 +380,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection,
+    Friend Shared Function GetDataTable(scConnection As SqlConnection,
                                                   stTransaction As SqlTransaction,
                                                   ParamArray aspParams() As SqlParameter) As clsDtGiftCardLog
 
@@ -444,7 +444,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableSort(strOrderBy As String,
+    Friend Shared Function GetDataTableSort(strOrderBy As String,
                                                       scConnection As SqlConnection,
                                                       stTransaction As SqlTransaction,
                                                       ParamArray aspParams() As SqlParameter) As clsDtGiftCardLog
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="aspParams"><see cref="SqlParameter">SqlParameter(s)</see> specifying column name(s) and column value(s) for row(s) to retrieve</param>
     ''' <returns>clsDtGiftCardLog Data Table object populated with the data retrieved.</returns>
     ''' <remarks>Specifying LIKE within this method is implied for string values, so including this within the strSearchString is redundant.</remarks>
-    Friend Overloads Shared Function GetDataTableLike(scConnection As SqlConnection, stTransaction As SqlTransaction,
+    Friend Shared Function GetDataTableLike(scConnection As SqlConnection, stTransaction As SqlTransaction,
                                                       ParamArray aspParams() As SqlParameter) As clsDtGiftCardLog
 
         Using clsTrace As New TraceObject()
@@ -574,7 +574,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' <param name="aspParams"><see cref="SqlParameter">SqlParameter(s)</see> specifying column name(s) and column value(s) for row(s) to retrieve</param>
     ''' <returns>clsDtGiftCardLog Data Table object populated with the data retrieved.</returns>
     ''' <remarks>Specifying LIKE within this method is implied for string values, so including this within the strSearchString is redundant.</remarks>
-    Friend Overloads Shared Function GetDataTableLikeSort(strOrderBy As String,
+    Friend Shared Function GetDataTableLikeSort(strOrderBy As String,
                                                           scConnection As SqlConnection, stTransaction As SqlTransaction,
                                                           ParamArray aspParams() As SqlParameter) As clsDtGiftCardLog
 
@@ -644,7 +644,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data 
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection, _
+    Friend Shared Function GetDataTable(scConnection As SqlConnection, _
                                                   stTransaction As SqlTransaction, _
                                                   guidGiftCardLogID As Guid) As clsDtGiftCardLog
 
@@ -694,7 +694,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataTableSort(strOrderBy As String,
+    Friend Shared Function GetDataTableSort(strOrderBy As String,
                                                       scConnection As SqlConnection, _
                                                       stTransaction As SqlTransaction, _
                                                       guidGiftCardLogID As Guid) As clsDtGiftCardLog
@@ -737,7 +737,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' </summary>
     ''' <param name="scConnection">SQL connection to use.</param>
     ''' <param name="stTransaction">Transaction in scope</param>
-    Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDsGiftCardLog
+    Friend Shared Function GetDataSet(scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDsGiftCardLog
 
         Using clsTrace As New TraceObject()
             Dim ds As clsDsGiftCardLog
@@ -783,7 +783,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     ''' Select [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] column data
     ''' from table [GiftCardLog] and load into clsDtGiftCardLog Data Table object.
     ''' </remarks>
-    Friend Overloads Shared Function GetDataSetSort(strOrderBy As String,
+    Friend Shared Function GetDataSetSort(strOrderBy As String,
                                                     scConnection As SqlConnection,
                                                     stTransaction As SqlTransaction) As clsDsGiftCardLog
 

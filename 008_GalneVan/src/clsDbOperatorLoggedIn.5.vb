@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
     ''' passes here, fails at the server, and reaches the caller as the wrapped
     ''' ApplicationException.
     ''' </summary>
-    Private Shared Sub ValidateOrderBy(ByVal strOrderBy As String)
+    Private Shared Sub ValidateOrderBy5(ByVal strOrderBy As String)
         ' Only letters, digits, underscores, whitespace, square brackets, commas and periods pass.
         ' So "[Register] DESC, [OperatorCode]" is accepted, while anything with a quote,
         ' semicolon, hyphen or parenthesis throws. Nothing and the empty string also throw,
@@ -91,7 +91,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
             Try
                 ' Validated before the clause is concatenated, so a rejected value never reaches
                 ' the server.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT " &
                             "[OperatorCode], " &
@@ -222,7 +222,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
                 ' Validation runs after the filter is built, so a bad parameter name is reported
                 ' before a bad ORDER BY. Either way the error is thrown before the command exists,
                 ' and ORDER BY is appended after WHERE as SQL requires.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 strSQL = strSQL & " ORDER BY " &
                         strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -346,7 +346,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
                 ' Checked after the WHERE clause is built, so a missing '@' on a parameter is
                 ' reported ahead of a rejected ORDER BY.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 strSQL = strSQL & " ORDER BY " &
                         strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
         Using mptTrace As New modPerformance.TraceObject
             Try
                 ' Validated before the clause is concatenated, as in GetDataTableSort.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 Dim strSQL As String
                 strSQL = "SELECT " &
                             "[OperatorCode], " &
@@ -530,7 +530,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
                 End If
 
                 ' Validation follows the filter loop, so parameter-name errors are reported first.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 strSQL = strSQL & " ORDER BY " &
                         strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
                 ' As in GetDataTableLikeSort, the ORDER BY is checked only after the LIKE and
                 ' equality conditions are built.
-                ValidateOrderBy(strOrderBy)
+                ValidateOrderBy5(strOrderBy)
                 strSQL = strSQL & " ORDER BY " &
                         strOrderBy
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Partial Public NotInheritable Class clsDbPayments
 
 #Region "Public Procedures"
-	Friend Overloads Shared Function GetDataTableLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDtPayments
+	Friend Shared Function GetDataTableLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDtPayments
 		Using objTrace As New TraceObject
 			Dim dtPayments As clsDtPayments
 			Try
@@ -66,7 +66,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' <summary>
 	''' Same filtering as GetDataTableLike, with the rows sorted.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDtPayments
+	Friend Shared Function GetDataTableLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDtPayments
 		Using objTrace As New TraceObject
 			Dim dtPayments As clsDtPayments
 			Try
@@ -111,7 +111,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' <summary>
 	''' Reads by ID only. An ID with no row gives an empty table, not Nothing.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDtPayments
+	Friend Shared Function GetDataTable(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDtPayments
 		Using objTrace As New TraceObject
 			Dim dtPayments As clsDtPayments
 			Try
@@ -135,7 +135,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dtPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDtPayments
+	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDtPayments
 		Using objTrace As New TraceObject
 			Dim dtPayments As clsDtPayments
 			Try
@@ -163,7 +163,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' <summary>
 	''' Unfiltered read of every Payments row into the typed dataset.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection) As clsDsPayments
+	Friend Shared Function GetDataSet(scConnection As SqlConnection) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection) As clsDsPayments
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -216,7 +216,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' Exact-match counterpart of GetDataSetLike. The parameter names must be column names, as
 	''' described for GetDataTableLike.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetDataSet(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -252,7 +252,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' Same LIKE-for-strings rule as GetDataTableLike, with the result in the dataset's Payments
 	''' table.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSetLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetDataSetLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -331,7 +331,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataSetLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetDataSetLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -371,7 +371,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
+	Friend Shared Function GetDataSet(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -394,7 +394,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' Runs the same query as the ID-based GetDataSet. The matching row is read from the returned
 	''' dataset's Payments table, which is empty when the ID has no row.
 	''' </summary>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
+	Friend Shared Function GetRecord(scConnection As SqlConnection, ByVal lngfldPaymentID As Long) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -447,7 +447,7 @@ Partial Public NotInheritable Class clsDbPayments
 	''' <summary>
 	''' With no parameters there is no WHERE clause, so every row is returned, not a single record.
 	''' </summary>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Return dsPayments
 		End Using
 	End Function
-	Friend Overloads Shared Function GetRecordLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
+	Friend Shared Function GetRecordLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try

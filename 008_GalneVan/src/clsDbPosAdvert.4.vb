@@ -1,5 +1,5 @@
 Partial Public NotInheritable Class clsDbPosAdvert
-  Private Shared Sub CheckOrderBy(strOrderBy As String)
+  Private Shared Sub CheckOrderBy4(strOrderBy As String)
     If String.IsNullOrEmpty(strOrderBy) Then Exit Sub
     If strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*") Then
       Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
@@ -228,7 +228,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
       Try
         ' The check runs inside Try, so its ArgumentException reaches the caller wrapped in an
         ' ApplicationException.
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy4(strOrderBy)
         Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
@@ -322,7 +322,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
           _strSelect &= " WHERE " & Join(_lstWhere.ToArray, " AND ")
         End If
         ' ORDER BY must follow WHERE, so it is appended only after the filter is complete.
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy4(strOrderBy)
         _strSelect &= " ORDER BY " & strOrderBy
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
@@ -426,7 +426,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         End If
         ' The order text is checked only after the filter is built. A parameter name without "@"
         ' therefore fails before the order text is examined.
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy4(strOrderBy)
         _strSelect &= " ORDER BY " & strOrderBy
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
@@ -494,7 +494,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
       Try
         Dim _strSelect As String
         '------------------------------------------------------------
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy4(strOrderBy)
         ' The order text follows the WHERE clause and is checked before being joined in.
         _strSelect = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] WHERE [AdvertGuid] = @AdvertGuid ORDER BY " & strOrderBy
         '------------------------------------------------------------
@@ -551,7 +551,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
       Try
         ' The check runs before the statement is built, so rejected text never reaches the
         ' server.
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy4(strOrderBy)
         Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60

@@ -15,7 +15,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="dsDataSet">The DataSet to populate.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub FillLike( _
+	Friend Shared Sub FillLike( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal ParamArray aspParams As SqlParameter())
@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="strOrderBy">The field and direction to sort by.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub FillLikeSort( _
+	Friend Shared Sub FillLikeSort( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
@@ -201,7 +201,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="dsDataSet">The DataSet to populate.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="intID">An Int32 value containing the "ID" which identifies the row.</param>
-	Friend Overloads Shared Sub Fill( _
+	Friend Shared Sub Fill( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal intID As Int32)
@@ -262,7 +262,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="strOrderBy">The field and direction to sort by.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="intID">An Int32 value containing the "ID" which identifies the row.</param>
-	Friend Overloads Shared Sub FillSort( _
+	Friend Shared Sub FillSort( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
@@ -324,7 +324,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="dsDataSet">The DataSet to populate.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
-	Friend Overloads Shared Sub Fill( _
+	Friend Shared Sub Fill( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal stTransaction As SqlTransaction)
@@ -385,7 +385,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="strOrderBy">The field and direction to sort by.</param>
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
-	Friend Overloads Shared Sub FillSort( _
+	Friend Shared Sub FillSort( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub Fill( _
+	Friend Shared Sub Fill( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal stTransaction As SqlTransaction, _
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub FillSort( _
+	Friend Shared Sub FillSort( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
@@ -604,7 +604,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub FillLike( _
+	Friend Shared Sub FillLike( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal stTransaction As SqlTransaction, _
@@ -687,7 +687,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
 	''' <param name="aspParams">The parameters and values used to filter records.</param>
-	Friend Overloads Shared Sub FillLikeSort( _
+	Friend Shared Sub FillLikeSort( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
@@ -773,7 +773,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	''' <param name="scConnection">The SqlConnection object to use to access the database.</param>
 	''' <param name="stTransaction">The SqlTransaction object to enrol the query in.</param>
 	''' <param name="intID">An Int32 value containing the "ID" which identifies the row.</param>
-	Friend Overloads Shared Sub Fill( _
+	Friend Shared Sub Fill( _
 	 ByVal dsDataSet As DataSet, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal stTransaction As SqlTransaction, _

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' Loads every kit row. The adapter adds rows to the "PosKit" table of the data set, creating
     ''' the table if it is absent, and never clears an existing one.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -46,7 +46,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' strOrderBy is appended verbatim after ORDER BY, so it must be valid T-SQL ordering text such
     ''' as "[PosKitSortOrder], [PosKitDescription]".
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -75,7 +75,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
     End Sub
 
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
     End Sub
 
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' String values are matched with LIKE, so callers supply the wildcards, e.g. "Combo%" matches
     ''' values starting with Combo. Values of other types use equality.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Combines the LIKE matching of FillLike with the verbatim ORDER BY text of FillSort.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter())
         Using oTrace As TraceObject = New TraceObject()
 
             Try
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Loads the kit with the given id. AddWithValue sends the Guid as uniqueidentifier.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid)
         Using oTrace As TraceObject = New TraceObject()
 
             Try

@@ -86,7 +86,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	'****************************************************************************************
 	' Updates a record in the database table "PosKit".
 	'****************************************************************************************
-	Friend Overloads Shared Sub Update(guidPosKitID As Guid, strProductCode As String, _
+	Friend Shared Sub Update(guidPosKitID As Guid, strProductCode As String, _
 	 strPosKitDescription As String, strPosKitAltDescription As String, dtPosKitStartDate As Date?, _
 	 dtPosKitEndDate As Date?, blnPosKitDateDependent As Boolean, decPosKitCost As Decimal, _
 	 blnPosKitAllowInterchange As Boolean, blnPosKitIsActive As Boolean, dtPosKitCreated As Date, _
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' Writes every column from the row on a new connection. The row's PosKitID picks the record to
 	''' update.
 	''' </summary>
-	Friend Overloads Shared Sub Update(drRow As clsDrPosKit)
+	Friend Shared Sub Update(drRow As clsDrPosKit)
 
 		Using objPerfTracer As New TraceObject
 
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	'****************************************************************************************
 	' Updates a record in the database table "PosKit".
 	'****************************************************************************************
-	Friend Overloads Shared Sub Update(guidPosKitID As Guid, ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Update(guidPosKitID As Guid, ParamArray aspParams() As SqlParameter)
 
 		Using objPerfTracer As New TraceObject
 
@@ -325,7 +325,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	' Updates a record in the database table "PosKit".
 	' This function must be called within a database transaction (MS SQL TransactionScope) for consistency.
 	'****************************************************************************************
-	Friend Overloads Shared Sub Update(scConnection As SqlConnection, guidPosKitID As Guid, _
+	Friend Shared Sub Update(scConnection As SqlConnection, guidPosKitID As Guid, _
 	 strProductCode As String, strPosKitDescription As String, strPosKitAltDescription As String, _
 	 dtPosKitStartDate As Date?, dtPosKitEndDate As Date?, blnPosKitDateDependent As Boolean, _
 	 decPosKitCost As Decimal, blnPosKitAllowInterchange As Boolean, blnPosKitIsActive As Boolean, _
@@ -415,7 +415,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' Writes every column from the row on the caller's open connection. The row's PosKitID picks
 	''' the record.
 	''' </summary>
-	Friend Overloads Shared Sub Update(scConnection As SqlConnection, drRow As clsDrPosKit)
+	Friend Shared Sub Update(scConnection As SqlConnection, drRow As clsDrPosKit)
 
 		Using objPerfTracer As New TraceObject
 
@@ -470,7 +470,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	' Updates a record in the database table "PosKit".
 	' This function must be called within a database transaction (MS SQL TransactionScope) for consistency.
 	'****************************************************************************************
-	Friend Overloads Shared Sub Update(scConnection As SqlConnection, guidPosKitID As Guid, _
+	Friend Shared Sub Update(scConnection As SqlConnection, guidPosKitID As Guid, _
 	 ParamArray aspParams() As SqlParameter)
 
 		Using objPerfTracer As New TraceObject

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataTable with any modifications pending.
 	''' </returns>
-	Friend Overloads Shared Function GetDataTableLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDtPosKit
+	Friend Shared Function GetDataTableLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDtPosKit
 		' This method combines a LIKE/exact filter built from aspParams with an ORDER BY from
 		' strOrderBy, and returns a typed table.
 		Using trace As New TraceObject()
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataTable with any modifications pending.
 	''' </returns>
-	Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection,guidPosKitID As Guid) As clsDtPosKit
+	Friend Shared Function GetDataTable(scConnection As SqlConnection,guidPosKitID As Guid) As clsDtPosKit
 		' This method looks up a single PosKitID. When nothing matches, it returns a table with no
 		' rows, not an exception.
 		Using trace As New TraceObject()
@@ -169,7 +169,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataTable with any modifications pending.
 	''' </returns>
-	Friend Overloads Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection,guidPosKitID As Guid) As clsDtPosKit
+	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection,guidPosKitID As Guid) As clsDtPosKit
 		' This method applies the same ID filter as GetDataTable. The ORDER BY only affects the
 		' result when more than one row shares the ID.
 		Using trace As New TraceObject()
@@ -227,7 +227,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection) As clsDsPosKit
+	Friend Shared Function GetDataSet(scConnection As SqlConnection) As clsDsPosKit
 		' This method is unfiltered and has no ORDER BY, so the whole PosKit table comes back in
 		' whatever order SQL Server produces.
 		Using trace As New TraceObject()
@@ -284,7 +284,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection) As clsDsPosKit
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection) As clsDsPosKit
 		' This method returns every row, ordered by strOrderBy.
 		Using trace As New TraceObject()
 			Try
@@ -341,7 +341,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
+	Friend Shared Function GetDataSet(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
 		' This method filters by exact match on every supplied parameter. An empty aspParams
 		' returns the whole table.
 		Using trace As New TraceObject()
@@ -412,7 +412,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
 		' This method uses the same exact-match filter as GetDataSet, followed by a
 		' caller-supplied sort.
 		Using trace As New TraceObject()
@@ -485,7 +485,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSetLike(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
+	Friend Shared Function GetDataSetLike(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
 		' Dataset counterpart of the LIKE filter: string parameters use LIKE and all other values
 		' use "=", with no ORDER BY.
 		Using trace As New TraceObject()
@@ -560,7 +560,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSetLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
+	Friend Shared Function GetDataSetLikeSort(strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
 		' This method uses the LIKE filter plus a caller-supplied sort. Parameter names and
 		' wildcards follow the same rules as GetDataTableLikeSort.
 		Using trace As New TraceObject()
@@ -637,7 +637,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSet(scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
+	Friend Shared Function GetDataSet(scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
 		' This method returns a dataset holding zero or more rows whose PosKitID equals
 		' guidPosKitID.
 		Using trace As New TraceObject()
@@ -694,7 +694,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
+	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
 		' This method uses the same ID filter as GetDataSet, with the rows ordered by strOrderBy.
 		Using trace As New TraceObject()
 			Try
@@ -751,7 +751,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
+	Friend Shared Function GetRecord(scConnection As SqlConnection,guidPosKitID As Guid) As clsDsPosKit
 		' This method runs the same query as GetDataSet by ID; only the error-message prefix
 		' differs. A missing ID yields an empty "PosKit" table.
 		Using trace As New TraceObject()
@@ -810,7 +810,7 @@ Partial Public NotInheritable Class clsDbPosKit
 	''' <returns>
 	'''     A strongly-typed DataSet.
 	''' </returns>
-	Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
+	Friend Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams As SqlParameter()) As clsDsPosKit
 		' This method returns every row matching all the parameters, so more than one row is
 		' possible. No parameters returns the whole table.
 		Using trace As New TraceObject()

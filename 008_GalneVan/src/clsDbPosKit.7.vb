@@ -20,7 +20,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' attached, so SqlClient refuses to run this on a connection that has a pending local
     ''' transaction.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosKit
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' to SQL Server. Returns Nothing when the table is empty. stTransaction must be the
     ''' connection's pending transaction when there is one; Nothing is accepted otherwise.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosKit
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -163,7 +163,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' Exact match on every parameter, string ones included. When several rows match, the first one
     ''' SQL Server returns is taken, with no ordering. Returns Nothing when nothing matches.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosKit
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -228,7 +228,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' Same as the exact-match GetDataRow but uses LIKE for string values. With a pattern such as
     ''' "KIT%" several kits may match, and only the first, in no set order, is returned.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosKit
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Looks a single kit up by id and returns Nothing when no row has that id.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid) As clsDrPosKit
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid) As clsDrPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -346,7 +346,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Returns every kit. When there are none the result is an empty table, never Nothing.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosKit
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' The sort text cannot be passed as a SQL parameter, so it is concatenated into the query and
     ''' must pass IsSafeOrderBy first.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosKit
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Exact-match filter returning every matching row, or an empty table when nothing matches.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -503,7 +503,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Same filter as GetDataTable with a validated ORDER BY appended.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -567,7 +567,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' LIKE for string values, "=" for all others, returning every matching row.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
+    Friend Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -628,7 +628,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Combines the LIKE filter with a validated sort, which again goes after the WHERE clause.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()
@@ -695,7 +695,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' Returns a table rather than a row for the id lookup; the table is empty when no kit has this
     ''' id.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid) As clsDtPosKit
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosKitID As Guid) As clsDtPosKit
 
         ' Create a new tracing object to wrap our method.
         Using tx As New TraceObject()

@@ -207,7 +207,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Insert Row Procedure
     ''' </summary>
-    Friend Overloads Shared Sub InsertManualKeys( _
+    Friend Shared Sub InsertManualKeys( _
         ByVal drRow As clsDrPosKit)
 
         Using objPerfTiming As New TraceObject
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Insert Row Procedure
     ''' </summary>
-    Friend Overloads Shared Sub InsertManualKeys( _
+    Friend Shared Sub InsertManualKeys( _
         ByVal scConnection As SqlConnection, _
         ByVal drRow As clsDrPosKit)
 

@@ -37,14 +37,14 @@ Partial Public NotInheritable Class clsDbPosKitItem
     End Function
 
     ''' <summary>
-    ''' Same as the unfiltered load but sorted. strOrderBy must pass CheckOrderBy, and Nothing is
+    ''' Same as the unfiltered load but sorted. strOrderBy must pass CheckOrderBy6, and Nothing is
     ''' rejected.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDsPosKitItem
         Using ptTiming As New TraceObject
             Try
                 ' Get records
-                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & CheckOrderBy(strOrderBy)
+                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & CheckOrderBy6(strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlClient.SqlDataAdapter(scCommand)
@@ -146,7 +146,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 End If
 
                 ' Add sort
-                strSQL += " ORDER BY " & CheckOrderBy(strOrderBy)
+                strSQL += " ORDER BY " & CheckOrderBy6(strOrderBy)
 
                 ' Load data table
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -256,7 +256,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 End If
 
                 ' Add sort
-                strSQL += " ORDER BY " & CheckOrderBy(strOrderBy)
+                strSQL += " ORDER BY " & CheckOrderBy6(strOrderBy)
 
                 ' Load data table
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
         Using ptTiming As New TraceObject
             Try
                 ' Get records
-                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & CheckOrderBy(strOrderBy)
+                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & CheckOrderBy6(strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@PosKitItemID", guidPosKitItemID)
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' passed. Failures throw ArgumentException or ArgumentNullException, which the calling
     ''' method's Try wraps in an ApplicationException.
     ''' </summary>
-    Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+    Private Shared Function CheckOrderBy6(ByVal strOrderBy As String) As String
         If (strOrderBy Is Nothing) Then
             Throw New ArgumentNullException("strOrderBy")
         End If

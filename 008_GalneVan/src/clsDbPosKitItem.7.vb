@@ -29,7 +29,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' parameter that already belongs to another collection, so each call needs fresh parameter
     ''' objects.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataRowLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                     ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                     ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDrPosKitItem
 
@@ -130,7 +130,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Reads one item by its key, or returns Nothing when no row has that id. AddWithValue sends
     ''' the Guid as a uniqueidentifier parameter, so no text conversion is involved.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataRow(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                 ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
                                                 ByVal guidPosKitItemID As Guid) As clsDrPosKitItem
 
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Loads every row of PosKitItem, with no filter, into a new typed table that the caller then
     ''' owns. The command times out after 60 seconds, which bounds a slow full read.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction) As clsDtPosKitItem
 
         Using tmrTimer As New TraceObject
@@ -243,7 +243,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
         End Using
     End Function
 
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String,
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
                                                   ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction) As clsDtPosKitItem
 
@@ -301,7 +301,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' "AB%" matches only the literal text AB%. Each name must start with '@' and equal a column
     ''' name once the '@' is trimmed.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                   ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtPosKitItem
 
@@ -372,7 +372,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Uses the same exact-match filter as the unsorted overload, followed by the checked sort
     ''' clause.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String,
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
                                                   ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                   ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtPosKitItem
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Pattern filter: string values become LIKE conditions and all others become equality tests.
     ''' When nothing matches, this returns an empty table rather than Nothing.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataTableLike(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                     ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                     ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtPosKitItem
 
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' ORDER BY is appended after the WHERE clause because SQL Server requires it as the last
     ''' clause of this SELECT.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, _
                                                     ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                     ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                     ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtPosKitItem
@@ -604,7 +604,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Returns the item with this id in table form, which is empty when no row matches, for callers
     ''' that need a table instead of a single row.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataTable(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction,
                                                   ByVal guidPosKitItemID As Guid) As clsDtPosKitItem
 
@@ -656,7 +656,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Even a single-id result goes through the ORDER BY check, so the same clause rules apply as
     ''' for the other sorted readers.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String,
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
                                                   ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                   ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                   ByVal guidPosKitItemID As Guid) As clsDtPosKitItem
@@ -715,7 +715,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fill with "PosKitItem" puts the rows into the dataset table of that name, and adds that
     ''' table if the dataset has none. The caller owns the returned dataset.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                 ByVal stTransaction As System.Data.SqlClient.SqlTransaction) As clsDsPosKitItem
 
         Using tmrTimer As New TraceObject
@@ -763,7 +763,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' <summary>
     ''' The sort clause is checked before Fill, so a rejected clause leaves no dataset filled.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String,
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String,
                                                     ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                     ByVal stTransaction As System.Data.SqlClient.SqlTransaction) As clsDsPosKitItem
 
@@ -815,7 +815,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Follows the same exact-match rules as the filtered GetDataTable: "=" for every value type,
     ''' column name taken from the parameter name, and AND between conditions.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
+    Friend Shared Function GetDataSet(ByVal scConnection As System.Data.SqlClient.SqlConnection, _
                                                 ByVal stTransaction As System.Data.SqlClient.SqlTransaction, _
                                                 ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsPosKitItem
 

@@ -5,7 +5,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Get typed DataSet, sorted
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
 		' Runs on the caller's connection and transaction, and the caller keeps ownership of both.
 		' If scConnection is closed, Fill opens it and closes it again afterwards. If it has a
 		' pending local transaction, stTransaction must be that transaction or the command fails.
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Get typed DataSet, string values matched with LIKE
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
+	Friend Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
 		' Same filter rules as GetDataSetSort, except that string values use LIKE and no sort is
 		' applied.
 		Using o As New modPerformance.TraceObject
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Get typed DataSet, string values matched with LIKE, sorted
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
+	Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
 		' Combines the LIKE rules of GetDataSetLike with the ORDER BY rules of GetDataSetSort.
 		Using o As New modPerformance.TraceObject
 			Try
@@ -191,7 +191,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' </summary>
 	''' <param name="guidPosKitItemID">PosKitItemID value</param>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidPosKitItemID As System.Guid) As clsDsPosKitItem
+	Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidPosKitItemID As System.Guid) As clsDsPosKitItem
 		' Looks up by PosKitItemID alone; no other column is filtered.
 		Using o As New modPerformance.TraceObject
 			Try
@@ -223,7 +223,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' </summary>
 	''' <param name="guidPosKitItemID">PosKitItemID value</param>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidPosKitItemID As System.Guid) As clsDsPosKitItem
+	Friend Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal guidPosKitItemID As System.Guid) As clsDsPosKitItem
 		' Returns the whole dataset rather than a row. Callers take the record from the PosKitItem
 		' table and must check its row count, which is zero when the ID does not exist.
 		Using o As New modPerformance.TraceObject
@@ -253,7 +253,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Return a single record object
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
+	Friend Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
 		' Exact-match filters, as in GetDataSetSort, with no sort. No TOP clause limits the
 		' result, so filters that match several rows return all of them.
 		Using o As New modPerformance.TraceObject
@@ -301,7 +301,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Return a single record object
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
+	Friend Shared Function GetRecordLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosKitItem
 		' String values use LIKE as in GetDataSetLike. As with the other GetRecord overloads, any
 		' number of rows may come back.
 		Using o As New modPerformance.TraceObject
@@ -354,7 +354,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' </summary>
 	''' <param name="dsDataSet">Typed dataset</param>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet)
+	Friend Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet)
 		' Opens its own connection from g_strConnectionString, so this read takes no part in any
 		' caller's transaction.
 		Using o As New modPerformance.TraceObject
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' <param name="dsDataSet">Typed dataset</param>
 	''' <param name="strOrderBy">Sort filter</param>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String)
+	Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String)
 		Using o As New modPerformance.TraceObject
 			Try
 				' No WHERE clause here; strOrderBy is placed into the SQL as written, under the
@@ -422,7 +422,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Fill typed DataSet
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+	Friend Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
 		' Exact-match filters on a connection of its own. An empty ParamArray fills the whole
 		' table, the same result as the parameterless Fill.
 		Using o As New modPerformance.TraceObject
@@ -477,7 +477,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Fill typed DataSet
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+	Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
 		' Exact-match filters followed by the caller's sort, on a connection of its own.
 		Using o As New modPerformance.TraceObject
 			Try
@@ -529,7 +529,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 	''' Fill typed DataSet
 	''' </summary>
 	''' -----------------------------------------------------------------------------
-	Friend Overloads Shared Sub FillLike(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
+	Friend Shared Sub FillLike(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlClient.SqlParameter)
 		' LIKE matching for String values, on a connection of its own, with results appended to
 		' dsDataSet.
 		Using o As New modPerformance.TraceObject

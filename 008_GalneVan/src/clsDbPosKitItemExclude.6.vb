@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <summary>Gets a PosKitItemExclude data set.</summary>
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPosKitItemExclude
+  Friend Shared Function GetRecord(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPosKitItemExclude
     ' This overload takes no transaction. SqlClient requires every command on a connection with a
     ' pending local transaction to carry that transaction, so this overload cannot be used on such
     ' a connection.
@@ -81,7 +81,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <summary>Gets a PosKitItemExclude data set using LIKE instead of equals for all string parameters.</summary>
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetRecordLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPosKitItemExclude
+  Friend Shared Function GetRecordLike(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter) As clsDsPosKitItemExclude
     Using TraceInfo As New TraceObject
       Dim dsPosKitItemExclude As clsDsPosKitItemExclude
       Try
@@ -141,7 +141,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <summary>Gets an PosKitItemExclude data row.</summary>
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
-  Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection,
+  Friend Shared Function GetDataRow(scConnection As SqlConnection,
   stTransaction As SqlTransaction) As clsDbPosKitItemExclude.clsDrPosKitItemExclude
     ' With no filter this reads the whole table just to return its first row.
     Using TraceInfo As New TraceObject
@@ -186,7 +186,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection,
+  Friend Shared Function GetDataRow(scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDrPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -238,7 +238,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataRowLike(scConnection As SqlConnection,
+  Friend Shared Function GetDataRowLike(scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDrPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -298,7 +298,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="guidPosKitItemExcludeID">The data row ID to retrieve.</param>
-  Friend Overloads Shared Function GetDataRow(scConnection As SqlConnection,
+  Friend Shared Function GetDataRow(scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   guidPosKitItemExcludeID As Guid) As clsDbPosKitItemExclude.clsDrPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -347,7 +347,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <summary>Gets an PosKitItemExclude data table.</summary>
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
-  Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection,
+  Friend Shared Function GetDataTable(scConnection As SqlConnection,
   stTransaction As SqlTransaction) As clsDbPosKitItemExclude.clsDtPosKitItemExclude
     Using TraceInfo As New TraceObject
       Dim dtPosKitItemExclude As clsDbPosKitItemExclude.clsDtPosKitItemExclude
@@ -387,7 +387,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="strOrderBy">The ORDER BY clause.</param>
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
-  Friend Overloads Shared Function GetDataTableSort(strOrderBy As String,
+  Friend Shared Function GetDataTableSort(strOrderBy As String,
   scConnection As SqlConnection,
   stTransaction As SqlTransaction) As clsDbPosKitItemExclude.clsDtPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataTable(scConnection As SqlConnection,
+  Friend Shared Function GetDataTable(scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDtPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -488,7 +488,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataTableSort(strOrderBy As String,
+  Friend Shared Function GetDataTableSort(strOrderBy As String,
   scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDtPosKitItemExclude
@@ -546,7 +546,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataTableLike(scConnection As SqlConnection,
+  Friend Shared Function GetDataTableLike(scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDtPosKitItemExclude
     Using TraceInfo As New TraceObject
@@ -603,7 +603,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
   ''' <param name="scConnection">The SQL connection to the database.</param>
   ''' <param name="stTransaction">The SQL transaction to use.</param>
   ''' <param name="aspParams">SQL parameters for looking up records to retrieve.</param>
-  Friend Overloads Shared Function GetDataTableLikeSort(strOrderBy As String,
+  Friend Shared Function GetDataTableLikeSort(strOrderBy As String,
   scConnection As SqlConnection,
   stTransaction As SqlTransaction,
   ParamArray aspParams() As SqlParameter) As clsDbPosKitItemExclude.clsDtPosKitItemExclude

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="scConnection">The connection against which to perform the command.</param>
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="scConnection">The connection against which to perform the command.</param>
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()
@@ -123,7 +123,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="scConnection">The connection against which to perform the command.</param>
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()
@@ -176,7 +176,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="scConnection">The connection against which to perform the command.</param>
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="scConnection">The connection against which to perform the command.</param>
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()
@@ -287,7 +287,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <param name="stTransaction">The transaction against which to perform the command.</param>
     ''' <param name="guidPosKitItemExcludeID">Key value to select data by.</param>
     ''' <remarks>Thrown if an error occurs.</remarks>
-    Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ByVal guidPosKitItemExcludeID As Guid)
+    Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ByVal guidPosKitItemExcludeID As Guid)
 
         ' Enable performance and error logging for this procedure
         Using poTrace As New modPerformance.TraceObject()

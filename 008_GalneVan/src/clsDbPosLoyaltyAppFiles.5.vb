@@ -9,7 +9,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' equality test, and the tests are joined with AND. With no parameters every row is
     ''' returned.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Pattern-match query. String values are compared with LIKE and all other values with
     ''' equality. There is no ORDER BY, so row order is whatever the server returns.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -127,7 +127,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' <summary>
     ''' Same filter as GetDataSetLike, with the result ordered by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -177,7 +177,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' <summary>
     ''' Looks up a single identifier. The data set comes back with no rows when nothing matches.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' <summary>
     ''' Identifier lookup with sorting.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 ' The sort check runs before the SQL is built, so a rejected sort order never
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Returns a whole data set rather than a row, using the same query as GetDataSet by
     ''' identifier. It holds no rows when the identifier is not found.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Exact-match filter without sorting. Despite the name, it returns the whole table when no
     ''' parameters are given.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Pattern version of GetRecord: strings are compared with LIKE, other values with
     ''' equality, and all tests are joined with AND.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' when the table is empty. Without an ORDER BY, SQL Server does not guarantee which row
     ''' comes first.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosLoyaltyAppFiles
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Dim drRow As clsDrPosLoyaltyAppFiles = Nothing
             Try
@@ -398,7 +398,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' even when several rows match, and with no parameters it is the first row of the whole
     ''' table.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyAppFiles
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Dim drRow As clsDrPosLoyaltyAppFiles = Nothing
             Try
@@ -449,7 +449,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Only the first match is returned, and which match comes first is not defined without an
     ''' ORDER BY.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyAppFiles
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Dim drRow As clsDrPosLoyaltyAppFiles = Nothing
             Try
@@ -502,7 +502,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Identifier lookup run under stTransaction. Returns Nothing when no row has that
     ''' identifier.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDrPosLoyaltyAppFiles
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosLoyaltyAppFileID As System.Guid) As clsDrPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Dim drRow As clsDrPosLoyaltyAppFiles = Nothing
             Try
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Reads the whole table under stTransaction. An empty table yields an empty typed table,
     ''' not Nothing.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosLoyaltyAppFiles
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosLoyaltyAppFiles
         Using mtoTrace As New modPerformance.TraceObject
             Try
                 Dim stSql As String

@@ -32,7 +32,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'look for the beginning of the string match with "Value".  Whereas passing a "Value" would look exactly for
     'the word "Value" in the field requested.
     'This allows much more flexible and dynamic searches on the data.
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
         ' Runs a SELECT of all eight columns filtered by the passed parameters and returns a
         ' new typed dataset. The command carries no transaction, so the connection must not
         ' have a pending local transaction, or SqlClient refuses to run it. The tracer is
@@ -126,7 +126,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'look for the beginning of the string match with "Value".  Whereas passing a "Value" would look exactly for
     'the word "Value" in the field requested.
     'This allows much more flexible and dynamic searches on the data.
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
         ' Same filtering as GetDataSetLike, with the validated ORDER BY appended after the
         ' WHERE clause.
         Using otiTracer As New modPerformance.TraceObject
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     End Function
 
     'Routine to return a single record based on the primary key value.  Returns a DataSet
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, _
             ByVal guidCardLogID As Guid) As clsDsPosLoyaltyCardLogs
         ' Looks up by CardLogID only. Returns an empty dataset, not Nothing, when no row has
         ' that id.
@@ -235,7 +235,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     End Function
 
     'Routine to return a single record based on the primary key value.  Returns a DataSet
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
             ByVal scConnection As SqlConnection, ByVal guidCardLogID As Guid) As clsDsPosLoyaltyCardLogs
         ' Key lookup with a sort clause. The ORDER BY applies only to the rows matching the
         ' one CardLogID.
@@ -280,7 +280,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     End Function
 
     'Internal routine will return a DataSet populated with the record matching the primary key passed in
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, _
             ByVal guidCardLogID As Guid) As clsDsPosLoyaltyCardLogs
         ' Same query and result as GetDataSet with a Guid; only the method name in the error
         ' text differs.
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'Internal routine will return a DataSet based on the parameters passed in
     'This routine also will disallow unsafe/unwanted queries against the database as we will check for things
     'like a preceeding "@".
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
         ' Every parameter is compared with "=", strings included. A "%" or "_" in a string
         ' value is therefore matched as a literal character here.
@@ -376,7 +376,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'like a preceeding "@".  This particular method will perform a LIKE statement on the string fields which will
     'allow searches based on wildcards or that meet a portion of the requested search value only.  Passing a
     'string like "Value%" will match anything starting with the word Value.
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, _
             ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
         ' Builds the same query as GetDataSetLike; only the method name in the error text
         ' differs.
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 #Region "Shared Select Methods"
 
     'Routine to return a DataRow contained in a type strong object
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
             ByVal stTransaction As SqlTransaction) As clsDrPosLoyaltyCardLogs
         ' Fetches the whole table only to return its first row. Without ORDER BY, SQL Server
         ' does not define which row comes first. Returns Nothing when the table is empty.
@@ -488,7 +488,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'Routine returns a record contained in a type-strong object.  This allows a cleaner shortcut to a
     'particular record.
     'It accepts a list of parameters to send to the database to query against
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
             ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCardLogs
         ' Equality-only filter like GetRecord, returning the first matching row or Nothing.
         ' When several rows match, which one is first is not defined, since the query has no
@@ -548,7 +548,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'This method differs from the GetDataRow in that it performs a LIKE query on string values rather than a =.
     'This enables the use of wildcards or a select based on a portion of a field as opposed to having to send
     'the exact value to be matched.
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, _
             ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCardLogs
         ' Same as the parameter form of GetDataRow, but string values use LIKE. With a
         ' wildcard value several rows can match, and only the first, in no defined order, is
@@ -610,7 +610,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     End Function
 
     'Routine to return a DataRow contained in a type strong object
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, _
             ByVal stTransaction As SqlTransaction, ByVal guidCardLogID As Guid) As clsDrPosLoyaltyCardLogs
         ' Key lookup run inside the passed transaction. Returns Nothing when the id is absent.
         Using otiTracer As New modPerformance.TraceObject

@@ -7,7 +7,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     'Table Specific SELECT Methods
 
     '-----------------------------------------------------------------------------------------------------------------------------------------------------------
-    Friend Overloads Shared Function GetDataTable( _
+    Friend Shared Function GetDataTable( _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
                 ParamArray ByVal aspParams() As SqlParameter) As clsDtPosLoyaltyCardLogs
@@ -123,7 +123,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' leaves a bare ORDER BY, which fails to parse and surfaces as the wrapped
     ''' ApplicationException.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort( _
+    Friend Shared Function GetDataTableSort( _
                 ByVal strOrderBy As String, _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
@@ -214,7 +214,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' This works like GetDataTable, but String values are matched with LIKE, so the caller can put
     ''' % and _ wildcards inside the value itself. All other values still use equality.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike( _
+    Friend Shared Function GetDataTableLike( _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
                 ParamArray ByVal aspParams() As SqlParameter) As clsDtPosLoyaltyCardLogs
@@ -304,7 +304,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' This combines the LIKE rule of GetDataTableLike with the verbatim ORDER BY of
     ''' GetDataTableSort, so the same conditions on strOrderBy apply.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort( _
+    Friend Shared Function GetDataTableLikeSort( _
                 ByVal strOrderBy As String, _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
@@ -399,7 +399,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' This fetches rows by CardLogID alone, with no caller-supplied parameter names involved. An
     ''' unmatched id gives an empty table rather than an error, so callers must check Rows.Count.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable( _
+    Friend Shared Function GetDataTable( _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
                 ByVal guidCardLogID As Guid) As clsDtPosLoyaltyCardLogs
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
     End Function
 
-    Friend Overloads Shared Function GetDataTableSort( _
+    Friend Shared Function GetDataTableSort( _
                 ByVal strOrderBy As String, _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
@@ -527,7 +527,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
 
     '-----------------------------------------------------------------------------------------------------------------------------------------------------------
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosLoyaltyCardLogs
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosLoyaltyCardLogs
 
         '-------------------------------------------------------------------------------------------------------------------------------------------------------
         Using toTrace As New TraceObject()
@@ -591,7 +591,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' Returns the unfiltered data set sorted by strOrderBy. That text is appended verbatim and
     ''' must be a non-empty, valid ORDER BY list.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosLoyaltyCardLogs
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosLoyaltyCardLogs
 
         '-------------------------------------------------------------------------------------------------------------------------------------------------------
         Using toTrace As New TraceObject()
@@ -655,7 +655,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' parameter overload, so the rules on '@' names, empty lists, DBNull values and fresh
     ''' parameters are the same.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet( _
+    Friend Shared Function GetDataSet( _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
                 ParamArray ByVal aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
@@ -740,7 +740,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' Returns an equality-filtered data set sorted by strOrderBy. The sort text is appended
     ''' verbatim and must be a valid, non-empty ORDER BY list.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort( _
+    Friend Shared Function GetDataSetSort( _
                 ByVal strOrderBy As String, _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
@@ -826,7 +826,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' Returns a data set filtered with LIKE for String values and equality for everything else.
     ''' Callers put any % or _ wildcards in the string value itself.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLike( _
+    Friend Shared Function GetDataSetLike( _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _
                 ParamArray ByVal aspParams() As SqlParameter) As clsDsPosLoyaltyCardLogs
@@ -913,7 +913,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
     ''' Returns a data set filtered with LIKE for String values and equality otherwise, sorted by
     ''' strOrderBy appended verbatim.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort( _
+    Friend Shared Function GetDataSetLikeSort( _
                 ByVal strOrderBy As String, _
                 ByVal scConnection As SqlConnection, _
                 ByVal stTransaction As SqlTransaction, _

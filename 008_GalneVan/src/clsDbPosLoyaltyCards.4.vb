@@ -5,7 +5,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a record from the database and returns in a dataset.</summary>
     ''' <param name="guidCardID">guidCardID</param>
     ''' <returns>A dataset containing the result.</returns>
-    Friend Overloads Shared Function GetRecord(ByVal guidCardID As System.Guid) As clsDsPosLoyaltyCards
+    Friend Shared Function GetRecord(ByVal guidCardID As System.Guid) As clsDsPosLoyaltyCards
         ' Opens and closes its own connection from g_strConnectionString, unlike the GetDataRow
         ' and GetDataTable methods, which use the connection passed in. Returns a dataset whose
         ' "PosLoyaltyCards" table holds the rows with this CardID, or no rows if there is none.
@@ -51,7 +51,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a record from the database and returns in a dataset.</summary>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement.</param>
     ''' <returns>A dataset containing the result.</returns>
-    Friend Overloads Shared Function GetRecord(ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCards
+    Friend Shared Function GetRecord(ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCards
         ' Each parameter name, minus its '@', is also used as the column name, so parameters must
         ' be named after columns of PosLoyaltyCards. With no parameters, no WHERE is added and
         ' every row is returned.
@@ -105,7 +105,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a record from the database and returns in a dataset.</summary>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement. All string values are treated as a 'like' statement.</param>
     ''' <returns>A dataset containing the result.</returns>
-    Friend Overloads Shared Function GetRecordLike(ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCards
+    Friend Shared Function GetRecordLike(ByVal ParamArray aspParams() As SqlParameter) As clsDsPosLoyaltyCards
         ' Works the same as GetRecord with parameters, except that string values are matched with
         ' LIKE instead of "=".
         Using Trace As New modPerformance.TraceObject
@@ -157,7 +157,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 #Region "Select DataRow"
     ''' <summary>Retrieves a row from the database table and returns in a dataset row.</summary>
     ''' <param name="scConnection">SqlConnection</param>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection) As clsDrPosLoyaltyCards
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection) As clsDrPosLoyaltyCards
         ' Uses the caller's connection and does not open or close it explicitly. If the connection
         ' is closed, Fill opens it and closes it again; if it is already open, it stays open.
         ' Returns the first row, or Nothing when the table is empty.
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a row from the database table and returns in a dataset row.</summary>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement.</param>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCards
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCards
         ' Follows the same naming rule as GetRecord: parameter names without their '@' are column
         ' names, and the conditions are joined with AND. With no parameters there is no WHERE.
         ' Only the first matching row is returned, or Nothing when none match; without ORDER BY,
@@ -234,7 +234,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a row from the database table and returns in a dataset row.</summary>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement. All string values are treated as a 'like' statement.</param>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCards
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosLoyaltyCards
         ' String values use LIKE with caller-supplied wildcards; all other values use "=". Returns
         ' the first matching row or Nothing.
         Using Trace As New modPerformance.TraceObject
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves a record from the database table and returns in a dataset row.</summary>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="guidCardID">CardID</param>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal guidCardID As System.Guid) As clsDrPosLoyaltyCards
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal guidCardID As System.Guid) As clsDrPosLoyaltyCards
         ' Returns the row with this CardID, or Nothing when no card has it. The caller's
         ' connection is handled as in the other GetDataRow overloads.
         Using Trace As New modPerformance.TraceObject
@@ -311,7 +311,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 #Region "Select DataTable"
     ''' <summary>Retrieves all records from the database table and returns in a datatable.</summary>
     ''' <param name="scConnection">SqlConnection</param>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection) As clsDtPosLoyaltyCards
         ' Returns every row of the table in no defined order. The table is not disposed here, so
         ' it belongs to the caller.
         Using Trace As New modPerformance.TraceObject
@@ -339,7 +339,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves all records from the database table and returns in a datatable.</summary>
     ''' <param name="strOrderBy">The order by clause of the SQL statement.</param>
     ''' <param name="scConnection">SqlConnection</param>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosLoyaltyCards
         ' strOrderBy is appended verbatim after ORDER BY, so it must be a complete sort list such
         ' as "[CardNumber] DESC". An empty string leaves "ORDER BY " with nothing after it, and
         ' the query fails; the caller receives that as ApplicationException.
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves all records from the database table and returns in a datatable.</summary>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement.</param>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
         ' Returns all rows whose columns equal the parameter values, with names mapped to columns
         ' as in GetRecord. With no parameters, the whole table is returned.
         Using Trace As New modPerformance.TraceObject
@@ -402,7 +402,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <param name="strOrderBy">The order by clause of the SQL statement.</param>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement.</param>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
         ' Filters as GetDataTable with parameters, then sorts by strOrderBy, which must not be
         ' empty.
         Using Trace As New modPerformance.TraceObject
@@ -440,7 +440,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <summary>Retrieves all records from the database table and returns in a datatable.</summary>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement. All string values are treated as a 'like' statement.</param>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
         ' String values use LIKE with caller-supplied wildcards; other values use "=". With no
         ' parameters, the whole table is returned.
         Using Trace As New modPerformance.TraceObject
@@ -480,7 +480,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <param name="strOrderBy">The order by clause of the SQL statement.</param>
     ''' <param name="scConnection">SqlConnection</param>
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement. All string values are treated as a 'like' statement.</param>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
         ' Filters as GetDataTableLike, then appends strOrderBy after the WHERE clause. strOrderBy
         ' must be a non-empty sort list.
         Using Trace As New modPerformance.TraceObject

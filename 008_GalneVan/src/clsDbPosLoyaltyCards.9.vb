@@ -94,8 +94,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If astrFilters.Count > 0 Then strSql &= " WHERE " & Join(astrFilters.ToArray, " AND ")
 
                 ' Append the order by clause
-                ValidateOrderBy(strOrderBy)
-                ' strOrderBy enters the SQL text as is, which is why ValidateOrderBy must run
+                ValidateOrderBy9(strOrderBy)
+                ' strOrderBy enters the SQL text as is, which is why ValidateOrderBy9 must run
                 ' first. A null or empty value fails validation, so this method always needs a
                 ' sort order.
                 strSql &= " ORDER BY " & strOrderBy
@@ -118,7 +118,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     End Sub
 
     ' Only allow known columns, optionally followed by ASC or DESC, in the order by clause.
-    Private Shared Sub ValidateOrderBy(ByVal strOrderBy As String)
+    Private Shared Sub ValidateOrderBy9(ByVal strOrderBy As String)
         ' This list must name the same columns as the SELECT lists, and a column added to one
         ' needs adding to the other. "CardNumber DESC, [CardID]" passes. "CardBalance DESC NULLS"
         ' (three words) and "Balance" (unknown column) are rejected.

@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <param name="strBarcode"></param>
     ''' <param name="decAmount"></param>
     ''' <param name="blnEnabled"></param>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intID As Integer, ByVal strBarcode As String, ByVal decAmount As Decimal, ByVal blnEnabled As Boolean)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intID As Integer, ByVal strBarcode As String, ByVal decAmount As Decimal, ByVal blnEnabled As Boolean)
         ' The caller owns scConnection: it must already be open, and it is left open. The row
         ' count from ExecuteNonQuery is ignored, so an ID that matches no row changes nothing and
         ' raises no error.
@@ -60,7 +60,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' is written as NULL. The WHERE uses the ID held in the row, so the row must still carry the
     ''' ID it was read with.
     ''' </summary>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal drRow As clsDrPosMarkdownBarcodes)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal drRow As clsDrPosMarkdownBarcodes)
         Using toTrace As New TraceObject
             Try
                 ' Create the SQL
@@ -92,7 +92,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     '''<summary>
     '''Update a specific row in the database (specific columns only)
     '''</summary>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intID As Integer, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal intID As Integer, ByVal ParamArray aspParams() As SqlParameter)
         ' Only the columns named by the parameters are written, and all other columns keep their
         ' values.
         Using toTrace As New TraceObject
@@ -142,7 +142,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' run a command on a connection with a pending local transaction unless the command carries
     ''' it. Nothing here commits or rolls back; that is left to the caller.
     ''' </summary>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer, ByVal strBarcode As String, ByVal decAmount As Decimal, ByVal blnEnabled As Boolean)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer, ByVal strBarcode As String, ByVal decAmount As Decimal, ByVal blnEnabled As Boolean)
         Using toTrace As New TraceObject
             Try
                 ' Create the SQL
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' This is the row-based form run inside stTransaction. The same ownership rules apply: the
     ''' connection stays open and the transaction stays pending.
     ''' </summary>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal drRow As clsDrPosMarkdownBarcodes)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal drRow As clsDrPosMarkdownBarcodes)
         Using toTrace As New TraceObject
             Try
                 ' Create the SQL
@@ -207,7 +207,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     '''<summary>
     '''Update a specific row in the database (specific columns only)
     '''</summary>
-    Friend Overloads Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Update(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer, ByVal ParamArray aspParams() As SqlParameter)
         ' This is the column-list update inside stTransaction, with the same rules for parameter
         ' names and parameter ownership.
         Using toTrace As New TraceObject
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Get the first row from the database
     ''' </summary>
     ''' <returns></returns>
-    Friend Overloads Shared Function GetDataRow() As clsDrPosMarkdownBarcodes
+    Friend Shared Function GetDataRow() As clsDrPosMarkdownBarcodes
         ' Returns Nothing when the table is empty. With no ORDER BY, the row returned is whichever
         ' one the server sends first. This opens its own connection from g_strConnectionString, so
         ' it takes no part in a caller's connection or transaction.
@@ -302,7 +302,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Get a specific row from the database using the @WHERE@ clause. ie ("MyCol1 = @MyCol1 AND MyCol2 = @MyCol2")
     ''' </summary>
     ''' <returns></returns>
-    Friend Overloads Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As clsDrPosMarkdownBarcodes
+    Friend Shared Function GetDataRow(ByVal ParamArray aspParams() As SqlParameter) As clsDrPosMarkdownBarcodes
         ' Each parameter adds "[col] = @col", and the conditions are joined with AND. For example,
         ' "@Barcode" and "@Enabled" give "WHERE [Barcode] = @Barcode AND [Enabled] = @Enabled".
         Using toTrace As New TraceObject
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' </summary>
     ''' <param name="aspParams"></param>
     ''' <returns></returns>
-    Friend Overloads Shared Function GetDataRowLike(ByVal ParamArray aspParams() As SqlParameter) As clsDrPosMarkdownBarcodes
+    Friend Shared Function GetDataRowLike(ByVal ParamArray aspParams() As SqlParameter) As clsDrPosMarkdownBarcodes
         ' Builds the same WHERE clause as GetDataRow, except that string values use LIKE. Only the
         ' first row found is returned, or Nothing when there is none.
         Using toTrace As New TraceObject
@@ -434,7 +434,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <summary>
     ''' Get a specific row from the database
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal intID As Integer) As clsDrPosMarkdownBarcodes
+    Friend Shared Function GetDataRow(ByVal intID As Integer) As clsDrPosMarkdownBarcodes
         ' Returns Nothing when no row has this ID; otherwise it returns the first row the server
         ' sends.
         Using toTrace As New TraceObject
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <summary>
     ''' Get all records from the database.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable() As clsDtPosMarkdownBarcodes
+    Friend Shared Function GetDataTable() As clsDtPosMarkdownBarcodes
         ' On success this always returns a table, empty when the database table has no rows, and
         ' never Nothing.
         Using toTrace As New TraceObject
@@ -526,7 +526,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <summary>
     ''' Get all records from the database sorted by the specified order.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtPosMarkdownBarcodes
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtPosMarkdownBarcodes
         Using toTrace As New TraceObject
             Try
                 ' Create the SQL
@@ -568,7 +568,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <summary>
     ''' Get the matching records from the database.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal ParamArray aspParams() As SqlParameter) As clsDtPosMarkdownBarcodes
+    Friend Shared Function GetDataTable(ByVal ParamArray aspParams() As SqlParameter) As clsDtPosMarkdownBarcodes
         ' Returns every matching row, or an empty table when nothing matches. With no parameters
         ' it returns the whole table.
         Using toTrace As New TraceObject
@@ -627,7 +627,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' <summary>
     ''' Get the matching records from the database sorted by the specified order.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosMarkdownBarcodes
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosMarkdownBarcodes
         ' Returns the matching rows in the given order. With no parameters every row is returned,
         ' sorted.
         Using toTrace As New TraceObject

@@ -7,7 +7,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     '
     ' ***********************************************************************
 
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
         ' Returns the rows that match every parameter, sorted by strOrderBy, in a new typed data
         ' set. The command runs on the caller's connection and transaction, and the caller keeps
         ' ownership of both. If the connection has an open transaction, stTransaction must be that
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Same as GetDataSetSort, except that String values are matched with LIKE and no sort order is
     ''' applied. Without ORDER BY, SQL Server returns the rows in no guaranteed order.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -142,7 +142,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Combines the LIKE filter of GetDataSetLike with the caller's sort order. It uses the
     ''' caller's connection and transaction.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Looks up one ID on the caller's connection and transaction. When no row has that ID, the
     ''' table in the returned data set is empty rather than Nothing.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             Dim strSql As String
 
@@ -234,7 +234,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' message. The result holds zero rows or one row, so callers must check Rows.Count before
     ''' reading the first row.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             Dim strSql As String
 
@@ -271,7 +271,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Equality-only filter on the caller's connection. Despite the name, any number of rows can
     ''' come back if the parameters do not include [ID].
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -317,7 +317,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Like GetRecord with parameters, except that String values use LIKE. A pattern can therefore
     ''' return many rows.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -368,7 +368,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' g_strConnectionString. Because it opens its own connection, this read runs outside any
     ''' transaction the caller holds.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
         Using objTrace As New TraceObject()
             Dim strSql As String
 
@@ -415,7 +415,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Whole table, sorted by strOrderBy, on its own connection. The sort text follows the same
     ''' rule as in GetDataSetSort.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using objTrace As New TraceObject()
             Dim strSql As String
 
@@ -457,7 +457,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Equality filter loaded into the caller's data set on its own connection. With no parameters
     ''' it loads every row.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Equality filter plus the caller's sort order, on its own connection. The ORDER BY is added
     ''' after the WHERE clause, which SQL requires.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -565,7 +565,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' LIKE for String values and "=" for all others, loaded into the caller's data set on its own
     ''' connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -622,7 +622,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' LIKE filter plus sort order, loaded into the caller's data set on its own connection.
     ''' strOrderBy must be a complete sort list.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New TraceObject()
             ' Declare variables
             Dim strSql As String
@@ -681,7 +681,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ''' Loads the row with the given ID into the caller's data set on its own connection. If the ID
     ''' does not exist, nothing is added, but the table is still created when it is missing.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal intID As Integer)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal intID As Integer)
         Using objTrace As New TraceObject()
             Dim strSql As String
 

@@ -221,7 +221,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' </summary>
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosOnSpecial
 
         ' No column is filtered, so rows flagged IsDeleted or not Enabled are returned too.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -275,7 +275,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="strOrderBy">The custom ORDER BY clause.</param>
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosOnSpecial
 
         ' Unfiltered, like GetDataSet, but sorted by BuildOrderBy; a null or empty clause throws.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -328,7 +328,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the dataset.</param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' Every parameter is compared with =, even String values; GetDataSetLike does pattern
         ' matching.
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the dataset.</param>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' Same = filtering as the GetDataSet parameter overload, followed by the ORDER BY.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -456,7 +456,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the dataset.</param>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' Same LIKE-or-= rule as GetDataTableLikeSort, returned as a dataset and unsorted.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the dataset.</param>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' Same LIKE-or-= rule as GetDataSetLike, plus the ORDER BY from BuildOrderBy.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -590,7 +590,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="intID">The ID of the PosOnSpecial record to be retrieved.</param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosOnSpecial
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosOnSpecial
 
         ' An unmatched ID gives a dataset whose PosOnSpecial table has no rows.
         Using objPerformanceTrace As New modPerformance.TraceObject
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="intID">The ID of the PosOnSpecial record to be retrieved.</param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosOnSpecial
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intID As Integer) As clsDsPosOnSpecial
 
         ' Every row with this ID is loaded, and nothing limits the result to one row. Callers
         ' wanting the first record read row 0 and must handle an empty table.
@@ -701,7 +701,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the record.</param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' All filters use =. The whole matching set is returned, not only the first row, and an
         ' empty parameter list returns the whole table.
@@ -763,7 +763,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' <param name="scConnection">The SQL connection to the database.</param>
     ''' <param name="stTransaction">The SQL transaction.</param>
     ''' <param name="aspParams">The parameters to be used to retrieve the record.</param>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosOnSpecial
 
         ' String values use LIKE and others use =. A pattern can match many rows, and all of them
         ' are returned.
@@ -832,7 +832,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ''' Fills a PosOnSpecial dataset.
     ''' </summary>
     ''' <param name="dsDataSet">The empty DataSet object to be filled.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
 
         ' Opens its own connection from g_strConnectionString, so it takes part in no caller's
         ' transaction. Rows are added to whatever dsDataSet already holds; if the table has a

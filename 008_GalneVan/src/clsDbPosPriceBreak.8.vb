@@ -158,14 +158,14 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
     End Sub
 
     ''' <summary>
-    ''' Same as Fill(DataSet), but sorted by strOrderBy once it passes CheckOrderBy.
+    ''' Same as Fill(DataSet), but sorted by strOrderBy once it passes CheckOrderBy8.
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using _trace As New TraceObject()
             Try
                 Dim strSQL As String = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], " & _
                         "[EndDate], [AvailableDays], [Active] " & _
-                        "FROM [PosPriceBreak] ORDER BY " & CheckOrderBy(strOrderBy)
+                        "FROM [PosPriceBreak] ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     Using sqlCommand As New SqlClient.SqlCommand(strSQL, sqlConnection)
@@ -242,7 +242,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 If asWhere.Count > 0 Then strSQL &= " WHERE " & Join(asWhere.ToArray(), " AND ")
                 ' ORDER BY must follow WHERE, so the sort is appended only after the filter has
                 ' been built.
-                strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+                strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     Using sqlCommand As New SqlClient.SqlCommand(strSQL, sqlConnection)
@@ -327,7 +327,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 Next
                 If asWhere.Count > 0 Then strSQL &= " WHERE " & Join(asWhere.ToArray(), " AND ")
                 ' Appended after the WHERE clause for the same reason as in FillSort.
-                strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+                strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     Using sqlCommand As New SqlClient.SqlCommand(strSQL, sqlConnection)
@@ -388,7 +388,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
             Try
                 Dim strSQL As String = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], " & _
                         "[EndDate], [AvailableDays], [Active] " & _
-                        "FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & CheckOrderBy(strOrderBy)
+                        "FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     Using sqlCommand As New SqlClient.SqlCommand(strSQL, sqlConnection)
@@ -440,14 +440,14 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
     End Sub
 
     ''' <summary>
-    ''' Caller's connection, no transaction, with the sort checked by CheckOrderBy.
+    ''' Caller's connection, no transaction, with the sort checked by CheckOrderBy8.
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection)
         Using _trace As New TraceObject()
             Try
                 Dim strSQL As String = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], " & _
                         "[EndDate], [AvailableDays], [Active] " & _
-                        "FROM [PosPriceBreak] ORDER BY " & CheckOrderBy(strOrderBy)
+                        "FROM [PosPriceBreak] ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     sqlCommand.CommandTimeout = 60
                     Using adpAdapter As New SqlClient.SqlDataAdapter(sqlCommand)
@@ -515,7 +515,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 Next
                 If asWhere.Count > 0 Then strSQL &= " WHERE " & Join(asWhere.ToArray(), " AND ")
                 ' Appended only after the WHERE clause, which SQL requires.
-                strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+                strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
                 Using sqlCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     sqlCommand.CommandTimeout = 60
                     sqlCommand.Parameters.AddRange(aspParams)
@@ -534,7 +534,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
     End Sub
 
     ' Allows only column names (optionally bracketed or qualified) with ASC/DESC, separated by commas.
-    Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+    Private Shared Function CheckOrderBy8(ByVal strOrderBy As String) As String
         ' Null or empty is returned unchanged. Every caller places the result directly after "
         ' ORDER BY ", which needs at least one sort term.
         If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy

@@ -50,7 +50,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	End Function
 
 	''' <summary>
-	''' Same as GetDataSet, with rows ordered by a caller-supplied column list that CheckOrderBy
+	''' Same as GetDataSet, with rows ordered by a caller-supplied column list that CheckOrderBy5
 	''' validates.
 	''' </summary>
 	Friend Shared Function GetDataSetSort( _
@@ -63,7 +63,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 				Dim strSQL As String = _
 					"SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] " & _
 						"FROM [PosPriceBreakQuantity] " & _
-						"ORDER BY " & CheckOrderBy(strOrderBy)
+						"ORDER BY " & CheckOrderBy5(strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 					strSQL &= " WHERE " & Join(lstParameters.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy5(strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -290,7 +290,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 					strSQL &= " WHERE " & Join(lstParameters.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy5(strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 			Try
 				Dim strSQL As String = _
 					"SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity]" & _
-						" WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & CheckOrderBy(strOrderBy)
+						" WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & CheckOrderBy5(strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -651,7 +651,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	''' ArgumentException wrapped in the method's ApplicationException, because every call to this
 	''' sits inside a Try.
 	''' </summary>
-	Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+	Private Shared Function CheckOrderBy5(ByVal strOrderBy As String) As String
 		For Each strItem As String In Split(strOrderBy, ",")
 			If Not rxOrderByItem.IsMatch(strItem) Then
 				Throw New ArgumentException("Invalid sort expression: " & strOrderBy)

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	''' <param name="stTransaction">An active database transaction, or Nothing</param>
 	''' <param name="aspParams">A list of 0 or more SqlClient.SqlParameter objects to filter by</param>
 	''' <remarks>Uses the LIKE SQL operator to filter strings</remarks>
-	Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
 
 		Using clsTiming As New modPerformance.TraceObject()
 			Try
@@ -91,7 +91,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	''' <param name="scConnection">An active database connection</param>
 	''' <param name="stTransaction">An active database transaction, or Nothing</param>
 	''' <remarks>Gets a single record with the <b>PriceBreakQuantityID</b> Primary Key.</remarks>
-	Friend Overloads Shared Sub Fill( _
+	Friend Shared Sub Fill( _
 		ByVal dsDataSet As DataSet, _
 		ByVal scConnection As SqlConnection, _
 		ByVal stTransaction As SqlTransaction, _

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' or Nothing when no row matches. There is no ORDER BY, so when several rows match, the
 	''' server decides which one comes first.
 	''' </summary>
-	Friend Overloads Shared Function GetDataRowLike( _
+	Friend Shared Function GetDataRowLike( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal ParamArray aspParams() As SqlParameter _
@@ -100,7 +100,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Looks up one printer by ID and returns Nothing when no row has that ID.
 	''' </summary>
-	Friend Overloads Shared Function GetDataRow( _
+	Friend Shared Function GetDataRow( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal guidPosPrinterID As System.Guid _
@@ -147,7 +147,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Reads every printer row, unfiltered and in no set order.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTable( _
+	Friend Shared Function GetDataTable( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ) As clsDtPosPrinter
@@ -187,7 +187,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Reads every printer row, ordered by the checked caller text.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableSort( _
+	Friend Shared Function GetDataTableSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
@@ -230,7 +230,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' Exact-match filter. Every parameter, string values too, is compared with =, so % and _
 	''' in a value are matched as literal characters.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTable( _
+	Friend Shared Function GetDataTable( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal ParamArray aspParams() As SqlParameter _
@@ -287,7 +287,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Exact-match filter as in GetDataTable, followed by the checked sort.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableSort( _
+	Friend Shared Function GetDataTableSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Same as the exact-match GetDataTable, except that string values are compared with LIKE.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableLike( _
+	Friend Shared Function GetDataTableLike( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal ParamArray aspParams() As SqlParameter _
@@ -407,7 +407,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' LIKE filter as in GetDataTableLike, followed by the checked sort.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableLikeSort( _
+	Friend Shared Function GetDataTableLikeSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
@@ -469,7 +469,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' Same ID lookup as GetDataRow, but returns a table, which is empty when the ID is not
 	''' found.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTable( _
+	Friend Shared Function GetDataTable( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal guidPosPrinterID As System.Guid _
@@ -512,7 +512,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' ID lookup with the checked sort appended after the WHERE clause.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTableSort( _
+	Friend Shared Function GetDataTableSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
@@ -557,7 +557,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' Fills the typed data set rather than a table. All rows go into the data set's
 	''' "PosPrinter" table.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSet( _
+	Friend Shared Function GetDataSet( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ) As clsDsPosPrinter
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <summary>
 	''' Data set holding every row, ordered by the checked caller text.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSetSort( _
+	Friend Shared Function GetDataSetSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
@@ -644,7 +644,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' Exact-match filter as in GetDataTable, with the rows loaded into the data set's
 	''' "PosPrinter" table.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSet( _
+	Friend Shared Function GetDataSet( _
 		  ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _
 		 ,ByVal ParamArray aspParams() As SqlParameter _
@@ -703,7 +703,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' Exact-match filter and checked sort, with the rows loaded into the data set's
 	''' "PosPrinter" table.
 	''' </summary>
-	Friend Overloads Shared Function GetDataSetSort( _
+	Friend Shared Function GetDataSetSort( _
 		  ByVal strOrderBy As String _
 		 ,ByVal scConnection As SqlConnection _
 		 ,ByVal stTransaction As SqlTransaction _

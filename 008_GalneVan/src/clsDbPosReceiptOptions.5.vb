@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' </summary>
 	''' <param name="strOrderBy">Sort Order for the data set.</param>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, _
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
 			ByVal scConnection As SqlConnection, _
 			ByVal ParamArray aspParams() As SqlParameter) As clsDsPosReceiptOptions
 		' The trace object is disposed on every exit from the method, including the rethrows
@@ -41,9 +41,9 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 				' returned.
 				If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 				' The sort order is joined into the SQL text rather than passed as a parameter,
-				' which is why it goes through CheckedOrderBy first. An invalid one throws before
+				' which is why it goes through CheckedOrderBy5 first. An invalid one throws before
 				' any command runs and is wrapped by the handler below.
-				strSQL &= " ORDER BY " & CheckedOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckedOrderBy5(strOrderBy)
 
 				' Fill a data set.
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -85,7 +85,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieves data from the database and returns it as a data set.
 	''' </summary>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, _
+	Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, _
 			ByVal ParamArray aspParams() As SqlParameter) As clsDsPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
@@ -143,7 +143,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' </summary>
 	''' <param name="strOrderBy">Sort Order for the data set.</param>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, _
+	Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, _
 			ByVal scConnection As SqlConnection, _
 			ByVal ParamArray aspParams() As SqlParameter) As clsDsPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 					End If
 				Next
 				If lstWhere.Count > 0 Then strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
-				strSQL &= " ORDER BY " & CheckedOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckedOrderBy5(strOrderBy)
 
 				' Fill a data set.
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieves data from the database and returns it as a data set.
 	''' </summary>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, _
+	Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, _
 			ByVal strReceiptName As String, _
 			ByVal strReceiptOptionName As String) As clsDsPosReceiptOptions
 		' Both key columns must match. The data set holds the matching rows, or none.
@@ -244,7 +244,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieves data from the database and returns it as a data set.
 	''' </summary>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, _
+	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
 			ByVal scConnection As SqlConnection, _
 			ByVal strReceiptName As String, _
 			ByVal strReceiptOptionName As String) As clsDsPosReceiptOptions
@@ -259,7 +259,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 					" FROM [PosReceiptOptions]" & _
 					" WHERE [ReceiptName] = @ReceiptName" & _
 					" AND [ReceiptOptionName] = @ReceiptOptionName" & _
-					" ORDER BY " & CheckedOrderBy(strOrderBy)
+					" ORDER BY " & CheckedOrderBy5(strOrderBy)
 
 				' Fill a data set.
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -290,7 +290,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieve a record from the database and return it as a dataset.
 	''' </summary>
 	''' <returns>clsDsPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, _
+	Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, _
 			ByVal strReceiptName As String, _
 			ByVal strReceiptOptionName As String) As clsDsPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
@@ -334,7 +334,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieve a list of records matching a criteria.
 	''' </summary>
 	''' <returns>Matching records as clsDsPosReceiptOptions.</returns>
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, _
+	Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, _
 			ByVal ParamArray aspParams() As SqlParameter) As clsDsPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
@@ -383,7 +383,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieve a list of records matching a criteria.
 	''' </summary>
 	''' <returns>Matching records as clsDsPosReceiptOptions.</returns>
-	Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, _
+	Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, _
 			ByVal ParamArray aspParams() As SqlParameter) As clsDsPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
@@ -434,7 +434,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' <summary>
 	''' Retrieve a first datarow from the database.
 	''' </summary>
-	Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosReceiptOptions
+	Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
 			' This stays Nothing and is returned as Nothing when no row matches.
@@ -479,7 +479,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieves a datarow by criteried.
 	''' </summary>
 	''' <returns>clsDrPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosReceiptOptions
+	Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
 			Dim drPosReceiptOptions As clsDrPosReceiptOptions = Nothing
@@ -532,7 +532,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' Retrieves a datarow by criteried.
 	''' </summary>
 	''' <returns>clsDrPosReceiptOptions</returns>
-	Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosReceiptOptions
+	Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
 			Dim drPosReceiptOptions As clsDrPosReceiptOptions = Nothing
@@ -586,7 +586,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' <summary>
 	''' Retrieve a datarow from the database.
 	''' </summary>
-	Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal strReceiptName As String, ByVal strReceiptOptionName As String) As clsDrPosReceiptOptions
+	Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal strReceiptName As String, ByVal strReceiptOptionName As String) As clsDrPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
 			Dim drPosReceiptOptions As clsDrPosReceiptOptions = Nothing
@@ -634,7 +634,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' <summary>
 	''' Retrieve a datatable from the database.
 	''' </summary>
-	Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosReceiptOptions
+	Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtPosReceiptOptions
 		Using oTrace As New modPerformance.TraceObject ' Remove this line if you do not want execution time traced.
 
 			Try
@@ -676,7 +676,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 	''' </summary>
 	''' <param name="strOrderBy">Sort Order to check.</param>
 	''' <returns>The unchanged sort order.</returns>
-	Private Shared Function CheckedOrderBy(ByVal strOrderBy As String) As String
+	Private Shared Function CheckedOrderBy5(ByVal strOrderBy As String) As String
 		' These must stay the same as the columns selected by the queries above, since a sort on
 		' any other name is refused.
 		Dim astrColumns() As String = {"ReceiptName", "ReceiptOptionName", "ReceiptOptionSortOrder", "ReceiptOptionValue"}

@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' Returns a DataTable with the data in PosReceiptOptions
   ''' </summary>
   ''' <param name="strOrderBy">The fields to sort on. These fields are inserted directly in the ORDER BY clause of the query. Cannot be null or an empty.</param>
-  Friend Overloads Shared Function GetDataTableSort(
+  Friend Shared Function GetDataTableSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction) _
@@ -76,7 +76,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTable(
+  Friend Shared Function GetDataTable(
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
                             ByVal ParamArray aspParams() As SqlClient.SqlParameter) _
@@ -159,7 +159,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTableSort(
+  Friend Shared Function GetDataTableSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTableLike(
+  Friend Shared Function GetDataTableLike(
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
                             ByVal ParamArray aspParams() As SqlClient.SqlParameter) _
@@ -311,7 +311,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTableLikeSort(
+  Friend Shared Function GetDataTableLikeSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' <remarks>
   ''' When no record is found a DataTable with 0 records is returned 
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTable(
+  Friend Shared Function GetDataTable(
                              ByVal scConnection As SqlClient.SqlConnection,
                              ByVal stTransaction As SqlClient.SqlTransaction,
                              ByVal strReceiptName As String,
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' <remarks>
   ''' When no record is found a DataTable with 0 records is returned 
   ''' </remarks>
-  Friend Overloads Shared Function GetDataTableSort(
+  Friend Shared Function GetDataTableSort(
                              ByVal strOrderBy As String,
                              ByVal scConnection As SqlClient.SqlConnection,
                              ByVal stTransaction As SqlClient.SqlTransaction,
@@ -509,7 +509,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' <summary>
   ''' Returns a DataSet with the data in PosReceiptOptions
   ''' </summary>
-  Friend Overloads Shared Function GetDataSet(
+  Friend Shared Function GetDataSet(
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction) _
                             As clsDsPosReceiptOptions
@@ -555,7 +555,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' Returns a DataSet with the data in PosReceiptOptions
   ''' </summary>
   ''' <param name="strOrderBy">The fields to sort on. These fields are inserted directly in the ORDER BY clause of the query. Cannot be null or an empty.</param>
-  Friend Overloads Shared Function GetDataSetSort(
+  Friend Shared Function GetDataSetSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction) _
@@ -611,7 +611,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataSet(
+  Friend Shared Function GetDataSet(
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
                             ByVal ParamArray aspParams() As SqlClient.SqlParameter) _
@@ -683,7 +683,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataSetSort(
+  Friend Shared Function GetDataSetSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
@@ -758,7 +758,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataSetLike(
+  Friend Shared Function GetDataSetLike(
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,
                             ByVal ParamArray aspParams() As SqlClient.SqlParameter) _
@@ -835,7 +835,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
   ''' retrieve the records of interest. All parameters are considerd
   ''' to be combined using AND.
   ''' </remarks>
-  Friend Overloads Shared Function GetDataSetLikeSort(
+  Friend Shared Function GetDataSetLikeSort(
                             ByVal strOrderBy As String,
                             ByVal scConnection As SqlClient.SqlConnection,
                             ByVal stTransaction As SqlClient.SqlTransaction,

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>Retrieve the specified data from the database using the connection passed in.</summary>
     ''' <param name="scConnection">The sql connection to be used to retrieve the data.</param>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
         ' Runs an exact-match query on the caller's connection and transaction, sorted by
         ' strOrderBy. The result is always a new clsDsPosSafeDrop.
         Using TraceObject As New modPerformance.TraceObject
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' <param name="scConnection">The sql connection to be used to retrieve the data.</param>
     ''' <param name="aspParams">SQL parameters used for WHERE clause, only value with string will use the LIKE comparision.</param>
 
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
         ' Same as GetDataSetSort without sorting, except that string-valued parameters are
         ' compared with LIKE.
         Using TraceObject As New modPerformance.TraceObject
@@ -165,7 +165,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' LIKE filtering combined with a required sort. Nothing or a blank strOrderBy throws, wrapped
     ''' in ApplicationException.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' <summary>Retrieve the specified data from the database using the connection passed in.</summary>
     ''' <param name="scConnection">The sql connection to be used to retrieve the data.</param>
     ''' <param name="guidSafeDropGuid">Guid</param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidSafeDropGuid As System.Guid) As clsDsPosSafeDrop
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidSafeDropGuid As System.Guid) As clsDsPosSafeDrop
         ' Returns the rows whose SafeDropGuid equals guidSafeDropGuid, as a new data set that is
         ' empty when none match.
         Using TraceObject As New modPerformance.TraceObject
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' <summary>
     ''' Same query and result as GetDataSet with a Guid; only the error message prefix differs.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidSafeDropGuid As System.Guid) As clsDsPosSafeDrop
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidSafeDropGuid As System.Guid) As clsDsPosSafeDrop
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -322,7 +322,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>Retrieve the specified data from the database using the connection passed in.</summary>
     ''' <param name="scConnection">The sql connection to be used to retrieve the data.</param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
         ' Exact-match filter like GetDataSetSort but without ORDER BY, so row order is whatever
         ' the server returns.
         Using TraceObject As New modPerformance.TraceObject
@@ -384,7 +384,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' LIKE filter for string values, with no ORDER BY and on the caller's connection and
     ''' transaction.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSafeDrop
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>Fills a data set with the records for this table.</summary>
     ''' <param name="dsDataSet">The dataset to be filled with the data.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
         ' Uses its own connection from g_strConnectionString, so it runs outside any transaction
         ' the caller holds. Rows are added to the PosSafeDrop table of dsDataSet and existing rows
         ' stay. If that table has a primary key, incoming rows with a matching key overwrite
@@ -504,7 +504,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' Fills all rows in strOrderBy order on a private connection. The sort is validated while the
     ''' SQL is built, before the connection opens, so a bad sort costs no connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -555,7 +555,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>Fills a data set with the records for this table.</summary>
     ''' <param name="dsDataSet">The dataset to be filled with the data.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
         ' Exact-match filter on a private connection. Calling with no parameters loads every row,
         ' like Fill without parameters.
         Using TraceObject As New modPerformance.TraceObject
@@ -626,7 +626,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' <summary>
     ''' Exact-match filter with a required sort on a private connection.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -692,7 +692,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>Fills a data set with the records for this table, comparing string values with LIKE.</summary>
     ''' <param name="dsDataSet">The dataset to be filled with the data.</param>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
         ' Fill with LIKE for string-valued parameters, on a private connection outside any caller
         ' transaction.
         Using TraceObject As New modPerformance.TraceObject
@@ -767,7 +767,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     ''' LIKE filtering plus required sort on a private connection. Rows are added to the existing
     ''' PosSafeDrop table of dsDataSet.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         Using TraceObject As New modPerformance.TraceObject
 
             Try

@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 	''' Checks that an ORDER BY clause holds only field names,
 	''' optionally followed by ASC or DESC, separated by commas.
 	''' </summary>
-	Private Shared Function IsValidOrderBy(ByVal strOrderBy As String) As Boolean
+	Private Shared Function IsValidOrderBy4(ByVal strOrderBy As String) As Boolean
 		' A field is a word or a bracketed word, optionally qualified once with a dot, with
 		' optional ASC or DESC. "[SaleNotesTemplateText] DESC, SaleNotesTemplateID" passes;
 		' parentheses, quotes, semicolons or spaces inside a bracketed name fail. A bare number
@@ -459,7 +459,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 				' Validation runs before the statement is built; a failure throws inside the Try
 				' and reaches the caller wrapped by the general catch.
-				If Not IsValidOrderBy(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If Not IsValidOrderBy4(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 				' SELECT Statement
 				strSelectCmd = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
@@ -608,7 +608,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 				' The ORDER BY is appended after the WHERE clause, as SQL requires; this check
 				' runs only after every parameter name has passed, so a bad name is reported
 				' first.
-				If Not IsValidOrderBy(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If Not IsValidOrderBy4(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSelectCmd &= " ORDER BY " & strOrderBy
 
 				' Create command for data adaptor
@@ -765,7 +765,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 				End If
 				' Nothing or an empty sort string fails here, so this overload always requires an
 				' ORDER BY.
-				If Not IsValidOrderBy(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If Not IsValidOrderBy4(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSelectCmd &= " ORDER BY " & strOrderBy
 
 				' Create command for data adaptor
@@ -870,7 +870,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 				' Checked before the statement is built, as in the other sort overloads; the sort
 				' only orders the rows that carry the given ID.
-				If Not IsValidOrderBy(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If Not IsValidOrderBy4(strOrderBy) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 				' SELECT Statement
 				strSelectCmd = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy

@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
   ''' <summary>
   ''' Updates matching record in table "PosSaleNotesTemplates".
   ''' </summary>
-  Friend Overloads Shared Sub Update(intSaleNotesTemplateID As Int32, strSaleNotesTemplateText As String)
+  Friend Shared Sub Update(intSaleNotesTemplateID As Int32, strSaleNotesTemplateText As String)
     Using objTrace As New TraceObject
 
       Try
@@ -454,7 +454,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
   ''' <summary>
   ''' Updates matching record in table "PosSaleNotesTemplates".
   ''' </summary>
-  Friend Overloads Shared Sub Update(drRow As clsDrPosSaleNotesTemplates)
+  Friend Shared Sub Update(drRow As clsDrPosSaleNotesTemplates)
     Using objTrace As New TraceObject
 
       Try
@@ -485,7 +485,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
   ''' <summary>
   ''' Updates matching record in table "PosSaleNotesTemplates".
   ''' </summary>
-  Friend Overloads Shared Sub Update(intSaleNotesTemplateID As Int32, ParamArray aspParams() As SqlParameter)
+  Friend Shared Sub Update(intSaleNotesTemplateID As Int32, ParamArray aspParams() As SqlParameter)
     ' Builds the SET list from the parameters. Each name, minus its leading @, is used as the
     ' column name, so every name must match a column. For example, @SaleNotesTemplateText gives
     ' "[SaleNotesTemplateText] = @SaleNotesTemplateText".
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
   ''' <summary>
   ''' Updates matching record in table "PosSaleNotesTemplates".
   ''' </summary>
-  Friend Overloads Shared Sub Update(scConnection As SqlConnection, intSaleNotesTemplateID As Int32, strSaleNotesTemplateText As String)
+  Friend Shared Sub Update(scConnection As SqlConnection, intSaleNotesTemplateID As Int32, strSaleNotesTemplateText As String)
     Using objTrace As New TraceObject
 
       Try
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
   ''' <summary>
   ''' Updates matching record in table "PosSaleNotesTemplates".
   ''' </summary>
-  Friend Overloads Shared Sub Update(scConnection As SqlConnection, drRow As clsDrPosSaleNotesTemplates)
+  Friend Shared Sub Update(scConnection As SqlConnection, drRow As clsDrPosSaleNotesTemplates)
     Using objTrace As New TraceObject
 
       Try

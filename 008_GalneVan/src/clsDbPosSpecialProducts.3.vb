@@ -5,7 +5,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 
     ' Gets a datatable
     ' Returns a datatable of PosSpecialProducts data
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
                 ByVal guidSpecialProductID As System.Guid) As clsDtPosSpecialProducts
         ' Returns a typed table instead of a dataset. Rows are restricted to one SpecialProductID
         ' and sorted by strOrderBy.

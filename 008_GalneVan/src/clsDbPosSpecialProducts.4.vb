@@ -20,7 +20,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Returns the first row whose columns equal all given parameters, or Nothing when none does.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosSpecialProducts
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosSpecialProducts
         ' The Using disposes the trace object on every exit, including a thrown exception.
         Using oTrace As New modPerformance.TraceObject
             Dim drDataRow As clsDrPosSpecialProducts = Nothing
@@ -81,7 +81,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Like GetDataRow, but string parameters are compared with LIKE.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosSpecialProducts
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDrPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Dim drDataRow As clsDrPosSpecialProducts = Nothing
             Try
@@ -127,7 +127,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Looks up a row by its SpecialProductID and returns Nothing when no row has that ID.
     ''' </summary>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDrPosSpecialProducts
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDrPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Dim drDataRow As clsDrPosSpecialProducts = Nothing
             Try
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Reads the whole table, unfiltered and unsorted.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Reads the whole table sorted by a validated ORDER BY expression.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 ' The invalid-sort exception is thrown inside the Try, so the general Catch wraps
@@ -220,7 +220,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' Returns all rows whose columns equal every given parameter, or an empty table when none
     ''' match.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim lstParams As New List(Of String)
@@ -255,7 +255,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Works as GetDataTable with parameters, then sorts by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim lstParams As New List(Of String)
@@ -295,7 +295,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Returns all rows matching every parameter, using LIKE for strings and "=" for other values.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim lstParams As New List(Of String)
@@ -334,7 +334,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Works as GetDataTableLike, then sorts by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim lstParams As New List(Of String)
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' Returns the rows with the given SpecialProductID as a table, which is empty when there is
     ''' none.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Filters by SpecialProductID and sorts. The sort is validated before the SQL text is built.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDtPosSpecialProducts
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidSpecialProductID As Guid) As clsDtPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 If Not IsValidOrderByClause(strOrderBy) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Loads the whole table into a new data set.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection) As clsDsPosSpecialProducts
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection) As clsDsPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
@@ -464,7 +464,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' <summary>
     ''' Loads the whole table, sorted, into a new data set.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsPosSpecialProducts
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 If Not IsValidOrderByClause(strOrderBy) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
@@ -492,7 +492,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     ''' Loads the rows whose columns equal every given parameter into a new data set. With no
     ''' parameters, every row is loaded.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSpecialProducts
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosSpecialProducts
         Using oTrace As New modPerformance.TraceObject
             Try
                 Dim lstParams As New List(Of String)

@@ -42,7 +42,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     'Retrieve the data from the server ordered
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDbPosSpecials.clsDtPosSpecials
         ' Returns every special ordered by strOrderBy. BuildOrderBy runs inside the Try, so an
         ' invalid or null sort expression reaches the caller wrapped in ApplicationException, not
         ' as ArgumentException.
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the table filtering the records
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
         ' Filters by exact match on every parameter, combined with AND. With no parameters there
         ' is no WHERE clause and all rows are returned.
         Using trace As New TraceObject()
@@ -118,7 +118,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the table filtering the records
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
         ' Same exact-match filter as GetDataTable, then sorted. The sort expression is validated
         ' first, so a bad one fails before any SQL is built.
         Using trace As New TraceObject()
@@ -155,7 +155,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the table filtering the records
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTableLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
         ' Same as the exact-match filter, except that string values are compared with LIKE, so the
         ' caller supplies any wildcards. A value of "%Lunch%" matches names containing Lunch,
         ' while "Lunch" matches only that exact text.
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the table filtering the records
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDbPosSpecials.clsDtPosSpecials
         ' Pattern filter as in GetDataTableLike, sorted by strOrderBy. The sort is validated
         ' before the WHERE clause is built.
         Using trace As New TraceObject()
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the record by its primary key
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDbPosSpecials.clsDtPosSpecials
         ' Lookup by key. When no row has this SpecialID, the returned table is empty rather than
         ' Nothing.
         Using trace As New TraceObject()
@@ -263,7 +263,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the record by its primary key
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDbPosSpecials.clsDtPosSpecials
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDbPosSpecials.clsDtPosSpecials
         ' Key lookup with a sort. The sort expression is still validated and must name at least
         ' one listed column, even though the key filter is applied.
         Using trace As New TraceObject()
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     'Retrieve the data from the server. DataSet
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDsPosSpecials
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDsPosSpecials
         ' DataSet counterpart of the unfiltered query: all rows, in no guaranteed order.
         Using trace As New TraceObject()
             Try
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     'Retrieve the data from the server ordered DataSet
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDsPosSpecials
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDsPosSpecials
         ' All rows as a DataSet, ordered by the validated sort expression.
         Using trace As New TraceObject()
             Try
@@ -353,7 +353,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Data Set filtering the records
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
         ' DataSet form of the exact-match filter. No parameters means no WHERE clause and every
         ' row.
         Using trace As New TraceObject()
@@ -390,7 +390,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Data Set filtering the records
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
         ' Exact-match filter plus sort. An invalid sort throws before the parameters are examined.
         Using trace As New TraceObject()
             Try
@@ -427,7 +427,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Data Set filtering the records
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
         ' DataSet form of the pattern filter. String values use LIKE with caller-supplied
         ' wildcards, and everything else uses equality.
         Using trace As New TraceObject()
@@ -464,7 +464,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Data Set filtering the records
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsPosSpecials
         ' Pattern filter plus sort, returned as a DataSet.
         Using trace As New TraceObject()
             Try
@@ -502,7 +502,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Dataset by its primary key
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDsPosSpecials
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDsPosSpecials
         ' Key lookup into the dataset. An unknown SpecialID leaves the PosSpecials table empty.
         Using trace As New TraceObject()
             Try
@@ -532,7 +532,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Function
 
     ' Retrieve the Dataset by its primary key
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDsPosSpecials
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidSpecialID As Guid) As clsDsPosSpecials
         ' Key lookup with a validated sort. A bad sort expression fails even when the key would
         ' match.
         Using trace As New TraceObject()

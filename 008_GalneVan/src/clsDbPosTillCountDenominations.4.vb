@@ -294,9 +294,9 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 			Dim dtDenominations As clsDtPosTillCountDenominations
 			Try
 				' The sort text is concatenated into the SQL, not passed as a parameter, so
-				' CheckOrderBy is the only filter on it. Its ArgumentException is caught below and
+				' CheckOrderBy4 is the only filter on it. Its ArgumentException is caught below and
 				' wrapped like a database error.
-				Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & CheckOrderBy(strOrderBy)
+				Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & CheckOrderBy4(strOrderBy)
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
 					Using adpAdapter As New SqlDataAdapter(scCommand)
@@ -377,7 +377,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 				End If
 				' ORDER BY has to follow the WHERE clause, so it is appended only after the
 				' filters.
-				strSql &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSql &= " ORDER BY " & CheckOrderBy4(strOrderBy)
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddRange(aspParams)
@@ -463,7 +463,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 					strSql &= " WHERE " & Join(aryWhere.ToArray, " AND ")
 				End If
 				' The sort is applied after the LIKE and "=" filters have been built.
-				strSql &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSql &= " ORDER BY " & CheckOrderBy4(strOrderBy)
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddRange(aspParams)
@@ -521,7 +521,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 			Try
 				' The result has at most one row, so the sort matters only to callers that expect
 				' the sorted form.
-				Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & CheckOrderBy(strOrderBy)
+				Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & CheckOrderBy4(strOrderBy)
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddWithValue("@DenominationID", intDenominationID)
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 	''' <summary>
 	''' Allows only column names, brackets, dots, commas and whitespace in an ORDER BY clause.
 	''' </summary>
-	Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+	Private Shared Function CheckOrderBy4(ByVal strOrderBy As String) As String
 		' Only word characters, square brackets, dots, commas and whitespace pass. "[SortIndex]
 		' DESC, Name" passes; "Value;" or "Name--" throws an ArgumentException. Nothing skips the
 		' check and is returned as is.

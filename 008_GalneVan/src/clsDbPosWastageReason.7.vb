@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with rows of data matching the supplied params
 	''' </summary>
-	Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection,
+	Friend Shared Function GetRecord(ByVal scConnection As SqlConnection,
 		ByVal stTransaction As SqlTransaction,
 		ByVal ParamArray aspParams() As SqlParameter) As clsDsPosWastageReason
 		' Runs on the caller's connection and transaction. stTransaction must be the transaction
@@ -90,7 +90,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' Works like GetRecord, but string-valued parameters are compared with LIKE, so the caller
 	''' supplies any '%' or '_' wildcards. A string without wildcards matches exactly, as with "=".
 	''' </summary>
-	Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection,
+	Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection,
 		ByVal stTransaction As SqlTransaction,
 		ByVal ParamArray aspParams() As SqlParameter) As clsDsPosWastageReason
 		Using oTrace As New TraceObject
@@ -149,7 +149,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with all records in the table
 	''' </summary>
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+	Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
 		' Opens its own connection from g_strConnectionString, so it cannot share an
 		' SqlTransaction held by the caller.
 		Using oTrace As New TraceObject
@@ -188,14 +188,14 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	End Sub
 
 	''' <summary>
-	''' Fills all rows ordered by strOrderBy, which SafeOrderBy checks before it reaches the SQL.
+	''' Fills all rows ordered by strOrderBy, which SafeOrderBy7 checks before it reaches the SQL.
 	''' </summary>
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
+	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
 		Using oTrace As New TraceObject
 
 			Try
 				' Create the sql query
-				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & SafeOrderBy(strOrderBy)
+				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & SafeOrderBy7(strOrderBy)
 
 				' Create the sql connection
 				Using scConnection = New SqlClient.SqlConnection(g_strConnectionString)
@@ -230,7 +230,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with rows of data matching the supplied params
 	''' </summary>
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -285,7 +285,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' Fills a DataSet with rows of data matching the supplied params and is sorted
 	''' by the order specified.
 	''' </summary>
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 				' ORDER BY has to follow the WHERE clause, so it is appended only after the loop
 				' has finished.
-				strSql &= " ORDER BY " & SafeOrderBy(strOrderBy)
+				strSql &= " ORDER BY " & SafeOrderBy7(strOrderBy)
 				' Create the sql connection
 				Using scConnection = New SqlClient.SqlConnection(g_strConnectionString)
 					' Open the database connection
@@ -345,7 +345,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' rather then =. Note: the method will revert to matching with an "=" for params which
 	''' are not string fields.
 	''' </summary>
-	Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -408,7 +408,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' rather then =. Note: the method will revert to matching with an "=" for params which
 	''' are not string fields. Then sorts by the order specified.
 	''' </summary>
-	Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 				' Appended after the WHERE clause for the same reason; the LIKE filter does not
 				' affect the sort.
-				strSql &= " ORDER BY " & SafeOrderBy(strOrderBy)
+				strSql &= " ORDER BY " & SafeOrderBy7(strOrderBy)
 				' Create the sql connection
 				Using scConnection = New SqlClient.SqlConnection(g_strConnectionString)
 					' Open the database connection
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with rows of data matching the table's primary key
 	''' </summary>
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal intWastageReasonID As Integer)
+	Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal intWastageReasonID As Integer)
 		' The filter is fixed to the id, so no column name comes from the caller here. An unknown
 		' id adds no rows.
 		Using oTrace As New TraceObject
@@ -516,12 +516,12 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Same id lookup as Fill, with the checked sort order appended after the WHERE clause.
 	''' </summary>
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal intWastageReasonID As Integer)
+	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal intWastageReasonID As Integer)
 		Using oTrace As New TraceObject
 
 			Try
 				' Create the sql query
-				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID" & " ORDER BY " & SafeOrderBy(strOrderBy)
+				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID" & " ORDER BY " & SafeOrderBy7(strOrderBy)
 
 				' Create the sql connection
 				Using scConnection = New SqlClient.SqlConnection(g_strConnectionString)
@@ -559,7 +559,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' Runs on the caller's connection without a transaction. If that connection has a transaction
 	''' pending, SqlCommand throws and the error is wrapped below.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection)
+	Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection)
 		Using oTrace As New TraceObject
 
 			Try
@@ -591,12 +591,12 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with all records in the table and sorts returned data
 	''' </summary>
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
+	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
 		Using oTrace As New TraceObject
 
 			Try
 				' Create the sql query
-				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & SafeOrderBy(strOrderBy)
+				Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & SafeOrderBy7(strOrderBy)
 
 
 				' Create the SqlCommand object
@@ -623,7 +623,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Fills a DataSet with rows of data matching the supplied params
 	''' </summary>
-	Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
 		' Uses the caller's connection without a transaction, so the same pending-transaction rule
 		' as the Fill above applies.
 		Using oTrace As New TraceObject
@@ -673,7 +673,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' Fills a DataSet with rows of data matching the supplied params
 	''' And sorts by supplied sort order
 	''' </summary>
-	Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -694,7 +694,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 				End If
 
 				' Appended after the WHERE clause, as SQL requires.
-				strSql &= " ORDER BY " & SafeOrderBy(strOrderBy)
+				strSql &= " ORDER BY " & SafeOrderBy7(strOrderBy)
 				' Create the SqlCommand object
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
@@ -723,7 +723,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' Like FillLike, but on the caller's connection and without a transaction. String values use
 	''' LIKE and all others use "=".
 	''' </summary>
-	Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTrace As New TraceObject
 
 			Try
@@ -774,7 +774,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' <summary>
 	''' Rejects a sort order that holds anything but column names, brackets, commas and spaces
 	''' </summary>
-	Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
+	Private Shared Function SafeOrderBy7(ByVal strOrderBy As String) As String
 		' Only letters, digits, underscores, whitespace, square brackets, commas and dots pass. So
 		' "[Text] DESC, WastageReasonID" is accepted, while text holding a quote, semicolon, dash
 		' or parenthesis is rejected. A sort order cannot be passed as a SqlParameter, which is

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbProduct
     ''' connection and transaction. A new clsDsProduct is always built, so when nothing matches the
     ''' "Product" table is empty rather than Nothing.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection,
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection,
                                 ByVal stTransaction As SqlTransaction,
                                 ByVal ParamArray aspParams As SqlParameter()) As clsDsProduct
         Using objTrace As New modPerformance.TraceObject
@@ -67,7 +67,7 @@ Partial Public NotInheritable Class clsDbProduct
         End Using
     End Function
 
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection,
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection,
                                 ByVal stTransaction As SqlTransaction,
                                 ByVal ParamArray aspParams As SqlParameter()) As clsDsProduct
         Using objTrace As New modPerformance.TraceObject

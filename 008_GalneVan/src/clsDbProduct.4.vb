@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbProduct
 	''' always written as given. No key is returned. Related values such as min and max weight are
 	''' not compared here.
 	''' </summary>
-	Friend Overloads Shared Sub Insert(ByVal scConnection As SqlConnection,
+	Friend Shared Sub Insert(ByVal scConnection As SqlConnection,
 																		 strfldProductCode As String,
 																		 lngfldProductEANBarcode As Long,
 																		 strfldProductGeneralStatement As String,

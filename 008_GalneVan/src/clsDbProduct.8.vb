@@ -99,7 +99,7 @@ Partial Public NotInheritable Class clsDbProduct
     ''' <param name="strfldProductCustom4">Optional.</param>
     ''' <param name="strfldProductCustom5">Optional.</param>
     ''' -----------------------------------------------------------------------------
-    Friend Overloads Shared Sub Update( _
+    Friend Shared Sub Update( _
                             ByVal strfldProductCode As String, _
                             ByVal lngfldProductEANBarcode As Long, _
                             ByVal strfldProductGeneralStatement As String, _

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     ''' <summary>
     ''' Deletes records.
     ''' </summary>
-    Friend Overloads Shared Sub Delete( _
+    Friend Shared Sub Delete( _
         ByVal scConnection As SqlConnection, _
         ByVal ParamArray aspParams() As SqlParameter)
 
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     ''' <summary>
     ''' Deletes a record.
     ''' </summary>
-    Friend Overloads Shared Sub Delete( _
+    Friend Shared Sub Delete( _
         ByVal scConnection As SqlConnection, _
         ByVal stTransaction As SqlTransaction, _
         ByVal strfldProductCode As String, _
@@ -101,7 +101,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     ''' <summary>
     ''' Deletes records.
     ''' </summary>
-    Friend Overloads Shared Sub Delete( _
+    Friend Shared Sub Delete( _
         ByVal scConnection As SqlConnection, _
         ByVal stTransaction As SqlTransaction, _
         ByVal ParamArray aspParams() As SqlParameter)

@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' <param name="aspParams">Parameters used to create the WHERE clause, may be empty for no WHERE clause</param>
     ''' <returns>The <c>clsDrProductCategory</c> object, will be Nothing if not found</returns>
     ''' <remarks>WHERE clause joins parameters on AND</remarks>
-    Friend Overloads Shared Function GetDataRow(ByVal ParamArray aspParams As SqlParameter()) As clsDrProductCategory
+    Friend Shared Function GetDataRow(ByVal ParamArray aspParams As SqlParameter()) As clsDrProductCategory
         ' The trace object wraps the whole body, so its timing ends on every exit path, whether a
         ' normal return or an exception.
         Using otiming As New modPerformance.TraceObject()
@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' <param name="aspParams">Parameters used to create the WHERE clause, may be empty for no WHERE clause</param>
     ''' <returns>The <c>clsDrProductCategory</c> object, will be Nothing if not found</returns>
     ''' <remarks>WHERE clause joins parameters on AND, uses LIKE comparison for string params</remarks>
-    Friend Overloads Shared Function GetDataRowLike(ByVal ParamArray aspParams As SqlParameter()) As clsDrProductCategory
+    Friend Shared Function GetDataRowLike(ByVal ParamArray aspParams As SqlParameter()) As clsDrProductCategory
         Using otiming As New modPerformance.TraceObject()
             Dim odr As clsDrProductCategory = Nothing
             Try
@@ -189,7 +189,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' </summary>
     ''' <param name="lngfldProductCategoryID">Parameter value matched to column [fldProductCategoryID] in the table</param>
     ''' <returns>The <c>clsDrProductCategory</c> object, will be Nothing if not found</returns>
-    Friend Overloads Shared Function GetDataRow(ByVal lngfldProductCategoryID As Int64) As clsDrProductCategory
+    Friend Shared Function GetDataRow(ByVal lngfldProductCategoryID As Int64) As clsDrProductCategory
         Using otiming As New modPerformance.TraceObject()
             Dim odr As clsDrProductCategory = Nothing
             Try
@@ -235,7 +235,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' and returns a <c>clsDtProductCategory</c> object.
     ''' </summary>
     ''' <returns><c>clsDtProductCategory</c> object</returns>
-    Friend Overloads Shared Function GetDataTable() As clsDtProductCategory
+    Friend Shared Function GetDataTable() As clsDtProductCategory
         ' With no filter and no ORDER BY, the table holds every row in an order SQL Server does
         ' not guarantee.
         Using otiming As New modPerformance.TraceObject()
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' that only valid SQL order by expressions make it into the parameter
     ''' value. (Typically, the incoming value would be provided by the
     ''' presentation code.)</remarks>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProductCategory
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProductCategory
         Using otiming As New modPerformance.TraceObject()
             Try
                 Dim strSql As String
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' <param name="aspParams">Parameters used to create the WHERE clause, may be empty for no WHERE clause</param>
     ''' <returns><c>clsDtProductCategory</c> object</returns>
     ''' <remarks>WHERE clause joins parameters on AND</remarks>
-    Friend Overloads Shared Function GetDataTable(ByVal ParamArray aspParams As SqlParameter()) As clsDtProductCategory
+    Friend Shared Function GetDataTable(ByVal ParamArray aspParams As SqlParameter()) As clsDtProductCategory
         ' Passing no parameters gives the same result as GetDataTable(). Each parameter adds an
         ' equality term, so string values must match exactly here, unlike GetDataTableLike.
         Using otiming As New modPerformance.TraceObject()
@@ -383,7 +383,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' dynamically inserted into the SQL statement. The caller MUST ensure
     ''' that only valid SQL order by expressions make it into the parameter
     ''' value.</remarks>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
                                                       ByVal ParamArray aspParams As SqlParameter()) _
                                                As clsDtProductCategory
         Using otiming As New modPerformance.TraceObject()
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' <param name="aspParams">Parameters used to create the WHERE clause, may be empty for no WHERE clause</param>
     ''' <returns><c>clsDtProductCategory</c> object</returns>
     ''' <remarks>WHERE clause joins parameters on AND, uses LIKE comparison for string params</remarks>
-    Friend Overloads Shared Function GetDataTableLike(ByVal ParamArray aspParams As SqlParameter()) As clsDtProductCategory
+    Friend Shared Function GetDataTableLike(ByVal ParamArray aspParams As SqlParameter()) As clsDtProductCategory
         ' A mix of parameters is allowed: string values use LIKE and all others use =, joined with
         ' AND.
         Using otiming As New modPerformance.TraceObject()
@@ -517,7 +517,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' dynamically inserted into the SQL statement. The caller MUST ensure
     ''' that only valid SQL order by expressions make it into the parameter
     ''' value.</remarks>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, _
                                                           ByVal ParamArray aspParams As SqlParameter()) _
                                                    As clsDtProductCategory
         Using otiming As New modPerformance.TraceObject()
@@ -583,7 +583,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' and returns a <c>clsDtProductCategory</c> object.
     ''' </summary>
     ''' <returns><c>clsDtProductCategory</c> object</returns>
-    Friend Overloads Shared Function GetDataTable(ByVal lngfldProductCategoryID As Int64) As clsDtProductCategory
+    Friend Shared Function GetDataTable(ByVal lngfldProductCategoryID As Int64) As clsDtProductCategory
         ' This filters on the id but returns a table, which is empty when no row has that id.
         Using otiming As New modPerformance.TraceObject()
             Try
@@ -629,7 +629,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' that only valid SQL order by expressions make it into the parameter
     ''' value. (Typically, the incoming value would be provided by the
     ''' presentation code.)</remarks>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, _
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, _
                                                       ByVal lngfldProductCategoryID As Int64) As clsDtProductCategory
         Using otiming As New modPerformance.TraceObject()
             Try
@@ -670,7 +670,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     '''   FROM ProductCategory
     ''' </summary>
     ''' <returns>The <c>clsDsProductCategory</c> object, will be empty if no rows found</returns>
-    Friend Overloads Shared Function GetDataSet() As clsDsProductCategory
+    Friend Shared Function GetDataSet() As clsDsProductCategory
         Using otiming As New modPerformance.TraceObject()
             Try
                 Dim strSql As String
@@ -715,7 +715,7 @@ Partial Public NotInheritable Class clsDbProductCategory
     ''' that only valid SQL order by expressions make it into the parameter
     ''' value. (Typically, the incoming value would be provided by the
     ''' presentation code.)</remarks>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsProductCategory
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsProductCategory
         Using otiming As New modPerformance.TraceObject()
             Try
                 Dim strSql As String

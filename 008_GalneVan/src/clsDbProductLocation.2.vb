@@ -261,7 +261,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Friend Overloads Shared Function GetDataRow() As clsDrProductLocation
+	Friend Shared Function GetDataRow() As clsDrProductLocation
 		Using tmrTimer As New modPerformance.TraceObject
 			' There is no WHERE or ORDER BY, so the whole table is loaded and the "first" row is
 			' whichever the server returns first. That row is not guaranteed to be the same
@@ -302,7 +302,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks>Note that aspParams MUST be named after the database fields they represent with a leading "@" sign.</remarks>
-	Friend Overloads Shared Function GetDataRow(ParamArray aspParams() As SqlParameter) As clsDrProductLocation
+	Friend Shared Function GetDataRow(ParamArray aspParams() As SqlParameter) As clsDrProductLocation
 		Using tmrTimer As New modPerformance.TraceObject
 			Dim drRow As clsDrProductLocation = Nothing
 			Try
@@ -354,7 +354,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks>Note that aspParams MUST be named after the database fields they represent with a leading "@" sign.</remarks>
-	Friend Overloads Shared Function GetDataRowLike(ParamArray aspParams() As SqlParameter) As clsDrProductLocation
+	Friend Shared Function GetDataRowLike(ParamArray aspParams() As SqlParameter) As clsDrProductLocation
 		' This is the pattern-matching variant of GetDataRow(aspParams). It returns only the first
 		' match, and Nothing when none matches.
 		Using tmrTimer As New modPerformance.TraceObject
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 	End Function
 
 
-	Friend Overloads Shared Function GetDataRow(ByVal lngfldProductLocationID As Int64) As clsDrProductLocation
+	Friend Shared Function GetDataRow(ByVal lngfldProductLocationID As Int64) As clsDrProductLocation
 		Using tmrTimer As New modPerformance.TraceObject
 			Dim drRow As clsDrProductLocation = Nothing
 			Try
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Friend Overloads Shared Function GetDataTable() As clsDtProductLocation
+	Friend Shared Function GetDataTable() As clsDtProductLocation
 		Using tmrTimer As New modPerformance.TraceObject
 			' dt is returned only after Fill succeeds. Every failure path throws, so an unassigned
 			' value never reaches the caller.
@@ -474,7 +474,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 		End Using
 	End Function
 
-Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProductLocation
+Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProductLocation
 		Using tmrTimer As New modPerformance.TraceObject
 			Dim dt As clsDtProductLocation
 			Try
@@ -509,7 +509,7 @@ Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks>Note that aspParams MUST be named after the database fields they represent with a leading "@" sign.</remarks>
-	Friend Overloads Shared Function GetDataTable(ParamArray aspParams() As SqlParameter) As clsDtProductLocation
+	Friend Shared Function GetDataTable(ParamArray aspParams() As SqlParameter) As clsDtProductLocation
 		' Every row matching all the parameters is returned, possibly none. With no parameters the
 		' whole table is returned.
 		Using tmrTimer As New modPerformance.TraceObject
@@ -555,7 +555,7 @@ Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String) As
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks>Note that aspParams MUST be named after the database fields they represent with a leading "@" sign.</remarks>
-	Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ParamArray aspParams() As SqlParameter) As clsDtProductLocation
+	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ParamArray aspParams() As SqlParameter) As clsDtProductLocation
 		' Filtering is the same as in GetDataTable(aspParams), with strOrderBy applied to the
 		' result.
 		Using tmrTimer As New modPerformance.TraceObject

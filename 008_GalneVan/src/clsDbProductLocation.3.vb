@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' every name must be "@" followed by a column of ProductLocation. With no parameters there
     ''' is no WHERE clause and every row is returned.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLike(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtProductLocation
+    Friend Shared Function GetDataTableLike(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtProductLocation
         Using Trace As New TraceObject
             Dim dtProductLocation As clsDtProductLocation
             Try
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' <summary>
     ''' Applies the same filter rules as GetDataTableLike, then sorts the rows by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtProductLocation
+    Friend Shared Function GetDataTableLikeSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtProductLocation
         Using Trace As New TraceObject
             Dim dtProductLocation As clsDtProductLocation
             Try
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 #Region "Public Overloads Shared Function GetDataTable(ByVal aintfldProductLocationID As SqlTypes.SqlInt64) As clsDtProductLocation"
     ' Returns a data table given the table's Primary Key
 
-    Friend Overloads Shared Function GetDataTable(ByVal lngfldProductLocationID As Long) As clsDtProductLocation
+    Friend Shared Function GetDataTable(ByVal lngfldProductLocationID As Long) As clsDtProductLocation
         ' Returns the rows whose fldProductLocationID equals the given key in a
         ' clsDtProductLocation. No match gives an empty table.
         Using Trace As New TraceObject
@@ -173,7 +173,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Performs the key lookup of GetDataTable(Long), with strOrderBy appended as the ORDER BY
     ''' list. The rule for strOrderBy in GetDataTableLikeSort applies here too.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(strOrderBy As String, lngfldProductLocationID As Long) As clsDtProductLocation
+    Friend Shared Function GetDataTableSort(strOrderBy As String, lngfldProductLocationID As Long) As clsDtProductLocation
         Using Trace As New TraceObject
             Dim dtProductLocation As clsDtProductLocation
             Try
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' <summary>
     ''' Returns every row of ProductLocation, unfiltered, in a clsDsProductLocation.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet() As clsDsProductLocation
+    Friend Shared Function GetDataSet() As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -239,7 +239,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Returns every row of ProductLocation, sorted by strOrderBy, which is appended unchanged
     ''' after ORDER BY.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(strOrderBy As String) As clsDsProductLocation
+    Friend Shared Function GetDataSetSort(strOrderBy As String) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' value must therefore match the column text exactly, and % or _ in it are not wildcards.
     ''' Each name must be "@" plus a column name, and passing no parameters returns every row.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSet(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
+    Friend Shared Function GetDataSet(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -314,7 +314,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Applies the exact-match filter of GetDataSet with parameters, then sorts the rows by
     ''' strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
+    Friend Shared Function GetDataSetSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' This is the data set counterpart of GetDataTableLike. String values use LIKE, all others
     ''' use =, and the rows fill the "ProductLocation" table of a clsDsProductLocation.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLike(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
+    Friend Shared Function GetDataSetLike(ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -401,7 +401,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' <summary>
     ''' Works as GetDataSetLike does, with the rows sorted by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
+    Friend Shared Function GetDataSetLikeSort(strOrderBy As String, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
@@ -449,7 +449,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 #Region "Public Overloads Shared Function GetDataSet(ByVal alngfldProductLocationID As Long) As clsDsProductLocation"
     ' Returns a data set given the table's Primary Key
 
-    Friend Overloads Shared Function GetDataSet(ByVal lngfldProductLocationID As Long) As clsDsProductLocation
+    Friend Shared Function GetDataSet(ByVal lngfldProductLocationID As Long) As clsDsProductLocation
         ' Returns the rows whose fldProductLocationID equals the key in a
         ' clsDsProductLocation. No match leaves the table empty.
         Using Trace As New TraceObject
@@ -481,7 +481,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' <summary>
     ''' Performs the key lookup of GetDataSet(Long), then sorts the rows by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetSort(strOrderBy As String, lngfldProductLocationID As Long) As clsDsProductLocation
+    Friend Shared Function GetDataSetSort(strOrderBy As String, lngfldProductLocationID As Long) As clsDsProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try

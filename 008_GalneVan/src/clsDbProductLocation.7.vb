@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' because SqlClient rejects a command that leaves out the connection's active transaction.
     ''' An unknown id gives an empty table, not an error.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal lngfldProductLocationID As Long) As clsDsProductLocation
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal lngfldProductLocationID As Long) As clsDsProductLocation
         ' Using ends the trace scope on a normal return and on a throw alike.
         Using clsEtx As New modPerformance.TraceObject
             Try
@@ -60,7 +60,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' without its '@', is used as the column name, so every name must match a column of
     ''' ProductLocation. An empty array adds no WHERE and returns every row.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDsProductLocation
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDsProductLocation
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -116,7 +116,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' with LIKE. The caller supplies any wildcards. A value such as "Shelf%" matches by
     ''' prefix, and a value without % or _ matches only that text.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDsProductLocation
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDsProductLocation
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' key on the table, a repeated call appends duplicate rows; with one, matching rows are
     ''' refreshed instead.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation]"
@@ -207,7 +207,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' list such as "[fldProductLocationDescription] ASC". It cannot be empty, because "ORDER
     ''' BY" with nothing after it fails on the server.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Uses the same filter building as the parameter overload of GetRecord, but runs on a
     ''' connection this method opens and closes itself.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -288,7 +288,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Equality filters plus ordering, on a connection owned here. strOrderBy follows the same
     ''' rule as in the unfiltered FillSort.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -339,7 +339,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Uses the LIKE rule of GetRecordLike: String values are matched as patterns, and all
     ''' other values by equality.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Combines FillLike's pattern matching with FillSort's ordering. strOrderBy is appended
     ''' after the WHERE clause under the same rule.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -447,7 +447,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' <summary>
     ''' Fills by id on its own connection. An unknown id adds no rows and raises no error.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal lngfldProductLocationID As Long)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal lngfldProductLocationID As Long)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID"
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' strOrderBy is appended after the id filter, under the same rule as in the unfiltered
     ''' FillSort.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal lngfldProductLocationID As Long)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal lngfldProductLocationID As Long)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID ORDER BY " & strOrderBy
@@ -517,7 +517,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' used while that connection has an active transaction. A closed connection is opened and
     ''' closed again by Fill, and an open one is left open for the caller.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation]"
@@ -546,7 +546,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Caller's-connection form of FillSort. The same strOrderBy rule and the same transaction
     ''' limit apply.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
@@ -573,7 +573,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Caller's-connection form with equality filters. Parameter names follow the '@' rule of
     ''' GetRecord, and an empty array returns every row.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)
@@ -615,7 +615,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Caller's-connection form with equality filters and ordering. The WHERE clause is built
     ''' first, and strOrderBy is appended after it.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter())
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams As SqlParameter())
         Using clsEtx As New modPerformance.TraceObject
             Try
                 Dim aryWhere As New List(Of String)

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="scConnection">SqlConnection: connection</param>
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <returns>Strong-typed single data row</returns>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrProductSuppliers
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDrProductSuppliers
 
         ' With no filter, the first row of the whole table is returned, in an order the server
         ' chooses.
@@ -82,7 +82,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause</param>
     ''' <returns>Strong-typed single data row</returns>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDrProductSuppliers
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDrProductSuppliers
 
         ' Each parameter name without its "@" becomes the column it filters, and all filters are
         ' joined with AND. For example, "@fldSupplierCode" and "@ProductSuppliersIsActive" give
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause with LIKE if string</param>
     ''' <returns>Strong-typed single data row</returns>
-    Friend Overloads Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDrProductSuppliers
+    Friend Shared Function GetDataRowLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDrProductSuppliers
 
         ' String values are matched with LIKE, so the caller supplies any wildcards. Every other
         ' value uses "=", including DBNull, and "= NULL" matches no row while ANSI_NULLS is on.
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="guidProductSuppliersID">Argument of type "uniqueidentifier"</param>
     ''' <returns>Strong-typed single data row</returns>
     ''' <remarks>All arguments for the data row's primary key must be passed to the method in the same order as listed in this method's parameter list.</remarks>
-    Friend Overloads Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDrProductSuppliers
+    Friend Shared Function GetDataRow(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDrProductSuppliers
 
         ' Filters on ProductSuppliersID, which the doc comments call the primary key, so at most
         ' one row is expected. Nothing means no link has that ID.
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="scConnection">SqlConnection: connection</param>
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtProductSuppliers
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtProductSuppliers
 
         ' Reads every row of ProductSuppliers, and an empty table comes back as an empty
         ' clsDtProductSuppliers, never Nothing.
@@ -369,7 +369,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="scConnection">SqlConnection: connection</param>
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtProductSuppliers
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtProductSuppliers
 
         ' Same read as GetDataTable without a filter, but sorted by strOrderBy, which must name
         ' columns of ProductSuppliers.
@@ -419,7 +419,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
 
         ' Applies the same filter rules as the parameterised GetDataRow, but returns every
         ' matching row. No match gives an empty table, not Nothing.
@@ -496,7 +496,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
 
         ' Filters exactly as the parameterised GetDataTable, then sorts by strOrderBy. With no
         ' parameters, it sorts the whole table.
@@ -574,7 +574,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause with LIKE if a string</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
+    Friend Shared Function GetDataTableLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
 
         ' Table form of GetDataRowLike. String parameters use LIKE and all others use "=", and
         ' every matching row is returned.
@@ -654,7 +654,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <param name="aspParams">SqlParameter(): parameters to be used to create the query's WHERE clause with LIKE if a string</param>
     ''' <returns>Strong-typed single data table</returns>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlParameter()) As clsDtProductSuppliers
 
         ' Combines the LIKE filter with a sort. The WHERE text is built first and ORDER BY is
         ' appended after it.
@@ -736,7 +736,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="guidProductSuppliersID">Argument of type "uniqueidentifier"</param>
     ''' <returns>Strong-typed single data table</returns>
     ''' <remarks>All arguments for the data row's primary key must be passed to the method in the same order as listed in this method's parameter list.</remarks>
-    Friend Overloads Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDtProductSuppliers
+    Friend Shared Function GetDataTable(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDtProductSuppliers
 
         ' Returns a table instead of a row for a single ID. No match gives an empty table, not
         ' Nothing.
@@ -789,7 +789,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="guidProductSuppliersID">Argument of type "uniqueidentifier"</param>
     ''' <returns>Strong-typed single data table</returns>
     ''' <remarks>All arguments for the data row's primary key must be passed to the method in the same order as listed in this method's parameter list.</remarks>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDtProductSuppliers
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidProductSuppliersID As Guid) As clsDtProductSuppliers
 
         ' The filter is on one ProductSuppliersID, so the sort changes the order only if that ID
         ' occurs in more than one row.
@@ -845,7 +845,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="scConnection">SqlConnection: connection</param>
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <returns>Strong-typed single data set</returns>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsProductSuppliers
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsProductSuppliers
 
         ' Loads the whole table into a typed data set instead of a bare table.
         Using objTrace As New modPerformance.TraceObject
@@ -893,7 +893,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <param name="scConnection">SqlConnection: connection</param>
     ''' <param name="stTransaction">SqlTransaction: transaction</param>
     ''' <returns>Strong-typed single data set</returns>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsProductSuppliers
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsProductSuppliers
 
         ' Data-set form of GetDataTableSort, filled into the "ProductSuppliers" table of the data
         ' set.

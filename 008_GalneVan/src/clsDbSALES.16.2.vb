@@ -1,3 +1,4 @@
+#If False Then ' the older ALLCAPS version of this class stays out (README)
 Partial Public NotInheritable Class clsDbSALES
     Partial Public Class clsDrSALES
         Inherits System.Data.DataRow
@@ -181,6 +182,7 @@ Partial Public NotInheritable Class clsDbSALES
         End Property
     End Class
 End Class
+#End If
 
 Public Class clsDsSALES
     Inherits DataSet

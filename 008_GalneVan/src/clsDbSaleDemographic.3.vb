@@ -7,7 +7,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed datatable
     ' usage: Dim dt As New clsDbSaleDemographic.clsDtSaleDemographic
     ' dt = clsDbSaleDemographic.GetDataTable(whereClauses)
-    Friend Overloads Shared Function GetDataTable(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
+    Friend Shared Function GetDataTable(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
         ' Returns typed rows matching every given parameter by equality. Each parameter names both
         ' the column and the value, and an empty list returns the whole table.
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
@@ -75,7 +75,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ''' Same equality filter as GetDataTable, with strOrderBy added after the WHERE clause. The sort
     ''' text follows the rule noted below.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
             Try
                 ' Get the command object
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed datatable
     ' usage: Dim dt As New clsDbSaleDemographic.clsDtSaleDemographic
     ' dt = clsDbSaleDemographic.GetDataTableLike(whereClauses)
-    Friend Overloads Shared Function GetDataTableLike(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
+    Friend Shared Function GetDataTableLike(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
         ' Like GetDataTable, except that string-valued parameters are matched with LIKE, while all
         ' other values still use equality.
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
@@ -182,7 +182,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ''' Combines the LIKE matching of GetDataTableLike with the ORDER BY handling of
     ''' GetDataTableSort. Each rule applies exactly as in those methods.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
+    Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDtSaleDemographic
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
             Try
                 ' Get the command object
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed datatable
     ' usage: Dim dt As New clsDbSaleDemographic.clsDtSaleDemographic
     ' dt = clsDbSaleDemographic.GetDataTable(intSaleDemographicID)
-    Friend Overloads Shared Function GetDataTable(ByVal intSaleDemographicID As Integer) As clsDtSaleDemographic
+    Friend Shared Function GetDataTable(ByVal intSaleDemographicID As Integer) As clsDtSaleDemographic
         ' Fetches rows by SaleDemographicID through a fixed parameter, so no column name is taken
         ' from the caller. If no row has this id, the result is an empty table rather than
         ' Nothing.
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ''' Same id lookup as GetDataTable(Integer), with strOrderBy appended as written. Any columns it
     ''' names must be among those selected or in the table.
     ''' </summary>
-    Friend Overloads Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal intSaleDemographicID As Integer) As clsDtSaleDemographic
+    Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal intSaleDemographicID As Integer) As clsDtSaleDemographic
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
             Try
                 ' Get the command object
@@ -314,7 +314,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSet()
-    Friend Overloads Shared Function GetDataSet() As clsDsSaleDemographic
+    Friend Shared Function GetDataSet() As clsDsSaleDemographic
 
         ' Returns every row of SaleDemographic in a typed data set, with no filter and no defined
         ' order.
@@ -354,7 +354,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSetSort(strOrderBy)
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsSaleDemographic
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsSaleDemographic
 
         ' Same as GetDataSet() but sorted by strOrderBy, which is placed straight into the SQL. It
         ' must therefore be a valid ordering list and not empty.
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSet(whereClauses)
-    Friend Overloads Shared Function GetDataSet(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
+    Friend Shared Function GetDataSet(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
 
         ' Data set form of GetDataTable with parameters. It follows the same rules: the name gives
         ' the column, conditions are joined with AND, and an empty list returns all rows.
@@ -443,7 +443,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSetSort(strOrderBy, whereClauses)
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
 
         ' Data set form of GetDataTableSort. The equality filter is applied first, then
         ' strOrderBy.
@@ -496,7 +496,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSetLike(whereClauses)
-    Friend Overloads Shared Function GetDataSetLike(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
+    Friend Shared Function GetDataSetLike(ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
 
         ' Data set form of GetDataTableLike. Strings are matched with LIKE and every other value
         ' with equality.
@@ -550,7 +550,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSetLikeSort(strOrderBy, whereClauses)
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter) As clsDsSaleDemographic
 
         ' Data set form of GetDataTableLikeSort. It uses LIKE for strings, equality for other
         ' values, and then applies strOrderBy.
@@ -605,7 +605,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ' Get a typed dataset
     ' usage: Dim ds As New clsDbSaleDemographic.clsDsSaleDemographic
     ' ds = clsDbSaleDemographic.GetDataSet(intSaleDemographicID)
-    Friend Overloads Shared Function GetDataSet(ByVal intSaleDemographicID As Integer) As clsDsSaleDemographic
+    Friend Shared Function GetDataSet(ByVal intSaleDemographicID As Integer) As clsDsSaleDemographic
 
         ' Data set form of the id lookup. The data set's table is empty when no row has this id.
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()

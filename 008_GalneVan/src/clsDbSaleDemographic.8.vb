@@ -9,7 +9,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
+	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
 
 		' The strOrderBy text goes into the SQL exactly as given, so it must be a valid column
 		' list such as "[SaleID], [Age]". An empty string leaves a bare ORDER BY, which the server
@@ -55,7 +55,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
 
 		' Each parameter name, minus its "@", is used as a column name, so names must match
 		' SaleDemographic columns. Values travel as SQL parameters, never as SQL text.
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
 
 		' This overload combines the criteria rules of Fill with the verbatim strOrderBy rule of
 		' FillSort.
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
 
 		Using objTrace As New modPerformance.TraceObject
 
@@ -228,7 +228,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, ParamArray aspParams As SqlParameter())
 
 		' This overload combines the LIKE criteria of FillLike with the verbatim strOrderBy of
 		' FillSort. WHERE is built first and ORDER BY appended last.
@@ -282,7 +282,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, _
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, _
 		intSaleDemographicID As Integer)
 
 		' Loads only rows whose SaleDemographicID equals the argument. If none match, nothing is
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, _
+	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, _
 		intSaleDemographicID As Integer)
 
 		' The ID filter is parameterized, but strOrderBy is still inserted into the text as-is.
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction)
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction)
 
 		' Same query as the all-rows Fill, but the command carries stTransaction. A connection
 		' with a pending local transaction requires this, and the read then sees that
@@ -393,7 +393,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
+	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
 
 		Using objTrace As New modPerformance.TraceObject
 
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
 
 		' Transaction version of the criteria Fill. The name rules and the all-rows result on
 		' empty criteria are the same.
@@ -476,7 +476,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
 
 		' Transaction version of the criteria FillSort. Criteria come first, then the verbatim
 		' ORDER BY.
@@ -527,7 +527,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillLike(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
 
 		' Transaction version of FillLike. Only String values use LIKE; all other values use "=".
 		Using objTrace As New modPerformance.TraceObject
@@ -581,7 +581,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="strOrderBy">Name of the columns to sort the data by 
 	''' (e.g. "[ColumnName1], [ColumnName2]")</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
+	Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams As SqlParameter())
 
 		' Transaction version of FillLikeSort, with the same LIKE and ORDER BY rules.
 		Using objTrace As New modPerformance.TraceObject
@@ -634,7 +634,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' </summary>
 	''' <param name="dsDataSet">DataSet to be populated with the SaleDemographic data</param>
 	''' <param name="scConnection">SqlConnection to use when accessing the server</param>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, _
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, stTransaction As SqlTransaction, _
 		intSaleDemographicID As Integer)
 
 		' Transaction version of the by-ID Fill. It returns at most the rows with that ID and
@@ -668,7 +668,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' Delete the specified row from the SaleDemographic table.
 	''' </summary>
 	''' <param name="intSaleDemographicID">Value of the SaleDemographicID identifying the row to delete</param>
-	Friend Overloads Shared Sub Delete(intSaleDemographicID As Integer)
+	Friend Shared Sub Delete(intSaleDemographicID As Integer)
 
 		' Delete opens its own connection from g_strConnectionString and takes no transaction. It
 		' therefore runs outside any transaction a caller holds, and SQL Server commits it on its
@@ -708,7 +708,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <param name="aspParams">Number of SqlParameters Names = Table column names. 
 	''' Minimum one paramter must be passed. Values = Values to which column must match.</param>
 	''' <remarks>If more than one value is provided, they are "AND"ed together.</remarks>
-	Friend Overloads Shared Sub Delete(ParamArray aspParams As SqlParameter())
+	Friend Shared Sub Delete(ParamArray aspParams As SqlParameter())
 
 		' If aspParams is empty, no WHERE clause is added and the statement removes every row in
 		' SaleDemographic.

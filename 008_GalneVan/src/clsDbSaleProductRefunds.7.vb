@@ -8,7 +8,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Builds an equality filter with one condition per parameter and runs it on the caller's
         ' connection and transaction. With no parameters, every row in SaleProductRefunds is
         ' returned.
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Uses the same equality filter as GetDataSet, followed by an ORDER BY clause.
         Using mtoTrace As New TraceObject
             Try
@@ -131,7 +131,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Works like GetDataSet, except that string-valued parameters are matched with LIKE and
         ' all others with equality.
         Using mtoTrace As New TraceObject
@@ -189,7 +189,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Combines the LIKE filter of GetDataSetLike with the ORDER BY of GetDataSetSort.
         Using mtoTrace As New TraceObject
             Try
@@ -243,7 +243,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="intSaleProductRefundID"></param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intSaleProductRefundID As Integer) As clsDsSaleProductRefunds
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intSaleProductRefundID As Integer) As clsDsSaleProductRefunds
         ' Reads by SaleProductRefundID alone. An ID with no match gives an empty dataset rather
         ' than Nothing.
         Using mtoTrace As New TraceObject
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="intSaleProductRefundID"></param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intSaleProductRefundID As Integer) As clsDsSaleProductRefunds
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal intSaleProductRefundID As Integer) As clsDsSaleProductRefunds
         ' Runs the same query and returns the same result as GetDataSet(Integer); only the error
         ' text names GetRecord.
         Using mtoTrace As New TraceObject
@@ -310,7 +310,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetRecord(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Uses the same equality filter as GetDataSet. The statement has no row limit, so several
         ' matching rows all come back despite the method name.
         Using mtoTrace As New TraceObject
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' <param name="scConnection"></param>
     ''' <param name="stTransaction"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSaleProductRefunds
         ' Uses the same LIKE-or-equality filter as GetDataSetLike, and every matching row is
         ' returned.
         Using mtoTrace As New TraceObject
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' Fills an existing strongly typed DataSet.
     ''' </summary>
     ''' <param name="dsDataSet"></param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet)
         ' Reads every row of SaleProductRefunds into the caller's dataset. It opens its own
         ' connection from g_strConnectionString and takes no transaction, so the read runs outside
         ' any transaction the caller holds.
@@ -442,7 +442,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' Fills an existing strongly typed DataSet, sorting it to the designated order.
     ''' </summary>
     ''' <param name="dsDataSet"></param>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String)
+    Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String)
         ' Performs an unfiltered read on its own connection, sorted by strOrderBy.
         Using mtoTrace As New TraceObject
             Try
@@ -476,7 +476,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' </summary>
     ''' <param name="dsDataSet"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlParameter)
         ' Uses the same equality filter as GetDataSet, but on a new connection from
         ' g_strConnectionString, outside any caller transaction.
         Using mtoTrace As New TraceObject
@@ -526,7 +526,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' </summary>
     ''' <param name="dsDataSet"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         ' Applies the equality filter and then the ORDER BY on a connection of its own.
         Using mtoTrace As New TraceObject
             Try
@@ -576,7 +576,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     ''' </summary>
     ''' <param name="dsDataSet"></param>
     ''' <param name="aspParams"></param>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(ByVal dsDataSet As System.Data.DataSet, ByVal ParamArray aspParams() As SqlParameter)
         ' Uses the same LIKE-or-equality rule as GetDataSetLike, filling the caller's dataset on a
         ' connection of its own.
         Using mtoTrace As New TraceObject

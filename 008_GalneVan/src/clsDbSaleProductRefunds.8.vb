@@ -40,7 +40,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 					strSQL &= " WHERE " & Join(aswhere.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cnPOS As New SqlConnection(g_strConnectionString)
@@ -122,7 +122,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 	End Sub
 	''' <summary>
 	''' Loads the record with the given id on a new connection, sorted by strOrderBy, which still
-	''' has to pass CheckOrderBy.
+	''' has to pass CheckOrderBy8.
 	''' </summary>
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal intSaleProductRefundID As Integer)
 		Using oTraceObj = New TraceObject()
@@ -132,7 +132,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 				'Create a SQL statement
 				strSQL = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds]"
 				strSQL &= " WHERE [SaleProductRefundID] = @SaleProductRefundID"
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cnPOS As New SqlConnection(g_strConnectionString)
@@ -200,7 +200,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
 				'Create a SQL statement
 				strSQL = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds]"
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection)
@@ -288,7 +288,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 					strSQL &= " WHERE " & Join(aswhere.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection)
@@ -384,7 +384,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 					strSQL &= " WHERE " & Join(aswhere.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection)
@@ -446,7 +446,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 				'Create a SQL statement
 				strSQL = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds]"
 				strSQL &= " WHERE [SaleProductRefundID] = @SaleProductRefundID"
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection)
@@ -508,7 +508,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
 				'Create a SQL statement
 				strSQL = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds]"
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -595,7 +595,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 					strSQL &= " WHERE " & Join(aswhere.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
+				strSQL &= " ORDER BY " & CheckOrderBy8(strOrderBy)
 
 				'Retrieve the data
 				Using cmPOS As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -665,7 +665,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 #End Region
 
 	''' <summary>Rejects ORDER BY clauses containing characters other than column names, separators and sort keywords.</summary>
-	Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+	Private Shared Function CheckOrderBy8(ByVal strOrderBy As String) As String
 		' Null or empty is returned unchanged, which leaves a bare " ORDER BY " that the server
 		' rejects. The sort overloads therefore need a non-empty column list.
 		If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy

@@ -111,7 +111,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     ''' <summary>
     '''  Inserts a record into the "SalesProducts" table.
     ''' </summary>
-    Friend Overloads Shared Sub Insert(
+    Friend Shared Sub Insert(
       ByVal lngfldSaleID As Long, 
       ByVal intfldSaleProductID As Integer, 
       ByVal strfldSaleProductCode As String, 
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     ''' <summary>
     '''  Inserts a record from a clsDrSalesProducts row into the "SalesProducts" table.
     ''' </summary>
-    Friend Overloads Shared Sub InsertManualKeys(drRow As clsDrSalesProducts)
+    Friend Shared Sub InsertManualKeys(drRow As clsDrSalesProducts)
         ' This inserts one SalesProducts row from a prepared row, including both key values. It
         ' uses the same statement and parameter types as the field-by-field overload, and the same
         ' error handling.

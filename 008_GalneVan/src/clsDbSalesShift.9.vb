@@ -138,7 +138,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	'/ Delete records from database.
 	'/ </summary>
 	'/ <param name="aspParams">Parameter array of type SqlParameter.</param>
-	Friend Overloads Shared Sub Delete(ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Delete(ParamArray aspParams() As SqlParameter)
 		Using pt As New modPerformance.TraceObject
 
 			Try
@@ -193,7 +193,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	'/ </summary>
 	'/ <param name="scConnection">SqlConnection object to be used.</param>
 	'/ <param name="lngfldSalesShiftID">A Long value containing the value of fldSalesShiftID field.</param>
-	Friend Overloads Shared Sub Delete(scConnection As SqlConnection, lngfldSalesShiftID As Long)
+	Friend Shared Sub Delete(scConnection As SqlConnection, lngfldSalesShiftID As Long)
 		' The caller owns the connection. It must already be open, and it is left open here.
 		Using pt As New modPerformance.TraceObject
 
@@ -225,7 +225,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	'/ </summary>
 	'/ <param name="scConnection">SqlConnection object to be used.</param>
 	'/ <param name="aspParams">Parameter array of type SqlParameter.</param>
-	Friend Overloads Shared Sub Delete(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Delete(scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
 		Using pt As New modPerformance.TraceObject
 
 			Try
@@ -274,7 +274,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	'/ <param name="scConnection">SqlConnection object to be used.</param>
 	'/ <param name="stTransaction">SqlTransaction object to be used.</param>
 	'/ <param name="lngfldSalesShiftID">A Long value containing the value of fldSalesShiftID field.</param>
-	Friend Overloads Shared Sub Delete(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldSalesShiftID As Long)
+	Friend Shared Sub Delete(scConnection As SqlConnection, stTransaction As SqlTransaction, lngfldSalesShiftID As Long)
 		Using pt As New modPerformance.TraceObject
 
 			Try
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	'/ <param name="scConnection">SqlConnection object to be used.</param>
 	'/ <param name="stTransaction">SqlTransaction object to be used.</param>
 	'/ <param name="aspParams">Parameter array of type SqlParameter.</param>
-	Friend Overloads Shared Sub Delete(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Delete(scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 		Using pt As New modPerformance.TraceObject
 
 			Try

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <summary>
     ''' Querieses the database and returns a dataset containing any records where the supplied parameters are like values in the corresponding fields.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
 
         ' Runs on the caller's connection and transaction, so the read sees the caller's
         ' uncommitted changes. SqlDataAdapter.Fill opens scConnection if it is closed and closes
@@ -93,7 +93,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' as written, so it must be a non-empty ORDER BY list of SubOperation columns, such as
     ''' "[fldSubOperationDate] DESC". Empty text leaves a bare ORDER BY and the query fails.
     ''' </summary>
-    Friend Overloads Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
+    Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
 
         Using oTrace As New modPerformance.TraceObject
             Try
@@ -157,7 +157,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' Querieses the database and returns a dataset containing the requested record.
     ''' </summary>
     ''' <param name="lngfldSubOperationID">Primary Key</param>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection,
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection,
                         ByVal stTransaction As SqlClient.SqlTransaction,
                         ByVal lngfldSubOperationID As Long) As clsDsSubOperation
 
@@ -204,7 +204,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' Querieses the database and returns a dataset containing the requested record.
     ''' </summary>
     ''' <param name="lngfldSubOperationID">Primary Key</param>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldSubOperationID As Long) As clsDsSubOperation
+    Friend Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldSubOperationID As Long) As clsDsSubOperation
 
         ' Builds the same query and returns the same result as GetDataSet by ID; only the error
         ' text differs.
@@ -247,7 +247,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <summary>
     ''' Querieses the database and returns a dataset containing the requested record.
     ''' </summary>
-    Friend Overloads Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
+    Friend Shared Function GetRecord(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
 
         ' Unlike GetRecordLike, this compares every value with "=", strings included, so a '%' in
         ' a value is matched literally.
@@ -304,7 +304,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <summary>
     ''' Querieses the database and returns a dataset containing the requested record.
     ''' </summary>
-    Friend Overloads Shared Function GetRecordLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
+    Friend Shared Function GetRecordLike(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
 
         ' Follows the same rules as GetDataSetLike: String values become LIKE patterns, everything
         ' else an equality test.
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' </summary>
     ''' <param name="dsDataSet">Target dataset (need not be typed); will generally be a clsDsSubOperation</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
 
         ' Opens its own connection from g_strConnectionString, so the read runs outside any
         ' transaction the caller holds.
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' </summary>
     ''' <param name="dsDataSet">Target dataset (need not be typed); will generally be a clsDsSubOperation</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
 
         ' Returns every row of SubOperation in strOrderBy order. strOrderBy follows the same rules
         ' as in GetDataSetLikeSort and must not be empty.
@@ -473,7 +473,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <param name="dsDataSet">Target dataset (need not be typed); will generally be a clsDsSubOperation</param>
     ''' <param name="aspParams">Fields and values to be searched for</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Exact-match filter on a private connection. Every value, strings included, is compared
         ' with "=".
@@ -541,7 +541,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <param name="strOrderBy">Fields to sort by</param>
     ''' <param name="aspParams">Fields and values to be searched for</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Exact-match filter with sorting. strOrderBy is appended after the WHERE text and must be
         ' a non-empty list of SubOperation columns.
@@ -609,7 +609,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <param name="dsDataSet">Target dataset (need not be typed); will generally be a clsDsSubOperation</param>
     ''' <param name="aspParams">Fields and values to be searched for</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Pattern filter on a private connection: String values become LIKE patterns, and all
         ' other values, Nothing and DBNull included, become "=" tests.
@@ -682,7 +682,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <param name="strOrderBy">Fields to sort by</param>
     ''' <param name="aspParams">Fields and values to be searched for</param>
     ''' <remarks>Fills the "SubOperation" table</remarks>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Pattern filter with sorting on a private connection. strOrderBy goes after the WHERE
         ' text and must not be empty.

@@ -8,7 +8,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' connection is closed the adapter opens and closes it. When a transaction is passed, the
     ''' connection must already be open.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -41,7 +41,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' <summary>
     ''' Loads every row, ordered by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -68,7 +68,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' Loads only rows whose columns equal all given parameters, joined with AND. Each parameter
     ''' name is '@' plus the column name.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' <summary>
     ''' Same filter as the parameterized Fill, then ordered by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -145,7 +145,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' <summary>
     ''' Like the parameterized Fill, except that string parameters are pattern matched.
     ''' </summary>
-    Friend Overloads Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLike(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' <summary>
     ''' Pattern filter as in FillLike, then ordered by strOrderBy.
     ''' </summary>
-    Friend Overloads Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
+    Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
@@ -224,7 +224,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' Loads the row with the given fldTransactionID, if it exists. At most one row is expected, as
     ''' the ID is the lookup key.
     ''' </summary>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldTransactionID As Int64)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal lngfldTransactionID As Int64)
         Using objTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String

@@ -26,6 +26,7 @@ Partial Public NotInheritable Class clsDbTransaction
     ''' These constants must match the column names in [Transaction] and the column keys of
     ''' clsDrTransaction exactly, because both the row lookups and the SQL text depend on them.
     ''' </summary>
+#If False Then ' these constants stand in clsDbTransaction.vb
     Public Const FieldNamefldTransactionID As String = "fldTransactionID"
     Public Const FieldNamefldProductCode As String = "fldProductCode"
     Public Const FieldNamefldGradeCode As String = "fldGradeCode"
@@ -53,6 +54,7 @@ Partial Public NotInheritable Class clsDbTransaction
     Public Const FieldNamefldExternalSerial As String = "fldExternalSerial"
     Public Const FieldNamefldIsProcessed As String = "fldIsProcessed"
     Public Const FieldNamefldTransactionActualWeight As String = "fldTransactionActualWeight"
+#End If
 
     ''' <summary>
     ''' Inserts every column except fldTransactionID so the table assigns the key, then writes that

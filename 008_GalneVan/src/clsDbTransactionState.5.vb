@@ -5,7 +5,7 @@ Partial Public NotInheritable Class clsDbTransactionState
   ' ******************************************************************************
   ' Rejects ORDER BY text that could end the statement or open a comment or string.
   ' ******************************************************************************
-  Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
+  Private Shared Sub CheckOrderBy5(ByVal strOrderBy As String)
     If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("/*")) Then
       Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
     End If
@@ -74,12 +74,12 @@ Partial Public NotInheritable Class clsDbTransactionState
 
   ''' <summary>
   ''' Same as the parameterised GetDataSet, with strOrderBy appended as the ORDER BY clause after it
-  ''' passes CheckOrderBy.
+  ''' passes CheckOrderBy5.
   ''' </summary>
   Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsTransactionState
     Using otracer As New modPerformance.TraceObject
       Try
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy5(strOrderBy)
         Dim spParam As SqlParameter
         Dim lstrClauses As New List(Of String)
         Dim strSql As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" & _
@@ -168,7 +168,7 @@ Partial Public NotInheritable Class clsDbTransactionState
   Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsTransactionState
     Using otracer As New modPerformance.TraceObject
       Try
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy5(strOrderBy)
         Dim spParam As SqlParameter
         Dim lstrClauses As New List(Of String)
         Dim strSql As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" & _
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class clsDbTransactionState
   Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal lngfldTransactionStateID As Long) As clsDsTransactionState
     Using otracer As New modPerformance.TraceObject
       Try
-        CheckOrderBy(strOrderBy)
+        CheckOrderBy5(strOrderBy)
         Dim strSql As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" & _
          " FROM [TransactionState]" & _
            " WHERE [fldTransactionStateID] = @fldTransactionStateID" & _

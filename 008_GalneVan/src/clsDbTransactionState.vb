@@ -467,7 +467,7 @@ Partial Public NotInheritable Class clsDbTransactionState
   ''' Overwrites both columns of the record with this ID. An ID that matches no record updates
   ''' nothing and raises no error, because the affected-row count is not checked.
   ''' </summary>
-  Friend Overloads Shared Sub Update(ByVal lngfldTransactionStateID As Long,
+  Friend Shared Sub Update(ByVal lngfldTransactionStateID As Long,
                            ByVal strfldTransactionStateDescription As String, ByVal blnfldTransactionStateActive As Boolean)
     Using pmTracer As New TraceObject
       Try
@@ -503,7 +503,7 @@ Partial Public NotInheritable Class clsDbTransactionState
   ''' Same as above, with all three values taken from the row. The row's ID selects which record
   ''' changes, so it must already hold the stored key.
   ''' </summary>
-  Friend Overloads Shared Sub Update(ByVal drRow As clsDrTransactionState)
+  Friend Shared Sub Update(ByVal drRow As clsDrTransactionState)
     Using pmTracer As New TraceObject
       Try
         ' Define the UPDATE SQL Statement.
@@ -537,7 +537,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 #End Region ' Update command
 
 #Region "Update TransactionCommand"
-  Friend Overloads Shared Sub Update(ByVal lngfldTransactionStateID As Long, ByVal ParamArray aspParams() As SqlParameter)
+  Friend Shared Sub Update(ByVal lngfldTransactionStateID As Long, ByVal ParamArray aspParams() As SqlParameter)
     Using pmTracer As New TraceObject
       Dim lstParams As New List(Of String)
       Try

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
     ''' <returns>A data set holding the matching records</returns>
-    Friend Overloads Shared Function GetDataSetSort _
+    Friend Shared Function GetDataSetSort _
     (ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, _
     ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' Runs on the caller's connection and transaction. Each parameter becomes a condition
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query. Not mandatory, can be Nothing.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
     ''' <returns>A data set holding the matching records</returns> 
-    Friend Overloads Shared Function GetDataSetLike _
+    Friend Shared Function GetDataSetLike _
     (ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, _
     ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' String-valued parameters match with LIKE and all others with =, joined by AND. There
@@ -182,7 +182,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query. Not mandatory, can be Nothing.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
     ''' <returns>A data set holding the matching records</returns> 
-    Friend Overloads Shared Function GetDataSetLikeSort _
+    Friend Shared Function GetDataSetLikeSort _
     (ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, _
     ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' Same matching rules as GetDataSetLike, with strOrderBy appended after the WHERE
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query. Not mandatory, can be Nothing.</param>
     ''' <param name="guidDBSynchID">ID of the record to retrieve.</param>
     ''' <returns>A data set holding the matching record</returns>
-    Friend Overloads Shared Function GetDataSet _
+    Friend Shared Function GetDataSet _
         (ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, _
          ByVal guidDBSynchID As Guid) As clsDsxDBSynch
         ' An unknown ID gives an empty table, not an error. Each stored record with that ID is
@@ -297,7 +297,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query. Not mandatory, can be Nothing.</param>
     ''' <param name="guidDBSynchID">ID of the record to retrieve.</param>
     ''' <returns>A data set holding the matching record</returns>
-    Friend Overloads Shared Function GetRecord _
+    Friend Shared Function GetRecord _
     (ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, _
      ByVal guidDBSynchID As Guid) As clsDsxDBSynch
 
@@ -347,7 +347,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
     ''' <returns>A data set holding the matching records</returns>
-    Friend Overloads Shared Function GetRecord _
+    Friend Shared Function GetRecord _
     (ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, _
      ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
 
@@ -416,7 +416,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' <param name="stTransaction">Ambient SqlTransaction to use for the query. Not mandatory, can be Nothing.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
     ''' <returns>A data set holding the matching records</returns>
-    Friend Overloads Shared Function GetRecordLike _
+    Friend Shared Function GetRecordLike _
     (ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, _
      ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' Same query rules as GetDataSetLike, with the GetRecord prefix in error messages.
@@ -469,7 +469,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' Fill a data set with all records in the xDBSynch table.
     ''' </summary>
     ''' <param name="dsDataSet">Data set to fill.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet)
         ' Opens its own connection from modGlobals.g_strConnectionString and uses no
         ' transaction, so it cannot take part in a transaction the caller holds. All rows are
         ' read, in no set order.
@@ -563,7 +563,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' </summary>
     ''' <param name="dsDataSet">Data set to fill.</param>
     ''' <param name="aspParams">List of SqlParameter objects to be used in the WHERE clause of the query.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlClient.SqlParameter())
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal ParamArray aspParams As SqlClient.SqlParameter())
 
         ' Same equality WHERE building as GetRecord, but on a new connection from
         ' modGlobals.g_strConnectionString and into the caller's data set.
@@ -834,7 +834,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ''' </summary>
     ''' <param name="dsDataSet">Data set to fill.</param>
     ''' <param name="guidDBSynchID">ID of the record to retrieve.</param>
-    Friend Overloads Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal guidDBSynchID As Guid)
+    Friend Shared Sub Fill(ByVal dsDataSet As DataSet, ByVal guidDBSynchID As Guid)
         ' Looks up one ID on its own connection and adds any match to the caller's data set.
         ' An unknown ID adds nothing and raises no error.
         Using objTrace As New TraceObject

@@ -63,7 +63,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 	''' Loads every xDBSynch row on the caller's connection. Without ORDER BY, the row order is not
 	''' guaranteed.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection)
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection)
 
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
@@ -129,7 +129,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 	''' Loads the rows whose columns equal the given parameter values, with one column per parameter
 	''' name.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, ParamArray aspParams() As SqlParameter)
 
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 	''' <summary>
 	''' Loads the rows whose DBSynchID equals guidDBSynchID on the caller's connection.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, guidDBSynchID As Guid)
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection, guidDBSynchID As Guid)
 
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
@@ -433,7 +433,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 	''' <summary>
 	''' Loads every xDBSynch row inside the caller's transaction.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection _
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection _
 		, stTransaction As SqlTransaction)
 
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
@@ -501,7 +501,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 	''' <summary>
 	''' Loads the rows equal to the given parameters inside the caller's transaction.
 	''' </summary>
-	Friend Overloads Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection _
+	Friend Shared Sub Fill(dsDataSet As DataSet, scConnection As SqlConnection _
 		, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()

@@ -1,6 +1,6 @@
 Partial Public NotInheritable Class clsDbxPrivilege
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataSetLikeSort( _
+  Friend Shared Function GetDataSetLikeSort( _
     ByVal strOrderBy As String, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDsxPrivilege ' Encapsulate data
@@ -84,7 +84,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataSet( _
+  Friend Shared Function GetDataSet( _
     ByVal guidPrivilegeID As Guid _
   ) As clsDsxPrivilege ' Encapsulate data from table or view "xPrivilege"
     ' Reads the one privilege with this ID into a new typed data set. An unknown ID gives an empty
@@ -128,7 +128,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataSetSort( _
+  Friend Shared Function GetDataSetSort( _
     ByVal strOrderBy As String, _
     ByVal guidPrivilegeID As Guid _
   ) As clsDsxPrivilege ' Encapsulate data from table or view "xPrivilege"
@@ -172,7 +172,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetRecord( _
+  Friend Shared Function GetRecord( _
     ByVal guidPrivilegeID As Guid _
   ) As clsDsxPrivilege ' Encapsulate data from table or view "xPrivilege"
     ' Same query and result as GetDataSet by ID, with its own error text.
@@ -215,7 +215,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetRecord( _
+  Friend Shared Function GetRecord( _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDsxPrivilege ' Encapsulate data
     ' Like GetDataSetLikeSort, but every parameter, strings included, is an exact match, and rows
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetRecordLike( _
+  Friend Shared Function GetRecordLike( _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDsxPrivilege ' Encapsulate data
     ' Like GetRecord with parameters, but string values use LIKE so they can carry wildcards.
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataRow( _
+  Friend Shared Function GetDataRow( _
     ByVal scConnection As SqlClient.SqlConnection _
   ) As clsDbxPrivilege.clsDrxPrivilege ' Encapsulate data from table or view "xPrivilege"
     ' Uses the caller's connection, which remains the caller's to open, close and dispose. Returns
@@ -376,7 +376,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataRow( _
+  Friend Shared Function GetDataRow( _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDbxPrivilege.clsDrxPrivilege ' Encapsulate data
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataRowLike( _
+  Friend Shared Function GetDataRowLike( _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDbxPrivilege.clsDrxPrivilege ' Encapsulate data
@@ -499,7 +499,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataRow( _
+  Friend Shared Function GetDataRow( _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal guidPrivilegeID As Guid _
   ) As clsDbxPrivilege.clsDrxPrivilege ' Encapsulate data from table or view "xPrivilege"
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataTable( _
+  Friend Shared Function GetDataTable( _
     ByVal scConnection As SqlClient.SqlConnection _
   ) As clsDbxPrivilege.clsDtxPrivilege ' Encapsulate data from table or view "xPrivilege"
     ' Reads the whole table, unsorted, on the caller's connection. The caller keeps ownership of
@@ -582,7 +582,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataTableSort( _
+  Friend Shared Function GetDataTableSort( _
     ByVal strOrderBy As String, _
     ByVal scConnection As SqlClient.SqlConnection _
   ) As clsDbxPrivilege.clsDtxPrivilege ' Encapsulate data from table or view "xPrivilege"
@@ -619,7 +619,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataTable( _
+  Friend Shared Function GetDataTable( _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _
   ) As clsDbxPrivilege.clsDtxPrivilege ' Encapsulate data
@@ -671,7 +671,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     End Using
   End Function
   ' ====================================================================================================
-  Friend Overloads Shared Function GetDataTableSort( _
+  Friend Shared Function GetDataTableSort( _
     ByVal strOrderBy As String, _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter _

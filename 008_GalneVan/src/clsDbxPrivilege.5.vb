@@ -238,7 +238,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' </summary>
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDsxPrivilege
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -272,7 +272,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="strOrderBy">Order by clause to be applied to the query</param>
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDsxPrivilege
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -305,7 +305,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <param name="aspParams">Record field values to match. Note: All paramters must supply a leading "@" in the Name property and only an equals "=" comparison will be tested for. The query is constructed as "field = @field [AND ...]"</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <param name="aspParams">Record field values to match. Note: All paramters must supply a leading "@" in the Name property and only an equals "=" comparison will be tested for. The query is constructed as "field = @field [AND ...]"</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <param name="aspParams">Record field values to match. Note: All paramters must supply a leading "@" in the Name property and only an equals "=" or "LIKE" comparison will be tested for. The query is constructed as "field = @field [LIKE or =] @field [AND ...]"</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
+    Friend Shared Function GetDataSetLike(ByVal scConnection As SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -520,7 +520,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <param name="guidPrivilegeID">Unique ID of the record</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal guidPrivilegeID As Guid) As clsDsxPrivilege
+    Friend Shared Function GetDataSet(ByVal scConnection As SqlClient.SqlConnection, ByVal guidPrivilegeID As Guid) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try
@@ -554,7 +554,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="scConnection">SqlConnection object to execute the query with</param>
     ''' <param name="guidPrivilegeID">Unique ID of the record</param>
     ''' <returns>Returns a clsDsxPrivilege (DataSet) object</returns>
-    Friend Overloads Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidPrivilegeID As Guid) As clsDsxPrivilege
+    Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal guidPrivilegeID As Guid) As clsDsxPrivilege
         Using objTrace As New TraceObject
             Dim data As clsDsxPrivilege
             Try

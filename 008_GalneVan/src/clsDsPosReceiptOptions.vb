@@ -28,7 +28,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
         ''' Always stores a sort order. To leave it DBNull, use NewPosReceiptOptionsRow, call
         ''' SetReceiptOptionSortOrderNull, then add the row.
         ''' </summary>
-        Public Overloads Function AddPosReceiptOptionsRow(ReceiptName As String, ReceiptOptionName As String, ReceiptOptionSortOrder As Integer, ReceiptOptionValue As Boolean) As clsDrPosReceiptOptions
+        Public Function AddPosReceiptOptionsRow(ReceiptName As String, ReceiptOptionName As String, ReceiptOptionSortOrder As Integer, ReceiptOptionValue As Boolean) As clsDrPosReceiptOptions
             Dim rowPosReceiptOptionsRow As clsDrPosReceiptOptions = CType(NewRow, clsDrPosReceiptOptions)
             ' Values must follow the column order set in InitClass: receipt name, option name,
             ' sort order, value.

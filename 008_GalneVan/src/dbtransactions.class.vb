@@ -6,13 +6,11 @@ Imports System.ComponentModel
 Imports System.Data.SqlClient
 
 Partial Public Class DbPcsTransaction
-    Implements INotifyPropertyChanged
 
     ''' <summary>
     ''' Bindings match on the name string passed with each event, so every name given to
     ''' RaisePropertyChanged must equal its property name exactly, misspellings included.
     ''' </summary>
-    Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
     ''' Column order is a contract: the reader constructor reads these columns by position 0 to 36,
