@@ -77,7 +77,7 @@ Public Class ProductMenuButton
     <Category("Data")> _
     <Description("Image to display on the button.")> _
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)> _
-    <DefaultValue(Nothing)> _
+    <DefaultValue(GetType(Image), Nothing)> _
     Public Property Image() As Image
         Get
             Return m_imgPropImage
@@ -357,6 +357,16 @@ Public Class ProductMenuButton
         ' Force redraw
         Invalidate()
 
+    End Sub
+
+    ''' <summary>
+    ''' The same without a size, for a button whose size its layout sets.
+    ''' </summary>
+    Public Sub UpdateProperties(ByVal imgTargetImage As Image, ByVal blnTargetVisiblity As Boolean, ByVal strTargetText As String, _
+      ByVal cTargetBorderColor As Color, ByVal fFont As Font, ByVal caAlignment As ContentAlignment, _
+      ByVal cTextColor As Color, ByVal cTextOutlineColor As Color, ByVal sngOutlineWidth As Decimal, ByVal cBackColor As Color)
+        UpdateProperties(imgTargetImage, blnTargetVisiblity, strTargetText, Size, cTargetBorderColor, fFont, caAlignment, _
+                         cTextColor, cTextOutlineColor, sngOutlineWidth, cBackColor)
     End Sub
 
     ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.ComponentModel.Design
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' Shared helpers only. MustInherit plus a protected constructor stops direct instantiation.
 ''' </summary>
@@ -52,4 +52,9 @@ Friend MustInherit Class DesignerTransactionUtility
         End Try
     End Function
 End Class
+
+''' <summary>
+''' An operation run inside a designer transaction by DesignerTransactionUtility.DoInTransaction.
+''' </summary>
+Public Delegate Function TransactionAwareParammedMethod(ByVal dhHost As IDesignerHost, ByVal objParam As Object) As Object
 End Namespace

@@ -1,4 +1,4 @@
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class MultiPaneControlSwitcher
     Inherits System.Windows.Forms.UserControl

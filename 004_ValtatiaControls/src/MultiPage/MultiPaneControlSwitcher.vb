@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' Side strip of toggle buttons, one for each page of the linked MultiPaneControl. Each button's
 ''' Tag holds its page, and every handler finds a page's button by that Tag.

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' Caption bar showing the Text of the linked control's selected page. The text is cached in
 ''' m_strText and refreshed when the selection or the page text changes.

@@ -4,7 +4,7 @@ Imports System.Drawing.Design
 Imports System.Runtime.Serialization
 Imports System.Security.Permissions
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' Toolbox entry that drops a MultiPaneControl already holding one page. Both are created in one
 ''' designer transaction, so one undo removes both.

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
     ''' <summary>
     ''' Sidebar that draws one row per page of the attached MultiPaneControl into an off-screen
     ''' bitmap. Every paint just copies that bitmap, so every state change must call RefreshControl
@@ -159,6 +159,11 @@ Namespace MultiPage
                 ' Assigning the same instance again skips the rebuild and repaint.
                 If Me.m_mpcControl IsNot value Then
                     Me.m_mpcControl = value
+                    If value IsNot Nothing Then
+                        For Each page As MultiPanePage In value.Controls
+                            Me.AttachPage(page)
+                        Next
+                    End If
                     Me.RefreshControl()
                     Me.Invalidate()
                 End If
@@ -185,12 +190,15 @@ Namespace MultiPage
 #Region "Protected Methods"
         Private Sub m_mpcControl_PageAdded(ByVal sender As Object, ByVal e As MultiPanePageEventArgs) _
             Handles m_mpcControl.PageAdded
+            Me.AttachPage(e.Page)
             Me.RefreshControl()
             Me.Invalidate()
         End Sub
 
         Private Sub m_mpcControl_PageRemoved(ByVal sender As Object, ByVal e As MultiPanePageEventArgs) _
             Handles m_mpcControl.PageRemoved
+            RemoveHandler e.Page.TextChanged, AddressOf Page_TextChanged
+            RemoveHandler e.Page.EnabledChanged, AddressOf Page_EnabledChanged
             Me.RefreshControl()
             Me.Invalidate()
         End Sub
@@ -199,6 +207,14 @@ Namespace MultiPage
             Handles m_mpcControl.SelectedPageChanged
             Me.RefreshControl()
             Me.Invalidate()
+        End Sub
+
+        ''' <summary>
+        ''' A page's row shows its Text and Enabled state, so either change redraws.
+        ''' </summary>
+        Private Sub AttachPage(ByVal page As MultiPanePage)
+            AddHandler page.TextChanged, AddressOf Page_TextChanged
+            AddHandler page.EnabledChanged, AddressOf Page_EnabledChanged
         End Sub
 
         Private Sub Page_TextChanged(ByVal sender As Object, ByVal e As EventArgs)

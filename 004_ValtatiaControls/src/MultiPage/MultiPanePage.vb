@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' A page of a MultiPaneControl, hidden from the toolbox, so it is added only through its
 ''' container.

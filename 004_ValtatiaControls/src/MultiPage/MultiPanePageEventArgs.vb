@@ -1,4 +1,4 @@
-Namespace MultiPage
+Namespace MultiPageContainer.MultiPage
 ''' <summary>
 ''' Carries the page that was added or removed.
 ''' </summary>
