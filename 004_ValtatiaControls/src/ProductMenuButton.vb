@@ -2,6 +2,8 @@ Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 
+' 008's product menu (frmPopupProductMenu) creates it as GalneVan.ProductMenuButton.
+Namespace Global.GalneVan
 ''' <summary>
 ''' Double-clicking the control in the designer creates a Click handler. Every appearance setter
 ''' calls Invalidate, so a property change repaints on the next paint cycle.
@@ -673,3 +675,4 @@ Public Class ProductMenuButton
     End Sub
 
 End Class
+End Namespace

@@ -3,7 +3,7 @@ Public Class ProductMenuButtonTests
     ''' <summary>
     ''' Reaches the mouse and drag handlers that the window system would call.
     ''' </summary>
-    Private Class TestButton : Inherits ProductMenuButton
+    Private Class TestButton : Inherits GalneVan.ProductMenuButton
         Public Sub Mouse(strWhat As String, x As Integer, y As Integer)
             Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
             Select Case strWhat
@@ -16,8 +16,8 @@ Public Class ProductMenuButtonTests
         ''' <summary>
         ''' Drops onto this button what a drag from pmbSource carries (its DropData).
         ''' </summary>
-        Public Function DropFrom(pmbSource As ProductMenuButton, objData As Object) As DragEventArgs
-            Dim tDropData As Type = GetType(ProductMenuButton).GetNestedType("DropData", Reflection.BindingFlags.NonPublic)
+        Public Function DropFrom(pmbSource As GalneVan.ProductMenuButton, objData As Object) As DragEventArgs
+            Dim tDropData As Type = GetType(GalneVan.ProductMenuButton).GetNestedType("DropData", Reflection.BindingFlags.NonPublic)
             Dim doData As New DataObject(Activator.CreateInstance(tDropData, pmbSource, objData))
             Dim e As New DragEventArgs(doData, 0, 0, 0, DragDropEffects.Move, DragDropEffects.None)
             OnDragOver(e)
@@ -28,7 +28,7 @@ Public Class ProductMenuButtonTests
 
     <Fact>
     Public Sub UpdatePropertiesShowsTheProduct()
-        Using pmb As New ProductMenuButton() With {.Size = New Size(64, 64)}
+        Using pmb As New GalneVan.ProductMenuButton() With {.Size = New Size(64, 64)}
             Using bmpProduct As New Bitmap(8, 8)
                 Using g As Graphics = Graphics.FromImage(bmpProduct)
                     g.Clear(Color.Lime)
