@@ -21,7 +21,13 @@ Public Class DatabaseConnectionEditor
             Return csb.ConnectionString
         End Get
         Set(ByVal value As String)
-            Dim csb As New SqlConnectionStringBuilder(value)
+            Dim csb As SqlConnectionStringBuilder
+            Try
+                csb = New SqlConnectionStringBuilder(value)
+            Catch ex As ArgumentException
+                ' An unparsable string leaves every field as it was.
+                Return
+            End Try
             txtUsername.Text = csb.UserID
             txtPassword.Text = csb.Password
             cmbServer.Text = csb.DataSource
