@@ -2,6 +2,8 @@ Imports System.ComponentModel
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 
+' 008's product menu (frmPopupProductMenu) creates it as GalneVan.ProductMenuButton.
+Namespace Global.GalneVan
 ''' <summary>
 ''' Double-clicking the control in the designer creates a Click handler. Every appearance setter
 ''' calls Invalidate, so a property change repaints on the next paint cycle.
@@ -77,7 +79,7 @@ Public Class ProductMenuButton
     <Category("Data")> _
     <Description("Image to display on the button.")> _
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)> _
-    <DefaultValue(Nothing)> _
+    <DefaultValue(GetType(Image), Nothing)> _
     Public Property Image() As Image
         Get
             Return m_imgPropImage
@@ -357,6 +359,16 @@ Public Class ProductMenuButton
         ' Force redraw
         Invalidate()
 
+    End Sub
+
+    ''' <summary>
+    ''' The same without a size, for a button whose size its layout sets.
+    ''' </summary>
+    Public Sub UpdateProperties(ByVal imgTargetImage As Image, ByVal blnTargetVisiblity As Boolean, ByVal strTargetText As String, _
+      ByVal cTargetBorderColor As Color, ByVal fFont As Font, ByVal caAlignment As ContentAlignment, _
+      ByVal cTextColor As Color, ByVal cTextOutlineColor As Color, ByVal sngOutlineWidth As Decimal, ByVal cBackColor As Color)
+        UpdateProperties(imgTargetImage, blnTargetVisiblity, strTargetText, Size, cTargetBorderColor, fFont, caAlignment, _
+                         cTextColor, cTextOutlineColor, sngOutlineWidth, cBackColor)
     End Sub
 
     ''' <summary>
@@ -663,3 +675,4 @@ Public Class ProductMenuButton
     End Sub
 
 End Class
+End Namespace
