@@ -142,7 +142,7 @@ Friend Class WebRequestor
 
     ''' <summary>
     ''' Like ProcessPost, except the body is returned as raw text instead of being deserialized into
-    ''' a type. A 4xx or 5xx status still throws through HandleErrors.
+    ''' a type, and the status is left for the caller to check.
     ''' </summary>
     Public Shared Function ProcessPostNoCheck(strBaseUri As String, strEndpoint As String, objBody As Object, Optional dicParameters As Dictionary(Of String, String) = Nothing, Optional intTimeout? As Integer = Nothing) As WebServiceResult
         Dim wrqRequest As HttpWebRequest = WebRequest.Create(GetUri(strBaseUri, strEndpoint, dicParameters)), bytRequest As Byte(), bytResponse As Byte(), intResponseCode As Integer
@@ -183,7 +183,6 @@ Friend Class WebRequestor
             End If
         End Try
 
-        HandleErrors(intResponseCode, bytResponse)
         Return New WebServiceResult(intResponseCode, ms_eEncoding.GetString(bytResponse))
     End Function
 
@@ -432,7 +431,7 @@ Friend Class WebRequestor
     End Function
 
     ''' <summary>
-    ''' Async counterpart of ProcessPostNoCheck. Error statuses still throw.
+    ''' Async counterpart of ProcessPostNoCheck. The status is left for the caller to check.
     ''' </summary>
     Public Shared Async Function ProcessPostNoCheckAsync(strBaseUri As String, strEndpoint As String, objBody As Object, Optional dicParameters As Dictionary(Of String, String) = Nothing, Optional intTimeout? As Integer = Nothing) As Task(Of WebServiceResult)
         Dim wrqRequest As HttpWebRequest = WebRequest.Create(GetUri(strBaseUri, strEndpoint, dicParameters)), bytRequest As Byte(), bytResponse As Byte(), intResponseCode As Integer
@@ -473,7 +472,6 @@ Friend Class WebRequestor
             End If
         End Try
 
-        HandleErrors(intResponseCode, bytResponse)
         Return New WebServiceResult(intResponseCode, ms_eEncoding.GetString(bytResponse))
     End Function
 
