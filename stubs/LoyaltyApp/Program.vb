@@ -170,6 +170,8 @@ Module Program
                 Throw New HttpError(422, "invalid_order_type", "Unknown order type.")
         End Select
         m_lstOrders.Add(oOrder)
+        ' The token is what the customer would scan: POST customer/scan {"token": "..."} accepts the order.
+        Console.WriteLine("order " & oOrder.Id & " (" & oOrder.OrderType & " " & oOrder.Amount & ") token " & oOrder.Token)
         Return oOrder
     End Function
 

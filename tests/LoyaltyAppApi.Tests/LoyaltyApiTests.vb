@@ -142,4 +142,28 @@ Public Class LoyaltyApiTests
         m_siServer.Scan(tTransaction.Token)
         Assert.Equal("invalid_state", Assert.Throws(Of LoyaltyException)(Sub() labApi.CancelTransaction(tTransaction.TransactionID)).ErrorCode)
     End Sub
+    <Fact>
+    Public Async Function AsyncCalls_RunEveryJob() As Task
+        Dim labApi As New LoyaltyApiProduction
+        Await Assert.ThrowsAsync(Of LoyaltyException)(Function() labApi.OpenSessionAsync(StandIn.Email, "wrong"))
+        Await labApi.OpenSessionAsync(StandIn.Email, StandIn.Password, StandIn.Pin)
+        Assert.True(Await labApi.VerifyPinCodeAsync(StandIn.Pin))
+        Assert.False(Await labApi.VerifyPinCodeAsync("0000"))
+
+        Dim tSale As Transaction = Await labApi.BeginPayWithCashAsync(5D)
+        m_siServer.Scan(tSale.Token)
+        Dim decBefore As Decimal = labApi.StoreBalance
+        Await labApi.UpdateStoreBalanceAsync()
+        Assert.Equal(decBefore - 5D, labApi.StoreBalance)
+        Assert.Equal(TransactionStatusEnum.Complete, Await labApi.GetTransactionStausAsync(tSale))
+        Assert.Equal(TransactionTypeEnum.Refund, (Await labApi.BeginRefundAsync(-5D, tSale.TransactionID)).TransactionType)
+
+        Dim tPay As Transaction = Await labApi.BeginPayWithPointsAsync(2D)
+        Await labApi.CancelTransactionAsync(tPay.TransactionID)
+        Assert.Contains(Await labApi.GetTransactionsASync(), Function(t) t.TransactionID = tPay.TransactionID AndAlso t.TransactionStatus = TransactionStatusEnum.Cancelled)
+        Assert.DoesNotContain(Await labApi.GetTransactionsASync(New Filter With {.TransactionType = TransactionFilterTypeEnum.PayWithCash}), Function(t) t.TransactionID = tPay.TransactionID)
+
+        Await labApi.CloseSessionAsync()
+        Assert.False(labApi.IsSessionOpen)
+    End Function
 End Class
