@@ -83,6 +83,6 @@ Public Class frmPopupLoyaltyAppEarn
 
     Private Async Function BeginPayWithCash(decAmount As Decimal) As Task(Of Valtatia.LoyaltyAppApi.Transaction)
         ' Earn runs on a pool thread so the loading animation keeps drawing.
-        Return Await Task(Of Valtatia.LoyaltyAppApi.Transaction).Factory.StartNew(Function() Valtatia.LoyaltyAppApi.LoyaltyAppManager.Earn(decAmount))
+        Return Await Task(Of Valtatia.LoyaltyAppApi.Transaction).Factory.StartNew(Function() LoyaltyAppManager.Earn(decAmount))
     End Function
 End Class

@@ -30,7 +30,7 @@ Partial Class frmPopupPaymentLoyaltyApp
         Me.kpKeypad = New GalneVan.Keypad()
         Me.qcdCode = New GalneVan.QrCodeDisplay()
         Me.TableLayoutPanel3 = New System.Windows.Forms.TableLayoutPanel()
-        Me.LoadingAnimation1 = New Valtatia.Controls.LoadingAnimation.LoadingAnimation()
+        Me.LoadingAnimation1 = New GalneVan.LoadingAnimation()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.cbShowCustomer = New System.Windows.Forms.CheckBox()
@@ -403,7 +403,7 @@ Partial Class frmPopupPaymentLoyaltyApp
     Friend WithEvents butErrorRetry As System.Windows.Forms.Button
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents LoadingAnimation1 As Valtatia.Controls.LoadingAnimation.LoadingAnimation
+    Friend WithEvents LoadingAnimation1 As GalneVan.LoadingAnimation
     Friend WithEvents butPrint As System.Windows.Forms.Button
     Friend WithEvents cbShowCustomer As System.Windows.Forms.CheckBox
     Friend WithEvents mpcContainer As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPaneControl

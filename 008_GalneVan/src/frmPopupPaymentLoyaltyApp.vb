@@ -164,7 +164,7 @@ Public Class frmPopupPaymentLoyaltyApp
             ' again.
             Dim tsTransactionStatus As TransactionStatusEnum = Await GetTransactionStatus()
 
-            If tsTransactionStatus = TransactionStatusEnum.Completed Then
+            If tsTransactionStatus = TransactionStatusEnum.Complete Then
                 Log.LogDebug("Loyaltyapp form: Transaction is complete!")
                 DialogResult = DialogResult.OK
             Else
