@@ -12,15 +12,15 @@ Public MustInherit Class Sql
     End Sub
 
     ''' <summary>
-    ''' Source and destination columns are paired by exact, case-sensitive name. A duplicate field
-    ''' name in either table makes Dictionary.Add throw. Source-only columns are not copied.
+    ''' Source and destination columns are paired by name, ignoring case as the rest of the
+    ''' upgrade does. A duplicate field name in either table makes Dictionary.Add throw. Source-only columns are not copied.
     ''' </summary>
     Public Shared Function GenerateTableDataCopy(ByVal tSource As Table, ByVal tDest As Table, ByVal blnUseTableLock As Boolean, Optional strSourceTableOverride As String = Nothing, Optional strDestTableOverride As String = Nothing) As String
         Dim sbSql As String
         Dim dictSource As Dictionary(Of String, Column)
         Dim dictDest As Dictionary(Of String, Column)
-        dictSource = New Dictionary(Of String, Column)
-        dictDest = New Dictionary(Of String, Column)
+        dictSource = New Dictionary(Of String, Column)(StringComparer.OrdinalIgnoreCase)
+        dictDest = New Dictionary(Of String, Column)(StringComparer.OrdinalIgnoreCase)
 
         For Each cColumn As Column In tSource.Columns
             dictSource.Add(cColumn.FieldName, cColumn)
@@ -152,10 +152,7 @@ Public MustInherit Class Sql
             strSql &= " NOT NULL"
         End If
 
-        If cColumn.IsIdentity Then
-            strSql &= " IDENTITY(1,1)"
-        End If
-
+        ' IDENTITY cannot be set by ALTER COLUMN; a change of identity rebuilds the table instead.
         strSql &= ";"
 
         Return strSql

@@ -392,10 +392,8 @@ Public Class Upgrader
 
             Next
 
-            'Remove the old indexes
-            For Each iRemove As Index In lstRemove
-                tLocal.Indexes.Remove(iRemove)
-            Next
+            ' The old indexes are left out of the adjusted table, and BuildTableModifyScript
+            ' drops every local index that the adjusted table no longer lists.
 
             'Copy the original indexes into the returned table
         Else
@@ -469,10 +467,8 @@ Public Class Upgrader
 
             Next
 
-            'Remove the old keys
-            For Each fkRemove As ForeignKey In lstRemove
-                tLocal.ForeignKeys.Remove(fkRemove)
-            Next
+            ' The old keys stay in the local schema, which the key manager is built from, and
+            ' are left out of the adjusted table, so GetKeysToDrop emits their drops.
 
         Else
             For Each fkLocal As ForeignKey In tLocal.ForeignKeys
@@ -650,7 +646,7 @@ Public Class Upgrader
 
         ' The event is raised after all adjustments, so handlers see the final values. It is
         ' raised only for columns found in both schemas; new columns do not raise it.
-        RaiseEvent FieldUpgradeCheck(Me, New FieldUpgradeCheckEventArgs(tRequired.TableName, cRequired.FieldName, cReturn, cRequired))
+        RaiseEvent FieldUpgradeCheck(Me, New FieldUpgradeCheckEventArgs(tRequired.TableName, cRequired.FieldName, cReturn, cLocal))
 
         Return cReturn
 
@@ -945,11 +941,11 @@ Public Class Upgrader
         For Each cRequired As Column In tRequired.Columns
             For Each cLocal As Column In tLocal.Columns
                 If cLocal.FieldName.Equals(cRequired.FieldName, StringComparison.OrdinalIgnoreCase) Then
-                    ' A column that loses its identity property forces a full table rebuild,
-                    ' because SQL Server cannot remove IDENTITY from an existing column with
-                    ' ALTER COLUMN. blnRecreate starts as False, so every other difference
+                    ' A column that loses or gains its identity property forces a full table
+                    ' rebuild, because SQL Server cannot change IDENTITY on an existing column
+                    ' with ALTER COLUMN. blnRecreate starts as False, so every other difference
                     ' goes through BuildTableModifyScript.
-                    If cLocal.IsIdentity = True AndAlso cRequired.IsIdentity = False Then
+                    If cLocal.IsIdentity <> cRequired.IsIdentity Then
                         blnRecreate = True
                     End If
                 End If
@@ -1013,9 +1009,10 @@ Public Class Upgrader
         'Firstly we need to drop all the outgoing foreign key references
         For Each fkLocal As ForeignKey In tLocal.ForeignKeys
             ' The outgoing keys are dropped first because the old table is dropped further
-            ' down and cannot be dropped while it still holds its keys. These drops are not
-            ' recorded in the manager.
+            ' down and cannot be dropped while it still holds its keys. Recording each drop
+            ' makes the final GetKeysToAdd pass add the adjusted table's keys back.
             lstReturn.Add(Sql.GenerateDropForeignKey(tLocal, fkLocal))
+            fkmForeignKeys.RecordKeyDropped(tLocal, fkLocal)
         Next
 
         'Also get the update manager to drop all incoming foreign keys and alter references as required.
@@ -1236,6 +1233,13 @@ Public Class Upgrader
                 lstReturn.Add(Sql.GenerateAddPrimaryKeyConstraint(tRequired))
             End If
         End If
+
+        'Local indexes that the adjusted table no longer lists are obsolete (IndexesRemoveOld).
+        For Each iLocal As Index In tLocal.Indexes
+            If Not tRequired.Indexes.Any(Function(i) i.IndexName.Equals(iLocal.IndexName, StringComparison.OrdinalIgnoreCase)) Then
+                lstReturn.Insert(0, Sql.GenerateDropIndex(tLocal, iLocal))
+            End If
+        Next
 
         'Secondly we loop through and drop or create the new indexes.
         For Each iRequired As Index In tRequired.Indexes
