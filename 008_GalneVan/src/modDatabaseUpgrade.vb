@@ -142,7 +142,7 @@ Module modDatabaseUpgrade
                 Using scSmsConnection As New SqlClient.SqlConnection(strSmsConnectionString)
                     scSmsConnection.Open()
 
-                    SmsPerformDataUpgrade(strPcsConnectionString, strSmsChangeLog, vSmsOldVersion, vNewVersion)
+                    SmsPerformDataUpgrade(strSmsConnectionString, strSmsChangeLog, vSmsOldVersion, vNewVersion)
                     SetSmsCurrentDatabaseVersion(vNewVersion, scSmsConnection)
 
                     scSmsConnection.Close()
