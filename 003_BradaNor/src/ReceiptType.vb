@@ -7,4 +7,8 @@ Public Enum ReceiptType
     Settlement
     Logon
     Audit
+    ' Names the till uses for the same copies.
+    Customer = CustomerCopy
+    Merchant = MerchantCopy
+    Sale = CustomerCopy
 End Enum

@@ -6,6 +6,9 @@ Public Enum TransactionStatus
     Approved
     Declined
     Cancelled
+    ' Names the till uses for Approved.
+    Success = Approved
+    Succeeded = Approved
 End Enum
 
 Public Enum TransactionType

@@ -617,9 +617,9 @@ Public Class clsEftposProviderPCEFTPOS : Implements IEftposProvider, IDisposable
         Dim objResult As TransactionResult
         m_intTransactionType = TransactionType.Refund
 
-        ' The refund amount is passed both as the starting amount and as the next constructor
-        ' argument. The cash value comes from decCashIn.
-        m_frmTransaction = New frmEftposTransaction(m_strPrompt, m_blnAllowAmount, decRefundAmount, decRefundAmount, m_blnAllowCashOut, m_decMaxCashOut, decCashIn, blnIsMoto)
+        ' The refund amount is the starting amount and MaxAmount its limit. The cash value comes
+        ' from decCashIn.
+        m_frmTransaction = New frmEftposTransaction(m_strPrompt, m_blnAllowAmount, decRefundAmount, m_decMaxAmount, m_blnAllowCashOut, m_decMaxCashOut, decCashIn, blnIsMoto)
         m_frmTransaction.ShowDialog(owner)
         ' Result is read once ShowDialog returns, which happens after a handler sets DialogResult.
         objResult = m_frmTransaction.Result
@@ -640,9 +640,8 @@ Public Class clsEftposProviderPCEFTPOS : Implements IEftposProvider, IDisposable
 
         m_intTransactionType = TransactionType.Sale
 
-        ' The sale amount is passed both as the starting amount and as the next constructor
-        ' argument.
-        m_frmTransaction = New frmEftposTransaction(m_strPrompt, m_blnAllowAmount, decSaleAmount, decSaleAmount, m_blnAllowCashOut, m_decMaxCashOut, decCashOut, blnIsMoto)
+        ' The sale amount is the starting amount and MaxAmount its limit.
+        m_frmTransaction = New frmEftposTransaction(m_strPrompt, m_blnAllowAmount, decSaleAmount, m_decMaxAmount, m_blnAllowCashOut, m_decMaxCashOut, decCashOut, blnIsMoto)
 
         m_frmTransaction.ShowDialog(owner)
 
