@@ -1,7 +1,7 @@
 Imports System.Security.Cryptography
 
 
-Public Class Log
+Friend Class Log
     Inherits Valtatia.Logging.Log
 
 
