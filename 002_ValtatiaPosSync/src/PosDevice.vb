@@ -69,7 +69,7 @@ Public Class PosDevice
 #Region " Requests and responses "
 
     Friend Function RequestUnloadSale(lngSaleID As Long) As Boolean
-        Dim spprResponse As SyncPacketPosResponse = Me.DoCommand(New SyncPacketServerRequest(SyncPacketServerRequestType.UnloadSale, lngSaleID))
+        Dim spprResponse As SyncPacketPosResponse = Me.DoCommand(New SyncPacketServerRequest(SyncPacketServerRequestType.RequestUnloadSale, lngSaleID))
         If spprResponse.PosResponseType = SyncPacketPosResponseType.UnloadSaleOkay Then
             Return True
         ElseIf spprResponse.PosResponseType = SyncPacketPosResponseType.UnloadSaleFail Then
@@ -80,7 +80,7 @@ Public Class PosDevice
     End Function
 
     Friend Function RequestLogOutOperator(intOperatorCode As Integer) As Boolean
-        Dim spprResponse As SyncPacketPosResponse = Me.DoCommand(New SyncPacketServerRequest(SyncPacketServerRequestType.LogOutOperator, intOperatorCode))
+        Dim spprResponse As SyncPacketPosResponse = Me.DoCommand(New SyncPacketServerRequest(SyncPacketServerRequestType.RequestLogOutOperator, intOperatorCode))
         If spprResponse.PosResponseType = SyncPacketPosResponseType.LogOutOperatorOkay Then
             Return True
         ElseIf spprResponse.PosResponseType = SyncPacketPosResponseType.LogOutOperatorFail Then

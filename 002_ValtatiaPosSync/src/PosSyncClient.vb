@@ -358,7 +358,7 @@ ReconnectOkay:
       End Try
 
       ' Inspect the response
-      If spsrResponse.ServerResponseType <> SyncPacketServerResponseType.PingOkay Then
+      If spsrResponse.ServerResponseType <> SyncPacketServerResponseType.Pong Then
          ' Something is definitely wrong here
          Throw New Exception("Incorrect response type received.")
       End If
@@ -419,7 +419,7 @@ ReconnectOkay:
       Dim spsrResponse As SyncPacketServerResponse
 
       Try
-         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.NotifySaleComplete, lngSaleID))
+         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.NotifySaleCompleted, lngSaleID))
       Catch ex As Exception
          ' Something went wrong
          Me.TearDownConnection()
@@ -509,7 +509,7 @@ ReconnectOkay:
       Dim spsrResponse As SyncPacketServerResponse
 
       Try
-         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.OperatorLogOn, intOperatorCode))
+         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.RequestOperatorLogOn, intOperatorCode))
       Catch ex As Exception
          ' Something went wrong
          Me.TearDownConnection()
@@ -533,7 +533,7 @@ ReconnectOkay:
       Dim spsrResponse As SyncPacketServerResponse
 
       Try
-         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.OperatorLogOff, intOperatorCode))
+         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.NotifyOperatorLoggedOff, intOperatorCode))
       Catch ex As Exception
          ' Something went wrong
          Me.TearDownConnection()
@@ -609,7 +609,7 @@ ReconnectOkay:
       Dim spsrResponse As SyncPacketServerResponse
 
       Try
-         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.InitializedBroadcast, intOperatorCode, strTerminal, lngSaleID, decTotal, blnInTender))
+         spsrResponse = Me.DoCommand(New SyncPacketPosRequest(SyncPacketPosRequestType.NotifyOperatorUpdated, intOperatorCode, strTerminal, lngSaleID, decTotal, blnInTender))
       Catch ex As Exception
          ' Something went wrong
          Me.TearDownConnection()
@@ -693,7 +693,7 @@ ReconnectOkay:
          Select Case spsrRequest.ServerRequestType
             Case SyncPacketServerRequestType.Ping
                ' Create the reply
-               Dim spprResponse As New SyncPacketPosResponse(SyncPacketPosResponseType.Ping, spsrRequest.RequestID)
+               Dim spprResponse As New SyncPacketPosResponse(SyncPacketPosResponseType.Pong, spsrRequest.RequestID)
                Dim bytResponse() As Byte = spprResponse.Compile()
                Dim bytLength() As Byte = BitConverter.GetBytes(bytResponse.Length)
 
@@ -719,9 +719,9 @@ ReconnectOkay:
                ' The reply defaults to Okay. Only a handler that sets RequestDenied, before
                ' returning or throwing, turns it into a denial.
                If sruseArguments.RequestDenied Then
-                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.RequestUnloadSaleDenied, spsrRequest.RequestID)
+                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.UnloadSaleFail, spsrRequest.RequestID)
                Else
-                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.RequestUnloadSaleOkay, spsrRequest.RequestID)
+                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.UnloadSaleOkay, spsrRequest.RequestID)
                End If
 
                Dim bytResponse() As Byte = spprResponse.Compile()
@@ -747,9 +747,9 @@ ReconnectOkay:
                Dim spprResponse As SyncPacketPosResponse
 
                If sruloArguments.RequestDenied Then
-                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.RequestOperatorLogOffDenied, spsrRequest.RequestID)
+                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.LogOutOperatorFail, spsrRequest.RequestID)
                Else
-                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.RequestOperatorLogOffOkay, spsrRequest.RequestID)
+                  spprResponse = New SyncPacketPosResponse(SyncPacketPosResponseType.LogOutOperatorOkay, spsrRequest.RequestID)
                End If
 
                Dim bytResponse() As Byte = spprResponse.Compile()
@@ -770,7 +770,7 @@ ReconnectOkay:
 
    Private Sub HandleServerBroadcast(spsbBroadcast As SyncPacketServerBroadcast)
       Select Case spsbBroadcast.ServerBroadcastType
-         Case SyncPacketServerBroadcastType.UserUpdated
+         Case SyncPacketServerBroadcastType.OperatorStatusUpdated
             ' Trigger our event...
             Try
                ' OperatorCode is read with .Value, so a broadcast without one throws inside this

@@ -148,7 +148,7 @@ Public Class PosSyncServer
         Dim lstDevices As New List(Of PosDevice)
 
         'create a new broadcast packet
-        Dim spPacket As New SyncPacketServerBroadcast(SyncPacketServerBroadcastType.OperatorUpdated, intOperatorCode, strTerminalName, lngSaleID, decTotal, blnInTender)
+        Dim spPacket As New SyncPacketServerBroadcast(SyncPacketServerBroadcastType.OperatorStatusUpdated, intOperatorCode, strTerminalName, lngSaleID, decTotal, blnInTender)
 
         'use the SyncRoot object to copy our device list
         SyncLock m_objSyncRoot
@@ -323,9 +323,9 @@ Public Class PosSyncServer
 
                 'return the device's response
                 If e.RequestDenied Then
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.AccessDenied, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleOwnershipFailed, spPacket.RequestID))
                 Else
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.AccessGranted, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleOwnershipOkay, spPacket.RequestID))
                 End If
 
             Case SyncPacketPosRequestType.NotifySaleCreated
@@ -339,7 +339,7 @@ Public Class PosSyncServer
                 End Try
 
                 'send the response
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleCreated, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleCreatedOkay, spPacket.RequestID))
 
             Case SyncPacketPosRequestType.NotifySaleCompleted
 
@@ -352,7 +352,7 @@ Public Class PosSyncServer
                 End Try
 
                 'send the response
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleCompleted, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleCompletedOkay, spPacket.RequestID))
 
             Case SyncPacketPosRequestType.NotifySaleUnloaded
 
@@ -365,7 +365,7 @@ Public Class PosSyncServer
                 End Try
 
                 'send the response
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleUnloaded, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleUnloadedOkay, spPacket.RequestID))
 
             Case SyncPacketPosRequestType.NotifySaleInTender
 
@@ -380,9 +380,9 @@ Public Class PosSyncServer
 
                 'return the device's response
                 If e.RequestDenied Then
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.InTenderDenied, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleInTenderFailed, spPacket.RequestID))
                 Else
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.InTenderGranted, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleInTenderOkay, spPacket.RequestID))
                 End If
 
             Case SyncPacketPosRequestType.NotifyClientOnline
@@ -403,9 +403,9 @@ Public Class PosSyncServer
 
                 'return the PosResponse to the device
                 If e.RequestDenied Then
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.AlreadyOnline, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifyClientOnlineFailed, spPacket.RequestID))
                 Else
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.ClientOnline, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifyClientOnlineOkay, spPacket.RequestID))
                 End If
 
             Case SyncPacketPosRequestType.NotifyClientOffline
@@ -427,7 +427,7 @@ Public Class PosSyncServer
                 End Try
 
                 'return the PosResponse to the device
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.ClientOffline, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifyClientOfflineOkay, spPacket.RequestID))
 
                 'unregister the device
                 UnregisterDevice(pdDevice)
@@ -452,9 +452,9 @@ Public Class PosSyncServer
 
                 'return the device's response
                 If e.RequestDenied Then
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.LogOnDenied, spPacket.RequestID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.OperatorLogOnFailed, spPacket.RequestID))
                 Else
-                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.LogOnGranted, spPacket.RequestID, e.SaleID))
+                    pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.OperatorLogOnOkay, spPacket.RequestID, e.SaleID))
                 End If
 
             Case SyncPacketPosRequestType.NotifyOperatorLoggedOff
@@ -468,7 +468,7 @@ Public Class PosSyncServer
                 End Try
 
                 'send the response
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.OperatorLoggedOff, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifyOperatorLogOffOkay, spPacket.RequestID))
 
             Case SyncPacketPosRequestType.NotifyOperatorUpdated
 
@@ -476,7 +476,7 @@ Public Class PosSyncServer
                 Dim e As New PosNotifyOperatorUpdatedEventArgs(pdDevice, spPacket.OperatorCode.Value, spPacket.Terminal, spPacket.SaleID, spPacket.Total, spPacket.InTender)
 
                 'return the PosResponse to the device before firing the event
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.OperatorUpdated, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifyOperatorUpdatedOkay, spPacket.RequestID))
 
                 'fire the PosNotifyOperatorUpdated event
                 Try
@@ -499,7 +499,7 @@ Public Class PosSyncServer
                 End Try
 
                 'return the operator statuses to the device
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.ReturnOperatorStatuses, spPacket.RequestID, e.OperatorStatuses))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.OperatorStatuses, spPacket.RequestID, e.OperatorStatuses))
 
             Case SyncPacketPosRequestType.NotifySaleDeleted
 
@@ -512,7 +512,7 @@ Public Class PosSyncServer
                 End Try
 
                 'send the response
-                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.SaleDeleted, spPacket.RequestID))
+                pdDevice.SendPacket(New SyncPacketServerResponse(SyncPacketServerResponseType.NotifySaleDeletedOkay, spPacket.RequestID))
 
         End Select
 

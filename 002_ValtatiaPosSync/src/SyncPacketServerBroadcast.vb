@@ -1,5 +1,5 @@
 ''' <summary>
-''' Message from the server with no RequestID. Only OperatorStatus has a body, and it uses the
+''' Message from the server with no RequestID. Only OperatorStatusUpdated has a body, and it uses the
 ''' same layout as NotifyOperatorUpdated in SyncPacketPosRequest: operator code, presence byte,
 ''' then the optional fields.
 ''' </summary>
@@ -44,7 +44,7 @@ Friend Class SyncPacketServerBroadcast
 
         ' Other broadcast types read only their type byte.
         Select Case Receive.ServerBroadcastType
-            Case SyncPacketServerBroadcastType.OperatorStatus
+            Case SyncPacketServerBroadcastType.OperatorStatusUpdated
 
                 ' Read operator code
                 Receive.OperatorCode = nsbStream.ReadInteger
@@ -69,7 +69,7 @@ Friend Class SyncPacketServerBroadcast
         nsbStream.WriteByte(Me.ServerBroadcastType)
 
         Select Case Me.ServerBroadcastType
-            Case SyncPacketServerBroadcastType.OperatorStatus
+            Case SyncPacketServerBroadcastType.OperatorStatusUpdated
 
                 ' Value throws InvalidOperationException if OperatorCode was never set. Only
                 ' the private constructor leaves it unset.
