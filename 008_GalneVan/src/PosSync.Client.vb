@@ -472,15 +472,8 @@ End If
   End Sub
   Private Shared Sub RefreshOperators()
     Dim lstOperators As List(Of OperatorStatus)
-    Do
-      Try
-        lstOperators = ms_pscClient.RequestOperatorStatuses
-      Catch ex As PosSyncDisconnectedException
-        Reconnect()
-        Continue Do
-      End Try
-      Exit Do
-    Loop
+    ' A lost connection is the callers' to handle: they drop the client and the watchdog reconnects.
+    lstOperators = ms_pscClient.RequestOperatorStatuses
 
     SyncLock (ms_objSyncRoot)
       ' The cache is replaced wholesale. For duplicate operator codes, the last entry wins.

@@ -163,7 +163,7 @@ Public Class frmPopupHotCashier
     Private Sub Populate()
 
         Dim lstCashiers As New List(Of DbPcsPosHotCashier)
-        Dim dctOperatorStatuses As New Dictionary(Of Integer, PosSync.OperatorStatus)
+        Dim dctOperatorStatuses As New Dictionary(Of Integer, Valtatia.PosSync.OperatorStatus)
 
         dctOperatorStatuses = PosSync.GetOperatorStatuses()
 
@@ -204,7 +204,7 @@ Public Class frmPopupHotCashier
 
                     If dctOperatorStatuses.ContainsKey(cashier.OperatorCode) Then
 
-                        Dim clsStatus As PosSync.OperatorStatus = dctOperatorStatuses.Item(cashier.OperatorCode)
+                        Dim clsStatus As Valtatia.PosSync.OperatorStatus = dctOperatorStatuses.Item(cashier.OperatorCode)
 
                         obj.Terminal = clsStatus.Terminal
 
@@ -235,12 +235,12 @@ Public Class frmPopupHotCashier
 
     Private Sub RefreshSales()
 
-        Dim dctOperatorStatuses As Dictionary(Of Integer, PosSync.OperatorStatus) = PosSync.GetOperatorStatuses()
+        Dim dctOperatorStatuses As Dictionary(Of Integer, Valtatia.PosSync.OperatorStatus) = PosSync.GetOperatorStatuses()
 
         For Each cashier In m_lstOperators
 
             If dctOperatorStatuses.ContainsKey(cashier.OperatorCode) Then
-                Dim clsStatus As PosSync.OperatorStatus = dctOperatorStatuses.Item(cashier.OperatorCode)
+                Dim clsStatus As Valtatia.PosSync.OperatorStatus = dctOperatorStatuses.Item(cashier.OperatorCode)
 
                 cashier.Terminal = clsStatus.Terminal
                 cashier.SaleID = clsStatus.SaleID
