@@ -23,7 +23,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' generated WastageReasonID.
 	''' </summary>
 	Friend Shared Function Insert(strText As String, blnEnabled As Boolean) As Integer
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Dim intReturn As Integer
 			Try
 				Dim strSql As String
@@ -65,7 +65,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Insert a user-defined WastageReasonID to table PosWastageReason
 	Friend Shared Sub Insert(intWastageReasonID As Integer, strText As String, blnEnabled As Boolean)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -92,7 +92,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason. The database will automatically generate keys (identity) and these will be set in the datarow.
 	Friend Shared Sub InsertAutoKeys(drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([Text], [Enabled]) VALUES (@Text, @Enabled)"
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason using manually provided keys.
 	Friend Shared Sub InsertManualKeys(drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -161,7 +161,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' here. The identity query below relies on that same connection.
 	''' </summary>
 	Friend Shared Function Insert(scConnection As SqlClient.SqlConnection, strText As String, blnEnabled As Boolean) As Integer
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Dim intReturn As Integer
 			Try
 				Dim strSql As String
@@ -191,7 +191,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Insert a user-defined WastageReasonID to table PosWastageReason
 	Friend Shared Sub Insert(scConnection As SqlClient.SqlConnection, intWastageReasonID As Integer, strText As String, blnEnabled As Boolean)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -214,7 +214,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason. The database will automatically generate keys (identity) and these will be set in the datarow.
 	Friend Shared Sub InsertAutoKeys(scConnection As SqlClient.SqlConnection, drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([Text], [Enabled]) VALUES (@Text, @Enabled)"
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason using manually provided keys.
 	Friend Shared Sub InsertManualKeys(scConnection As SqlClient.SqlConnection, drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -269,7 +269,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' commands join stTransaction, so a rollback by the caller also discards the inserted row.
 	''' </summary>
 	Friend Shared Function Insert(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, strText As String, blnEnabled As Boolean) As Integer
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Dim intReturn As Integer
 			Try
 				Dim strSql As String
@@ -300,7 +300,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Insert a user-defined WastageReasonID to table PosWastageReason
 	Friend Shared Sub Insert(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, intWastageReasonID As Integer, strText As String, blnEnabled As Boolean)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason. The database will automatically generate keys (identity) and these will be set in the datarow.
 	Friend Shared Sub InsertAutoKeys(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([Text], [Enabled]) VALUES (@Text, @Enabled)"
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
 	'Inserts a new row in table PosWastageReason using manually provided keys.
 	Friend Shared Sub InsertManualKeys(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "INSERT INTO [PosWastageReason] ([WastageReasonID], [Text], [Enabled]) VALUES (@WastageReasonID, @Text, @Enabled)"
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' reports 0 rows and the call still completes without error.
 	''' </summary>
 	Friend Shared Sub Update(intWastageReasonID As Integer, strText As String, blnEnabled As Boolean)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "UPDATE [PosWastageReason] SET [Text] = @Text, [Enabled] = @Enabled WHERE [WastageReasonID] = @WastageReasonID"
@@ -407,7 +407,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	End Sub
 
 	Friend Shared Sub Update(drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "UPDATE [PosWastageReason] SET [Text] = @Text, [Enabled] = @Enabled WHERE [WastageReasonID] = @WastageReasonID"
@@ -437,7 +437,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' PosWastageReason, and its value is written to that column.
 	''' </summary>
 	Friend Shared Sub Update(intWastageReasonID As Integer, ParamArray aspParams() As SqlParameter)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Dim strSql As String
 			Dim lst As New List(Of String)
 			Try
@@ -492,7 +492,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' overload cannot be used on a connection that has a pending local transaction.
 	''' </summary>
 	Friend Shared Sub Update(scConnection As SqlClient.SqlConnection, intWastageReasonID As Integer, strText As String, blnEnabled As Boolean)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "UPDATE [PosWastageReason] SET [Text] = @Text, [Enabled] = @Enabled WHERE [WastageReasonID] = @WastageReasonID"
@@ -518,7 +518,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 	''' WastageReasonID selects which row is updated.
 	''' </summary>
 	Friend Shared Sub Update(scConnection As SqlClient.SqlConnection, drRow As clsDrPosWastageReason)
-		Using trace As New Valtatia.Logging.modPerformance.TraceObject
+		Using trace As New modPerformance.TraceObject
 			Try
 				Dim strSql As String
 				strSql = "UPDATE [PosWastageReason] SET [Text] = @Text, [Enabled] = @Enabled WHERE [WastageReasonID] = @WastageReasonID"

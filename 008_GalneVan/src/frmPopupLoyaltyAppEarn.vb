@@ -28,11 +28,11 @@ Public Class frmPopupLoyaltyAppEarn
 
     Private Sub butPrint_Click(sender As Object, e As EventArgs)
         Try
-            Dim intPrinterWidth As Integer = Valtatia.PosHardwareInterface.API.PosHardware.PrinterWidthPixels1
+            Dim intPrinterWidth As Integer = PosHardware.PrinterWidthPixels1
             ' A width of zero or less skips printing silently.
             If intPrinterWidth > 0 Then
                 Using bmpVoucher As Bitmap = m_lavVoucher.RenderReceptBitmap(intPrinterWidth)
-                    Valtatia.PosHardwareInterface.API.PosHardware.ReceiptPrint1Bitmap(bmpVoucher, Me)
+                    PosHardware.ReceiptPrint1Bitmap(bmpVoucher, Me)
                 End Using
             End If
         Catch ex As Exception

@@ -27,8 +27,8 @@ Partial Class frmPopupPostcode
         Me.lblPrompt = New System.Windows.Forms.Label()
         Me.txtPostcode = New System.Windows.Forms.TextBox()
         Me.butCancel = New System.Windows.Forms.Button()
-        Me.kpKeypad = New Valtatia.POS.Keypad()
-        Me.atmManager = New Valtatia.HardwareInterface.ActiveTextboxManager(Me.components)
+        Me.kpKeypad = New Keypad()
+        Me.atmManager = New ActiveTextboxManager(Me.components)
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
@@ -120,10 +120,10 @@ Partial Class frmPopupPostcode
 
     End Sub
 
-    Friend WithEvents kpKeypad As Valtatia.POS.Keypad
+    Friend WithEvents kpKeypad As Keypad
     Friend WithEvents lblPrompt As Label
     Friend WithEvents txtPostcode As TextBox
     Friend WithEvents butCancel As Button
-    Friend WithEvents atmManager As Valtatia.HardwareInterface.ActiveTextboxManager
+    Friend WithEvents atmManager As ActiveTextboxManager
     Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
 End Class

@@ -1382,7 +1382,7 @@ Public Class frmPrimary
                 Try
 
                     'Render the shift end receipt
-                    saleReceiptLines = Valtatia.POS.ReceiptRendering.ReceiptProcessor.Process(New ShiftEndReceiptData(cnnConnection, lngID, g_intOperatorCode, "Shift Receipt"), cnnConnection, "Shift Receipt", PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, False)
+                    saleReceiptLines = ReceiptProcessor.Process(New ShiftEndReceiptData(cnnConnection, lngID, g_intOperatorCode, "Shift Receipt"), cnnConnection, "Shift Receipt", PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, False)
 
                     'Ask to print
                     Dim result As MsgBoxResult = MsgBox("Print to printer (yes) or bitmap (no)?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, "Shift Print")
@@ -1577,7 +1577,7 @@ Public Class frmPrimary
                 'Load the sale
                 Dim sSale As Sale = Sale.Load(strIDText, cnnConnection, Nothing)
 
-                PosHardware.ReceiptPrint1(Valtatia.POS.ReceiptRendering.ReceiptProcessor.Process(New SaleReceiptData(cnnConnection, sSale, Config.ReceiptLayoutCustomer, False, 0D), cnnConnection, Config.ReceiptLayoutCustomer, PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, True), Nothing, Me)
+                PosHardware.ReceiptPrint1(ReceiptProcessor.Process(New SaleReceiptData(cnnConnection, sSale, Config.ReceiptLayoutCustomer, False, 0D), cnnConnection, Config.ReceiptLayoutCustomer, PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, True), Nothing, Me)
 
                 'Close the connection
                 cnnConnection.Close()

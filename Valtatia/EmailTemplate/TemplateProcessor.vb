@@ -27,7 +27,8 @@ Namespace EmailTemplate
                     xctTransform.Load(xrReader)
                 End Using
                 Return New TemplateProcessor(xctTransform)
-            Catch ex As Exception When TypeOf ex Is XmlException OrElse TypeOf ex Is XsltException
+            Catch ex As Exception
+                ' Any load failure: Mono even fails while making the XsltException's message.
                 Return Nothing
             End Try
         End Function

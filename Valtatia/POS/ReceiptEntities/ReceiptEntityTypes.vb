@@ -56,7 +56,7 @@ Namespace POS.ReceiptEntities
     Public Class ReceiptEntityBitmap
         Inherits ReceiptEntity
 
-        Public ReadOnly Property Bitmap As System.Drawing.Bitmap
+        Public Shadows ReadOnly Property Bitmap As System.Drawing.Bitmap
         Public ReadOnly Property Alignment As HorizontalAlignment
         ''' <summary>The file the image was loaded from, if any.</summary>
         Public ReadOnly Property FileName As String
