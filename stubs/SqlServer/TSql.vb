@@ -1,0 +1,526 @@
+' Stand-in for SQL Server: the T-SQL side. Splits a batch into statements and rewrites the T-SQL
+' forms the suite sends (TOP, GETDATE, ISNULL, DATEADD, CAST, hints, #temp and @table names,
+' catalog names, OBJECT_NAME/COL_NAME) into SQLite text. Statement kinds that SQLite lacks (MERGE,
+' OUTPUT, DDL, sp_rename) are carried out by SqliteEngine.vb on top of these helpers.
+Imports System.Text
+
+Public Enum TokKind
+    Word
+    Name
+    Str
+    Num
+    Var
+    Op
+End Enum
+
+Public Class Tok
+    Public Kind As TokKind
+    Public Text As String
+
+    Public Sub New(kind As TokKind, text As String)
+        Me.Kind = kind : Me.Text = text
+    End Sub
+
+    Public Function [Is](ParamArray words As String()) As Boolean
+        If Kind <> TokKind.Word AndAlso Kind <> TokKind.Op Then Return False
+        For Each w In words
+            If String.Equals(Text, w, StringComparison.OrdinalIgnoreCase) Then Return True
+        Next
+        Return False
+    End Function
+
+    Public ReadOnly Property IsIdent As Boolean
+        Get
+            Return Kind = TokKind.Name OrElse Kind = TokKind.Word
+        End Get
+    End Property
+
+    ''' <summary>The SQLite text of this token.</summary>
+    Public Function Emit() As String
+        If Kind = TokKind.Name Then Return """" & Text.Replace("""", """""") & """"
+        Return Text
+    End Function
+End Class
+
+''' <summary>A declared T-SQL type: base name in lower case, P1 (length or precision, -1 for MAX,
+''' 0 when absent) and P2 (scale).</summary>
+Public Class TypeName
+    Public Base As String = "", P1 As Integer, P2 As Integer
+
+    Public Shared Function Parse(decl As String) As TypeName
+        Dim t As New TypeName()
+        If String.IsNullOrEmpty(decl) Then Return t
+        Dim m = RegularExpressions.Regex.Match(decl.ToLowerInvariant(), "^\s*([a-z0-9_ ]+?)\s*(?:\(\s*(max|-1|\d+)\s*(?:,\s*(\d+))?\s*\))?\s*$")
+        If Not m.Success Then t.Base = decl.ToLowerInvariant() : Return t
+        t.Base = m.Groups(1).Value
+        If m.Groups(2).Success Then t.P1 = If(m.Groups(2).Value = "max" OrElse m.Groups(2).Value = "-1", -1, CInt(m.Groups(2).Value))
+        If m.Groups(3).Success Then t.P2 = CInt(m.Groups(3).Value)
+        Return t
+    End Function
+
+    Public Overrides Function ToString() As String
+        If P1 = 0 AndAlso P2 = 0 Then Return Base.ToUpperInvariant()
+        Return Base.ToUpperInvariant() & "(" & If(P1 = -1, "MAX", P1.ToString()) & If(P2 <> 0 OrElse Base = "decimal" OrElse Base = "numeric", "," & P2, "") & ")"
+    End Function
+End Class
+
+Public Module TSql
+    Private ReadOnly Starters As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+        "SELECT", "INSERT", "UPDATE", "DELETE", "MERGE", "DECLARE", "SET", "EXEC", "EXECUTE", "CREATE", "DROP", "ALTER", "TRUNCATE", "USE", "BEGIN", "COMMIT", "ROLLBACK"}
+    Private ReadOnly Hints As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
+        "NOLOCK", "HOLDLOCK", "TABLOCK", "TABLOCKX", "UPDLOCK", "ROWLOCK", "READPAST", "XLOCK", "PAGLOCK", "NOWAIT", "READUNCOMMITTED", "READCOMMITTED", "REPEATABLEREAD", "SERIALIZABLE", ","}
+
+    Public Function Tokenize(sql As String) As List(Of Tok)
+        Dim list As New List(Of Tok)
+        Dim i = 0, n = sql.Length
+        While i < n
+            Dim c = sql(i)
+            If Char.IsWhiteSpace(c) Then
+                i += 1
+            ElseIf c = "-"c AndAlso i + 1 < n AndAlso sql(i + 1) = "-"c Then
+                While i < n AndAlso sql(i) <> vbLf : i += 1 : End While
+            ElseIf c = "/"c AndAlso i + 1 < n AndAlso sql(i + 1) = "*"c Then
+                Dim e = sql.IndexOf("*/", i + 2)
+                i = If(e < 0, n, e + 2)
+            ElseIf c = "'"c OrElse ((c = "N"c OrElse c = "n"c) AndAlso i + 1 < n AndAlso sql(i + 1) = "'"c) Then
+                If c <> "'"c Then i += 1
+                Dim sb As New StringBuilder("'")
+                i += 1
+                While i < n
+                    If sql(i) = "'"c Then
+                        If i + 1 < n AndAlso sql(i + 1) = "'"c Then sb.Append("''") : i += 2 : Continue While
+                        Exit While
+                    End If
+                    sb.Append(sql(i)) : i += 1
+                End While
+                i += 1
+                list.Add(New Tok(TokKind.Str, sb.Append("'").ToString()))
+            ElseIf c = "["c OrElse c = """"c Then
+                Dim close = If(c = "["c, "]"c, """"c)
+                Dim sb As New StringBuilder()
+                i += 1
+                While i < n
+                    If sql(i) = close Then
+                        If i + 1 < n AndAlso sql(i + 1) = close Then sb.Append(close) : i += 2 : Continue While
+                        Exit While
+                    End If
+                    sb.Append(sql(i)) : i += 1
+                End While
+                i += 1
+                list.Add(New Tok(TokKind.Name, sb.ToString()))
+            ElseIf c = "0"c AndAlso i + 1 < n AndAlso (sql(i + 1) = "x"c OrElse sql(i + 1) = "X"c) Then
+                Dim s = i + 2
+                i = s
+                While i < n AndAlso Uri.IsHexDigit(sql(i)) : i += 1 : End While
+                list.Add(New Tok(TokKind.Str, "X'" & sql.Substring(s, i - s) & If((i - s) Mod 2 = 1, "0", "") & "'"))
+            ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso i + 1 < n AndAlso Char.IsDigit(sql(i + 1))) Then
+                Dim s = i
+                While i < n AndAlso (Char.IsDigit(sql(i)) OrElse sql(i) = "."c OrElse ((sql(i) = "e"c OrElse sql(i) = "E"c) AndAlso i + 1 < n AndAlso (Char.IsDigit(sql(i + 1)) OrElse sql(i + 1) = "-"c))) : i += 1 : End While
+                list.Add(New Tok(TokKind.Num, sql.Substring(s, i - s)))
+            ElseIf Char.IsLetter(c) OrElse c = "_"c OrElse c = "#"c OrElse c = "@"c OrElse c = "$"c Then
+                Dim s = i
+                i += 1
+                While i < n AndAlso (Char.IsLetterOrDigit(sql(i)) OrElse sql(i) = "_"c OrElse sql(i) = "#"c OrElse sql(i) = "@"c OrElse sql(i) = "$"c) : i += 1 : End While
+                Dim w = sql.Substring(s, i - s)
+                If c = "@"c Then
+                    list.Add(New Tok(TokKind.Var, w.ToLowerInvariant()))
+                ElseIf c = "#"c Then
+                    list.Add(New Tok(TokKind.Name, w))
+                Else
+                    list.Add(New Tok(TokKind.Word, w))
+                End If
+            Else
+                Dim two = If(i + 1 < n, sql.Substring(i, 2), "")
+                If two = "<>" OrElse two = "!=" OrElse two = "<=" OrElse two = ">=" OrElse two = "||" Then
+                    list.Add(New Tok(TokKind.Op, two)) : i += 2
+                Else
+                    list.Add(New Tok(TokKind.Op, c.ToString())) : i += 1
+                End If
+            End If
+        End While
+        Return list
+    End Function
+
+    ''' <summary>Splits a batch at semicolons, and where a new statement plainly begins without one
+    ''' (SET FMTONLY ON select ..., DECLARE @t TABLE(...) INSERT ...).</summary>
+    Public Function Split(tokens As List(Of Tok)) As List(Of List(Of Tok))
+        Dim result As New List(Of List(Of Tok))
+        Dim cur As New List(Of Tok)
+        Dim depth = 0, sawValues = False
+        For i = 0 To tokens.Count - 1
+            Dim t = tokens(i)
+            If depth = 0 AndAlso t.Is(";") Then
+                If cur.Count > 0 Then result.Add(cur)
+                cur = New List(Of Tok) : sawValues = False
+                Continue For
+            End If
+            If depth = 0 AndAlso cur.Count > 0 AndAlso t.Kind = TokKind.Word AndAlso Starters.Contains(t.Text) AndAlso StartsNew(cur, t, sawValues) Then
+                result.Add(cur)
+                cur = New List(Of Tok) : sawValues = False
+            End If
+            If t.Is("(") Then depth += 1
+            If t.Is(")") Then depth -= 1
+            If depth = 0 AndAlso t.Is("VALUES") Then sawValues = True
+            cur.Add(t)
+        Next
+        If cur.Count > 0 Then result.Add(cur)
+        Return result
+    End Function
+
+    Private Function StartsNew(cur As List(Of Tok), t As Tok, sawValues As Boolean) As Boolean
+        Dim first = cur(0).Text.ToUpperInvariant()
+        Dim prev = cur(cur.Count - 1)
+        If first = "SET" Then Return cur.Count >= 3 AndAlso prev.Is("ON", "OFF")
+        If prev.Is("THEN", "UNION", "ALL", "EXCEPT", "INTERSECT", "EXISTS", "(", "ON") Then Return False
+        Select Case first
+            Case "WITH"
+                Return Not (prev.Is(")") AndAlso t.Is("SELECT", "INSERT", "UPDATE", "DELETE", "MERGE"))
+            Case "DECLARE"
+                Return prev.Is(")") OrElse Not cur.Any(Function(x) x.Is("TABLE"))
+            Case "SELECT"
+                Return True
+            Case "INSERT"
+                Return Not t.Is("SELECT") OrElse sawValues
+            Case "UPDATE"
+                Return Not t.Is("SET")
+            Case "MERGE"
+                Return t.Is("SELECT", "DECLARE", "MERGE", "EXEC", "EXECUTE", "CREATE", "DROP", "ALTER") OrElse (t.Is("SET") AndAlso Not prev.Is("UPDATE"))
+            Case "ALTER"
+                Return Not t.Is("SET", "ALTER", "DROP")
+            Case "BEGIN", "COMMIT", "ROLLBACK"
+                Return True
+            Case Else
+                Return True
+        End Select
+    End Function
+
+    Public Function Join(tokens As IEnumerable(Of Tok)) As String
+        Dim sb As New StringBuilder()
+        Dim prev As Tok = Nothing
+        For Each t In tokens
+            If prev IsNot Nothing AndAlso Not prev.Is(".") AndAlso Not t.Is(".") Then sb.Append(" "c)
+            sb.Append(t.Emit())
+            prev = t
+        Next
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>Index of the token that closes the parenthesis opened at index open.</summary>
+    Public Function CloseOf(t As List(Of Tok), open As Integer) As Integer
+        Dim depth = 0
+        For i = open To t.Count - 1
+            If t(i).Is("(") Then depth += 1
+            If t(i).Is(")") Then depth -= 1 : If depth = 0 Then Return i
+        Next
+        Return t.Count - 1
+    End Function
+
+    ''' <summary>First index at or after start, at parenthesis depth 0, of one of the words.</summary>
+    Public Function FindTop(t As List(Of Tok), start As Integer, ParamArray words As String()) As Integer
+        Dim depth = 0
+        For i = start To t.Count - 1
+            If t(i).Is("(") Then depth += 1
+            If t(i).Is(")") Then depth -= 1
+            If depth = 0 AndAlso t(i).Is(words) Then Return i
+            If depth < 0 Then Return -1
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>Splits a token range at the commas of depth 0.</summary>
+    Public Function SplitCommas(t As List(Of Tok)) As List(Of List(Of Tok))
+        Dim result As New List(Of List(Of Tok)) From {New List(Of Tok)}
+        Dim depth = 0
+        For Each x In t
+            If x.Is("(") Then depth += 1
+            If x.Is(")") Then depth -= 1
+            If depth = 0 AndAlso x.Is(",") Then result.Add(New List(Of Tok)) : Continue For
+            result(result.Count - 1).Add(x)
+        Next
+        Return result
+    End Function
+
+    ''' <summary>Reads a possibly qualified object name at index i ([db].[dbo].[T], dbo.T, #T, @t);
+    ''' returns the last part and moves i past it.</summary>
+    Public Function ReadObjectName(t As List(Of Tok), ByRef i As Integer) As String
+        Dim name = t(i).Text
+        i += 1
+        While i < t.Count AndAlso t(i).Is(".")
+            i += 1
+            If i < t.Count AndAlso t(i).Is(".") Then Continue While
+            name = t(i).Text : i += 1
+        End While
+        Return name
+    End Function
+
+    ''' <summary>Rewrites T-SQL expressions and names into SQLite text, in place. vars resolves
+    ''' @@IDENTITY and the like; tableVars lists the batch's DECLAREd table variables.</summary>
+    Public Function Rewrite(src As List(Of Tok), vars As Func(Of String, String), tableVars As ICollection(Of String)) As List(Of Tok)
+        Dim t As New List(Of Tok)(src)
+        Dim limits As New List(Of List(Of Tok))
+        Dim i = 0
+        While i < t.Count
+            Dim x = t(i)
+            Dim nextOpen = i + 1 < t.Count AndAlso t(i + 1).Is("(")
+            ' Qualified names: [sys].[objects], information_schema.tables, master..sysdatabases, dbo.T.
+            If x.IsIdent AndAlso i + 2 < t.Count AndAlso t(i + 1).Is(".") AndAlso (i = 0 OrElse Not t(i - 1).Is(".")) Then
+                Dim p = x.Text.ToLowerInvariant()
+                If p = "sys" OrElse p = "information_schema" Then
+                    t(i) = New Tok(TokKind.Name, p & "." & t(i + 2).Text.ToLowerInvariant()) : t.RemoveRange(i + 1, 2) : Continue While
+                End If
+                If p = "dbo" Then t.RemoveRange(i, 2) : Continue While
+                If t(i + 2).Is(".") Then t.RemoveRange(i, 3) : Continue While
+                If i + 3 < t.Count AndAlso t(i + 2).Text.ToLowerInvariant() = "dbo" AndAlso t(i + 3).Is(".") Then t.RemoveRange(i, 2) : Continue While
+            End If
+            If x.Kind = TokKind.Word AndAlso (x.Is("sysobjects", "sysdatabases", "syscolumns")) Then t(i) = New Tok(TokKind.Name, x.Text.ToLowerInvariant())
+            If x.Kind = TokKind.Var Then
+                If x.Text.StartsWith("@@") Then
+                    t(i) = New Tok(TokKind.Num, vars(x.Text.ToUpperInvariant()))
+                ElseIf tableVars.Contains(x.Text) Then
+                    t(i) = New Tok(TokKind.Name, x.Text)
+                End If
+            End If
+            If x.Kind = TokKind.Word AndAlso nextOpen Then
+                Dim close = CloseOf(t, i + 1)
+                Select Case x.Text.ToUpperInvariant()
+                    Case "GETDATE", "SYSDATETIME", "CURRENT_TIMESTAMP" : t(i) = New Tok(TokKind.Word, "tsql_getdate")
+                    Case "GETUTCDATE", "SYSUTCDATETIME" : t(i) = New Tok(TokKind.Word, "tsql_getutcdate")
+                    Case "NEWID" : t(i) = New Tok(TokKind.Word, "tsql_newid")
+                    Case "ISNULL" : t(i) = New Tok(TokKind.Word, "IFNULL")
+                    Case "LEN" : t(i) = New Tok(TokKind.Word, "LENGTH")
+                    Case "CHARINDEX", "LEFT", "RIGHT" : t(i) = New Tok(TokKind.Word, "tsql_" & x.Text.ToLowerInvariant())
+                    Case "DATEADD", "DATEDIFF", "DATEPART"
+                        t(i) = New Tok(TokKind.Word, "tsql_" & x.Text.ToLowerInvariant())
+                        t(i + 2) = New Tok(TokKind.Str, "'" & t(i + 2).Text.ToLowerInvariant() & "'")
+                    Case "YEAR", "MONTH", "DAY"
+                        t.InsertRange(i + 2, {New Tok(TokKind.Str, "'" & x.Text.ToLowerInvariant() & "'"), New Tok(TokKind.Op, ",")})
+                        t(i) = New Tok(TokKind.Word, "tsql_datepart")
+                    Case "SCOPE_IDENTITY", "IDENT_CURRENT"
+                        t(i) = New Tok(TokKind.Num, vars("@@IDENTITY")) : t.RemoveRange(i + 1, close - i)
+                    Case "CAST", "CONVERT"
+                        Dim inner = t.GetRange(i + 2, close - i - 2)
+                        Dim expr As List(Of Tok), typ As List(Of Tok)
+                        If x.Is("CAST") Then
+                            Dim a = FindTop(inner, 0, "AS")
+                            expr = inner.GetRange(0, a) : typ = inner.GetRange(a + 1, inner.Count - a - 1)
+                        Else
+                            Dim parts = SplitCommas(inner)
+                            typ = parts(0) : expr = parts(1)
+                        End If
+                        Dim repl As New List(Of Tok) From {New Tok(TokKind.Word, "tsql_cast"), New Tok(TokKind.Op, "(")}
+                        repl.AddRange(expr)
+                        repl.Add(New Tok(TokKind.Op, ","))
+                        repl.Add(New Tok(TokKind.Str, "'" & String.Join("", typ.Select(Function(y) y.Text)).ToLowerInvariant() & "'"))
+                        repl.Add(New Tok(TokKind.Op, ")"))
+                        t.RemoveRange(i, close - i + 1) : t.InsertRange(i, repl)
+                        Continue While
+                    Case "OBJECT_NAME", "COL_NAME", "OBJECT_ID"
+                        Dim args = SplitCommas(t.GetRange(i + 2, close - i - 2))
+                        Dim sql As String
+                        If x.Is("OBJECT_NAME") Then
+                            sql = "(SELECT ""name"" FROM ""sys.objects"" WHERE ""object_id"" = (" & Join(args(0)) & "))"
+                        ElseIf x.Is("COL_NAME") Then
+                            sql = "(SELECT ""name"" FROM ""sys.columns"" WHERE ""object_id"" = (" & Join(args(0)) & ") AND ""column_id"" = (" & Join(args(1)) & "))"
+                        Else
+                            sql = "(SELECT ""object_id"" FROM ""sys.objects"" WHERE ""name"" = tsql_objname(" & Join(args(0)) & "))"
+                        End If
+                        t.RemoveRange(i, close - i + 1)
+                        t.InsertRange(i, Rewrite(Tokenize(sql), vars, tableVars))
+                        Continue While
+                End Select
+            End If
+            If x.Is("COLLATE") AndAlso i + 1 < t.Count Then t.RemoveRange(i, 2) : Continue While
+            If x.Is("WITH") AndAlso nextOpen Then
+                Dim close = CloseOf(t, i + 1)
+                If close > i + 2 AndAlso t.Skip(i + 2).Take(close - i - 2).All(Function(h) Hints.Contains(h.Text)) Then t.RemoveRange(i, close - i + 1) : Continue While
+            End If
+            If x.Is("TOP") AndAlso i > 0 AndAlso t(i - 1).Is("SELECT", "DISTINCT") Then
+                Dim lim As List(Of Tok)
+                If nextOpen Then
+                    Dim close = CloseOf(t, i + 1)
+                    lim = t.GetRange(i + 1, close - i)
+                    t.RemoveRange(i, close - i + 1)
+                Else
+                    lim = t.GetRange(i + 1, 1)
+                    t.RemoveRange(i, 2)
+                End If
+                If i < t.Count AndAlso t(i).Is("PERCENT") Then t.RemoveAt(i)
+                lim = Rewrite(lim, vars, tableVars)
+                ' The limit goes at the end of this SELECT: before the parenthesis that closes
+                ' its scope, or at the end of the statement.
+                Dim depth = 0, at = t.Count
+                For j = i To t.Count - 1
+                    If t(j).Is("(") Then depth += 1
+                    If t(j).Is(")") Then depth -= 1 : If depth < 0 Then at = j : Exit For
+                Next
+                limits.Add(lim)
+                t.Insert(at, New Tok(TokKind.Word, "/*LIMIT" & (limits.Count - 1) & "*/"))
+                Continue While
+            End If
+            i += 1
+        End While
+        ' Place the LIMIT clauses at their markers.
+        For k = t.Count - 1 To 0 Step -1
+            If t(k).Text.StartsWith("/*LIMIT") Then
+                Dim lim = limits(CInt(t(k).Text.Substring(7, t(k).Text.Length - 9)))
+                t.RemoveAt(k)
+                t.InsertRange(k, {New Tok(TokKind.Word, "LIMIT")}.Concat(lim))
+            End If
+        Next
+        Return t
+    End Function
+End Module
+
+''' <summary>The T-SQL functions SQLite lacks, registered on every connection.</summary>
+Public Class SqlFunctions
+    Private Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+
+    Private Shared Function D(v As Object) As DateTime
+        If TypeOf v Is DateTime Then Return CDate(v)
+        Return DateTime.Parse(Convert.ToString(v, Inv), Inv)
+    End Function
+
+    Private Shared Function S(v As DateTime) As String
+        Return v.ToString(Engine.DateFormat, Inv)
+    End Function
+
+    Private Shared Function Null(args As Object()) As Boolean
+        Return args.Any(Function(a) a Is Nothing OrElse TypeOf a Is DBNull)
+    End Function
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class GetDate : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            Return S(DateTime.Now)
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getutcdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class GetUtcDate : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            Return S(DateTime.UtcNow)
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_newid", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class NewId : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            Return Guid.NewGuid().ToString("D").ToUpperInvariant()
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_dateadd", Arguments:=3, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class DateAdd : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim n = Convert.ToDouble(args(1), Inv), d0 = D(args(2))
+            Select Case CStr(args(0))
+                Case "year", "yy", "yyyy" : Return S(d0.AddYears(CInt(n)))
+                Case "month", "mm", "m" : Return S(d0.AddMonths(CInt(n)))
+                Case "week", "wk", "ww" : Return S(d0.AddDays(7 * n))
+                Case "day", "dd", "d", "dayofyear", "dy", "y", "weekday", "dw" : Return S(d0.AddDays(n))
+                Case "hour", "hh" : Return S(d0.AddHours(n))
+                Case "minute", "mi", "n" : Return S(d0.AddMinutes(n))
+                Case "second", "ss", "s" : Return S(d0.AddSeconds(n))
+                Case Else : Return S(d0.AddMilliseconds(n))
+            End Select
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_datediff", Arguments:=3, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class DateDiff : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim a = D(args(1)), b = D(args(2))
+            Select Case CStr(args(0))
+                Case "year", "yy", "yyyy" : Return CLng(b.Year - a.Year)
+                Case "month", "mm", "m" : Return CLng((b.Year - a.Year) * 12 + b.Month - a.Month)
+                Case "day", "dd", "d" : Return CLng((b.Date - a.Date).TotalDays)
+                Case "hour", "hh" : Return CLng(Math.Floor((b - a).TotalHours))
+                Case "minute", "mi", "n" : Return CLng(Math.Floor((b - a).TotalMinutes))
+                Case "second", "ss", "s" : Return CLng(Math.Floor((b - a).TotalSeconds))
+                Case Else : Return CLng((b - a).TotalMilliseconds)
+            End Select
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_datepart", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class DatePart : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim d0 = D(args(1))
+            Select Case CStr(args(0))
+                Case "year", "yy", "yyyy" : Return CLng(d0.Year)
+                Case "month", "mm", "m" : Return CLng(d0.Month)
+                Case "hour", "hh" : Return CLng(d0.Hour)
+                Case "minute", "mi", "n" : Return CLng(d0.Minute)
+                Case "second", "ss", "s" : Return CLng(d0.Second)
+                Case "weekday", "dw" : Return CLng(d0.DayOfWeek) + 1
+                Case "dayofyear", "dy" : Return CLng(d0.DayOfYear)
+                Case Else : Return CLng(d0.Day)
+            End Select
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_charindex", Arguments:=-1, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class CharIndex : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim start = If(args.Length > 2, Math.Max(0, Convert.ToInt32(args(2)) - 1), 0)
+            Dim hay = Convert.ToString(args(1), Inv)
+            If start > hay.Length Then Return 0L
+            Return CLng(hay.IndexOf(Convert.ToString(args(0), Inv), start, StringComparison.OrdinalIgnoreCase) + 1)
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_left", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class Left : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim s0 = Convert.ToString(args(0), Inv)
+            Return s0.Substring(0, Math.Min(s0.Length, Math.Max(0, Convert.ToInt32(args(1)))))
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_right", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class Right : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim s0 = Convert.ToString(args(0), Inv)
+            Dim n = Math.Min(s0.Length, Math.Max(0, Convert.ToInt32(args(1))))
+            Return s0.Substring(s0.Length - n)
+        End Function
+    End Class
+
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_objname", Arguments:=1, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class ObjName : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Return Tokenize(Convert.ToString(args(0), Inv)).Last().Text
+        End Function
+    End Class
+
+    ''' <summary>CAST/CONVERT: values stay in the forms the engine stores (text dates, text
+    ''' GUIDs, 0/1 bits).</summary>
+    <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_cast", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class Cast : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim v = args(0)
+            Dim t = TypeName.Parse(CStr(args(1)))
+            Select Case t.Base
+                Case "date" : Return S(D(v).Date)
+                Case "datetime", "datetime2", "smalldatetime" : Return S(D(v))
+                Case "int", "bigint", "smallint", "tinyint" : Return CLng(Math.Truncate(Convert.ToDouble(v, Inv)))
+                Case "bit" : Return If(Convert.ToDouble(v, Inv) <> 0, 1L, 0L)
+                Case "decimal", "numeric", "money", "smallmoney" : Return CDbl(Math.Round(Convert.ToDecimal(v, Inv), If(t.Base.EndsWith("money"), 4, t.P2)))
+                Case "float", "real" : Return Convert.ToDouble(v, Inv)
+                Case "uniqueidentifier" : Return Convert.ToString(v, Inv).ToUpperInvariant()
+                Case "varbinary", "binary" : Return If(TypeOf v Is Byte(), v, Text.Encoding.UTF8.GetBytes(Convert.ToString(v, Inv)))
+                Case Else
+                    If TypeOf v Is Double Then Return CDbl(v).ToString("0.############", Inv)
+                    Return Convert.ToString(v, Inv)
+            End Select
+        End Function
+    End Class
+End Class
