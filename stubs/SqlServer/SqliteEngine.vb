@@ -637,19 +637,25 @@ Public Class Engine
                 Dim kind = If(args.Count > 2, args(2).ToUpperInvariant(), "OBJECT")
                 If kind = "COLUMN" Then
                     Dim dot = args(0).LastIndexOf("."c)
-                    Dim tbl = TSql.Tokenize(args(0).Substring(0, dot)).Last().Text, col = TSql.Tokenize(args(0).Substring(dot + 1)).Last().Text
+                    Dim tbl = Unquote(args(0).Substring(0, dot)), col = Unquote(args(0).Substring(dot + 1))
                     Dim td = Def(tbl)
                     td.Col(col).Name = args(1)
                     For Each k In td.Cons : k.Cols = k.Cols.Select(Function(x) If(String.Equals(x, col, StringComparison.OrdinalIgnoreCase), args(1), x)).ToList() : Next
                     Raw("ALTER TABLE " & TableDef.Q(tbl) & " RENAME COLUMN " & TableDef.Q(col) & " TO " & TableDef.Q(args(1)))
                     td.Save(m_conn)
                 Else
-                    RenameTable(TSql.Tokenize(args(0)).Last().Text, TSql.Tokenize(args(1)).Last().Text)
+                    RenameTable(Unquote(args(0)), Unquote(args(1)))
                 End If
                 Return {}
             Case Else
                 Throw New SqlFault(2812, "Could not find stored procedure '" & proc & "'.")
         End Select
+    End Function
+
+    ''' <summary>The last part of a name given as text: [dbo].[T], dbo.T or T.</summary>
+    Private Shared Function Unquote(name As String) As String
+        If name.Contains("[") OrElse name.Contains("""") Then Return TSql.Tokenize(name).Last().Text
+        Return name.Substring(name.LastIndexOf("."c) + 1)
     End Function
 
     ' ---- DDL ----
