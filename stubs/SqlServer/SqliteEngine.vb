@@ -56,7 +56,7 @@ Public Class Engine
     End Sub
 
     Private Sub Open(database As String)
-        Dim file = IO.Path.Combine(m_dataDir, database.ToLowerInvariant() & ".sqlite")
+        Dim file = FileOf(database)
         Dim conn As New SqliteConnection("Data Source=" & file & ";Version=3;Default Timeout=30")
         conn.Open()
         TableDef.Exec(conn, "PRAGMA journal_mode=WAL")
@@ -66,6 +66,12 @@ Public Class Engine
         m_conn = conn : m_file = file : Me.Database = database
     End Sub
 
+    ''' <summary>A database's file: an existing one whatever its case, else one named as given.</summary>
+    Private Function FileOf(database As String) As String
+        Dim found = IO.Directory.GetFiles(m_dataDir, "*.sqlite").FirstOrDefault(Function(f) String.Equals(IO.Path.GetFileNameWithoutExtension(f), database, StringComparison.OrdinalIgnoreCase))
+        Return If(found, IO.Path.Combine(m_dataDir, database & ".sqlite"))
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If m_conn IsNot Nothing Then m_conn.Dispose()
         m_conn = Nothing
@@ -74,7 +80,7 @@ Public Class Engine
     ' ---- transactions ----
 
     Public Sub Begin()
-        If m_tranDepth = 0 Then Raw("BEGIN")
+        If m_tranDepth = 0 Then Raw("BEGIN IMMEDIATE")
         m_tranDepth += 1
     End Sub
 
@@ -183,7 +189,7 @@ Public Class Engine
                     Dim i = 2
                     CreateTable(ParseTable(TSql.ReadObjectName(t, i), t, i))
                 ElseIf kw2 = "DATABASE" Then
-                    Using c As New SqliteConnection("Data Source=" & IO.Path.Combine(m_dataDir, t(2).Text.ToLowerInvariant() & ".sqlite") & ";Version=3")
+                    Using c As New SqliteConnection("Data Source=" & FileOf(t(2).Text) & ";Version=3")
                         c.Open()
                     End Using
                 Else

@@ -262,4 +262,26 @@ Public Class SqlServerTests
             Assert.Equal(2, Scalar(cn, "SELECT COUNT(*) FROM [INFORMATION_SCHEMA].[TABLES] WHERE [TABLE_SCHEMA] = 'dbo'"))
         End Using
     End Sub
+    <Fact>
+    Public Sub UpgradeTableCopyKeepsRowsAndIdentityAcrossRename()
+        Dim tmp = Guid.NewGuid().ToString()
+        Using cn = Open(), tx = cn.BeginTransaction()
+            Exec(cn, "CREATE TABLE [P] ([Code] [VARCHAR](20) NOT NULL, [ID] [INT] NOT NULL IDENTITY(1,1), PRIMARY KEY CLUSTERED ([Code] ASC));", tx)
+            Exec(cn, "INSERT INTO [P] ([Code]) VALUES ('A'); INSERT INTO [P] ([Code]) VALUES ('B')", tx)
+            Exec(cn, "CREATE TABLE [" & tmp & "] ([Code] [VARCHAR](30) NOT NULL, [ID] [INT] NOT NULL IDENTITY(1,1), [Price] [MONEY] NOT NULL DEFAULT ((0)));", tx)
+            Exec(cn, "SET IDENTITY_INSERT [" & tmp & "] ON;", tx)
+            Exec(cn, "INSERT INTO [" & tmp & "] ([Code], [ID])" & vbNewLine & "SELECT [Code], [ID] FROM [P]" & vbNewLine & "WITH (HOLDLOCK TABLOCKX);", tx)
+            Exec(cn, "SET IDENTITY_INSERT [" & tmp & "] OFF;", tx)
+            Exec(cn, "DROP TABLE [P];", tx)
+            Exec(cn, "EXECUTE sp_rename N'" & tmp & "', N'P', 'OBJECT';", tx)
+            Exec(cn, "ALTER TABLE [P] ADD PRIMARY KEY ([Code] ASC);", tx)
+            Exec(cn, "INSERT INTO [P] ([Code]) VALUES ('C')", tx)
+            tx.Commit()
+        End Using
+        Using cn = Open()
+            Assert.Equal(3, Scalar(cn, "SELECT [ID] FROM [P] WHERE [Code] = 'C'"))
+            Assert.Equal(0D, CDec(Scalar(cn, "SELECT [Price] FROM [P] WHERE [Code] = 'C'")))
+            Assert.Equal(1, Scalar(cn, "SELECT COUNT(*) FROM sysobjects WHERE [xtype] = 'U'"))
+        End Using
+    End Sub
 End Class
