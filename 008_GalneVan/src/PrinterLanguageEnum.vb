@@ -10,4 +10,6 @@ Public Enum PrinterLanguageEnum
     Senor
     <Description("ESC/P Modern")>
     EscPNew
+    <Description("RM-5800 Internal Printer")>
+    RM5800
 End Enum

@@ -2,8 +2,8 @@
 ''' Scale implementation that interacts with the POS hardware simulator.
 ''' </summary>
 ''' <remarks></remarks>
-Public Class clsScaleSimulator
-    Inherits clsScale
+Public Class ScaleSimulator
+    Inherits ScaleBase
     Implements IDisposable
 
 
@@ -14,14 +14,12 @@ Public Class clsScaleSimulator
 
 
     Private m_blnDisposed As Boolean
-    Private m_blnEnabled As Boolean
 
 
 #Region " Constructor & properties "
 
     ''' <summary>
-    ''' The simulated scale is opened here and closed only in Dispose. StartScale and StopScale
-    ''' only toggle ScaleActive in between, so they can be called repeatedly.
+    ''' The simulated scale is opened here and closed only in Dispose.
     ''' </summary>
     Public Sub New()
         MyBase.New()
@@ -29,39 +27,9 @@ Public Class clsScaleSimulator
         ' Set the reference to the simulator
         Me.m_objSimulator = SimulatorManager.Simulator
 
-        ' Open the simulated scale
+        ' Open the simulated scale; it reports weights from now on.
         Me.m_objSimulator.ScaleOpen = True
-    End Sub
-
-    ''' <summary>
-    ''' This is only a stored flag. Simulator weights are forwarded whether or not it is set.
-    ''' </summary>
-    Public Overrides Property DeviceEnabled As Boolean
-        Get
-            SyncLock Me
-                Return m_blnEnabled
-            End SyncLock
-        End Get
-        Set(value As Boolean)
-            Debugger.Break()  ' Setting the device enabled property should never be done like this
-            ' (You should not set this simulated property yourself - it is done by the code below)
-            SyncLock Me
-                m_blnEnabled = value
-            End SyncLock
-        End Set
-    End Property
-
-#End Region
-
-#Region " Public methods "
-
-    Public Overrides Sub StartScale()
         Me.m_objSimulator.ScaleActive = True
-    End Sub
-
-
-    Public Overrides Sub StopScale()
-        Me.m_objSimulator.ScaleActive = False
     End Sub
 
 #End Region
@@ -69,10 +37,16 @@ Public Class clsScaleSimulator
 #Region " Simulator event handlers "
 
     ''' <summary>
-    ''' Weights are passed on unchanged, so the simulator must already report kilograms.
+    ''' Weights are passed on unchanged, so the simulator must already report kilograms. The
+    ''' price is the unit price given by SetParams times the net weight.
     ''' </summary>
     Private Sub m_objSimulator_WeightObtained(decWeight As Decimal) Handles m_objSimulator.WeightObtained
-        OnWeightObtained(decWeight)
+        Dim decTare, decPrice As Decimal
+        SyncLock Me
+            decTare = TareKg
+            decPrice = PricePerUnitIncTax
+        End SyncLock
+        OnWeightObtained(If(decWeight < 0, ScaleStatusEnum.Underflow, ScaleStatusEnum.Valid), decTare, decWeight - decTare, Math.Round((decWeight - decTare) * decPrice, 2))
     End Sub
 
 #End Region
@@ -83,6 +57,7 @@ Public Class clsScaleSimulator
         If Not Me.m_blnDisposed Then
             If disposing Then
                 'Free other state (managed objects).
+                Me.m_objSimulator.ScaleActive = False
                 Me.m_objSimulator.ScaleOpen = False
             End If
 

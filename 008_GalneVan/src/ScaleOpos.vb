@@ -4,8 +4,8 @@ Imports Microsoft.PointOfService
 ''' Scale implementation that uses an OPOS scale driver.
 ''' </summary>
 ''' <remarks></remarks>
-Public Class clsScaleOpos
-    Inherits clsScale
+Public Class ScaleOpos
+    Inherits ScaleBase
     Implements IDisposable
 
     ''' <summary>
@@ -35,6 +35,9 @@ Public Class clsScaleOpos
 
         m_peExplorer = peExplorer
         m_strDeviceName = strDeviceName
+
+        StartScale()
+        If m_sScale Is Nothing Then Throw New ApplicationException("Unable to open scale device.")
     End Sub
 
 
@@ -42,7 +45,7 @@ Public Class clsScaleOpos
     ''' Only valid after StartScale has opened a device, because m_sScale is Nothing before
     ''' that.
     ''' </summary>
-    Public Overrides Property DeviceEnabled As Boolean
+    Public Property DeviceEnabled As Boolean
         Get
             Return m_sScale.DeviceEnabled
         End Get
@@ -55,7 +58,7 @@ Public Class clsScaleOpos
 
 #Region " Public methods "
 
-    Public Overrides Sub StartScale()
+    Private Sub StartScale()
         ' Must be cleared before the thread starts, or a previous StopScale would make the new
         ' loop exit at once.
         m_mreThreadExit.Reset()
@@ -89,7 +92,7 @@ Public Class clsScaleOpos
         Next
     End Sub
 
-    Public Overrides Sub StopScale()
+    Private Sub StopScale()
 
         ' Stop the scale read thread if it is running
         If m_tReadThread IsNot Nothing AndAlso m_tReadThread.IsAlive Then
@@ -134,7 +137,7 @@ Public Class clsScaleOpos
                     ' Errors, including "Scale not ready", are dropped and the loop tries
                     ' again straight away.
                     Dim decWeight As Decimal = GetWeight()
-                    OnWeightObtained(decWeight)
+                    OnWeightObtained(ScaleStatusEnum.Valid, TareKg, decWeight, Math.Round(decWeight * PricePerUnitIncTax, 2))
                 Catch
                     ''Ignore error
                 End Try

@@ -5,8 +5,8 @@ Imports System.IO.Ports
 ''' Sends jobs to a serial printer. Each job opens its own connection and closes it when done, so
 ''' nothing stays open between jobs.
 ''' </summary>
-Public Class clsPrinterSerial
-    Inherits clsPrinter
+Public Class ReceiptPrinterSerial
+    Inherits ReceiptPrinter
 
     Private m_strComPort As String
     Private m_intBaud As Integer
@@ -60,7 +60,7 @@ Public Class clsPrinterSerial
         'We'll do this every time we connect, so we create some closeable object
     End Sub
 
-    Protected Overrides Sub Print(lstReceiptEntities As List(Of ReceiptEntity), lavVoucher As LoyaltyAppVoucher)
+    Protected Overrides Sub Print(lstReceiptEntities As List(Of ReceiptEntity), lavVoucher As LoyaltyAppVoucher, wwWindow As IWin32Window)
         Dim prsStream As PrinterStream
 
         ' A fresh connection per job. Using closes it even if a write throws, leaving the port
@@ -89,7 +89,7 @@ Public Class clsPrinterSerial
     ''' No Init is sent, so printer state left by earlier jobs applies. The caller keeps ownership
     ''' of bBitmap.
     ''' </summary>
-    Public Overrides Sub PrintBitmap(bBitmap As Bitmap)
+    Public Overrides Sub PrintBitmap(bBitmap As Bitmap, wwWindow As IWin32Window)
         Dim prsStream As PrinterStream
 
         Using m_ssStream As IO.Stream = GetStream()

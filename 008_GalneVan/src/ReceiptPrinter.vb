@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 ''' Base for receipt printers. Subclasses must set m_intWidthChars and m_intWidthPixels in their
 ''' constructors, because the width properties only read these fields.
 ''' </summary>
-Public MustInherit Class clsPrinter
+Public MustInherit Class ReceiptPrinter
     Protected m_intWidthChars As Integer
     Protected m_intWidthPixels As Integer
 
@@ -25,19 +25,27 @@ Public MustInherit Class clsPrinter
     ''' Checks the status of the printer, and if in the correct state to do so, issues a
     ''' command to get it to report its current status.
     ''' </summary>
-    Public Overridable Sub Watchdog()
+    Public Overridable Sub OnWatchdog()
 
     End Sub
+
+    ''' <summary>
+    ''' Sets the device up once after it is built; False when it can't be used. By default there is
+    ''' nothing to do.
+    ''' </summary>
+    Public Overridable Function Initialize() As Boolean
+        Return True
+    End Function
 
     ''' <summary>
     ''' Joins the lines with vbNewLine and parses the tags once. This overload owns any bitmaps
     ''' loaded during parsing and disposes them after the job, so an override must not keep them
     ''' past its Print call.
     ''' </summary>
-    Public Sub Print(lstReceiptLines As List(Of String), lavVoucher As LoyaltyAppVoucher)
+    Public Sub Print(lstReceiptLines As List(Of String), lavVoucher As LoyaltyAppVoucher, wwWindow As IWin32Window)
         Dim lstReceiptEntities As List(Of ReceiptEntity) = BreakDownTaggedString(String.Join(vbNewLine, lstReceiptLines))
 
-        Print(lstReceiptEntities, lavVoucher)
+        Print(lstReceiptEntities, lavVoucher, wwWindow)
         'Dispose of any bitmaps that have been created
         For Each reEntity As ReceiptEntity In lstReceiptEntities
             If TypeOf reEntity Is ReceiptEntityBitmap Then DirectCast(reEntity, ReceiptEntityBitmap).Bitmap?.Dispose()
@@ -223,8 +231,21 @@ Public MustInherit Class clsPrinter
     ''' The entities come from BreakDownTaggedString, and lavVoucher may be Nothing. The public
     ''' overload disposes the bitmaps after this call returns.
     ''' </summary>
-    Protected MustOverride Sub Print(lstReceiptEntities As List(Of ReceiptEntity), lavVoucher As LoyaltyAppVoucher)
+    Protected MustOverride Sub Print(lstReceiptEntities As List(Of ReceiptEntity), lavVoucher As LoyaltyAppVoucher, wwWindow As IWin32Window)
 
-    Public MustOverride Sub PrintBitmap(bBitmap As Bitmap)
+    Public MustOverride Sub PrintBitmap(bBitmap As Bitmap, wwWindow As IWin32Window)
+
+    ''' <summary>
+    ''' The largest receipt font that fits intWidthChars regular characters across intWidthPixels,
+    ''' or the smallest when none does.
+    ''' </summary>
+    Protected Shared Function GetBestReceiptFont(intWidthPixels As Integer, intWidthChars As Integer) As ReceiptFont
+        Dim rfBest As New ReceiptFont(FontSize.Small)
+        For Each fsSize As FontSize In {FontSize.Medium, FontSize.Large, FontSize.Huge, FontSize.Massive}
+            Dim rfFont As New ReceiptFont(fsSize)
+            If rfFont.FontSize(CharFlags.Regular).Width * intWidthChars <= intWidthPixels Then rfBest = rfFont
+        Next
+        Return rfBest
+    End Function
 
 End Class
