@@ -1,6 +1,6 @@
 Imports Valtatia.Logging
 
-Public Class clsDisplayManager
+Public Class DisplayManager
     Implements IDisposable
     Private m_blnDisposed As Boolean
 
@@ -25,7 +25,11 @@ Public Class clsDisplayManager
         End Get
     End Property
 
-    Public Sub New()
+    ''' <summary>
+    ''' g_objDisplayManager is made before the settings are loaded, so the screens are set up only
+    ''' here, once the front end starts.
+    ''' </summary>
+    Public Sub Initialize()
         Using oTImer As New TraceObject
             m_blnFullScreen = Settings.FullScreen
             m_semDisplaySecondaryMode = Settings.DisplaySecondaryMode
@@ -34,7 +38,7 @@ Public Class clsDisplayManager
 
             ' Subscribed only after the first configuration, with the cached settings already
             ' in place for change detection.
-            AddHandler clsApplicationMessager.AppConfigChanged, AddressOf EventHandlerAppConfigChanged
+            AddHandler ApplicationMessager.AppConfigChanged, AddressOf EventHandlerAppConfigChanged
         End Using
     End Sub
 
@@ -43,7 +47,7 @@ Public Class clsDisplayManager
 
             ' The event is shared, so it keeps this instance referenced until the handler is
             ' removed.
-            RemoveHandler clsApplicationMessager.AppConfigChanged, AddressOf EventHandlerAppConfigChanged
+            RemoveHandler ApplicationMessager.AppConfigChanged, AddressOf EventHandlerAppConfigChanged
 
             ' Each form has its own Try, so a failure on the secondary screen still lets the
             ' primary be closed.
@@ -254,6 +258,23 @@ Public Class clsDisplayManager
                 m_frmSecondary = Nothing
             End If
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Keeps a form inside the working area of the screen that the staff form is on (the primary
+    ''' screen before it exists): a larger form is shrunk to it, and a form that sticks out is
+    ''' moved back in.
+    ''' </summary>
+    Public Sub CheckFormBounds(frmForm As Form)
+        Dim rctArea As Rectangle = If(m_frmPrimary IsNot Nothing, Screen.FromControl(m_frmPrimary), Screen.PrimaryScreen).WorkingArea
+        Dim rctForm As Rectangle = frmForm.Bounds
+
+        rctForm.Width = Math.Min(rctForm.Width, rctArea.Width)
+        rctForm.Height = Math.Min(rctForm.Height, rctArea.Height)
+        rctForm.X = Math.Max(rctArea.Left, Math.Min(rctForm.X, rctArea.Right - rctForm.Width))
+        rctForm.Y = Math.Max(rctArea.Top, Math.Min(rctForm.Y, rctArea.Bottom - rctForm.Height))
+
+        If rctForm <> frmForm.Bounds Then frmForm.Bounds = rctForm
     End Sub
 
 #Region " IDisposable Support "

@@ -9,6 +9,10 @@ Public MustInherit Class LineDisplay
     Public MustOverride ReadOnly Property Columns As Integer
     Public MustOverride ReadOnly Property Rows As Integer
     Friend MustOverride Sub SetDisplay(cbBuffer As CompositingBuffer)
+
+    Public Sub ClearDisplay()
+        SetDisplay(New CompositingBuffer(Columns, Rows))
+    End Sub
 End Class
 
 ''' <summary>

@@ -5,7 +5,7 @@ Partial Public Class frmConfig
 ''' Fills every control from the saved Settings when the form opens. Nothing is written back to the
 ''' settings here.
 ''' </summary>
-Private Sub frmConfig_Load(sender As Object, e As EventArgs)
+Private Sub frmConfig_Load(sender As Object, e As EventArgs) Handles Me.Load
   ' The trace scope is disposed when the load ends, including when one of the assignments below
   ' throws.
   Using New TraceObject
