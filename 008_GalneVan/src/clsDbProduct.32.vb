@@ -572,7 +572,7 @@ Partial Public NotInheritable Class clsDbProduct
                                 ' wins.
                                 If GetProductWeightBasedDictionary.ContainsKey(CStr(drProduct(FieldNamefldProductEANBarcode))) Then
                                     'If the barcode is duplicated, only an active product overwrites the stored value
-                                    If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
+                                    If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
                                 Else
                                     'If the barcode is as yet not duplicated, just insert its details into the dictionary
                                     GetProductWeightBasedDictionary.Add(CStr(drProduct(FieldNamefldProductEANBarcode)), CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False)))
@@ -617,7 +617,7 @@ Partial Public NotInheritable Class clsDbProduct
                             ' row is kept, and only later active duplicates overwrite it.
                             If GetProductWeightBasedDictionary.ContainsKey(CStr(drProduct(FieldNamefldProductEANBarcode))) Then
                                 'If the barcode is duplicated, only an active product overwrites the stored value
-                                If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
+                                If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
                             Else
                                 'If the barcode is as yet not duplicated, just insert its details into the dictionary
                                 GetProductWeightBasedDictionary.Add(CStr(drProduct(FieldNamefldProductEANBarcode)), CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False)))

@@ -1,0 +1,413 @@
+Imports System.Data.SqlClient
+Imports System.ComponentModel
+
+''' <summary>
+''' One row of [Config]. New objects are new, loaded ones are clean, and every setter but the
+''' key's marks the record dirty. The shared Save moves a list through the temp table #Source.
+''' </summary>
+Public Class DbPcsConfig
+    Implements INotifyPropertyChanged
+
+    Public Const SQLTIMEOUT As Integer = 30000
+    Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
+
+    Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
+
+#Region "Fields"
+    Private m_strfldConfigKey As String
+    Private m_strfldConfigValue As String
+    Private m_strConfigDescription As String
+
+    Private m_blnIsNew As Boolean
+    Private m_blnIsDirty As Boolean
+
+    Public Shared ReadOnly EscapedSelectFields As String() = New String() {"[fldConfigKey]", "[fldConfigValue]", "[ConfigDescription]"}
+#End Region
+
+#Region "Properties"
+
+    Public Property fldConfigKey As String
+        Get
+            Return m_strfldConfigKey
+        End Get
+        Set(value As String)
+            If Object.Equals(m_strfldConfigKey, value) Then Return
+            m_strfldConfigKey = value
+            RaisePropertyChanged("fldConfigKey")
+        End Set
+    End Property
+
+    Public Property fldConfigValue As String
+        Get
+            Return m_strfldConfigValue
+        End Get
+        Set(value As String)
+            If Object.Equals(m_strfldConfigValue, value) Then Return
+            m_strfldConfigValue = value
+            m_blnIsDirty = True
+            RaisePropertyChanged("fldConfigValue")
+        End Set
+    End Property
+
+    Public Property ConfigDescription As String
+        Get
+            Return m_strConfigDescription
+        End Get
+        Set(value As String)
+            If Object.Equals(m_strConfigDescription, value) Then Return
+            m_strConfigDescription = value
+            m_blnIsDirty = True
+            RaisePropertyChanged("ConfigDescription")
+        End Set
+    End Property
+#End Region
+
+#Region "Constructors"
+
+    Public Sub New()
+        m_blnIsNew = True
+    End Sub
+
+    ''' <summary>
+    ''' Reads by position, in the order of EscapedSelectFields.
+    ''' </summary>
+    Protected Sub New(drReader As SqlDataReader)
+        m_strfldConfigKey = If(drReader.IsDBNull(0), Nothing, CType(drReader(0), String))
+        m_strfldConfigValue = If(drReader.IsDBNull(1), Nothing, CType(drReader(1), String))
+        m_strConfigDescription = If(drReader.IsDBNull(2), Nothing, CType(drReader(2), String))
+    End Sub
+
+    ''' <summary>
+    ''' A column whose ordinal is -1 is skipped and keeps its default.
+    ''' </summary>
+    Public Sub New(drReader As SqlDataReader, oOrdinals As Ordinals)
+        If oOrdinals.FieldfldConfigKey > -1 Then m_strfldConfigKey = If(drReader.IsDBNull(oOrdinals.FieldfldConfigKey), Nothing, CType(drReader(oOrdinals.FieldfldConfigKey), String))
+        If oOrdinals.FieldfldConfigValue > -1 Then m_strfldConfigValue = If(drReader.IsDBNull(oOrdinals.FieldfldConfigValue), Nothing, CType(drReader(oOrdinals.FieldfldConfigValue), String))
+        If oOrdinals.FieldConfigDescription > -1 Then m_strConfigDescription = If(drReader.IsDBNull(oOrdinals.FieldConfigDescription), Nothing, CType(drReader(oOrdinals.FieldConfigDescription), String))
+    End Sub
+#End Region
+
+#Region "Helper Classes"
+
+    Public NotInheritable Class Ordinals
+        Public FieldfldConfigKey As Integer
+        Public FieldfldConfigValue As Integer
+        Public FieldConfigDescription As Integer
+
+        Public Sub New(drReader As SqlDataReader, Optional strFieldPrefix As String = Nothing)
+            Dim lstFields As New List(Of String)
+            For intField As Integer = 0 To drReader.FieldCount - 1
+                lstFields.Add(drReader.GetName(intField).ToLower())
+            Next
+            Me.FieldfldConfigKey = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "fldConfigKey").ToLower())
+            Me.FieldfldConfigValue = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "fldConfigValue").ToLower())
+            Me.FieldConfigDescription = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "ConfigDescription").ToLower())
+        End Sub
+    End Class
+
+    Public Structure Changes
+        Public Total As Integer
+        Public Inserted As Integer
+        Public Updated As Integer
+        Public Deleted As Integer
+
+        Public Sub New(intInserted As Integer, intUpdated As Integer, intDeleted As Integer)
+            Me.Total = intInserted + intUpdated + intDeleted
+            Me.Inserted = intInserted
+            Me.Updated = intUpdated
+            Me.Deleted = intDeleted
+        End Sub
+    End Structure
+#End Region
+
+    Protected Sub RaisePropertyChanged(strPropertyName As String)
+        RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(strPropertyName))
+    End Sub
+
+#Region "Set parameters"
+
+    Protected Sub SetParamsInsert(scCommand As SqlCommand)
+        scCommand.Parameters(0).Value = If(m_strfldConfigKey, DBNull.Value)
+        scCommand.Parameters(1).Value = If(m_strfldConfigValue, DBNull.Value)
+        scCommand.Parameters(2).Value = If(m_strConfigDescription, DBNull.Value)
+    End Sub
+
+    Protected Sub SetParamsUpdate(scCommand As SqlCommand)
+        scCommand.Parameters(0).Value = If(m_strfldConfigKey, DBNull.Value)
+        scCommand.Parameters(1).Value = If(m_strfldConfigValue, DBNull.Value)
+        scCommand.Parameters(2).Value = If(m_strConfigDescription, DBNull.Value)
+    End Sub
+
+    Protected Sub SetRowMerge(drRow As DataRow)
+        drRow(0) = If(m_strfldConfigKey, DBNull.Value)
+        drRow(1) = If(m_strfldConfigValue, DBNull.Value)
+        drRow(2) = If(m_strConfigDescription, DBNull.Value)
+        drRow(3) = m_blnIsDirty
+    End Sub
+#End Region
+
+#Region "Loaders"
+
+    Public Shared Function LoadAll(scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As List(Of DbPcsConfig)
+        Using scCommand As SqlCommand = CreateSelect(Nothing, Nothing, Nothing, scConnection, stTransaction)
+            Return LoadFromCommandList(scCommand)
+        End Using
+    End Function
+
+    Public Shared Function LoadByID(strfldConfigKey As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As DbPcsConfig
+        Using scCommand As SqlCommand = CreateSelect(New String() {"[fldConfigKey] = @fldConfigKey"}, New SqlParameter() {CreateParam("@fldConfigKey", SqlDbType.VarChar, strfldConfigKey)}, Nothing, scConnection, stTransaction)
+            Return LoadFromCommand(scCommand)
+        End Using
+    End Function
+#End Region
+
+#Region "Savers"
+
+    ''' <summary>
+    ''' Inserts a new record, updates a dirty one and sends nothing for a clean one.
+    ''' </summary>
+    Public Sub Save(scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing)
+        If m_blnIsNew Then
+            Using scCommand As SqlCommand = CreateInsert(scConnection, stTransaction)
+                SetParamsInsert(scCommand)
+                scCommand.ExecuteNonQuery()
+            End Using
+        ElseIf m_blnIsDirty Then
+            Using scCommand As SqlCommand = CreateUpdate(scConnection, stTransaction)
+                SetParamsUpdate(scCommand)
+                scCommand.ExecuteNonQuery()
+            End Using
+        Else
+            Return
+        End If
+        m_blnIsNew = False
+        m_blnIsDirty = False
+    End Sub
+
+    ''' <summary>
+    ''' Only new or dirty records are uploaded; nothing else in the table is touched.
+    ''' </summary>
+    Public Shared Function Save(lstRecords As List(Of DbPcsConfig), scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As Changes
+        Dim llstRecords As New LinkedList(Of DbPcsConfig)
+        For Each oRecord As DbPcsConfig In lstRecords
+            If oRecord.m_blnIsNew OrElse oRecord.m_blnIsDirty Then llstRecords.AddLast(oRecord)
+        Next
+        Return BulkMerge(llstRecords.ToArray(), True, True, False, scConnection, stTransaction)
+    End Function
+
+    ''' <summary>
+    ''' Creates #Source, uploads the records, merges them, then drops #Source. Inside a caller's
+    ''' transaction the drop is skipped after a failure, which the rollback undoes.
+    ''' </summary>
+    Protected Shared Function BulkMerge(atRecords As DbPcsConfig(), blnInsert As Boolean, blnUpdate As Boolean, blnDelete As Boolean, scConnection As SqlConnection, stTransaction As SqlTransaction) As Changes
+        Dim oChanges As Changes
+        Dim oException As Exception = Nothing
+
+        CreateMergeSourceTempTable(scConnection, stTransaction)
+        Try
+            UploadMergeRecordsToTemp(atRecords, scConnection, stTransaction)
+            Using scMerge As SqlCommand = CreateBulkMerge(blnInsert, blnUpdate, blnDelete, scConnection, stTransaction)
+                oChanges = ProcessMerge(atRecords, scMerge)
+            End Using
+        Catch oEx As Exception
+            oException = oEx
+        Finally
+            If oException Is Nothing OrElse stTransaction Is Nothing Then DropSourceTempTable(scConnection, stTransaction)
+        End Try
+        If oException IsNot Nothing Then Throw oException
+
+        For Each oRecord As DbPcsConfig In atRecords
+            oRecord.m_blnIsNew = False
+            oRecord.m_blnIsDirty = False
+        Next
+        Return oChanges
+    End Function
+
+    Protected Shared Function ProcessMerge(atRecords As DbPcsConfig(), scMerge As SqlCommand) As Changes
+        Dim intInserted As Integer
+        Dim intUpdated As Integer
+        Dim intDeleted As Integer
+        Using drChanges As SqlDataReader = scMerge.ExecuteReader()
+            Try
+                While drChanges.Read()
+                    Select Case CStr(drChanges(0)).ToLower()
+                        Case "insert"
+                            intInserted += 1
+                        Case "update"
+                            intUpdated += 1
+                        Case "delete"
+                            intDeleted += 1
+                    End Select
+                End While
+            Finally
+                drChanges.Close()
+            End Try
+        End Using
+        Return New Changes(intInserted, intUpdated, intDeleted)
+    End Function
+
+    Protected Shared Sub UploadMergeRecordsToTemp(atRecords As DbPcsConfig(), scConnection As SqlConnection, stTransaction As SqlTransaction)
+        Using dt As DataTable = CreateBulkMergeTable()
+            Dim drRow As DataRow
+            For Each oRecord As DbPcsConfig In atRecords
+                drRow = dt.NewRow()
+                oRecord.SetRowMerge(drRow)
+                dt.Rows.Add(drRow)
+            Next
+            Using bc As New SqlBulkCopy(scConnection, SqlBulkCopyOptions.Default, stTransaction)
+                bc.DestinationTableName = "#Source"
+                ' Mapped by name: [__RecordIndex__] has no source column and numbers the rows from 0.
+                For Each oColumn As DataColumn In dt.Columns
+                    bc.ColumnMappings.Add(New SqlBulkCopyColumnMapping(oColumn.ColumnName, oColumn.ColumnName))
+                Next
+                bc.WriteToServer(dt)
+            End Using
+        End Using
+    End Sub
+
+    Protected Shared Sub CreateMergeSourceTempTable(scConnection As SqlConnection, stTransaction As SqlTransaction)
+        Const strSQL As String = "CREATE TABLE [#Source] ([fldConfigKey] VARCHAR(MAX), [fldConfigValue] VARCHAR(MAX), [ConfigDescription] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
+        Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
+            scCommand.CommandTimeout = SQLTIMEOUT
+            scCommand.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Protected Shared Sub DropSourceTempTable(scConnection As SqlConnection, stTransaction As SqlTransaction)
+        Using scCommand As New SqlCommand("DROP TABLE [#Source]", scConnection, stTransaction)
+            scCommand.CommandTimeout = SQLTIMEOUT
+            scCommand.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Protected Shared Function CreateBulkMergeTable() As DataTable
+        Dim dt As New DataTable("Config")
+        dt.Columns.Add("fldConfigKey", GetType(String))
+        dt.Columns.Add("fldConfigValue", GetType(String))
+        dt.Columns.Add("ConfigDescription", GetType(String))
+        dt.Columns.Add(BULK_MERGE_MODIFIED_FLAG_FIELD, GetType(Boolean))
+        Return dt
+    End Function
+#End Region
+
+#Region "Data access helper functions"
+
+    Protected Shared Function LoadFromCommand(scCommand As SqlCommand) As DbPcsConfig
+        Dim oRecord As DbPcsConfig = Nothing
+        Using drReader As SqlDataReader = scCommand.ExecuteReader()
+            Try
+                If drReader.Read() Then oRecord = New DbPcsConfig(drReader)
+            Finally
+                drReader.Close()
+            End Try
+        End Using
+        Return oRecord
+    End Function
+
+    Protected Shared Function LoadFromCommandList(scCommand As SqlCommand) As List(Of DbPcsConfig)
+        Dim lstRecords As New List(Of DbPcsConfig)
+        Using drReader As SqlDataReader = scCommand.ExecuteReader()
+            Try
+                While drReader.Read()
+                    lstRecords.Add(New DbPcsConfig(drReader))
+                End While
+            Finally
+                drReader.Close()
+            End Try
+        End Using
+        Return lstRecords
+    End Function
+
+    Protected Shared Function CreateParam(strName As String, sdtType As SqlDbType, objValue As Object) As SqlParameter
+        Return New SqlParameter(strName, sdtType) With {.Value = objValue}
+    End Function
+
+    ''' <summary>
+    ''' Conditions are ANDed, each in brackets; values go in through aspParams. A negative limit
+    ''' means no TOP clause.
+    ''' </summary>
+    Protected Shared Function CreateSelect(astrWhere As String(), aspParams As SqlParameter(), astrSort As String(), scConnection As SqlConnection, stTransaction As SqlTransaction, Optional intLimit As Integer = -1) As SqlCommand
+        Dim strSQL As String = If(intLimit < 0, "SELECT ", "SELECT TOP (" & intLimit & ") ")
+        strSQL &= String.Join(", ", EscapedSelectFields) & vbCrLf & "FROM [Config]"
+        If astrWhere IsNot Nothing AndAlso astrWhere.Length > 0 Then
+            strSQL &= vbCrLf & "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
+        End If
+        If astrSort IsNot Nothing AndAlso astrSort.Length > 0 Then
+            strSQL &= vbCrLf & "ORDER BY " & String.Join(", ", astrSort)
+        End If
+        Dim scCommand As New SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+        If aspParams IsNot Nothing AndAlso aspParams.Length > 0 Then scCommand.Parameters.AddRange(aspParams)
+        Return scCommand
+    End Function
+
+    Protected Shared Function CreateInsert(scConnection As SqlConnection, stTransaction As SqlTransaction) As SqlCommand
+        Const strSQL As String = "INSERT INTO [Config] ([fldConfigKey], [fldConfigValue], [ConfigDescription])" & vbCrLf & "VALUES (@fldConfigKey, @fldConfigValue, @ConfigDescription)"
+        Dim scCommand As New SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+        scCommand.Parameters.Add("@fldConfigKey", SqlDbType.VarChar)
+        scCommand.Parameters.Add("@fldConfigValue", SqlDbType.VarChar)
+        scCommand.Parameters.Add("@ConfigDescription", SqlDbType.NVarChar)
+        Return scCommand
+    End Function
+
+    Protected Shared Function CreateUpdate(scConnection As SqlConnection, stTransaction As SqlTransaction) As SqlCommand
+        Const strSQL As String = "UPDATE [Config]" & vbCrLf & "SET [fldConfigValue] = @fldConfigValue, [ConfigDescription] = @ConfigDescription" & vbCrLf & "WHERE ([fldConfigKey] = @fldConfigKey)"
+        Dim scCommand As New SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+        scCommand.Parameters.Add("@fldConfigKey", SqlDbType.VarChar)
+        scCommand.Parameters.Add("@fldConfigValue", SqlDbType.VarChar)
+        scCommand.Parameters.Add("@ConfigDescription", SqlDbType.NVarChar)
+        Return scCommand
+    End Function
+
+    ''' <summary>
+    ''' Rows pair on the key. A matched row is updated only when its __MODIFIED__ flag is set, and
+    ''' with delete on, every row missing from #Source is removed.
+    ''' </summary>
+    Protected Shared Function CreateBulkMerge(blnInsert As Boolean, blnUpdate As Boolean, blnDelete As Boolean, scConnection As SqlConnection, stTransaction As SqlTransaction) As SqlCommand
+        Dim strSQL As String = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf
+        strSQL &= "MERGE INTO [Config] AS d" & vbCrLf & "USING [#Source] AS s" & vbCrLf & "ON (d.[fldConfigKey] = s.[fldConfigKey])" & vbCrLf
+        If blnInsert Then
+            strSQL &= "WHEN NOT MATCHED BY TARGET" & vbCrLf & "    THEN INSERT ([fldConfigKey], [fldConfigValue], [ConfigDescription])" & vbCrLf & "    VALUES (s.[fldConfigKey], s.[fldConfigValue], s.[ConfigDescription])" & vbCrLf
+        End If
+        If blnDelete Then
+            strSQL &= "WHEN NOT MATCHED BY SOURCE" & vbCrLf & "    THEN DELETE" & vbCrLf
+        End If
+        If blnUpdate Then
+            strSQL &= "WHEN MATCHED AND [" & BULK_MERGE_MODIFIED_FLAG_FIELD & "] = 1" & vbCrLf & "    THEN UPDATE SET d.[fldConfigValue] = s.[fldConfigValue], d.[ConfigDescription] = s.[ConfigDescription]" & vbCrLf
+        End If
+        strSQL &= "OUTPUT $action, s.[__RecordIndex__] INTO @Output;" & vbCrLf
+        strSQL &= "SELECT * FROM @Output"
+        Return New SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+    End Function
+#End Region
+
+#Region "Selector Methods"
+    ''' <summary>
+    ''' The value stored under the key, or Nothing when there is no such row.
+    ''' </summary>
+    Public Shared Function GetConfig(strKey As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As String
+        Dim oConfig As DbPcsConfig = LoadByID(strKey, scConnection, stTransaction)
+        Return If(oConfig Is Nothing, Nothing, oConfig.fldConfigValue)
+    End Function
+
+    Public Shared Sub SetConfig(strKey As String, strValue As String, strDescription As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing)
+        Dim oConfig As DbPcsConfig = LoadByID(strKey, scConnection, stTransaction)
+        If oConfig Is Nothing Then oConfig = New DbPcsConfig With {.fldConfigKey = strKey}
+        oConfig.fldConfigValue = strValue
+        oConfig.ConfigDescription = strDescription
+        oConfig.Save(scConnection, stTransaction)
+    End Sub
+
+    ''' <summary>
+    ''' Rows whose key is LIKE the pattern (wildcards are the caller's), ordered by one column,
+    ''' which must be one of this table's.
+    ''' </summary>
+    Public Shared Function GetConfigLikeSort(strKeyLike As String, strSortField As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As List(Of DbPcsConfig)
+        Dim strSort As String = "[" & strSortField & "]"
+        If Not EscapedSelectFields.Contains(strSort, StringComparer.OrdinalIgnoreCase) Then Throw New ArgumentException("Unknown sort field: " & strSortField, NameOf(strSortField))
+        Using scCommand As SqlCommand = CreateSelect(New String() {"[fldConfigKey] LIKE @fldConfigKey"}, New SqlParameter() {CreateParam("@fldConfigKey", SqlDbType.VarChar, strKeyLike)}, New String() {strSort}, scConnection, stTransaction)
+            Return LoadFromCommandList(scCommand)
+        End Using
+    End Function
+#End Region
+
+End Class
