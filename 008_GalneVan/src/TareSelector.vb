@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports System.Data.SqlClient
 Imports System.Drawing
 
-<ComponentModel.DefaultEvent("TareSelected")> _
+<System.ComponentModel.DefaultEvent("TareSelected")> _
 Partial Public Class TareSelector
 
 #Region "Class Variables and Properties"
@@ -31,7 +31,7 @@ Partial Public Class TareSelector
 
     Private m_blnTareSet As Boolean
     Private m_decTareValue As Decimal
-    <ComponentModel.Browsable(False)>
+    <System.ComponentModel.Browsable(False)>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     Public Property TareValue As Decimal
         Get
