@@ -33,7 +33,7 @@ Public Class ApplicationMessager
     Public Shared Event SaleResume(lngSaleID As Long)
     Public Shared Event SaleComplete(lngSaleID As Long, decTotal As Decimal, decPaid As Decimal, decCashOut As Decimal, decChange As Decimal)
 
-    Public Shared Event LoyaltyCardSelected(lngSaleID As Long, plcCard As Entities.PosLoyaltyCard, blnNeedNotify As Boolean)
+    Public Shared Event LoyaltyCardSelected(lngSaleID As Long, plcCard As PosLoyaltyCard, blnNeedNotify As Boolean)
     Public Shared Event LoyaltyCardNotFound(lngSaleID As Long)
 
     Public Shared Event SaleItemAdded(lngSaleID As Long, intLineID As Integer, strBarcode As String, strDescription As String,
@@ -214,7 +214,7 @@ Public Class ApplicationMessager
     ''' plcCard is passed by reference, so a listener that changes the card object changes it for
     ''' the caller and for every later listener.
     ''' </summary>
-    Public Shared Sub OnLoyaltyCardSelected(lngSaleID As Long, plcCard As Entities.PosLoyaltyCard, blnNeedNotify As Boolean)
+    Public Shared Sub OnLoyaltyCardSelected(lngSaleID As Long, plcCard As PosLoyaltyCard, blnNeedNotify As Boolean)
         Try
             RaiseEvent LoyaltyCardSelected(lngSaleID, plcCard, blnNeedNotify)
         Catch ex As Exception
