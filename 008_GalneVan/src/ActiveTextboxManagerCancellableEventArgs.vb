@@ -1,6 +1,6 @@
 ''' <summary>
-''' Raised by ActiveTextboxManager before it acts on the Enter key; setting Cancel stops the move to
-''' the next textbox.
+''' Passed with ActiveTextboxManager.BeforeEnterKey: a handler sets Cancel to stop the Enter key
+''' moving along the textbox chain.
 ''' </summary>
 Public Class ActiveTextboxManagerCancellableEventArgs
     Inherits System.ComponentModel.CancelEventArgs
