@@ -142,7 +142,7 @@ Public Class EberIntegration
         <JsonProperty("custom_store_id")>
         Public Property StoreID As String
 
-        <JsonProperty("customer_staff_id")>
+        <JsonProperty("custom_staff_id")>
         Public Property StaffID As String
 
         <JsonProperty("notify")>
@@ -213,13 +213,18 @@ Public Class EberIntegration
     ''' </summary>
     Public Shared Property ApiKey As String
 
+    ''' <summary>
+    ''' Where every request goes. Set it to reach another server, e.g. a local stand-in.
+    ''' </summary>
+    Public Shared Property BaseUrl As String = "https://api.eber.co/v3/public/integration"
+
     ''' <param name="intUserID">Member ID in EBER system.</param>
     ''' <param name="strRewardHash">Issued reward hash in EBER system.</param>
     Public Shared Function GetIssuedReward(intUserID As Integer, strRewardHash As String) As Models.IssuedReward
 
         ' The whole available_reward list is fetched and searched here for the matching hash. The
         ' first match is returned.
-        Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(Http.WebGet(String.Format("https://api.eber.co/v3/public/integration/user/{0}/available_reward", intUserID), ApiKey).Body)
+        Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(Http.WebGet(String.Format(BaseUrl & "/user/{0}/available_reward", intUserID), ApiKey).Body)
 
         reply.CheckForErrors()
 
@@ -238,7 +243,7 @@ Public Class EberIntegration
     Public Shared Async Function GetIssuedRewardAsync(intUserID As Integer, strRewardHash As String) As Task(Of Models.IssuedReward)
 
         Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(
-            (Await Http.WebGetAsync(String.Format("https://api.eber.co/v3/public/integration/user/{0}/available_reward", intUserID), ApiKey)).Body
+            (Await Http.WebGetAsync(String.Format(BaseUrl & "/user/{0}/available_reward", intUserID), ApiKey)).Body
         )
 
         reply.CheckForErrors()
@@ -257,7 +262,7 @@ Public Class EberIntegration
     Public Shared Function GetAvailableRewards(intUserID As Integer) As Models.AvailableRewards
 
         ' The same endpoint that GetIssuedReward searches, returned whole.
-        Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(Http.WebGet(String.Format("https://api.eber.co/v3/public/integration/user/{0}/available_reward", intUserID), ApiKey).Body)
+        Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(Http.WebGet(String.Format(BaseUrl & "/user/{0}/available_reward", intUserID), ApiKey).Body)
 
         reply.CheckForErrors()
 
@@ -268,7 +273,7 @@ Public Class EberIntegration
     Public Shared Async Function GetAvailableRewardsAsync(intUserID As Integer) As Task(Of Models.AvailableRewards)
 
         Dim reply As AvailableRewardResponse = JsonConvert.DeserializeObject(Of AvailableRewardResponse)(
-            (Await Http.WebGetAsync(String.Format("https://api.eber.co/v3/public/integration/user/{0}/available_reward", intUserID), ApiKey)).Body
+            (Await Http.WebGetAsync(String.Format(BaseUrl & "/user/{0}/available_reward", intUserID), ApiKey)).Body
         )
 
         reply.CheckForErrors()
@@ -296,7 +301,7 @@ Public Class EberIntegration
         Dim params As String = EberIntegration.GetSearchParams(intUserID, dtFromDate, dtToDate, strStoreID, strUseStoreID, strRewardID, strStatus)
 
         ' The "?" is added only when at least one filter exists, which avoids a bare trailing "?".
-        Dim reply As PointTransactionResponse = JsonConvert.DeserializeObject(Of PointTransactionResponse)(Http.WebGet("https://api.eber.co/v3/public/integration/point_transaction" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey).Body)
+        Dim reply As PointTransactionResponse = JsonConvert.DeserializeObject(Of PointTransactionResponse)(Http.WebGet(BaseUrl & "/point_transaction" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey).Body)
 
         reply.CheckForErrors()
 
@@ -315,7 +320,7 @@ Public Class EberIntegration
         Dim params As String = EberIntegration.GetSearchParams(intUserID, dtFromDate, dtToDate, strStoreID, strUseStoreID, strRewardID, strStatus)
 
         Dim reply As PointTransactionResponse = JsonConvert.DeserializeObject(Of PointTransactionResponse)(
-            (Await Http.WebGetAsync("https://api.eber.co/v3/public/integration/point_transaction" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)).Body
+            (Await Http.WebGetAsync(BaseUrl & "/point_transaction" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)).Body
         )
 
         reply.CheckForErrors()
@@ -383,7 +388,7 @@ Public Class EberIntegration
         ' The same filters apply here: only non-Nothing arguments become query parameters.
         Dim params As String = EberIntegration.GetUserSearchParams(strPhone, strPhoneCode, strEmail, strQrCode, strExternalMemberID)
 
-        Dim reply As Http.HttpResponse = Http.WebGet("https://api.eber.co/v3/public/integration/user/show" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)
+        Dim reply As Http.HttpResponse = Http.WebGet(BaseUrl & "/user/show" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)
         ' The body is parsed twice. It is first read as Response so that errors throw, and only
         ' then as UserInfo, whose fields sit at the top level of the body rather than under
         ' "data".
@@ -397,7 +402,7 @@ Public Class EberIntegration
 
         Dim params As String = EberIntegration.GetUserSearchParams(strPhone, strPhoneCode, strEmail, strQrCode, strExternalMemberID)
 
-        Dim reply As Http.HttpResponse = Await Http.WebGetAsync("https://api.eber.co/v3/public/integration/user/show" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)
+        Dim reply As Http.HttpResponse = Await Http.WebGetAsync(BaseUrl & "/user/show" & If(params IsNot Nothing AndAlso params.Length > 0, "?" & params, String.Empty), ApiKey)
         JsonConvert.DeserializeObject(Of Response)(reply.Body).CheckForErrors()
 
         Return JsonConvert.DeserializeObject(Of Models.UserInfo)(reply.Body)
@@ -459,7 +464,7 @@ Public Class EberIntegration
         Dim strItemDataJson As String = If(lstSaleItems IsNot Nothing, Global.Newtonsoft.Json.JsonConvert.SerializeObject(lstSaleItems), Nothing)
         Dim request As New IssuePointsRequest With {.EMailAddress = strEmail, .PhoneNo = strPhoneNo, .PhoneCode = strPhoneCode, .DisplayName = strDisplayName, .Amount = decAmount, .Points = intPoints, .SaleNotes = strNotes, .TransactionNo = strTransactionNo, .Notify = blnNotify, .CustomStoreID = strCustomStoreID, .CustomStaffID = strCustomStaffID, .ItemDataJson = strItemDataJson}
 
-        Dim reply As IssuePointsResponse = JsonConvert.DeserializeObject(Of IssuePointsResponse)(Http.WebPost("https://api.eber.co/v3/public/integration/issue_point", ApiKey, request).Body)
+        Dim reply As IssuePointsResponse = JsonConvert.DeserializeObject(Of IssuePointsResponse)(Http.WebPost(BaseUrl & "/issue_point", ApiKey, request).Body)
 
         reply.CheckForErrors()
 
@@ -474,7 +479,7 @@ Public Class EberIntegration
         Dim request As New IssuePointsRequest With {.EMailAddress = strEmail, .PhoneNo = strPhoneNo, .PhoneCode = strPhoneCode, .DisplayName = strDisplayName, .Amount = decAmount, .Points = intPoints, .SaleNotes = strNotes, .TransactionNo = strTransactionNo, .Notify = blnNotify, .CustomStoreID = strCustomStoreID, .CustomStaffID = strCustomStaffID, .ItemDataJson = strItemDataJson}
 
         Dim reply As IssuePointsResponse = JsonConvert.DeserializeObject(Of IssuePointsResponse)(
-            (Await Http.WebPostAsync("https://api.eber.co/v3/public/integration/issue_point", ApiKey, request)).Body
+            (Await Http.WebPostAsync(BaseUrl & "/issue_point", ApiKey, request)).Body
         )
 
         reply.CheckForErrors()
@@ -496,7 +501,7 @@ Public Class EberIntegration
 
         ' Notify is always True here, and the POS sale ID is sent as text in transaction_no.
         Dim request As New RedeemRewardRequest With {.UserID = intUserID, .RewardID = intRewardID, .Quantity = intQuantity, .CustomStoreID = strStoreID, .CustomStaffID = strOperatorID, .TransactionNo = lngSaleID.ToString, .Notify = True}
-        Dim reply As RedeemRewardResponse = JsonConvert.DeserializeObject(Of RedeemRewardResponse)(Http.WebPost("https://api.eber.co/v3/public/integration/redeem_reward", ApiKey, request).Body)
+        Dim reply As RedeemRewardResponse = JsonConvert.DeserializeObject(Of RedeemRewardResponse)(Http.WebPost(BaseUrl & "/redeem_reward", ApiKey, request).Body)
 
         reply.CheckForErrors()
 
@@ -508,7 +513,7 @@ Public Class EberIntegration
 
         Dim request As New RedeemRewardRequest With {.UserID = intUserID, .RewardID = intRewardID, .Quantity = intQuantity, .CustomStoreID = strStoreID, .CustomStaffID = strOperatorID, .TransactionNo = lngSaleID.ToString, .Notify = True}
         Dim reply As RedeemRewardResponse = JsonConvert.DeserializeObject(Of RedeemRewardResponse)(
-            (Await Http.WebPostAsync("https://api.eber.co/v3/public/integration/redeem_reward", ApiKey, request)).Body
+            (Await Http.WebPostAsync(BaseUrl & "/redeem_reward", ApiKey, request)).Body
         )
 
         reply.CheckForErrors()
@@ -525,7 +530,7 @@ Public Class EberIntegration
 
         ' Notify left as Nothing is passed through unchanged, not forced to True or False.
         Dim request As New UseIssuedRewardRequest With {.RewardID = intRewardID, .RewardHash = strRewardHash, .StoreID = strStoreID, .StaffID = strOperatorID, .Notify = blnNotify}
-        Dim reply As UseIssuedRewardResponse = JsonConvert.DeserializeObject(Of UseIssuedRewardResponse)(Http.WebPost("https://api.eber.co/v3/public/integration/issued_reward/use", ApiKey, request).Body)
+        Dim reply As UseIssuedRewardResponse = JsonConvert.DeserializeObject(Of UseIssuedRewardResponse)(Http.WebPost(BaseUrl & "/issued_reward/use", ApiKey, request).Body)
 
         reply.CheckForErrors()
 
@@ -537,7 +542,7 @@ Public Class EberIntegration
 
         Dim request As New UseIssuedRewardRequest With {.RewardID = intRewardID, .RewardHash = strRewardHash, .StoreID = strStoreID, .StaffID = strOperatorID, .Notify = blnNotify}
         Dim reply As UseIssuedRewardResponse = JsonConvert.DeserializeObject(Of UseIssuedRewardResponse)(
-            (Await Http.WebPostAsync("https://api.eber.co/v3/public/integration/issued_reward/use", ApiKey, request)).Body
+            (Await Http.WebPostAsync(BaseUrl & "/issued_reward/use", ApiKey, request)).Body
         )
 
         reply.CheckForErrors()
@@ -553,7 +558,7 @@ Public Class EberIntegration
 
         ' The reply carries no data here. It is parsed only so that an error field raises
         ' EberException.
-        JsonConvert.DeserializeObject(Of Response)(Http.WebPost("https://api.eber.co/v3/public/integration/point_transaction/void", ApiKey, request).Body).CheckForErrors()
+        JsonConvert.DeserializeObject(Of Response)(Http.WebPost(BaseUrl & "/point_transaction/void", ApiKey, request).Body).CheckForErrors()
 
     End Sub
 
@@ -561,7 +566,7 @@ Public Class EberIntegration
 
         Dim request As New VoidPointTransactionRequest With {.TransactionID = intTransactionID}
 
-        JsonConvert.DeserializeObject(Of Response)((Await Http.WebPostAsync("https://api.eber.co/v3/public/integration/point_transaction/void", ApiKey, request)).Body).CheckForErrors()
+        JsonConvert.DeserializeObject(Of Response)((Await Http.WebPostAsync(BaseUrl & "/point_transaction/void", ApiKey, request)).Body).CheckForErrors()
 
     End Function
 

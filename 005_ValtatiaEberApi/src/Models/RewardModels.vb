@@ -76,4 +76,32 @@ Namespace Models
 
     End Class
 
+    ''' <summary>
+    ''' A reward that a member holds, ready to be used at the till. Hash is the code the member
+    ''' shows; Reward says what it is worth.
+    ''' </summary>
+    Public Class IssuedReward
+
+        <JsonProperty("id")>
+        Public Property ID As Integer
+
+        <JsonProperty("hash")>
+        Public Property Hash As String
+
+        <JsonProperty("reward")>
+        Public Property Reward As Reward
+
+        Public Overrides Function ToString() As String
+            Return CStr(ID) & ": " & If(Reward IsNot Nothing, Reward.ToString(), "null")
+        End Function
+
+    End Class
+
+    Public Class AvailableRewards
+
+        <JsonProperty("issued_rewards")>
+        Public ReadOnly Property IssuedRewards As New List(Of IssuedReward)
+
+    End Class
+
 End Namespace
