@@ -1,0 +1,341 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class frmPopupEberIdentify
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.lblIdentIntructions = New System.Windows.Forms.Label()
+        Me.lblIdentPhoneNoLabel = New System.Windows.Forms.Label()
+        Me.txtIdentPhoneNo = New System.Windows.Forms.TextBox()
+        Me.butIdentCancel = New System.Windows.Forms.Button()
+        Me.mpcContainer = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPaneControl()
+        Me.mppIdent = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage()
+        Me.kpIdentPhoneKeypad = New GalneVan.Keypad()
+        Me.mppComms = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage()
+        Me.tlpCommsTicker = New System.Windows.Forms.TableLayoutPanel()
+        Me.laCommsTicker = New Valtatia.Controls.LoadingAnimation.LoadingAnimation()
+        Me.lblCommsStatus = New System.Windows.Forms.Label()
+        Me.mppError = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage()
+        Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
+        Me.butErrorRetry = New System.Windows.Forms.Button()
+        Me.butErrorClose = New System.Windows.Forms.Button()
+        Me.tlpError = New System.Windows.Forms.TableLayoutPanel()
+        Me.pbError = New System.Windows.Forms.PictureBox()
+        Me.lblErrorText = New System.Windows.Forms.Label()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.atmInput = New GalneVan.ActiveTextboxManager(Me.components)
+        Me.mpcContainer.SuspendLayout()
+        Me.mppIdent.SuspendLayout()
+        Me.mppComms.SuspendLayout()
+        Me.tlpCommsTicker.SuspendLayout()
+        Me.mppError.SuspendLayout()
+        Me.TableLayoutPanel1.SuspendLayout()
+        Me.tlpError.SuspendLayout()
+        CType(Me.pbError, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'lblIdentIntructions
+        '
+        Me.lblIdentIntructions.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblIdentIntructions.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblIdentIntructions.Location = New System.Drawing.Point(3, 0)
+        Me.lblIdentIntructions.Name = "lblIdentIntructions"
+        Me.lblIdentIntructions.Size = New System.Drawing.Size(394, 57)
+        Me.lblIdentIntructions.TabIndex = 0
+        Me.lblIdentIntructions.Text = "Scan the QR code on the customer's phone now, or enter phone number below."
+        Me.lblIdentIntructions.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'lblIdentPhoneNoLabel
+        '
+        Me.lblIdentPhoneNoLabel.AutoSize = True
+        Me.lblIdentPhoneNoLabel.Location = New System.Drawing.Point(0, 57)
+        Me.lblIdentPhoneNoLabel.Margin = New System.Windows.Forms.Padding(0)
+        Me.lblIdentPhoneNoLabel.Name = "lblIdentPhoneNoLabel"
+        Me.lblIdentPhoneNoLabel.Size = New System.Drawing.Size(101, 24)
+        Me.lblIdentPhoneNoLabel.TabIndex = 1
+        Me.lblIdentPhoneNoLabel.Text = "Phone No:"
+        '
+        'txtIdentPhoneNo
+        '
+        Me.txtIdentPhoneNo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.txtIdentPhoneNo.Location = New System.Drawing.Point(0, 84)
+        Me.txtIdentPhoneNo.Margin = New System.Windows.Forms.Padding(0, 3, 0, 3)
+        Me.txtIdentPhoneNo.Name = "txtIdentPhoneNo"
+        Me.txtIdentPhoneNo.Size = New System.Drawing.Size(400, 29)
+        Me.txtIdentPhoneNo.TabIndex = 2
+        '
+        'butIdentCancel
+        '
+        Me.butIdentCancel.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.butIdentCancel.Location = New System.Drawing.Point(0, 445)
+        Me.butIdentCancel.Margin = New System.Windows.Forms.Padding(0, 3, 0, 0)
+        Me.butIdentCancel.Name = "butIdentCancel"
+        Me.butIdentCancel.Size = New System.Drawing.Size(400, 66)
+        Me.butIdentCancel.TabIndex = 4
+        Me.butIdentCancel.Text = "Cancel"
+        Me.butIdentCancel.UseVisualStyleBackColor = True
+        '
+        'mpcContainer
+        '
+        Me.mpcContainer.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.mpcContainer.BackColor = System.Drawing.Color.Transparent
+        Me.mpcContainer.Controls.Add(Me.mppIdent)
+        Me.mpcContainer.Controls.Add(Me.mppComms)
+        Me.mpcContainer.Controls.Add(Me.mppError)
+        Me.mpcContainer.Location = New System.Drawing.Point(12, 56)
+        Me.mpcContainer.Name = "mpcContainer"
+        Me.mpcContainer.SelectedPage = Me.mppIdent
+        Me.mpcContainer.Size = New System.Drawing.Size(400, 511)
+        Me.mpcContainer.TabIndex = 1
+        Me.mpcContainer.Text = "MultiPaneControl1"
+        '
+        'mppIdent
+        '
+        Me.mppIdent.Controls.Add(Me.butIdentCancel)
+        Me.mppIdent.Controls.Add(Me.txtIdentPhoneNo)
+        Me.mppIdent.Controls.Add(Me.lblIdentPhoneNoLabel)
+        Me.mppIdent.Controls.Add(Me.lblIdentIntructions)
+        Me.mppIdent.Controls.Add(Me.kpIdentPhoneKeypad)
+        Me.mppIdent.Name = "mppIdent"
+        Me.mppIdent.Size = New System.Drawing.Size(400, 511)
+        Me.mppIdent.TabIndex = 0
+        '
+        'kpIdentPhoneKeypad
+        '
+        Me.kpIdentPhoneKeypad.EnableDecimal = False
+        Me.kpIdentPhoneKeypad.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.kpIdentPhoneKeypad.Location = New System.Drawing.Point(0, 119)
+        Me.kpIdentPhoneKeypad.Margin = New System.Windows.Forms.Padding(0, 3, 0, 3)
+        Me.kpIdentPhoneKeypad.Name = "kpIdentPhoneKeypad"
+        Me.kpIdentPhoneKeypad.Size = New System.Drawing.Size(400, 320)
+        Me.kpIdentPhoneKeypad.TabIndex = 3
+        '
+        'mppComms
+        '
+        Me.mppComms.Controls.Add(Me.tlpCommsTicker)
+        Me.mppComms.Controls.Add(Me.lblCommsStatus)
+        Me.mppComms.Name = "mppComms"
+        Me.mppComms.Size = New System.Drawing.Size(400, 511)
+        Me.mppComms.TabIndex = 1
+        '
+        'tlpCommsTicker
+        '
+        Me.tlpCommsTicker.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.tlpCommsTicker.ColumnCount = 3
+        Me.tlpCommsTicker.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpCommsTicker.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 256.0!))
+        Me.tlpCommsTicker.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpCommsTicker.Controls.Add(Me.laCommsTicker, 1, 1)
+        Me.tlpCommsTicker.Location = New System.Drawing.Point(0, 124)
+        Me.tlpCommsTicker.Margin = New System.Windows.Forms.Padding(0, 3, 0, 0)
+        Me.tlpCommsTicker.Name = "tlpCommsTicker"
+        Me.tlpCommsTicker.RowCount = 3
+        Me.tlpCommsTicker.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpCommsTicker.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 256.0!))
+        Me.tlpCommsTicker.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpCommsTicker.Size = New System.Drawing.Size(400, 387)
+        Me.tlpCommsTicker.TabIndex = 2
+        '
+        'laCommsTicker
+        '
+        Me.laCommsTicker.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.laCommsTicker.Location = New System.Drawing.Point(75, 68)
+        Me.laCommsTicker.Name = "laCommsTicker"
+        Me.laCommsTicker.Size = New System.Drawing.Size(250, 250)
+        Me.laCommsTicker.TabIndex = 0
+        Me.laCommsTicker.Text = "LoadingAnimation1"
+        '
+        'lblCommsStatus
+        '
+        Me.lblCommsStatus.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblCommsStatus.Location = New System.Drawing.Point(0, 0)
+        Me.lblCommsStatus.Margin = New System.Windows.Forms.Padding(0)
+        Me.lblCommsStatus.Name = "lblCommsStatus"
+        Me.lblCommsStatus.Size = New System.Drawing.Size(400, 121)
+        Me.lblCommsStatus.TabIndex = 1
+        Me.lblCommsStatus.Text = "Please wait... Gears are turning."
+        Me.lblCommsStatus.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'mppError
+        '
+        Me.mppError.Controls.Add(Me.TableLayoutPanel1)
+        Me.mppError.Controls.Add(Me.tlpError)
+        Me.mppError.Controls.Add(Me.lblErrorText)
+        Me.mppError.Name = "mppError"
+        Me.mppError.Size = New System.Drawing.Size(400, 511)
+        Me.mppError.TabIndex = 2
+        '
+        'TableLayoutPanel1
+        '
+        Me.TableLayoutPanel1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.TableLayoutPanel1.ColumnCount = 2
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Controls.Add(Me.butErrorRetry, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.butErrorClose, 1, 0)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(0, 445)
+        Me.TableLayoutPanel1.Margin = New System.Windows.Forms.Padding(0)
+        Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
+        Me.TableLayoutPanel1.RowCount = 1
+        Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.TableLayoutPanel1.Size = New System.Drawing.Size(400, 66)
+        Me.TableLayoutPanel1.TabIndex = 7
+        '
+        'butErrorRetry
+        '
+        Me.butErrorRetry.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.butErrorRetry.Location = New System.Drawing.Point(0, 0)
+        Me.butErrorRetry.Margin = New System.Windows.Forms.Padding(0, 0, 3, 0)
+        Me.butErrorRetry.Name = "butErrorRetry"
+        Me.butErrorRetry.Size = New System.Drawing.Size(197, 66)
+        Me.butErrorRetry.TabIndex = 7
+        Me.butErrorRetry.Text = "<< Retry"
+        Me.butErrorRetry.UseVisualStyleBackColor = True
+        '
+        'butErrorClose
+        '
+        Me.butErrorClose.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.butErrorClose.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.butErrorClose.Location = New System.Drawing.Point(203, 0)
+        Me.butErrorClose.Margin = New System.Windows.Forms.Padding(3, 0, 0, 0)
+        Me.butErrorClose.Name = "butErrorClose"
+        Me.butErrorClose.Size = New System.Drawing.Size(197, 66)
+        Me.butErrorClose.TabIndex = 6
+        Me.butErrorClose.Text = "Close"
+        Me.butErrorClose.UseVisualStyleBackColor = True
+        '
+        'tlpError
+        '
+        Me.tlpError.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+            Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.tlpError.ColumnCount = 3
+        Me.tlpError.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpError.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 128.0!))
+        Me.tlpError.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpError.Controls.Add(Me.pbError, 1, 1)
+        Me.tlpError.Location = New System.Drawing.Point(0, 121)
+        Me.tlpError.Margin = New System.Windows.Forms.Padding(0)
+        Me.tlpError.Name = "tlpError"
+        Me.tlpError.RowCount = 3
+        Me.tlpError.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpError.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 128.0!))
+        Me.tlpError.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
+        Me.tlpError.Size = New System.Drawing.Size(400, 275)
+        Me.tlpError.TabIndex = 4
+        '
+        'pbError
+        '
+        Me.pbError.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.pbError.Image = My.Resources.Resources.TransactionFailed
+        Me.pbError.Location = New System.Drawing.Point(136, 73)
+        Me.pbError.Margin = New System.Windows.Forms.Padding(0)
+        Me.pbError.Name = "pbError"
+        Me.pbError.Size = New System.Drawing.Size(128, 128)
+        Me.pbError.TabIndex = 3
+        Me.pbError.TabStop = False
+        '
+        'lblErrorText
+        '
+        Me.lblErrorText.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblErrorText.Location = New System.Drawing.Point(2, 0)
+        Me.lblErrorText.Margin = New System.Windows.Forms.Padding(0)
+        Me.lblErrorText.Name = "lblErrorText"
+        Me.lblErrorText.Size = New System.Drawing.Size(398, 121)
+        Me.lblErrorText.TabIndex = 2
+        Me.lblErrorText.Text = "Something bad bappened..."
+        Me.lblErrorText.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        '
+        'Label2
+        '
+        Me.Label2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 21.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(12, 9)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(400, 47)
+        Me.Label2.TabIndex = 0
+        Me.Label2.Text = "Eber Member"
+        Me.Label2.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        '
+        'atmInput
+        '
+        Me.atmInput.ErrorTextboxColor = System.Drawing.Color.White
+        Me.atmInput.KeyInputControl = Me.kpIdentPhoneKeypad
+        '
+        'frmPopupEberIdentify
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.ClientSize = New System.Drawing.Size(424, 583)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.mpcContainer)
+        Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmPopupEberIdentify"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "Eber Member"
+        Me.mpcContainer.ResumeLayout(False)
+        Me.mppIdent.ResumeLayout(False)
+        Me.mppIdent.PerformLayout()
+        Me.mppComms.ResumeLayout(False)
+        Me.tlpCommsTicker.ResumeLayout(False)
+        Me.mppError.ResumeLayout(False)
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.tlpError.ResumeLayout(False)
+        CType(Me.pbError, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblIdentIntructions As Label
+    Friend WithEvents lblIdentPhoneNoLabel As Label
+    Friend WithEvents txtIdentPhoneNo As TextBox
+    Friend WithEvents kpIdentPhoneKeypad As Keypad
+    Friend WithEvents atmInput As ActiveTextboxManager
+    Friend WithEvents butIdentCancel As Button
+    Friend WithEvents mpcContainer As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPaneControl
+    Friend WithEvents mppIdent As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
+    Friend WithEvents Label2 As Label
+    Friend WithEvents mppComms As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
+    Friend WithEvents laCommsTicker As Valtatia.Controls.LoadingAnimation.LoadingAnimation
+    Friend WithEvents tlpCommsTicker As TableLayoutPanel
+    Friend WithEvents lblCommsStatus As Label
+    Friend WithEvents mppError As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
+    Friend WithEvents lblErrorText As Label
+    Friend WithEvents pbError As PictureBox
+    Friend WithEvents tlpError As TableLayoutPanel
+    Friend WithEvents butErrorClose As Button
+    Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
+    Friend WithEvents butErrorRetry As Button
+End Class
