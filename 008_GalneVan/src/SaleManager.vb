@@ -559,7 +559,14 @@ Public Class SaleManager
             decDiscount = RoundMoneyToWholeCents(decDiscountableIncTax * decRate)
             decTotalIncTax -= decDiscount
         End If
-        If m_pbpButtons IsNot Nothing Then m_pbpButtons.Item(PosButtonAction.SaleDiscount).Highlight = blnDiscount
+        If m_pbpButtons IsNot Nothing Then
+            m_pbpButtons.Item(PosButtonAction.SaleDiscount).Highlight = blnDiscount
+            m_pbpButtons.ItemCount = Lines.Where(Function(i) i.IsParentIndexNull).Sum(Function(i) i.Quantity)
+            m_pbpButtons.SubTotal = decTotalIncTax + decDiscount + decMarkDown
+            m_pbpButtons.Markdowns = decMarkDown
+            m_pbpButtons.Discounts = decDiscount
+            m_pbpButtons.Total = decTotalIncTax
+        End If
 
         Sale.fldSaleGrandTotalEx = decTotalIncTax
         Sale.fldSaleTaxTotal = decTotalTax
