@@ -1772,6 +1772,20 @@ Public Class ConfigManager
         End Set
     End Property
 
+    Private _EberBaseUrl As String = "https://api.eber.co/v3/public/integration"
+    <Category("Integration")>
+    <Description("(String) Address of the Eber API; point it at a local stand-in to run without the Eber servers.")>
+    <DefaultValue("https://api.eber.co/v3/public/integration")>
+    <ConfigEntry("POSEberBaseUrl", True, True)>
+    Public Property EberBaseUrl() As String
+        Get
+            Return _EberBaseUrl
+        End Get
+        Set(value As String)
+            _EberBaseUrl = value
+        End Set
+    End Property
+
     Private _EberCategorySource As modEnums.EberCategorySourceEnum = modEnums.EberCategorySourceEnum.ProductType
     <Category("Integration")>
     <Description("(Enum) What category source to use when sending sale lines to Eber. Values: ProductType, ProductCategory, ProductGrade.")>

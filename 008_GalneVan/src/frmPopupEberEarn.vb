@@ -50,6 +50,7 @@ Public Class frmPopupEberEarn
 
         ' Configure API integration
         Valtatia.EberApi.EberIntegration.ApiKey = Config.EberApiKey
+        Valtatia.EberApi.EberIntegration.BaseUrl = Config.EberBaseUrl
 
         ' User already identified?
         If (UserInfo IsNot Nothing) Then
