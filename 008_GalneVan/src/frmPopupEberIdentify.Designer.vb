@@ -32,7 +32,7 @@ Partial Class frmPopupEberIdentify
         Me.kpIdentPhoneKeypad = New GalneVan.Keypad()
         Me.mppComms = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage()
         Me.tlpCommsTicker = New System.Windows.Forms.TableLayoutPanel()
-        Me.laCommsTicker = New Valtatia.Controls.LoadingAnimation.LoadingAnimation()
+        Me.laCommsTicker = New GalneVan.LoadingAnimation()
         Me.lblCommsStatus = New System.Windows.Forms.Label()
         Me.mppError = New Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
@@ -328,7 +328,7 @@ Partial Class frmPopupEberIdentify
     Friend WithEvents mppIdent As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
     Friend WithEvents Label2 As Label
     Friend WithEvents mppComms As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
-    Friend WithEvents laCommsTicker As Valtatia.Controls.LoadingAnimation.LoadingAnimation
+    Friend WithEvents laCommsTicker As GalneVan.LoadingAnimation
     Friend WithEvents tlpCommsTicker As TableLayoutPanel
     Friend WithEvents lblCommsStatus As Label
     Friend WithEvents mppError As Valtatia.Controls.MultiPageContainer.MultiPage.MultiPanePage
