@@ -62,14 +62,3 @@ Public MustInherit Class PrinterControlSequences
         Return bResult
     End Function
 End Class
-
-Public Module ByteArrayFunctions
-    ''' <summary>The arrays one after the other in a single array.</summary>
-    Public Function ConcatArrays(ParamArray aabytArrays As Byte()()) As Byte()
-        Dim lstBytes As New List(Of Byte)
-        For Each abytArray As Byte() In aabytArrays
-            lstBytes.AddRange(abytArray)
-        Next
-        Return lstBytes.ToArray()
-    End Function
-End Module

@@ -97,4 +97,29 @@ Public Module modHelpers
         End Get
     End Property
 
+    ''' <summary>
+    ''' An element named strName holding the object for an e-mail template: a dictionary gives one
+    ''' child per key, any other object one child per readable public property of a simple type.
+    ''' Nothing gives an empty element.
+    ''' </summary>
+    Public Function ToXElement(objValue As Object, strName As String) As XElement
+        Dim xeResult As New XElement(strName)
+        If objValue Is Nothing Then Return xeResult
+        Dim dicValues As IDictionary = TryCast(objValue, IDictionary)
+        If dicValues IsNot Nothing Then
+            For Each deEntry As DictionaryEntry In dicValues
+                xeResult.Add(New XElement(Xml.XmlConvert.EncodeName(CStr(deEntry.Key)), If(deEntry.Value, "")))
+            Next
+            Return xeResult
+        End If
+        For Each piProperty As Reflection.PropertyInfo In objValue.GetType().GetProperties()
+            If Not piProperty.CanRead OrElse piProperty.GetIndexParameters().Length > 0 Then Continue For
+            Dim tType As Type = If(Nullable.GetUnderlyingType(piProperty.PropertyType), piProperty.PropertyType)
+            If tType.IsPrimitive OrElse tType.IsEnum OrElse tType Is GetType(String) OrElse tType Is GetType(Decimal) OrElse
+                tType Is GetType(Date) OrElse tType Is GetType(Guid) Then
+                xeResult.Add(New XElement(piProperty.Name, If(piProperty.GetValue(objValue), "")))
+            End If
+        Next
+        Return xeResult
+    End Function
 End Module
