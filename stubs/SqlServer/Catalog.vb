@@ -197,7 +197,8 @@ Public Module CatalogViews
         For k = 0 To tables.Count - 1 : idOf(tables(k).Name) = (k + 1) * 1000 : Next
         rows("sys.schemas").Add({1, "dbo"})
         For Each bt In TypeIds.Where(Function(p) p.Key <> "sysname")
-            rows("sys.types").Add({bt.Key, bt.Value(0), bt.Value(0), 4, bt.Value(1), bt.Value(2), bt.Value(3), 1, 0})
+            ' SQL Server names the rowversion type "timestamp" in its catalog.
+            rows("sys.types").Add({If(bt.Key = "rowversion", "timestamp", bt.Key), bt.Value(0), bt.Value(0), 4, bt.Value(1), bt.Value(2), bt.Value(3), 1, 0})
         Next
         rows("sys.types").Add({"sysname", 231, 256, 4, 256, 0, 0, 0, 0})
         For Each t In tables

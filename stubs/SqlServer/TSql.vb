@@ -1,6 +1,6 @@
 ' Stand-in for SQL Server: the T-SQL side. Splits a batch into statements and rewrites the T-SQL
 ' forms the suite sends (TOP, GETDATE, ISNULL, DATEADD, CAST, hints, #temp and @table names,
-' catalog names, OBJECT_NAME/COL_NAME) into SQLite text. Statement kinds that SQLite lacks (MERGE,
+' catalog names, OBJECT_NAME/COL_NAME/TYPE_NAME/OBJECT_DEFINITION) into SQLite text. Statement kinds that SQLite lacks (MERGE,
 ' OUTPUT, DDL, sp_rename) are carried out by SqliteEngine.vb on top of these helpers.
 Imports System.Text
 
@@ -314,11 +314,15 @@ Public Module TSql
                         repl.Add(New Tok(TokKind.Op, ")"))
                         t.RemoveRange(i, close - i + 1) : t.InsertRange(i, repl)
                         Continue While
-                    Case "OBJECT_NAME", "COL_NAME", "OBJECT_ID"
+                    Case "OBJECT_NAME", "COL_NAME", "OBJECT_ID", "TYPE_NAME", "OBJECT_DEFINITION"
                         Dim args = SplitCommas(t.GetRange(i + 2, close - i - 2))
                         Dim sql As String
                         If x.Is("OBJECT_NAME") Then
                             sql = "(SELECT ""name"" FROM ""sys.objects"" WHERE ""object_id"" = (" & Join(args(0)) & "))"
+                        ElseIf x.Is("TYPE_NAME") Then
+                            sql = "(SELECT ""name"" FROM ""sys.types"" WHERE ""user_type_id"" = (" & Join(args(0)) & "))"
+                        ElseIf x.Is("OBJECT_DEFINITION") Then
+                            sql = "(SELECT ""definition"" FROM ""sys.default_constraints"" WHERE ""object_id"" = (" & Join(args(0)) & "))"
                         ElseIf x.Is("COL_NAME") Then
                             sql = "(SELECT ""name"" FROM ""sys.columns"" WHERE ""object_id"" = (" & Join(args(0)) & ") AND ""column_id"" = (" & Join(args(1)) & "))"
                         Else
