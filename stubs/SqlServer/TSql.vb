@@ -1,7 +1,8 @@
 ' Stand-in for SQL Server: the T-SQL side. Splits a batch into statements and rewrites the T-SQL
 ' forms the suite sends (TOP, GETDATE, ISNULL, DATEADD, CAST, hints, #temp and @table names,
-' catalog names, OBJECT_NAME/COL_NAME/TYPE_NAME/OBJECT_DEFINITION) into SQLite text. Statement kinds that SQLite lacks (MERGE,
-' OUTPUT, DDL, sp_rename) are carried out by SqliteEngine.vb on top of these helpers.
+' catalog names, OBJECT_NAME/COL_NAME/TYPE_NAME/OBJECT_DEFINITION) into SQLite text. Statement
+' kinds that SQLite lacks (MERGE, OUTPUT, DDL, sp_rename) are carried out by SqliteEngine.vb on top
+' of these helpers.
 Imports System.Text
 
 Public Enum TokKind
