@@ -385,7 +385,13 @@ Public Class DbPcsConfig
     ''' The value stored under the key, or Nothing when there is no such row.
     ''' </summary>
     Public Shared Function GetConfig(strKey As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing) As String
-        Dim oConfig As DbPcsConfig = LoadByID(strKey, scConnection, stTransaction)
+        Dim oConfig As DbPcsConfig
+        Try
+            oConfig = LoadByID(strKey, scConnection, stTransaction)
+        Catch ex As SqlException When ex.Number = 208
+            ' A database that the upgrade has not built yet has no [Config] table: no value.
+            Return Nothing
+        End Try
         Return If(oConfig Is Nothing, Nothing, oConfig.fldConfigValue)
     End Function
 
