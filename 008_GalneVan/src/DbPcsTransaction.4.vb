@@ -158,7 +158,7 @@ Partial Public Class DbPcsTransaction
                 "[fldProductCode] = @fldProductCode",
                 "ISNULL([fldTransactionSold], 0) = 0"
             }, New SqlParameter() {
-                CreateParam(Of String)("@fldProductCode", SqlDbType.VarChar, strProductCode)
+                CreateParam("@fldProductCode", SqlDbType.VarChar, strProductCode)
             }, New String() {
                 "[fldTransactionDateTime] ASC"
             }, scConnection, stTransaction)
@@ -478,7 +478,7 @@ Partial Public Class DbPcsTransaction
         Optional stTransaction As SqlTransaction = Nothing
     ) As Task(Of Integer)
         Dim intResult As Integer
-        Using scCommand As SqlClient.SqlCommand = CreateCount(scConnection:=scConnection, stTransaction:=stTransaction)
+        Using scCommand As SqlClient.SqlCommand = CreateCount(astrWhere:=Nothing, aspParams:=Nothing, scConnection:=scConnection, stTransaction:=stTransaction)
             Dim objResult As Object = Await LoadFromScalarAsync(scCommand)
             intResult = CInt(objResult)
         End Using
@@ -493,7 +493,7 @@ Partial Public Class DbPcsTransaction
         ByVal scConnection As SqlClient.SqlConnection,
         Optional stTransaction As SqlTransaction = Nothing
     ) As Task(Of List(Of DbPcsTransaction))
-        Using scCommand As SqlClient.SqlCommand = CreateSelect(scConnection:=scConnection, stTransaction:=stTransaction)
+        Using scCommand As SqlClient.SqlCommand = CreateSelect(astrWhere:=Nothing, aspParams:=Nothing, astrSort:=Nothing, scConnection:=scConnection, stTransaction:=stTransaction)
             Return Await LoadFromCommandListAsync(scCommand)
         End Using
     End Function

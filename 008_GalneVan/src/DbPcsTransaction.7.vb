@@ -69,7 +69,7 @@ Partial Public Class DbPcsTransaction
 		Return transactions
 	End Function
 
-	Public Shared Iterator Function GetSelectFieldList(strTableAlias As String, strPrefix As String) As IEnumerable(Of String)
+	Public Shared Iterator Function GetSelectFieldList(strTableAlias As String, Optional strPrefix As String = Nothing) As IEnumerable(Of String)
 		' With no prefix, columns keep their own names.
 		If String.IsNullOrEmpty(strPrefix) Then
 			For Each strField As String In EscapedSelectFields

@@ -75,44 +75,44 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
         ''' and the matching typed accessor then fails.
         ''' </summary>
         Friend Sub InitVars()
-            Me.m_dcCardLogID = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogID)
-            Me.m_dcCardID = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardID)
-            Me.m_dcCardLogTimestamp = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogTimestamp)
-            Me.m_dcSaleID = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameSaleID)
-            Me.m_dcCardLogDollarsEarned = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogDollarsEarned)
-            Me.m_dcCardLogPointsEarned = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogPointsEarned)
-            Me.m_dcCardLogDollarsRedeemed = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogDollarsRedeemed)
-            Me.m_dcCardLogPointsRedeemed = MyBase.Columns(clsDtPosLoyaltyCardLogs.FieldNameCardLogPointsRedeemed)
+            Me.m_dcCardLogID = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogID)
+            Me.m_dcCardID = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardID)
+            Me.m_dcCardLogTimestamp = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogTimestamp)
+            Me.m_dcSaleID = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameSaleID)
+            Me.m_dcCardLogDollarsEarned = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogDollarsEarned)
+            Me.m_dcCardLogPointsEarned = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogPointsEarned)
+            Me.m_dcCardLogDollarsRedeemed = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogDollarsRedeemed)
+            Me.m_dcCardLogPointsRedeemed = MyBase.Columns(clsDbPosLoyaltyCardLogs.FieldNameCardLogPointsRedeemed)
 
         End Sub
 
         Private Sub InitClass()
             ' The order of the Columns.Add calls fixes the column order that
             ' AddPosLoyaltyCardLogsRow relies on.
-            Me.m_dcCardLogID = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogID, GetType(System.Guid), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogID = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogID, GetType(System.Guid), Nothing, System.Data.MappingType.Element)
             ' CardLogID, CardID and CardLogTimestamp must hold values; the other five columns may
             ' be DBNull and have Is...Null and Set...Null helpers.
             Me.m_dcCardLogID.AllowDBNull = False
             MyBase.Columns.Add(Me.m_dcCardLogID)
-            Me.m_dcCardID = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardID, GetType(System.Guid), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardID = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardID, GetType(System.Guid), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardID.AllowDBNull = False
             MyBase.Columns.Add(Me.m_dcCardID)
-            Me.m_dcCardLogTimestamp = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogTimestamp, GetType(System.DateTime), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogTimestamp = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogTimestamp, GetType(System.DateTime), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardLogTimestamp.AllowDBNull = False
             MyBase.Columns.Add(Me.m_dcCardLogTimestamp)
-            Me.m_dcSaleID = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameSaleID, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
+            Me.m_dcSaleID = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameSaleID, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
             Me.m_dcSaleID.AllowDBNull = True
             MyBase.Columns.Add(Me.m_dcSaleID)
-            Me.m_dcCardLogDollarsEarned = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogDollarsEarned, GetType(System.Decimal), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogDollarsEarned = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogDollarsEarned, GetType(System.Decimal), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardLogDollarsEarned.AllowDBNull = True
             MyBase.Columns.Add(Me.m_dcCardLogDollarsEarned)
-            Me.m_dcCardLogPointsEarned = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogPointsEarned, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogPointsEarned = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogPointsEarned, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardLogPointsEarned.AllowDBNull = True
             MyBase.Columns.Add(Me.m_dcCardLogPointsEarned)
-            Me.m_dcCardLogDollarsRedeemed = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogDollarsRedeemed, GetType(System.Decimal), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogDollarsRedeemed = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogDollarsRedeemed, GetType(System.Decimal), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardLogDollarsRedeemed.AllowDBNull = True
             MyBase.Columns.Add(Me.m_dcCardLogDollarsRedeemed)
-            Me.m_dcCardLogPointsRedeemed = New DataColumn(clsDtPosLoyaltyCardLogs.FieldNameCardLogPointsRedeemed, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
+            Me.m_dcCardLogPointsRedeemed = New DataColumn(clsDbPosLoyaltyCardLogs.FieldNameCardLogPointsRedeemed, GetType(System.Int64), Nothing, System.Data.MappingType.Element)
             Me.m_dcCardLogPointsRedeemed.AllowDBNull = True
             MyBase.Columns.Add(Me.m_dcCardLogPointsRedeemed)
         End Sub

@@ -46,19 +46,19 @@ Partial Public NotInheritable Class clsDbAccess
         End Function
         
         Friend Sub InitVars()
-            Me.m_dcfldAccessID = MyBase.Columns(clsDtAccess.FieldNamefldAccessID)
-            Me.m_dcfldAccessDescription = MyBase.Columns(clsDtAccess.FieldNamefldAccessDescription)
-            Me.m_dcfldAccessActive = MyBase.Columns(clsDtAccess.FieldNamefldAccessActive)
+            Me.m_dcfldAccessID = MyBase.Columns(clsDbAccess.FieldNamefldAccessID)
+            Me.m_dcfldAccessDescription = MyBase.Columns(clsDbAccess.FieldNamefldAccessDescription)
+            Me.m_dcfldAccessActive = MyBase.Columns(clsDbAccess.FieldNamefldAccessActive)
         End Sub
         
         Private Sub InitClass()
-            Me.m_dcfldAccessID = New Global.System.Data.DataColumn(clsDtAccess.FieldNamefldAccessID, GetType(Long), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldAccessID = New Global.System.Data.DataColumn(clsDbAccess.FieldNamefldAccessID, GetType(Long), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldAccessID.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldAccessID)
-            Me.m_dcfldAccessDescription = New Global.System.Data.DataColumn(clsDtAccess.FieldNamefldAccessDescription, GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldAccessDescription = New Global.System.Data.DataColumn(clsDbAccess.FieldNamefldAccessDescription, GetType(String), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldAccessDescription.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldAccessDescription)
-            Me.m_dcfldAccessActive = New Global.System.Data.DataColumn(clsDtAccess.FieldNamefldAccessActive, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldAccessActive = New Global.System.Data.DataColumn(clsDbAccess.FieldNamefldAccessActive, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldAccessActive.AllowDBNull = true
             MyBase.Columns.Add(Me.m_dcfldAccessActive)
         End Sub

@@ -8,7 +8,6 @@ Imports System.Collections.Generic
 Imports System.Data
 Imports System.Text.RegularExpressions
 Imports System.Data.SqlClient
-Imports System.Threading.Thread
 Imports System.Threading
 
 Imports Valtatia.Logging

@@ -16,15 +16,15 @@ Partial Public NotInheritable Class clsDbPosPrinter
         ''' Nothing, and the matching row property then fails.
         ''' </summary>
         Friend Sub InitVars()
-            Me.m_dcPosPrinterID = Me.Columns(Me.FieldNamePosPrinterID)
-            Me.m_dcName = Me.Columns(Me.FieldNameName)
-            Me.m_dcReceiptName = Me.Columns(Me.FieldNameReceiptName)
-            Me.m_dcDevice = Me.Columns(Me.FieldNameDevice)
-            Me.m_dcPrinterType = Me.Columns(Me.FieldNamePrinterType)
-            Me.m_dcWidthChars = Me.Columns(Me.FieldNameWidthChars)
-            Me.m_dcFontSize = Me.Columns(Me.FieldNameFontSize)
-            Me.m_dcCutDots = Me.Columns(Me.FieldNameCutDots)
-            Me.m_dcActive = Me.Columns(Me.FieldNameActive)
+            Me.m_dcPosPrinterID = Me.Columns(clsDbPosPrinter.FieldNamePosPrinterID)
+            Me.m_dcName = Me.Columns(clsDbPosPrinter.FieldNameName)
+            Me.m_dcReceiptName = Me.Columns(clsDbPosPrinter.FieldNameReceiptName)
+            Me.m_dcDevice = Me.Columns(clsDbPosPrinter.FieldNameDevice)
+            Me.m_dcPrinterType = Me.Columns(clsDbPosPrinter.FieldNamePrinterType)
+            Me.m_dcWidthChars = Me.Columns(clsDbPosPrinter.FieldNameWidthChars)
+            Me.m_dcFontSize = Me.Columns(clsDbPosPrinter.FieldNameFontSize)
+            Me.m_dcCutDots = Me.Columns(clsDbPosPrinter.FieldNameCutDots)
+            Me.m_dcActive = Me.Columns(clsDbPosPrinter.FieldNameActive)
         End Sub
 
         ''' <summary>
@@ -35,32 +35,32 @@ Partial Public NotInheritable Class clsDbPosPrinter
         Private Sub InitClass()
             ' The Guid is never generated here, so the caller must assign it. No unique constraint
             ' or primary key is declared, so the table itself accepts duplicate IDs.
-            Me.m_dcPosPrinterID = New DataColumn(Me.FieldNamePosPrinterID, GetType(Guid), Nothing, MappingType.Element)
+            Me.m_dcPosPrinterID = New DataColumn(clsDbPosPrinter.FieldNamePosPrinterID, GetType(Guid), Nothing, MappingType.Element)
             Me.m_dcPosPrinterID.AllowDBNull = False
             Me.Columns.Add(Me.m_dcPosPrinterID)
-            Me.m_dcName = New DataColumn(Me.FieldNameName, GetType(String), Nothing, MappingType.Element)
+            Me.m_dcName = New DataColumn(clsDbPosPrinter.FieldNameName, GetType(String), Nothing, MappingType.Element)
             Me.m_dcName.AllowDBNull = False
             Me.Columns.Add(Me.m_dcName)
-            Me.m_dcReceiptName = New DataColumn(Me.FieldNameReceiptName, GetType(String), Nothing, MappingType.Element)
+            Me.m_dcReceiptName = New DataColumn(clsDbPosPrinter.FieldNameReceiptName, GetType(String), Nothing, MappingType.Element)
             Me.m_dcReceiptName.AllowDBNull = False
             Me.Columns.Add(Me.m_dcReceiptName)
-            Me.m_dcDevice = New DataColumn(Me.FieldNameDevice, GetType(String), Nothing, MappingType.Element)
+            Me.m_dcDevice = New DataColumn(clsDbPosPrinter.FieldNameDevice, GetType(String), Nothing, MappingType.Element)
             Me.m_dcDevice.AllowDBNull = False
             Me.Columns.Add(Me.m_dcDevice)
-            Me.m_dcPrinterType = New DataColumn(Me.FieldNamePrinterType, GetType(Integer), Nothing, MappingType.Element)
+            Me.m_dcPrinterType = New DataColumn(clsDbPosPrinter.FieldNamePrinterType, GetType(Integer), Nothing, MappingType.Element)
             Me.m_dcPrinterType.AllowDBNull = False
             Me.Columns.Add(Me.m_dcPrinterType)
-            Me.m_dcWidthChars = New DataColumn(Me.FieldNameWidthChars, GetType(Integer), Nothing, MappingType.Element)
+            Me.m_dcWidthChars = New DataColumn(clsDbPosPrinter.FieldNameWidthChars, GetType(Integer), Nothing, MappingType.Element)
             Me.m_dcWidthChars.AllowDBNull = False
             Me.Columns.Add(Me.m_dcWidthChars)
             ' FontSize is the only floating-point column.
-            Me.m_dcFontSize = New DataColumn(Me.FieldNameFontSize, GetType(Double), Nothing, MappingType.Element)
+            Me.m_dcFontSize = New DataColumn(clsDbPosPrinter.FieldNameFontSize, GetType(Double), Nothing, MappingType.Element)
             Me.m_dcFontSize.AllowDBNull = False
             Me.Columns.Add(Me.m_dcFontSize)
-            Me.m_dcCutDots = New DataColumn(Me.FieldNameCutDots, GetType(Integer), Nothing, MappingType.Element)
+            Me.m_dcCutDots = New DataColumn(clsDbPosPrinter.FieldNameCutDots, GetType(Integer), Nothing, MappingType.Element)
             Me.m_dcCutDots.AllowDBNull = False
             Me.Columns.Add(Me.m_dcCutDots)
-            Me.m_dcActive = New DataColumn(Me.FieldNameActive, GetType(Boolean), Nothing, MappingType.Element)
+            Me.m_dcActive = New DataColumn(clsDbPosPrinter.FieldNameActive, GetType(Boolean), Nothing, MappingType.Element)
             Me.m_dcActive.AllowDBNull = False
             Me.Columns.Add(Me.m_dcActive)
         End Sub

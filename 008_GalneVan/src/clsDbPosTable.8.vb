@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbPosTable
 			Using drDataReader As SqlDataReader = cmdCommand.ExecuteReader()
 				Try
 					While drDataReader.Read()
-						asTables.Add(New RestaurantTable(drDataReader))
+						asTables.Add(New RestaurantTable(New DbPcsPosTable(drDataReader, New DbPcsPosTable.Ordinals(drDataReader))))
 					End While
 				Finally
 					drDataReader.Close()

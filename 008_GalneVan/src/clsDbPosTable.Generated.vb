@@ -18,7 +18,7 @@ Partial Public NotInheritable Class clsDbPosTable
             Using sdrReader As SqlDataReader = scCommand.ExecuteReader()
                 Try
                     While sdrReader.Read()
-                        lstTables.Add(New RestaurantTable(sdrReader))
+                        lstTables.Add(New RestaurantTable(New DbPcsPosTable(sdrReader, New DbPcsPosTable.Ordinals(sdrReader))))
                     End While
                 Finally
                     ' Closes the reader before the command is disposed, even when a

@@ -27,35 +27,35 @@ Partial Public NotInheritable Class clsDbSalesShift
         Public Event SalesShiftRowDeleted As SalesShiftRowChangeEventHandler
         
         Friend Sub InitVars()
-            Me.m_dcfldSalesShiftID = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftID)
-            Me.m_dcfldSalesShiftOpenDate = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftOpenDate)
-            Me.m_dcfldSalesShiftCloseDate = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftCloseDate)
-            Me.m_dcfldSalesShiftClosed = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftClosed)
-            Me.m_dcfldSalesShiftComputerName = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftComputerName)
-            Me.m_dcfldSalesShiftNote = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftNote)
-            Me.m_dcfldSalesShiftExported = MyBase.Columns(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftExported)
+            Me.m_dcfldSalesShiftID = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftID)
+            Me.m_dcfldSalesShiftOpenDate = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftOpenDate)
+            Me.m_dcfldSalesShiftCloseDate = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftCloseDate)
+            Me.m_dcfldSalesShiftClosed = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftClosed)
+            Me.m_dcfldSalesShiftComputerName = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftComputerName)
+            Me.m_dcfldSalesShiftNote = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftNote)
+            Me.m_dcfldSalesShiftExported = MyBase.Columns(clsDbSalesShift.FieldNamefldSalesShiftExported)
         End Sub
         
         Private Sub InitClass()
-            Me.m_dcfldSalesShiftID = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftID, GetType(Long), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftID = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftID, GetType(Long), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftID.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldSalesShiftID)
-            Me.m_dcfldSalesShiftOpenDate = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftOpenDate, GetType(Date), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftOpenDate = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftOpenDate, GetType(Date), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftOpenDate.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldSalesShiftOpenDate)
-            Me.m_dcfldSalesShiftCloseDate = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftCloseDate, GetType(Date), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftCloseDate = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftCloseDate, GetType(Date), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftCloseDate.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldSalesShiftCloseDate)
-            Me.m_dcfldSalesShiftClosed = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftClosed, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftClosed = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftClosed, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftClosed.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldSalesShiftClosed)
-            Me.m_dcfldSalesShiftComputerName = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftComputerName, GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftComputerName = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftComputerName, GetType(String), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftComputerName.AllowDBNull = false
             MyBase.Columns.Add(Me.m_dcfldSalesShiftComputerName)
-            Me.m_dcfldSalesShiftNote = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftNote, GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftNote = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftNote, GetType(String), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftNote.AllowDBNull = true
             MyBase.Columns.Add(Me.m_dcfldSalesShiftNote)
-            Me.m_dcfldSalesShiftExported = New Global.System.Data.DataColumn(clsDbSalesShift.clsDtSalesShift.FieldNamefldSalesShiftExported, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
+            Me.m_dcfldSalesShiftExported = New Global.System.Data.DataColumn(clsDbSalesShift.FieldNamefldSalesShiftExported, GetType(Boolean), Nothing, Global.System.Data.MappingType.Element)
             Me.m_dcfldSalesShiftExported.AllowDBNull = true
             MyBase.Columns.Add(Me.m_dcfldSalesShiftExported)
         End Sub
