@@ -213,7 +213,7 @@ Public Class Customer
 
         ' The search runs over Cache.Customers in memory, not the database, so it only sees
         ' customers already in that collection.
-        For Each cCustomer In Cache.Customers
+        For Each cCustomer In Cache.Customers.Select(Function(c) New Customer With {.ID = c.fldCustomerID, .Code = c.fldCustomerCode, .Name = c.fldCustomerName, .Address = c.fldCustomerAddress, .City = c.fldCustomerCity, .State = c.fldCustomerState, .Postcode = c.fldCustomerPostcode, .Telephone = c.fldCustomerTel, .Fax = c.fldCustomerFax, .Email = c.fldCustomerEmail, .Web = c.fldCustomerWeb})
             If cCustomer.SearchMatch(strMatch) Then
                 lstCustomers.Add(cCustomer)
             End If

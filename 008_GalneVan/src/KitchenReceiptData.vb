@@ -22,7 +22,7 @@ Public Class KitchenReceiptData
                    lstItems As List(Of SaleLine),
                    strReceiptName As String)
 
-        Dim dctPayments As Dictionary(Of Long, DbPcsPayment) = DbPcsPayment.GetPaymentsDictionary(True, scConnection, Nothing)
+        Dim dctPayments As Dictionary(Of Long, String) = DbPcsPayment.GetPaymentsDictionary(True, scConnection, Nothing)
 
         PrintProperties = New ReceiptDataPrintProperties(intOperatorCode, strOperatorName, "receipt")
         ConfigTable = ReceiptProcessor.GetConfigDictionary(scConnection)

@@ -54,7 +54,7 @@ Public Class ProductCollection
 
     Protected Overrides Sub SetItem(index As Integer, item As Product)
         ' Unhook the product being replaced, not the new one, before it is overwritten.
-        RemoveHandler Item(index).PropertyChanged, AddressOf PropertyChanged
+        RemoveHandler Me.Item(index).PropertyChanged, AddressOf PropertyChanged
         MyBase.SetItem(index, item)
         AddHandler item.PropertyChanged, AddressOf PropertyChanged
     End Sub

@@ -567,7 +567,7 @@ Public Class SaleDisplayConfigurableEntry
     ''' <remarks></remarks>
     <Browsable(False)>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-     Default Public Property EntryValue(ByVal sdcColumn As SaleDisplayColumn) As String
+     Default Public Property Item(ByVal sdcColumn As SaleDisplayColumn) As String
         Get
             Dim index As Integer = m_sdccColumns.IndexOf(sdcColumn)
             If index >= 0 Then

@@ -112,7 +112,7 @@ Public Class SaleManager
             NotifyLine(dr, Nothing, True)
         Next
 
-        CurrentSaleCustomer = If(Sale.fldCustomerID.HasValue, Cache.GetCustomerByID(Sale.fldCustomerID.Value), Nothing)
+        CurrentSaleCustomer = Cache.GetCustomerByID(Sale.fldCustomerID)
         Postcode = If(Sale.fldSalePostcode, String.Empty)
         CurrentLoyaltyCard = Nothing
         If Sale.LoyaltyCardID.HasValue Then
@@ -209,35 +209,40 @@ Public Class SaleManager
 #Region "Lines"
 
     ''' <summary>
-    ''' Adds a line priced from decPricePerItem, the price of the whole quantity or weight of one
-    ''' item (inc tax when blnPriceIncludesTax). decPricePerUnitIncTax, when given, is the unit price
-    ''' shown for the line.
+    ''' Adds a line priced from price, the price of the whole quantity or weight of one item (inc
+    ''' tax when applyTax). The parameter names are the ones the sale screen's callers use:
+    ''' pricePerBaseUnit is the weight (in base units) that the price covers, applyPrice that the
+    ''' line is weight based, allowOverrides that the weight and setPriceManually that the price
+    ''' was keyed by hand. pricePerUnitIncTax, when given, is the unit price shown for the line.
+    ''' isBarcodeScan tells that the line came from a scanned label; the scanned barcode is kept
+    ''' either way.
     ''' </summary>
     Public Function AddProduct(pProduct As Product,
                                intInsertAt As Integer?,
                                strScannedBarcode As String,
                                strDescription As String,
                                intQuantity As Integer,
-                               decWeight As Decimal,
-                               decPricePerItem As Decimal,
-                               blnWeightBased As Boolean,
-                               blnPriceIncludesTax As Boolean,
-                               blnWeightManualEntry As Boolean,
-                               blnPriceManualEntry As Boolean,
-                               blnPrintLabel As Boolean,
-                               blnIsWeightCalculated As Boolean,
-                               gcGiftCard As GiftCard,
-                               blnIsSpecial As Boolean,
-                               decPricePerUnitIncTax As Decimal?) As dsSaleEntry.dtSaleLinesRow
-        Dim pPricing As New Pricing(intQuantity, decWeight, blnWeightBased, If(pProduct?.Taxable, True))
-        If blnPriceIncludesTax Then
-            pPricing.PricePerItemIncTax = decPricePerItem
+                               pricePerBaseUnit As Decimal,
+                               price As Decimal,
+                               applyPrice As Boolean,
+                               Optional applyTax As Boolean = False,
+                               Optional allowOverrides As Boolean = False,
+                               Optional setPriceManually As Boolean = False,
+                               Optional blnPrintLabel As Boolean = False,
+                               Optional blnIsWeightCalculated As Boolean = False,
+                               Optional gcGiftCard As GiftCard = Nothing,
+                               Optional isSpecial As Boolean = False,
+                               Optional pricePerUnitIncTax As Decimal? = Nothing,
+                               Optional isBarcodeScan As Boolean = False) As dsSaleEntry.dtSaleLinesRow
+        Dim pPricing As New Pricing(intQuantity, pricePerBaseUnit, applyPrice, If(pProduct?.Taxable, True))
+        If applyTax Then
+            pPricing.PricePerItemIncTax = price
         Else
-            pPricing.PricePerItemExTax = decPricePerItem
+            pPricing.PricePerItemExTax = price
         End If
 
-        Dim dr As dsSaleEntry.dtSaleLinesRow = AddProduct(pProduct, intInsertAt, strScannedBarcode, strDescription, pPricing, blnWeightManualEntry, blnPriceManualEntry, blnPrintLabel, blnIsWeightCalculated, gcGiftCard, blnIsSpecial)
-        If decPricePerUnitIncTax.HasValue Then dr.PricePerUnitIncTax = decPricePerUnitIncTax.Value
+        Dim dr As dsSaleEntry.dtSaleLinesRow = AddProduct(pProduct, intInsertAt, strScannedBarcode, strDescription, pPricing, allowOverrides, setPriceManually, blnPrintLabel, blnIsWeightCalculated, gcGiftCard, isSpecial)
+        If pricePerUnitIncTax.HasValue Then dr.PricePerUnitIncTax = pricePerUnitIncTax.Value
         Return dr
     End Function
 

@@ -119,7 +119,7 @@ Public Class frmPopupMarkdownMultiMode
             m_decDiscountPercentage = value
             If IsPercentage Then
                 ' When multiple modes are active, use checks to limit the scope of UI changes
-                If Config.MarkdownPercentageMethod = frmPopupMarkdown.MarkdownPercentageMethodType.TakeOffPercentage Then
+                If Config.MarkdownPercentageMethod = PercentageMarkdownTypeEnum.PercentageOff Then
                     txtAmount.Text = m_decDiscountPercentage.ToString("0.##") & "%"
                 Else
                     txtAmount.Text = (100D - m_decDiscountPercentage).ToString("0.##") & "%"
@@ -156,7 +156,7 @@ Public Class frmPopupMarkdownMultiMode
         If rbPercentage.Checked Then
             ' In the other method the box shows the amount taken off, e.g. a stored 80 is shown as
             ' "20%".
-            If Config.MarkdownPercentageMethod = frmPopupMarkdown.MarkdownPercentageMethodType.TakeOffPercentage Then
+            If Config.MarkdownPercentageMethod = PercentageMarkdownTypeEnum.PercentageOff Then
                 txtAmount.Text = DiscountPercentage.ToString("0.##") & "%"
             Else
                 txtAmount.Text = (100D - DiscountPercentage).ToString("0.##") & "%"
@@ -217,7 +217,7 @@ Public Class frmPopupMarkdownMultiMode
             End If
         Else
             If TryParsePercentage(txtAmount.Text, decParsedValue) Then
-                If Config.MarkdownPercentageMethod = frmPopupMarkdown.MarkdownPercentageMethodType.TakeOffPercentage Then
+                If Config.MarkdownPercentageMethod = PercentageMarkdownTypeEnum.PercentageOff Then
                     DiscountPercentage = Math.Round(decParsedValue, 2)
                 Else
                     ' This is the inverse of the display: entering 20 stores 80.

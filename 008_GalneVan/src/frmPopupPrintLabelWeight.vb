@@ -266,7 +266,7 @@ Public Class frmPopupPrintLabelWeight
         m_blnIgnoreScaleData = True
 
         'Send scale reset command
-        ApplicationMessager.OnSaleScaleEnd()
+        ApplicationMessager.OnSaleScaleEnd(Nothing)
 
         'Reset scale so tare and price not always set from previous weight
         PosHardware.ScaleResetParams()

@@ -290,7 +290,7 @@ Public Class frmPopupProductMenu
                 UpdateEnableState()
             ElseIf Not String.IsNullOrEmpty(row.ProductMenuProductCode) Then
                 m_strSelectedProduct = row.ProductMenuProductCode
-                Dim e1 As New ProductMenuProductSelectedEventArgs(row.ProductMenuProductCode)
+                Dim e1 As New ProductMenuProductSelectedEventArgs(row.ProductMenuProductCode, Me)
                 RaiseEvent ProductSelected(Me, e1)
                 ' Close takes precedence over Result. When Result is Nothing, the popup stays open
                 ' with no colour feedback.

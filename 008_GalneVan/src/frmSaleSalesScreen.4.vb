@@ -219,7 +219,7 @@ Partial Public Class frmSaleSalesScreen
 									End Using
 								End If
 
-								If Config.ReceiptMethod = ReceiptMethod.Email Then
+								If Config.ReceiptMethod = ReceiptMethodEnum.Basic Then
 									If (Config.EmailReceiptEnable AndAlso
 										Not String.IsNullOrEmpty(strCustomerEmail) AndAlso
 										frmPopupAsk.Ask(g_objDisplayManager.PrimaryForm,
@@ -581,7 +581,7 @@ Partial Public Class frmSaleSalesScreen
 								' Receipt errors are logged and swallowed, so the gift card
 								' reminder and the screen reset still run.
 								Try
-									If Config.ReceiptMethod = ReceiptMethod.Email Then
+									If Config.ReceiptMethod = ReceiptMethodEnum.Basic Then
 										If (Config.EmailReceiptEnable AndAlso
 											Not String.IsNullOrEmpty(strCustomerEmail) AndAlso
 											frmPopupAsk.Ask(g_objDisplayManager.PrimaryForm,

@@ -701,7 +701,7 @@ Public Class frmSaleSalesScreenMenu
                         ApplicationMessager.OnSaleComplete(lngSalePrevious, 0D, 0D, 0D, 0D)    ' hopefully there are no paymets received, don't pass them if there are any
                         txtTotal.Text = ""
 
-                        If Config.ReceiptMethod = ReceiptMethodEnum.Printer Then
+                        If Config.ReceiptMethod = ReceiptMethodEnum.Basic Then
                             If Config.PosPrintReceipt Then
                                 BusinessLogic.PrintReceipt(lngSalePrevious, Me)
                             End If
@@ -826,7 +826,7 @@ Public Class frmSaleSalesScreenMenu
                         ApplicationMessager.OnSaleComplete(lngSalePrevious, frmPopup.Total, frmPopup.Paid, frmPopup.CashOut, frmPopup.Change)
                         txtTotal.Text = ""
 
-                        If Config.ReceiptMethod = ReceiptMethodEnum.Printer Then
+                        If Config.ReceiptMethod = ReceiptMethodEnum.Basic Then
                             If Config.PosPrintReceipt Then
                                 ' Any voucher earned above is printed with the receipt.
                                 BusinessLogic.PrintReceipt(lngSalePrevious, Me, False, lvLoyaltyVoucher)

@@ -67,10 +67,10 @@ Public Class frmSecondaryInPayment
     Private Sub PopulateItems(lngSaleID As Long)
         Try
             Dim pricing As Pricing = New Pricing(Config.TaxRate)
-            Dim lstDbCustSaleItems As List(Of POSTransactDatabase.DBEntities.DbCustSaleItem)
+            Dim lstDbCustSaleItems As List(Of DbCustSaleItem)
             Using sqlConn As New SqlConnection(g_strConnectionString)
                 sqlConn.Open()
-                lstDbCustSaleItems = POSTransactDatabase.DBEntities.DbCustSaleItem.LoadBySaleID(lngSaleID, sqlConn)
+                lstDbCustSaleItems = DbCustSaleItem.LoadBySaleID(lngSaleID, sqlConn)
 
                 sqlConn.Close()
             End Using
@@ -79,7 +79,7 @@ Public Class frmSecondaryInPayment
             ' shows an empty list rather than a partial one.
             m_dtSaleLines.Rows.Clear()
             If lstDbCustSaleItems.Count > 0 Then
-                For Each objSaleItem As POSTransactDatabase.DBEntities.DbCustSaleItem In lstDbCustSaleItems
+                For Each objSaleItem As DbCustSaleItem In lstDbCustSaleItems
                     ' One Pricing object is reused for every item; each pass sets that item's
                     ' details and unit price before the line price is read.
                     pricing.UpdateProductDetails(objSaleItem.fldSaleProductQuantity, objSaleItem.fldSaleProductWeight, objSaleItem.fldSaleProductWeightBased.GetValueOrDefault(), objSaleItem.fldProductTax)
