@@ -189,7 +189,7 @@ Public Class BarcodeData
 	''' </summary>
 	Private Shared Function DecodeVariableMeasure(strScannerData As String, ByRef bdOutput As BarcodeData) As Boolean
 		Dim results As New List(Of VariableMeasureResult)
-		For Each format In DbPcsPosBarcodeFormat.MatchingFormats(strScannerData)
+		For Each format As DbPcsPosBarcodeFormat In DbPcsPosBarcodeFormat.MatchingFormats(strScannerData)
 			Dim vmr = ExtractBarcodeData(strScannerData, format.DataFormat)
 			If vmr IsNot Nothing Then results.Add(vmr)
 		Next

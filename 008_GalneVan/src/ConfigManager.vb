@@ -665,6 +665,20 @@ Public Class ConfigManager
         End Set
     End Property
 
+    Private _FullyCustomVariableMeasureBarcodeLogic As Boolean = False
+    <Category("Logic")>
+    <Description("Decode variable measure barcodes only through the configured barcode formats.")>
+    <DefaultValue(False)>
+    <ConfigEntry("POSFullyCustomVariableMeasureBarcodeLogic", True, True)>
+    Public Property FullyCustomVariableMeasureBarcodeLogic() As Boolean
+        Get
+            Return _FullyCustomVariableMeasureBarcodeLogic
+        End Get
+        Set(value As Boolean)
+            _FullyCustomVariableMeasureBarcodeLogic = value
+        End Set
+    End Property
+
     Private _RestrictTillOpen As Boolean = False
     <Category("Options")>
     <Description("Disable the till open button to the configured access list.")>

@@ -144,4 +144,33 @@ Public Class EANFunctions
         Return strCompleteBarcode
     End Function
 
+    ''' <summary>
+    ''' Builds a GS1-128 scan from a product code and the optional parts, each left out when
+    ''' Nothing. A 12-digit code gets a leading "1" and a 13-digit code its check digit, so the
+    ''' GTIN always has 14 digits. Item1 is the element string as a scanner sends it, Item2 the
+    ''' barcode it was compiled from.
+    ''' </summary>
+    Public Shared Function BuildEAN128(ByVal strCode As String, ByVal dtmProductionDate As Date?, ByVal dtmBestBeforeDate As Date?, ByVal strSerialNo As String,
+                                       ByVal intQuantity As Integer?, ByVal decPricePerUnit As Decimal?, ByVal decNetWeight As Decimal?, ByVal decAmountPayable As Decimal?) As Tuple(Of String, Valtatia.Barcoding.Parsing.EAN128)
+        Dim objBarcode As New Valtatia.Barcoding.Parsing.EAN128
+
+        If strCode.Length = 12 Then
+            objBarcode.GTIN = "1" & strCode & CalculateEANCheckDigit("1" & strCode)
+        ElseIf strCode.Length = 13 Then
+            objBarcode.GTIN = strCode & CalculateEANCheckDigit(strCode)
+        Else
+            objBarcode.GTIN = strCode
+        End If
+
+        objBarcode.ProductionDate = dtmProductionDate
+        objBarcode.BestBeforeDate = dtmBestBeforeDate
+        objBarcode.SerialNo = If(String.IsNullOrEmpty(strSerialNo), Nothing, strSerialNo)
+        objBarcode.Quantity = intQuantity
+        objBarcode.PricePerUnit = decPricePerUnit
+        objBarcode.NetWeight = decNetWeight
+        objBarcode.AmountPayable = decAmountPayable
+
+        Return Tuple.Create(objBarcode.Compile(), objBarcode)
+    End Function
+
 End Class

@@ -1099,7 +1099,7 @@ Public Class PosHardware
     ''' <summary>
     ''' Prints on printer #1 under its mutex, with the retry prompt in ReceiptPrint.
     ''' </summary>
-    Public Shared Sub ReceiptPrint1(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher, wwWindow As Windows.Forms.IWin32Window)
+    Public Shared Sub ReceiptPrint1(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher, Optional wwWindow As Windows.Forms.IWin32Window = Nothing)
         ReceiptPrint(ms_mPrinter1Mutex, ms_pPrinter1, lstReceipt, lavVoucher, wwWindow)
     End Sub
 
@@ -1280,7 +1280,7 @@ Public Class PosHardware
         End If
     End Sub
 
-    Public Shared Sub ReceiptPrint2(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher, wwWindow As Windows.Forms.IWin32Window)
+    Public Shared Sub ReceiptPrint2(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher, Optional wwWindow As Windows.Forms.IWin32Window = Nothing)
         ReceiptPrint(ms_mPrinter2Mutex, ms_pPrinter2, lstReceipt, lavVoucher, wwWindow)
     End Sub
 

@@ -143,7 +143,7 @@ Public Class RM5800CommsTimeoutHandler
 #End Region
 
 #Region "Public functions"
-    Public Sub Write(ByVal abytData As Byte())
+    Public Sub Write(ByVal ParamArray abytData As Byte())
         ExecuteCommand(New CommsCommand With _
                        {
                          .Command = CommandEnum.Write,
@@ -151,7 +151,7 @@ Public Class RM5800CommsTimeoutHandler
                        })
     End Sub
 
-    Public Sub WriteNoResume(ByVal abytData As Byte())
+    Public Sub WriteNoResume(ByVal ParamArray abytData As Byte())
         ExecuteCommand(New CommsCommand With _
                        {
                          .Command = CommandEnum.Write,

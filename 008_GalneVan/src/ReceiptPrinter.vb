@@ -152,9 +152,10 @@ Public MustInherit Class ReceiptPrinter
 
     ''' <summary>
     ''' Builds a preview by producing the same byte stream a printer would receive, always with
-    ''' ESC/P sequences. The emulator then draws it at intWidthDots using the 12x24 font.
+    ''' ESC/P sequences. The emulator then draws it at intWidthDots using the 12x24 font. The lines
+    ''' come already laid out for the printer's width in characters, intWidthChars.
     ''' </summary>
-    Public Shared Function RenderToBitmap(lstReceiptLines As List(Of String), intWidthDots As Integer) As Bitmap
+    Public Shared Function RenderToBitmap(lstReceiptLines As List(Of String), intWidthDots As Integer, Optional intWidthChars As Integer = 0) As Bitmap
         Dim lstReceiptEntities As List(Of ReceiptEntity) = BreakDownTaggedString(String.Join(vbNewLine, lstReceiptLines))
 
         For intCount As Integer = 1 To Settings.ExtraLinesBeforeReceiptCut

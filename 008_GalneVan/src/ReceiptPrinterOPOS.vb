@@ -310,7 +310,7 @@ Public Class ReceiptPrinterOpos
     ''' PrintNormal as text. Chr maps values above 127 through the current code page.
     ''' </summary>
     Private Function BytesToChars(ByVal abytBytes() As Byte) As String
-        Dim strBuilder As New Text.StringBuilder
+        Dim strBuilder As New System.Text.StringBuilder
         For Each bytByte As Byte In abytBytes
             strBuilder.Append(Chr(bytByte))
         Next

@@ -14,7 +14,7 @@ Public Class ReceiptProcessor
     ''' </summary>
     Private Shared ms_eEncoding As New System.Text.UTF8Encoding(False)
 
-    Public Shared Function Process(rdsData As IReceiptDataSource, scConnection As SqlConnection, strReceiptName As String, intReceiptWidthChars As Integer, intWeightDecimalPlaces As Integer, blnReprint As Boolean) As List(Of String)
+    Public Shared Function Process(rdsData As IReceiptDataSource, scConnection As SqlConnection, strReceiptName As String, intReceiptWidthChars As Integer, intWeightDecimalPlaces As Integer, Optional blnReprint As Boolean = False) As List(Of String)
         Dim prReceiptFormat As DbPcsPosReceipt
 
         ' A missing template name raises an error rather than giving an empty receipt.

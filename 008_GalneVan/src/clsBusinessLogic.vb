@@ -61,7 +61,7 @@ Public Class clsBusinessLogic
                     ' A missing privilege, or one that fails to load, leaves an empty
                     ' PermissionSet, never Nothing.
                     If dboOperator.OperatorPreviledge.HasValue Then
-                        g_psOperatorPermissions = PermissionSet.Load(scConnection, dboOperator.OperatorPreviledge.Value)
+                        g_psOperatorPermissions = PermissionSet.LoadByPrivilegeID(scConnection, dboOperator.OperatorPreviledge.Value)
 
                         If g_psOperatorPermissions Is Nothing Then
                             g_psOperatorPermissions = New PermissionSet
@@ -111,7 +111,7 @@ Public Class clsBusinessLogic
                         g_strOperatorUserName = CStr(dtOperator.Rows(0)("fldOperatorName"))
 
                         If Not dtOperator.Rows(0).IsNull("OperatorPreviledge") Then
-                            g_psOperatorPermissions = PermissionSet.Load(scConnection, dtOperator.Rows(0)("OperatorPreviledge"))
+                            g_psOperatorPermissions = PermissionSet.LoadByPrivilegeID(scConnection, dtOperator.Rows(0)("OperatorPreviledge"))
 
                             If g_psOperatorPermissions Is Nothing Then
                                 g_psOperatorPermissions = New PermissionSet
@@ -161,7 +161,7 @@ Public Class clsBusinessLogic
                         g_strOperatorUserName = drOperator.fldOperatorName
 
                         If Not dtOperator.Rows(0).IsNull("OperatorPreviledge") Then
-                            g_psOperatorPermissions = PermissionSet.Load(scConnection, dtOperator.Rows(0)("OperatorPreviledge"))
+                            g_psOperatorPermissions = PermissionSet.LoadByPrivilegeID(scConnection, dtOperator.Rows(0)("OperatorPreviledge"))
 
                             If g_psOperatorPermissions Is Nothing Then
                                 g_psOperatorPermissions = New PermissionSet
@@ -1248,7 +1248,7 @@ Public Class clsBusinessLogic
         Dim drSaleLine As dsSaleEntry.dtSaleLinesRow
         Dim blnTaxable As Boolean
         Dim decCostPrice As Decimal
-        Dim boLine As New Pricing
+        Dim boLine As New Pricing(Config.TaxRate)
         For Each sdSaleProduct In DbCustSaleItem.LoadBySaleID(lngSaleID, scConnection)
             ' The line's own Taxable flag wins; the product's tax flag applies only when the line
             ' has none.

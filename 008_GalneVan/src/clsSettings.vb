@@ -228,6 +228,7 @@ Public Class clsSettings
     Public WindowsPrinterRaw1CutDots As Integer = 30
     Public WindowsPrinterRaw1Language As PrinterLanguageEnum = PrinterLanguageEnum.EscP
     Public WindowsPrinterRaw1PrintAsBitmap As Boolean = False
+    Public OposPrinter1Language As PrinterLanguageEnum = PrinterLanguageEnum.EscP
 
     Public PrinterRM5800Printer1ComPort As String = "COM4"
     Public PrinterRM5800Printer1CutDots As Integer = 30
@@ -261,6 +262,7 @@ Public Class clsSettings
     Public WindowsPrinterRaw2CutDots As Integer = 30
     Public WindowsPrinterRaw2Language As PrinterLanguageEnum = PrinterLanguageEnum.EscP
     Public WindowsPrinterRaw2PrintAsBitmap As Boolean = False
+    Public OposPrinter2Language As PrinterLanguageEnum = PrinterLanguageEnum.EscP
 
     Public PrinterRM5800Printer2ComPort As String = "COM4"
     Public PrinterRM5800Printer2CutDots As Integer = 30

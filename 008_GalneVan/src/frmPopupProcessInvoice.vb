@@ -249,7 +249,7 @@ Public Class frmPopupProcessInvoice
                         End Using
                         ApplicationMessager.OnSaleComplete(objSale.fldSaleID, frmTender.Total, frmTender.Paid, frmTender.CashOut, frmTender.Change)
 
-                        If (Config.ReceiptMethod = Enums.eReceiptMethod.AutoPrint) Then
+                        If (Config.ReceiptMethod = ReceiptMethodEnum.Basic) Then
                             PrintReceipt(objSale.fldSaleID, Me, False, Nothing, Nothing)
                         Else
                             Using frmReceipt As New frmPopupReceipt

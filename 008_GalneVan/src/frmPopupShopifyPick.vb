@@ -389,7 +389,7 @@ Public Class frmPopupShopifyPick
             End Using
 
             '4. Last print the receipt and show the change popup if required
-            If Config.ReceiptMethod = ReceiptMethods.Print Then
+            If Config.ReceiptMethod = ReceiptMethodEnum.Basic Then
               PrintReceipt(salSale.SaleID, Me, False, Nothing, Nothing)
             Else
               Using frmPopupReceipt As New frmPopupReceipt

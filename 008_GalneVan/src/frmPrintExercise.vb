@@ -54,7 +54,7 @@ Public Class frmPrintExercise
             sales = DbPcsSale.LoadAll(connection, Nothing)
             connection.Close()
         End Using
-        sales.RemoveAll(Function(s As DbPcsSale) Not s.fldSaleComplete)
+        sales.RemoveAll(Function(s As DbPcsSale) Not s.fldSaleComplete.GetValueOrDefault)
         ' The negated comparison sorts by descending SaleID, so Take(100) keeps the 100 highest
         ' IDs.
         sales.Sort(Function(l As DbPcsSale, r As DbPcsSale) (-l.fldSaleID.CompareTo(r.fldSaleID)))
