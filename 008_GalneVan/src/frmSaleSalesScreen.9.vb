@@ -401,4 +401,80 @@ Partial Public Class frmSaleSalesScreen
 
 #End Region
 
+#Region "SMS orders"
+
+    ''' <summary>
+    ''' Loads an order of the stock system (its [SmsOrder] and [SmsOrderLine] in the SMS database)
+    ''' into the sale: one line per order line at the product's price, and the order's ID on the
+    ''' sale, so that tender completes the order. An order not on file or already completed, and a
+    ''' line whose product is not on file, are told to the operator.
+    ''' </summary>
+    Private Sub LoadSmsOrder(intOrderID As Integer)
+        Try
+            Dim lstLines As New List(Of KeyValuePair(Of String, Decimal))
+            Using scConnection As New SqlConnection(g_strSmsConnectionString)
+                scConnection.Open()
+                Using scCommand As New SqlCommand("SELECT [SmsOrderComplete] FROM [SmsOrder] WHERE [SmsOrderID] = @SmsOrderID", scConnection)
+                    scCommand.Parameters.Add("@SmsOrderID", SqlDbType.Int).Value = intOrderID
+                    Dim objComplete As Object = scCommand.ExecuteScalar()
+                    If objComplete Is Nothing OrElse CBool(objComplete) Then
+                        MessageBox.Show(g_objDisplayManager.PrimaryForm, If(objComplete Is Nothing, "SMS order " & intOrderID & " was not found.", "SMS order " & intOrderID & " has already been completed."),
+                                        "Load Order", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Return
+                    End If
+                End Using
+                Using scCommand As New SqlCommand("SELECT [ProductCode], [Quantity] FROM [SmsOrderLine] WHERE [SmsOrderID] = @SmsOrderID ORDER BY [SmsOrderLineID]", scConnection)
+                    scCommand.Parameters.Add("@SmsOrderID", SqlDbType.Int).Value = intOrderID
+                    Using sdrReader As SqlDataReader = scCommand.ExecuteReader()
+                        While sdrReader.Read()
+                            lstLines.Add(New KeyValuePair(Of String, Decimal)(sdrReader.GetString(0), sdrReader.GetDecimal(1)))
+                        End While
+                    End Using
+                End Using
+            End Using
+
+            MakeSureSaleExists()
+            m_smSaleManager.Sale.SmsOrderID = intOrderID
+            Dim lstMissing As New List(Of String)
+            For Each kvpLine In lstLines
+                If Not Cache.ProductsByCode.ContainsKey(kvpLine.Key) Then
+                    lstMissing.Add(kvpLine.Key)
+                    Continue For
+                End If
+                Dim pProduct As Product = Cache.ProductsByCode(kvpLine.Key)
+                ' A weight-based line orders its weight; any other line a count of items.
+                Dim pPricing As Pricing = If(pProduct.WeightBased, New Pricing(1, kvpLine.Value, pProduct), New Pricing(CInt(kvpLine.Value), pProduct.FixWeight, pProduct))
+                m_smSaleManager.AddProduct(pProduct, Nothing, Nothing, Nothing, pPricing, False, False, False, False, Nothing, False)
+            Next
+            m_smSaleManager.UpdatePriceBreaks()
+            m_smSaleManager.UpdateSaleRowTotals()
+            m_smSaleManager.UpdateSaleTotal()
+            m_smSaleManager.SaveSale(True)
+            UpdateFormState()
+
+            If lstMissing.Count > 0 Then
+                MessageBox.Show(g_objDisplayManager.PrimaryForm, "These products of the order are not on file and were left out: " & String.Join(", ", lstMissing),
+                                "Load Order", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        Catch ex As Exception
+            HandleError(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Marks the stock system's order as completed by the sale.
+    ''' </summary>
+    Private Sub CompleteSmsOrder(intOrderID As Integer, lngSaleID As Long)
+        Using scConnection As New SqlConnection(g_strSmsConnectionString)
+            scConnection.Open()
+            Using scCommand As New SqlCommand("UPDATE [SmsOrder] SET [SmsOrderComplete] = 1, [SmsOrderSaleID] = @SaleID WHERE [SmsOrderID] = @SmsOrderID", scConnection)
+                scCommand.Parameters.Add("@SaleID", SqlDbType.BigInt).Value = lngSaleID
+                scCommand.Parameters.Add("@SmsOrderID", SqlDbType.Int).Value = intOrderID
+                scCommand.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+#End Region
+
 End Class
