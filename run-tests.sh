@@ -10,6 +10,8 @@ for proj in tests/*/*.vbproj; do
   name=$(basename "$proj" .vbproj)
   dll=$(dirname "$proj")/bin/Debug/net48/$name.dll
   echo "== $name"
-  xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow -parallel none || status=1
+  # -noappdomain: under Mono, unloading the tests' AppDomain can leave the runner spinning after the
+  # last test; the timeout stops a project that hangs all the same.
+  timeout 1200 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$dll" -noshadow -parallel none -noappdomain || status=1
 done
 exit $status

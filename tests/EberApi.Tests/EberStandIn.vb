@@ -17,7 +17,7 @@ Public Class EberStandIn
         Dim intPort As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
 
-        Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EberStub.exe")
+        Dim strExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "EberStub.exe")
         m_objProcess = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{strExe}"" {intPort}") With {
             .UseShellExecute = False, .RedirectStandardOutput = True}}
         ' The stand-in prints one line a request; the first says that it is listening.

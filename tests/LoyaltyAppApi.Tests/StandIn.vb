@@ -17,7 +17,7 @@ Public Class StandIn
         Dim intPort As Integer = CType(tlFree.LocalEndpoint, IPEndPoint).Port
         tlFree.Stop()
 
-        Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LoyaltyApp.exe")
+        Dim strExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "LoyaltyApp.exe")
         m_pProcess = Process.Start(New ProcessStartInfo("mono", $"""{strExe}"" {intPort} {Email} {Password} {Pin} 100000 100") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         BaseUri = $"http://127.0.0.1:{intPort}/"
         Environment.SetEnvironmentVariable("LOYALTYAPP_BASE_URI", BaseUri)

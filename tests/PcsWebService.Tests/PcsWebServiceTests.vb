@@ -20,7 +20,7 @@ Public Class PcsWebServiceTests
         tlFree.Start()
         Dim intPort As Integer = CType(tlFree.LocalEndpoint, IPEndPoint).Port
         tlFree.Stop()
-        Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PcsWebService.exe")
+        Dim strExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "PcsWebService.exe")
         m_pProcess = Process.Start(New ProcessStartInfo("mono", $"""{strExe}"" {intPort} {Password} ""{m_strProducts}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         ' The stand-in prints one line once it listens.
         m_pProcess.StandardOutput.ReadLine()

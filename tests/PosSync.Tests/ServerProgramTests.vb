@@ -13,7 +13,7 @@ Public Class ServerProgramTests
         Dim intPort As Integer = CType(tlProbe.LocalEndpoint, IPEndPoint).Port
         tlProbe.Stop()
 
-        Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ValtatiaPosSyncServer.exe")
+        Dim strExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "ValtatiaPosSyncServer.exe")
         Using pServer As Process = Process.Start(New ProcessStartInfo("mono", String.Format("""{0}"" {1}", strExe, intPort)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Try
                 ' The program says it listens once PosSyncServer has started.
