@@ -393,6 +393,35 @@ Public Class SqlFunctions
         Return args.Any(Function(a) a Is Nothing OrElse TypeOf a Is DBNull)
     End Function
 
+    ''' <summary>T-SQL's LIKE in place of SQLite's: case-insensitive, with [abc], [a-z] and [^abc] classes, so that [%] and [_] match the character itself.</summary>
+    <Mono.Data.Sqlite.SqliteFunction(Name:="like", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class [Like] : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim pattern = Convert.ToString(args(0), Inv), rx As New Text.StringBuilder("^")
+            Dim i = 0
+            While i < pattern.Length
+                Dim c = pattern(i)
+                Dim close = If(c = "["c, pattern.IndexOf("]"c, i + 2), -1)
+                If c = "%"c Then
+                    rx.Append(".*")
+                ElseIf c = "_"c Then
+                    rx.Append(".")
+                ElseIf close > 0 Then
+                    Dim body = pattern.Substring(i + 1, close - i - 1)
+                    Dim negate = body.StartsWith("^") AndAlso body.Length > 1
+                    If negate Then body = body.Substring(1)
+                    rx.Append(If(negate, "[^", "[")).Append(Text.RegularExpressions.Regex.Escape(body).Replace("]", "\]")).Append("]")
+                    i = close
+                Else
+                    rx.Append(Text.RegularExpressions.Regex.Escape(c.ToString()))
+                End If
+                i += 1
+            End While
+            Return If(Text.RegularExpressions.Regex.IsMatch(Convert.ToString(args(1), Inv), rx.Append("$").ToString(), Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline), 1, 0)
+        End Function
+    End Class
+
     <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
     Public Class GetDate : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object

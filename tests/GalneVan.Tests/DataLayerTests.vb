@@ -14,4 +14,119 @@ Public Class DataLayerTests
             Assert.Equal("second", DbPcsConfig.GetConfig("POSTestKey", scConnection))
         End Using
     End Sub
+
+    Private Shared Function InsertCustomer(strCode As String, strName As String, Optional strCity As String = Nothing) As Long
+        Return clsDbCustomer.Insert(strCode, strName, Nothing, strCity, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, True, 10, True, Nothing, Nothing)
+    End Function
+
+    <Fact>
+    Public Sub CustomerInsertReturnsTheIdentityAndIsReadByKeyLikeAndSorted()
+        TillDatabase.Create()
+        Dim lngFirst = InsertCustomer("C1", "Zelda Brown", "Hobart")
+        Dim lngSecond = InsertCustomer("C2", "Adam Browning")
+        InsertCustomer("C3", "Carl Smith")
+        Assert.Equal(lngFirst + 1, lngSecond)
+
+        Dim drCustomer = clsDbCustomer.GetDataRow(lngSecond)
+        Assert.Equal("Adam Browning", drCustomer.fldCustomerName)
+        Assert.True(drCustomer.IsfldCustomerCityNull())
+        Assert.Equal(10L, drCustomer.fldCustomerPoints)
+
+        Dim dtLike = clsDbCustomer.GetDataTableLikeSort("[fldCustomerName] DESC", clsDbCustomer.LikeParamfldCustomerName("Brown"))
+        Assert.Equal({"Zelda Brown", "Adam Browning"}, dtLike.Select(Function(dr) dr.fldCustomerName).ToArray())
+
+        Dim dtSorted = clsDbCustomer.GetDataTableSort("[fldCustomerCode] DESC")
+        Assert.Equal({"C3", "C2", "C1"}, dtSorted.Select(Function(dr) dr.fldCustomerCode).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CustomerRowsAreUpdatedFilledAndDeleted()
+        TillDatabase.Create()
+        Dim lngID = InsertCustomer("C1", "Zelda Brown")
+        InsertCustomer("C2", "Adam Browning")
+
+        clsDbCustomer.Update(lngID, clsDbCustomer.ParamfldCustomerName("Zelda Green"))
+        Dim drCustomer = clsDbCustomer.GetDataRow(lngID)
+        Assert.Equal("Zelda Green", drCustomer.fldCustomerName)
+        drCustomer.fldCustomerCity = "Launceston"
+        clsDbCustomer.Update(drCustomer)
+        Assert.Equal("Launceston", clsDbCustomer.GetDataRow(lngID).fldCustomerCity)
+
+        Dim dsCustomer As New clsDsCustomer()
+        clsDbCustomer.FillSort(dsCustomer, "[fldCustomerCode]")
+        Assert.Equal(2, dsCustomer.Customer.Count)
+        Assert.Equal("Zelda Green", dsCustomer.Customer(0).fldCustomerName)
+
+        clsDbCustomer.Delete(lngID)
+        Assert.Null(clsDbCustomer.GetDataRow(lngID))
+        Assert.Equal(1, clsDbCustomer.GetDataTable().Count)
+    End Sub
+
+    <Fact>
+    Public Sub StartUpConfigIsSeededFromDefaultsThenSavedAndReloaded()
+        Dim strConnection = TillDatabase.Create()
+        Dim cmFirst As New ConfigManager()
+        cmFirst.LoadConfig(strConnection)
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Assert.Equal("True", DbPcsConfig.GetConfig("POSEnableDatabaseLog", scConnection))
+        End Using
+
+        cmFirst.DatabaseLogLevel = Valtatia.Logging.LogLevel.Warning
+        cmFirst.DebugLogEFTCalls = False
+        cmFirst.SQLConnectionSMS = "Data Source=.;Initial Catalog=Sms"
+        cmFirst.SaveConfig(strConnection)
+
+        Dim cmSecond As New ConfigManager()
+        cmSecond.LoadConfig(strConnection)
+        Assert.Equal(Valtatia.Logging.LogLevel.Warning, cmSecond.DatabaseLogLevel)
+        Assert.False(cmSecond.DebugLogEFTCalls)
+        Assert.Equal("Data Source=.;Initial Catalog=Sms", cmSecond.SQLConnectionSMS)
+    End Sub
+
+    Private Shared Function NewOperator(shtCode As Short, strName As String) As DbPcsOperator
+        Return New DbPcsOperator() With {.fldOperatorCode = shtCode, .fldOperatorName = strName, .fldOperatorActive = True, .OperatorPreviledge = Guid.NewGuid(), .OperatorTimeout = TimeSpan.FromMinutes(5)}
+    End Function
+
+    <Fact>
+    Public Sub OperatorIsSavedLoadedChangedAndSavedAgain()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            NewOperator(7, "Ann").Save(scConnection)
+            Dim opLoaded = DbPcsOperator.LoadByID(7, scConnection)
+            Assert.Equal("Ann", opLoaded.fldOperatorName)
+            Assert.Equal(TimeSpan.FromMinutes(5), opLoaded.OperatorTimeout)
+
+            opLoaded.fldOperatorName = "Anne"
+            opLoaded.fldOperatorActive = False
+            opLoaded.Save(scConnection)
+            Dim opReloaded = DbPcsOperator.LoadByID(7, scConnection)
+            Assert.Equal("Anne", opReloaded.fldOperatorName)
+            Assert.False(opReloaded.fldOperatorActive)
+            Assert.Equal(opLoaded.OperatorPreviledge, opReloaded.OperatorPreviledge)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OperatorsAreBulkMergedInsertedUpdatedAndSynced()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim chInsert = DbPcsOperator.Save(New List(Of DbPcsOperator) From {NewOperator(1, "Ann"), NewOperator(2, "Bob"), NewOperator(3, "Cy")}, scConnection)
+            Assert.Equal(3, chInsert.Inserted)
+
+            Dim lstOperators = DbPcsOperator.LoadAll(scConnection).OrderBy(Function(op) op.fldOperatorCode).ToList()
+            Assert.Equal({"Ann", "Bob", "Cy"}, lstOperators.Select(Function(op) op.fldOperatorName).ToArray())
+            lstOperators(1).fldOperatorName = "Rob"
+            lstOperators.Add(NewOperator(4, "Di"))
+            Dim chSave = DbPcsOperator.Save(lstOperators, scConnection)
+            Assert.Equal({1, 1, 0}, {chSave.Inserted, chSave.Updated, chSave.Deleted})
+            Assert.Equal("Rob", DbPcsOperator.LoadByID(2, scConnection).fldOperatorName)
+
+            Dim chSync = DbPcsOperator.Sync(lstOperators.Take(2).ToList(), scConnection)
+            Assert.Equal(2, chSync.Deleted)
+            Assert.Equal(2, DbPcsOperator.LoadAll(scConnection).Count)
+        End Using
+    End Sub
 End Class
