@@ -247,7 +247,7 @@ Public Class Engine
     Private Function Command(sql As String) As SqliteCommand
         If Trace Then Console.Error.WriteLine("[" & SessionId & "] " & sql)
         Dim cmd As New SqliteCommand(sql, m_conn)
-        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(sql, "(?<![\w@""])@\w+")
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(sql, "(?<![\w@""`])@\w+")
             Dim name = m.Value
             If cmd.Parameters.Contains(name) Then Continue For
             Dim v As Object = Nothing

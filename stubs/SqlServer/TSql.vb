@@ -36,9 +36,9 @@ Public Class Tok
         End Get
     End Property
 
-    ''' <summary>The SQLite text of this token.</summary>
+    ''' <summary>The SQLite text of this token. A name goes in backticks: SQLite reads an unknown "name" as a string, where SQL Server refuses it.</summary>
     Public Function Emit() As String
-        If Kind = TokKind.Name Then Return """" & Text.Replace("""", """""") & """"
+        If Kind = TokKind.Name Then Return "`" & Text.Replace("`", "``") & "`"
         Return Text
     End Function
 End Class
@@ -96,8 +96,8 @@ Public Module TSql
                 End While
                 i += 1
                 list.Add(New Tok(TokKind.Str, sb.Append("'").ToString()))
-            ElseIf c = "["c OrElse c = """"c Then
-                Dim close = If(c = "["c, "]"c, """"c)
+            ElseIf c = "["c OrElse c = """"c OrElse c = "`"c Then
+                Dim close = If(c = "["c, "]"c, c)
                 Dim sb As New StringBuilder()
                 i += 1
                 While i < n

@@ -129,4 +129,66 @@ Public Class DataLayerTests
             Assert.Equal(2, DbPcsOperator.LoadAll(scConnection).Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OrderByTextIsRefusedBeforeTheQueryAndUnknownColumnsByTheServer()
+        Dim strConnection = TillDatabase.Create()
+        InsertCustomer("C1", "Zelda Brown")
+        Dim exInjected = Assert.Throws(Of ApplicationException)(Function() clsDbCustomer.GetDataTableSort("[fldCustomerName]; DELETE FROM [Customer]"))
+        Assert.Contains("Invalid ORDER BY", exInjected.InnerException.Message)
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim exShape = Assert.Throws(Of ApplicationException)(Function() clsDbCustomer.GetDataTableSort("LEN(fldCustomerName)", scConnection, CType(Nothing, SqlTransaction)))
+            Assert.IsType(Of ArgumentException)(exShape.InnerException)
+            Dim exColumn = Assert.Throws(Of ApplicationException)(Function() clsDbCustomer.GetDataTableSort("[NoSuchColumn] DESC", scConnection, CType(Nothing, SqlTransaction)))
+            Assert.IsType(Of SqlException)(exColumn.InnerException)
+        End Using
+        Assert.Equal(1, clsDbCustomer.GetDataTable().Count)
+    End Sub
+
+    <Fact>
+    Public Sub LikeParametersMatchAnEscapedWildcardLiterally()
+        TillDatabase.Create()
+        InsertCustomer("C1", "50% Club")
+        InsertCustomer("C2", "500 club")
+        InsertCustomer("C3", "Club_5")
+        Assert.Equal({"50% Club"}, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("50%")).Select(Function(dr) dr.fldCustomerName).ToArray())
+        Assert.Equal(3, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("CLUB")).Count)
+        Assert.Equal(1, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("b_")).Count)
+    End Sub
+
+    <Fact>
+    Public Sub NullColumnsReadAsTheCallersDefaults()
+        Dim strConnection = TillDatabase.Create()
+        Dim lngID = InsertCustomer("C1", "Zelda Brown")
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim cCustomer = Customer.LoadByID(lngID, scConnection)
+            Assert.Equal(String.Empty, cCustomer.City)
+            Assert.Equal("Zelda Brown", cCustomer.Name)
+
+            For Each bln In {CType(Nothing, Boolean?), True}
+                Dim ppProduct As New DbPcsProduct() With {.fldProductCode = If(bln.HasValue, "P2", "P1"), .fldProductEANBarcode = If(bln.HasValue, 222, 111), .fldProductDescription = "Beef", .fldProductGeneralStatement = "", .fldProductActive = True, .fldProductWeightBase = bln}
+                ppProduct.Save(scConnection)
+            Next
+        End Using
+        Dim dicWeightBased = clsDbProduct.GetProductWeightBasedDictionary()
+        Assert.False(dicWeightBased("111"))
+        Assert.True(dicWeightBased("222"))
+    End Sub
+
+    <Fact>
+    Public Sub ConfigRowsFillTheTypedDataSetTable()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            DbPcsConfig.SetConfig("POSAlpha", "1", "first", scConnection)
+            DbPcsConfig.SetConfig("POSBeta", "2", Nothing, scConnection)
+        End Using
+        Dim dsConfig = clsDbConfig.GetDataSetLikeSort("[fldConfigKey] DESC", clsDbConfig.LikeParamfldConfigKey("POS"))
+        Assert.Equal(1, dsConfig.Tables.Count)
+        Assert.Equal({"POSBeta", "POSAlpha"}, dsConfig.Config.Select(Function(dr) dr.fldConfigKey).ToArray())
+        Assert.True(dsConfig.Config(0).IsConfigDescriptionNull())
+        Assert.Equal("1", dsConfig.Config(1).fldConfigValue)
+    End Sub
 End Class
