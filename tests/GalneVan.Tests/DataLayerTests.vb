@@ -191,4 +191,26 @@ Public Class DataLayerTests
         Assert.True(dsConfig.Config(0).IsConfigDescriptionNull())
         Assert.Equal("1", dsConfig.Config(1).fldConfigValue)
     End Sub
+
+    <Fact>
+    Public Sub SoldItemsAreTakenOffTheStockOfActiveProducts()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            For Each strCode In {"P1", "P2"}
+                Dim ppProduct As New DbPcsProduct() With {.fldProductCode = strCode, .fldProductEANBarcode = If(strCode = "P1", 111, 222), .fldProductDescription = "Beef", .fldProductGeneralStatement = "", .fldProductActive = strCode = "P1", .fldProductLevel = 10D, .fldProductLevelWeight = 25.5D}
+                ppProduct.Save(scConnection)
+            Next
+            Dim dicBarcodes = DbPcsProduct.GetBarcodeToProductCodeDictionary(scConnection)
+            Assert.Equal({"111"}, dicBarcodes.Keys.ToArray())
+
+            DbPcsProduct.RemoveItemsFromStock(New List(Of DbPcsProduct.ItemStockRemovalEntry) From {
+                New DbPcsProduct.ItemStockRemovalEntry(dicBarcodes("111"), 2, 3.2D),
+                New DbPcsProduct.ItemStockRemovalEntry("P1", 1, 0.05D),
+                New DbPcsProduct.ItemStockRemovalEntry("P2", 1, 1D)}, scConnection)
+            Dim ppSold = DbPcsProduct.LoadByID("P1", scConnection)
+            Assert.Equal({7D, 22.25D}, {ppSold.fldProductLevel.Value, ppSold.fldProductLevelWeight.Value})
+            Assert.Equal(10D, DbPcsProduct.LoadByID("P2", scConnection).fldProductLevel.Value)
+        End Using
+    End Sub
 End Class
