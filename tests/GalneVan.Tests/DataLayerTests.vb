@@ -213,4 +213,44 @@ Public Class DataLayerTests
             Assert.Equal(10D, DbPcsProduct.LoadByID("P2", scConnection).fldProductLevel.Value)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ABulkMergeInsideATransactionIsUndoneByRollback()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Using stTransaction = scConnection.BeginTransaction()
+                DbPcsOperator.Save(New List(Of DbPcsOperator) From {NewOperator(1, "Ann"), NewOperator(2, "Bob")}, scConnection, stTransaction)
+                Assert.Equal(2, DbPcsOperator.LoadAll(scConnection, stTransaction).Count)
+                stTransaction.Rollback()
+            End Using
+            Assert.Empty(DbPcsOperator.LoadAll(scConnection))
+            Using stTransaction = scConnection.BeginTransaction()
+                DbPcsOperator.Save(New List(Of DbPcsOperator) From {NewOperator(3, "Cy")}, scConnection, stTransaction)
+                stTransaction.Commit()
+            End Using
+        End Using
+        Using scOther As New SqlConnection(strConnection)
+            scOther.Open()
+            Assert.Equal("Cy", DbPcsOperator.LoadAll(scOther).Single().fldOperatorName)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewPaymentTypesGetTheKeysTheServerGives()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim pCash As New DbPcsPayment() With {.fldPaymentDescription = "Cash", .fldPaymentActive = True, .fldPaymentIncludeInTakings = True}
+            pCash.Save(scConnection)
+            Assert.True(pCash.fldPaymentID > 0)
+
+            Dim lstNew As New List(Of DbPcsPayment) From {
+                New DbPcsPayment() With {.fldPaymentDescription = "Card", .fldPaymentActive = True},
+                New DbPcsPayment() With {.fldPaymentDescription = "Voucher", .fldPaymentActive = False}}
+            Assert.Equal(2, DbPcsPayment.Save(lstNew, scConnection).Inserted)
+            Assert.Equal({pCash.fldPaymentID + 1, pCash.fldPaymentID + 2}, lstNew.Select(Function(p) p.fldPaymentID).ToArray())
+            Assert.Equal("Voucher", DbPcsPayment.LoadByID(lstNew(1).fldPaymentID, scConnection).fldPaymentDescription)
+        End Using
+    End Sub
 End Class
