@@ -253,4 +253,19 @@ Public Class DataLayerTests
             Assert.Equal("Voucher", DbPcsPayment.LoadByID(lstNew(1).fldPaymentID, scConnection).fldPaymentDescription)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TenderedPaymentsOfASaleAreStoredWithSurchargeAndTotalled()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            For Each decAmount In {12.5D, 7.25D}
+                Dim ptPayment As New DbPcsPosPaymentsTransaction() With {.TransactionGuid = Guid.NewGuid(), .TransactionSaleID = 42, .TransactionPaymentID = 1, .TransactionAmount = decAmount, .TransactionSurcharge = 0.15D, .TransactionGiftCardCode = "GC1"}
+                ptPayment.Save(scConnection)
+            Next
+            Dim lstLoaded = DbPcsPosPaymentsTransaction.LoadBySaleID(42, scConnection)
+            Assert.Equal({0.15D, 0.15D}, lstLoaded.Select(Function(pt) pt.TransactionSurcharge.Value).ToArray())
+            Assert.Equal(19.75D, DbPcsPosPaymentsTransaction.GetSaleTotal(42, scConnection))
+        End Using
+    End Sub
 End Class
