@@ -36,9 +36,9 @@ Public Class Tok
         End Get
     End Property
 
-    ''' <summary>The SQLite text of this token.</summary>
+    ''' <summary>The SQLite text of this token. A name goes in backticks: SQLite reads an unknown "name" as a string, where SQL Server refuses it.</summary>
     Public Function Emit() As String
-        If Kind = TokKind.Name Then Return """" & Text.Replace("""", """""") & """"
+        If Kind = TokKind.Name Then Return "`" & Text.Replace("`", "``") & "`"
         Return Text
     End Function
 End Class
@@ -96,8 +96,8 @@ Public Module TSql
                 End While
                 i += 1
                 list.Add(New Tok(TokKind.Str, sb.Append("'").ToString()))
-            ElseIf c = "["c OrElse c = """"c Then
-                Dim close = If(c = "["c, "]"c, """"c)
+            ElseIf c = "["c OrElse c = """"c OrElse c = "`"c Then
+                Dim close = If(c = "["c, "]"c, c)
                 Dim sb As New StringBuilder()
                 i += 1
                 While i < n
@@ -392,6 +392,35 @@ Public Class SqlFunctions
     Private Shared Function Null(args As Object()) As Boolean
         Return args.Any(Function(a) a Is Nothing OrElse TypeOf a Is DBNull)
     End Function
+
+    ''' <summary>T-SQL's LIKE in place of SQLite's: case-insensitive, with [abc], [a-z] and [^abc] classes, so that [%] and [_] match the character itself.</summary>
+    <Mono.Data.Sqlite.SqliteFunction(Name:="like", Arguments:=2, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
+    Public Class [Like] : Inherits Mono.Data.Sqlite.SqliteFunction
+        Public Overrides Function Invoke(args As Object()) As Object
+            If Null(args) Then Return DBNull.Value
+            Dim pattern = Convert.ToString(args(0), Inv), rx As New Text.StringBuilder("^")
+            Dim i = 0
+            While i < pattern.Length
+                Dim c = pattern(i)
+                Dim close = If(c = "["c, pattern.IndexOf("]"c, i + 2), -1)
+                If c = "%"c Then
+                    rx.Append(".*")
+                ElseIf c = "_"c Then
+                    rx.Append(".")
+                ElseIf close > 0 Then
+                    Dim body = pattern.Substring(i + 1, close - i - 1)
+                    Dim negate = body.StartsWith("^") AndAlso body.Length > 1
+                    If negate Then body = body.Substring(1)
+                    rx.Append(If(negate, "[^", "[")).Append(Text.RegularExpressions.Regex.Escape(body).Replace("]", "\]")).Append("]")
+                    i = close
+                Else
+                    rx.Append(Text.RegularExpressions.Regex.Escape(c.ToString()))
+                End If
+                i += 1
+            End While
+            Return If(Text.RegularExpressions.Regex.IsMatch(Convert.ToString(args(1), Inv), rx.Append("$").ToString(), Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline), 1, 0)
+        End Function
+    End Class
 
     <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
     Public Class GetDate : Inherits Mono.Data.Sqlite.SqliteFunction
