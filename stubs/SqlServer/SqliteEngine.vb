@@ -57,7 +57,7 @@ Public Class Engine
 
     Private Sub Open(database As String)
         Dim file = FileOf(database)
-        Dim conn As New SqliteConnection("Data Source=" & file & ";Version=3;Default Timeout=30")
+        Dim conn As New SqliteConnection("Data Source=" & file & ";Version=3;Default Timeout=30;Journal Mode=WAL")
         conn.Open()
         TableDef.Exec(conn, "PRAGMA journal_mode=WAL")
         TableDef.EnsureTables(conn, "main")
