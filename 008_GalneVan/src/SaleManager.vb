@@ -188,7 +188,7 @@ Public Class SaleManager
             .PriceBreakPricePerUnitIncTax = If(dr.IsPriceBreakPricePerUnitIncTaxNull, CType(Nothing, Decimal?), dr.PriceBreakPricePerUnitIncTax)
             .PriceBreakTaxPerItem = If(dr.IsPriceBreakTaxPerItemNull, CType(Nothing, Decimal?), dr.PriceBreakTaxPerItem)
             .IsPriceBreak = dr.IsPriceBreak
-            .Printed = dr.Printed
+            .Printed = If(dr.IsPrintedNull, CType(Nothing, Boolean?), dr.Printed)
             .IsSurchargeRow = dr.IsSurchargeRow
             .IsDiscountable = dr.IsDiscountable
         End With
