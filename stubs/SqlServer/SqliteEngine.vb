@@ -333,6 +333,14 @@ Public Class Engine
         Dim t = Rw(src)
         If t.Any(Function(x) x.Kind = TokKind.Name AndAlso CatalogViews.IsView(x.Text)) Then CatalogViews.Build(m_conn, Database, m_dataDir)
         Dim result = Query(TSql.Join(t))
+        ' SQLite declares no type for an expression column: it gets the one SQL Server gives it,
+        ' else the one its values show (Tds.vb).
+        If result.Types.Contains("") Then
+            Dim typed = TSql.SelectTypes(src, AddressOf Def)
+            For i = 0 To If(typed.Count = result.Types.Count, typed.Count, 0) - 1
+                If result.Types(i) = "" AndAlso typed(i) IsNot Nothing Then result.Types(i) = typed(i).ToString()
+            Next
+        End If
         If m_fmtOnly Then result.Rows.Clear()
         m_rowCount = result.Rows.Count
         Return New StmtResult With {.Rows = result}

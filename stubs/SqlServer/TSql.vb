@@ -1,6 +1,7 @@
 ' Stand-in for SQL Server: the T-SQL side. Splits a batch into statements and rewrites the T-SQL
 ' forms the suite sends (TOP, GETDATE, ISNULL, DATEADD, CAST, hints, #temp and @table names,
-' catalog names, OBJECT_NAME/COL_NAME/TYPE_NAME/OBJECT_DEFINITION) into SQLite text. Statement
+' catalog names, OBJECT_NAME/COL_NAME/TYPE_NAME/OBJECT_DEFINITION) into SQLite text, and types a
+' SELECT's expression columns as SQL Server does (SQLite declares none for them). Statement
 ' kinds that SQLite lacks (MERGE, OUTPUT, DDL, sp_rename) are carried out by SqliteEngine.vb on top
 ' of these helpers.
 Imports System.Text
@@ -373,6 +374,186 @@ Public Module TSql
             End If
         Next
         Return t
+    End Function
+
+    ' ---- the T-SQL types of a SELECT's columns ----
+
+    Private ReadOnly Precedence As String() = {"datetimeoffset", "datetime2", "datetime", "smalldatetime", "date", "time", "float", "real", "decimal", "numeric", "money", "smallmoney",
+        "bigint", "int", "smallint", "tinyint", "bit", "ntext", "text", "image", "uniqueidentifier", "nvarchar", "nchar", "varchar", "char", "varbinary", "binary"}
+    Private ReadOnly SourceEnd As String() = {"ON", "JOIN", "INNER", "LEFT", "RIGHT", "FULL", "CROSS", "OUTER", "WITH", "WHERE", "GROUP", "ORDER", "PIVOT", "UNPIVOT"}
+
+    ''' <summary>The T-SQL type of each column of the statement's outer SELECT list, as SQL Server
+    ''' types an expression: from the declared columns of the FROM clause's tables (found by def),
+    ''' CAST/CONVERT, literals, functions and arithmetic; Nothing where it can't be told. Empty when
+    ''' the list holds a *.</summary>
+    Public Function SelectTypes(t As List(Of Tok), def As Func(Of String, TableDef)) As List(Of TypeName)
+        Dim result As New List(Of TypeName)
+        Dim i = FindTop(t, 0, "SELECT") + 1
+        If i = 0 OrElse i >= t.Count Then Return result
+        If t(i).Is("DISTINCT", "ALL") Then i += 1
+        If t(i).Is("TOP") Then i = If(t(i + 1).Is("("), CloseOf(t, i + 1) + 1, i + 2)
+        If t(i).Is("PERCENT") Then i += 1
+        If t(i).Is("WITH") AndAlso t(i + 1).Is("TIES") Then i += 2
+        Dim listEnd = FindTop(t, i, "FROM", "INTO", "WHERE", "GROUP", "HAVING", "ORDER", "UNION", "EXCEPT", "INTERSECT", "OPTION")
+        Dim scope = FromScope(t, FindTop(t, i, "FROM"), def)
+        For Each item In SplitCommas(t.GetRange(i, If(listEnd < 0, t.Count, listEnd) - i))
+            If item.Count = 0 OrElse item.Last().Is("*") AndAlso (item.Count = 1 OrElse item(item.Count - 2).Is(".")) Then Return New List(Of TypeName)
+            ' Drop the column's name: expr AS [Name], expr [Name].
+            If item.Count > 2 AndAlso item(item.Count - 2).Is("AS") Then
+                item = item.Take(item.Count - 2).ToList()
+            ElseIf item.Count > 1 AndAlso item.Last().IsIdent AndAlso Not item.Last().Is("END") AndAlso Not item(item.Count - 2).Is(".") AndAlso (item(item.Count - 2).Kind <> TokKind.Op OrElse item(item.Count - 2).Is(")")) Then
+                item = item.Take(item.Count - 1).ToList()
+            End If
+            result.Add(ExprType(item, scope))
+        Next
+        Return result
+    End Function
+
+    ''' <summary>The tables of a FROM clause by name and alias (Nothing for a derived table or CTE).</summary>
+    Private Function FromScope(t As List(Of Tok), from As Integer, def As Func(Of String, TableDef)) As Dictionary(Of String, TableDef)
+        Dim scope As New Dictionary(Of String, TableDef)(StringComparer.OrdinalIgnoreCase)
+        If from < 0 Then Return scope
+        Dim last = FindTop(t, from + 1, "WHERE", "GROUP", "HAVING", "ORDER", "UNION", "EXCEPT", "INTERSECT", "OPTION")
+        If last < 0 Then last = t.Count
+        Dim i = from + 1
+        While i < last
+            Dim td As TableDef = Nothing
+            If t(i).Is("(") Then
+                i = CloseOf(t, i) + 1
+            Else
+                Dim name = ReadObjectName(t, i)
+                td = def(name) : scope(name) = td
+            End If
+            If i < last AndAlso t(i).Is("AS") Then i += 1
+            If i < last AndAlso t(i).IsIdent AndAlso Not t(i).Is(SourceEnd) Then scope(t(i).Text) = td : i += 1
+            ' On to the next table: after a JOIN, APPLY or comma of this level.
+            Dim depth = 0
+            While i < last
+                If t(i).Is("(") Then depth += 1
+                If t(i).Is(")") Then depth -= 1
+                i += 1
+                If depth = 0 AndAlso t(i - 1).Is("JOIN", "APPLY", ",") Then Exit While
+            End While
+        End While
+        Return scope
+    End Function
+
+    Private Function ExprType(e As List(Of Tok), scope As Dictionary(Of String, TableDef)) As TypeName
+        If e.Count = 0 Then Return Nothing
+        ' Arithmetic: the operand type of highest precedence; decimal precision and scale as SQL Server works them out.
+        Dim parts As New List(Of List(Of Tok)) From {New List(Of Tok)}, ops As New List(Of String), depth = 0
+        For Each x In e
+            If depth = 0 AndAlso x.Kind = TokKind.Op AndAlso x.Is("+", "-", "*", "/", "%") AndAlso parts.Last().Count > 0 Then
+                ops.Add(x.Text) : parts.Add(New List(Of Tok)) : Continue For
+            End If
+            If x.Is("(", "CASE") Then depth += 1
+            If x.Is(")", "END") Then depth -= 1
+            parts.Last().Add(x)
+        Next
+        If parts.Count > 1 Then
+            Dim acc = ExprType(parts(0), scope)
+            For k = 1 To parts.Count - 1 : acc = Combine(acc, ops(k - 1), ExprType(parts(k), scope)) : Next
+            Return acc
+        End If
+        Dim first = e(0), n = e.Count
+        If first.Is("-", "+") Then Return ExprType(e.Skip(1).ToList(), scope)
+        If first.Is("(") AndAlso CloseOf(e, 0) = n - 1 Then Return If(n > 1 AndAlso e(1).Is("SELECT"), Nothing, ExprType(e.GetRange(1, n - 2), scope))
+        If n = 1 AndAlso first.Kind = TokKind.Num Then
+            If first.Text.IndexOfAny({"e"c, "E"c}) >= 0 Then Return TypeName.Parse("float")
+            Dim dot = first.Text.IndexOf("."c)
+            If dot < 0 Then Return TypeName.Parse(If(Decimal.Parse(first.Text, Globalization.CultureInfo.InvariantCulture) > Integer.MaxValue, "bigint", "int"))
+            Return New TypeName With {.Base = "decimal", .P1 = Math.Max(first.Text.Length - 1, 1), .P2 = first.Text.Length - dot - 1}
+        End If
+        If n = 1 AndAlso first.Kind = TokKind.Str Then Return TypeName.Parse(If(first.Text.StartsWith("X'"), "varbinary", "nvarchar"))
+        If first.Is("CASE") AndAlso e(n - 1).Is("END") Then
+            ' The first typed result, after THEN or ELSE at this CASE's own level.
+            Dim results As New List(Of List(Of Tok)), cur As List(Of Tok) = Nothing
+            For k = 1 To n - 1
+                Dim x = e(k)
+                If depth = 0 AndAlso x.Is("WHEN", "THEN", "ELSE", "END") Then
+                    cur = If(x.Is("THEN", "ELSE"), New List(Of Tok), Nothing)
+                    If cur IsNot Nothing Then results.Add(cur)
+                    Continue For
+                End If
+                If x.Is("(", "CASE") Then depth += 1
+                If x.Is(")", "END") Then depth -= 1
+                If cur IsNot Nothing Then cur.Add(x)
+            Next
+            Return FirstTyped(results, scope)
+        End If
+        If first.Kind = TokKind.Word AndAlso n > 2 AndAlso e(1).Is("(") AndAlso CloseOf(e, 1) = n - 1 Then
+            Dim inner = e.GetRange(2, n - 3)
+            Dim args = SplitCommas(inner)
+            If args(0).Count > 1 AndAlso args(0)(0).Is("DISTINCT", "ALL") Then args(0).RemoveAt(0)
+            Select Case first.Text.ToUpperInvariant()
+                Case "ISNULL", "COALESCE" : Return FirstTyped(args, scope)
+                Case "IIF" : Return FirstTyped(args.Skip(1).ToList(), scope)
+                Case "NULLIF", "MIN", "MAX", "ABS", "ROUND", "FLOOR", "CEILING", "UPPER", "LOWER", "LTRIM", "RTRIM", "LEFT", "RIGHT", "SUBSTRING", "REPLACE" : Return ExprType(args(0), scope)
+                Case "SUM", "AVG"
+                    Dim a = ExprType(args(0), scope)
+                    If a IsNot Nothing AndAlso (a.Base = "tinyint" OrElse a.Base = "smallint" OrElse a.Base = "bit") Then Return TypeName.Parse("int")
+                    If a IsNot Nothing AndAlso (a.Base = "decimal" OrElse a.Base = "numeric") Then Return New TypeName With {.Base = "decimal", .P1 = 38, .P2 = a.P2}
+                    Return a
+                Case "CAST"
+                    Dim at = FindTop(inner, 0, "AS")
+                    If at > 0 Then Return TypeName.Parse(String.Join("", inner.Skip(at + 1).Select(Function(y) y.Text)))
+                Case "CONVERT" : Return TypeName.Parse(String.Join("", args(0).Select(Function(y) y.Text)))
+                Case "COUNT", "LEN", "CHARINDEX", "DATEDIFF", "DATEPART", "YEAR", "MONTH", "DAY" : Return TypeName.Parse("int")
+                Case "COUNT_BIG" : Return TypeName.Parse("bigint")
+                Case "GETDATE", "GETUTCDATE" : Return TypeName.Parse("datetime")
+                Case "DATEADD" : Return If(args.Count > 2, ExprType(args(2), scope), Nothing)
+            End Select
+            Return Nothing
+        End If
+        ' [table.]column: its declared type, from its table by name or alias.
+        If Not e(n - 1).IsIdent OrElse first.Is("NULL") Then Return Nothing
+        Dim tables As IEnumerable(Of TableDef) = scope.Values
+        If n >= 3 AndAlso e(n - 2).Is(".") Then
+            Dim td As TableDef = Nothing
+            If Not scope.TryGetValue(e(n - 3).Text, td) Then Return Nothing
+            tables = {td}
+        ElseIf n > 1 Then
+            Return Nothing
+        End If
+        Dim c = tables.Where(Function(x) x IsNot Nothing).Select(Function(x) x.Col(e(n - 1).Text)).FirstOrDefault(Function(x) x IsNot Nothing)
+        Return If(c Is Nothing, Nothing, c.Type)
+    End Function
+
+    Private Function FirstTyped(exprs As List(Of List(Of Tok)), scope As Dictionary(Of String, TableDef)) As TypeName
+        Return exprs.Select(Function(x) ExprType(x, scope)).FirstOrDefault(Function(x) x IsNot Nothing)
+    End Function
+
+    Private Function Rank(t As TypeName) As Integer
+        Dim r = Array.IndexOf(Precedence, t.Base)
+        Return If(r < 0, Precedence.Length, r)
+    End Function
+
+    ''' <summary>Precision and scale of a number type.</summary>
+    Private Function PrecScale(t As TypeName) As Integer()
+        Select Case t.Base
+            Case "decimal", "numeric" : Return {If(t.P1 = 0, 18, t.P1), t.P2}
+            Case "money" : Return {19, 4}
+            Case "smallmoney" : Return {10, 4}
+            Case "bigint" : Return {19, 0}
+            Case "smallint" : Return {5, 0}
+            Case "tinyint" : Return {3, 0}
+            Case "bit" : Return {1, 0}
+            Case Else : Return {10, 0}
+        End Select
+    End Function
+
+    Private Function Combine(a As TypeName, op As String, b As TypeName) As TypeName
+        If a Is Nothing OrElse b Is Nothing Then Return If(a, b)
+        Dim hi = If(Rank(b) < Rank(a), b, a)
+        If hi.Base <> "decimal" AndAlso hi.Base <> "numeric" Then Return hi
+        Dim x = PrecScale(a), y = PrecScale(b), p, s As Integer
+        Select Case op
+            Case "*" : p = x(0) + y(0) + 1 : s = x(1) + y(1)
+            Case "/" : s = Math.Max(6, x(1) + y(0) + 1) : p = x(0) - x(1) + y(1) + s
+            Case Else : s = Math.Max(x(1), y(1)) : p = Math.Max(x(0) - x(1), y(0) - y(1)) + s + 1
+        End Select
+        If p > 38 Then s = Math.Max(38 - (p - s), Math.Min(s, 6)) : p = 38
+        Return New TypeName With {.Base = "decimal", .P1 = p, .P2 = s}
     End Function
 End Module
 

@@ -414,7 +414,7 @@ Public Class TdsSession
     End Sub
 
     ''' <summary>How one result column goes on the wire, chosen from its declared T-SQL type, or
-    ''' from its values when SQLite reports none (an expression).</summary>
+    ''' from its values when none can be told (TSql.SelectTypes).</summary>
     Private Class OutCol
         Private Kind As String, Size As Integer, Prec As Integer, Scale As Integer, Plp As Boolean
 

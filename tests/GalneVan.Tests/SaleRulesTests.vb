@@ -263,6 +263,25 @@ Public Class SaleRulesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SuspendedSaleComesBackWithItsLines()
+        Dim smSale = OpenTillWithShelf()
+        Scan(smSale, "A")
+        Scan(smSale, "N")
+        Recalculate(smSale)
+
+        ' Resuming: a new sale screen's SaleManager given the stored header fills its lines from the database.
+        Dim smResumed As New SaleManager(Nothing, Nothing)
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            smResumed.Sale = DbPcsSale.LoadByID(smSale.Sale.fldSaleID, scConnection)
+        End Using
+        smResumed.PopulateSale()
+        Assert.Equal({"A", "N"}, smResumed.DsSale.dtSaleLines.Select(Function(dr) dr.ProductCode))
+        Assert.Equal({11D, 5D}, smResumed.DsSale.dtSaleLines.Select(Function(dr) dr.GrandTotal))
+        Assert.Equal(16D, smResumed.UpdateSaleTotal())
+    End Sub
+
 #End Region
 
 End Class

@@ -140,6 +140,29 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
+    Public Sub ExpressionColumnsGoOutAsSqlServerTypesThem()
+        Using cn = Open()
+            Exec(cn, "CREATE TABLE [Product] ([ProductID] INT NOT NULL, [Value] MONEY NULL, [Weight] DECIMAL(29,9) NULL, [Small] SMALLINT NULL)")
+            Exec(cn, "CREATE TABLE [Line] ([LineID] INT NOT NULL, [ProductID] INT NULL, [Cost] MONEY NULL, [Qty] INT NULL)")
+            ' Whole amounts, which SQLite keeps as integers.
+            Exec(cn, "INSERT INTO [Product] VALUES (1, 3, 2, 4); INSERT INTO [Line] VALUES (1, 1, NULL, 2); INSERT INTO [Line] VALUES (2, 1, 5, 1)")
+            Using r = New SqlCommand("SELECT l.[Cost], ISNULL(l.[Cost], p.[Value]) AS [Cost], CAST(l.[Qty] AS DECIMAL(10,2)) [QtyDec], l.[Qty] * p.[Value] + 0.5 AS [Ext], " &
+                                     "CASE WHEN l.[Qty] > 1 THEN p.[Weight] ELSE 0 END, COALESCE(NULL, p.[Small]) FROM [Line] l LEFT JOIN [dbo].[Product] AS p ON p.[ProductID] = l.[ProductID] ORDER BY l.[LineID]", cn).ExecuteReader()
+                Assert.Equal({"money", "money", "decimal", "decimal", "decimal", "smallint"}, Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetDataTypeName(i)))
+                Assert.True(r.Read())
+                Assert.True(r.IsDBNull(0)) : Assert.Equal(3D, r.GetDecimal(1)) : Assert.Equal(2D, r.GetDecimal(2)) : Assert.Equal(6.5D, r.GetDecimal(3)) : Assert.Equal(2D, r.GetDecimal(4)) : Assert.Equal(4S, r.GetInt16(5))
+                Assert.True(r.Read())
+                Assert.Equal(5D, r.GetDecimal(0)) : Assert.Equal(5D, r.GetDecimal(1))
+            End Using
+            Using r = New SqlCommand("SELECT SUM(p.[Value]), SUM([Qty]), SUM(p.[Small]), MAX([Cost]), COUNT(*) FROM [Line] JOIN [Product] p ON p.[ProductID] = [Line].[ProductID]", cn).ExecuteReader()
+                Assert.Equal({"money", "int", "int", "money", "int"}, Enumerable.Range(0, r.FieldCount).Select(Function(i) r.GetDataTypeName(i)))
+                Assert.True(r.Read())
+                Assert.Equal(6D, r.GetDecimal(0)) : Assert.Equal(3, r.GetInt32(1)) : Assert.Equal(8, r.GetInt32(2)) : Assert.Equal(5D, r.GetDecimal(3))
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BulkCopyIntoSourceThenMergeReportsActions()
         Using cn = Open()
             Exec(cn, "CREATE TABLE [Addon] ([AddonID] UNIQUEIDENTIFIER NOT NULL, [Name] NVARCHAR(50) NULL, [Qty] DECIMAL(29,9) NULL, PRIMARY KEY ([AddonID]))")
