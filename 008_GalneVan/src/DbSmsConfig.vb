@@ -369,7 +369,8 @@ Public Class DbSmsConfig
             ' A database that the upgrade has not built yet has no [Config] table: no value.
             Return Nothing
         End Try
-        Return If(oConfig Is Nothing, Nothing, oConfig.fldConfigValue)
+        ' A key that ConfigManager added with its empty default holds no value either.
+        Return If(oConfig Is Nothing OrElse String.IsNullOrEmpty(oConfig.fldConfigValue), Nothing, oConfig.fldConfigValue)
     End Function
 
     Public Shared Sub SetConfig(strKey As String, strValue As String, scConnection As SqlConnection, Optional stTransaction As SqlTransaction = Nothing)

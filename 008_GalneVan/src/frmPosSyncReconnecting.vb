@@ -10,7 +10,8 @@ Public Class frmPosSyncReconnecting
         Dim offset As Point = Screen.PrimaryScreen.Bounds.Size - Me.Size
         Me.Location = New Point(CInt(offset.X / 2), CInt(offset.Y / 2))
 
-        ' start reconnect process
+        ' start reconnect process; the worker reports back on this dialog's own thread
+        Threading.SynchronizationContext.SetSynchronizationContext(New DialogContext(Me))
         m_bwReconnect = New BackgroundWorker()
         m_bwReconnect.RunWorkerAsync()
 
@@ -36,5 +37,20 @@ Public Class frmPosSyncReconnecting
             Me.Close()
         End If
     End Sub
+
+    ''' <summary>
+    ''' Posts to the dialog's thread. Mono's Windows Forms context posts every callback to the first
+    ''' UI thread, which waits in PosSync.Reconnect until this dialog closes.
+    ''' </summary>
+    Private Class DialogContext
+        Inherits Threading.SynchronizationContext
+        Private ReadOnly m_frmDialog As Form
+        Public Sub New(frmDialog As Form)
+            m_frmDialog = frmDialog
+        End Sub
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            m_frmDialog.BeginInvoke(d, state)
+        End Sub
+    End Class
 
 End Class
