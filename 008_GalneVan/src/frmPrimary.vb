@@ -827,10 +827,10 @@ Public Class frmPrimary
 
                 'We now have a new form
                 m_frmDisplayedForm = frmForm
-                ' The form is made an MDI child of this window (IsMdiContainer is True in the
-                ' designer) and is then reparented into pnlFormContainer. This keeps it inside the
-                ' panel row, between the menu strip and the status strip.
-                m_frmDisplayedForm.MdiParent = Me
+                ' The form is made a child window (not top-level) and placed in pnlFormContainer.
+                ' This keeps it inside the panel row, between the menu strip and the status strip.
+                ' (Mono refuses to reparent an MDI child out of its MDI client.)
+                m_frmDisplayedForm.TopLevel = False
                 m_frmDisplayedForm.Parent = pnlFormContainer
                 m_frmDisplayedForm.Dock = DockStyle.Fill
                 m_frmDisplayedForm.Show()
@@ -914,7 +914,7 @@ Public Class frmPrimary
 
             'Create the lock form
             m_frmLockForm = New frmSaleLockScreen
-            m_frmLockForm.MdiParent = Me
+            m_frmLockForm.TopLevel = False
             m_frmLockForm.Parent = pnlFormContainer
             m_frmLockForm.Dock = DockStyle.Fill
             m_frmLockForm.Show()

@@ -679,9 +679,9 @@ Public Class frmSecondary
             m_frmDisplayedForm = frmForm
 
 
-            ' The child becomes an MDI child of this form, then is reparented into the border
-            ' panel so it fills the area inside the borders.
-            m_frmDisplayedForm.MdiParent = Me
+            ' The child becomes a child window (not top-level) in the border panel, so it fills
+            ' the area inside the borders.
+            m_frmDisplayedForm.TopLevel = False
 
             m_frmDisplayedForm.Parent = Me.pnlFormContainer
             m_frmDisplayedForm.Dock = DockStyle.Fill
