@@ -555,7 +555,7 @@ Partial Class frmPrimary
         Me.Controls.Add(Me.tlpLayout)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.IsMdiContainer = True
+        Me.IsMdiContainer = False
         Me.MainMenuStrip = Me.msMenu
         Me.MaximizeBox = False
         Me.Name = "frmPrimary"

@@ -829,7 +829,7 @@ Public Class frmPrimary
                 m_frmDisplayedForm = frmForm
                 ' The form is made a child window (not top-level) and placed in pnlFormContainer.
                 ' This keeps it inside the panel row, between the menu strip and the status strip.
-                ' (Mono refuses to reparent an MDI child out of its MDI client.)
+                ' (No MDI: Mono refuses to reparent an MDI child out of its MDI client, whose grey area covers the window.)
                 m_frmDisplayedForm.TopLevel = False
                 m_frmDisplayedForm.Parent = pnlFormContainer
                 m_frmDisplayedForm.Dock = DockStyle.Fill

@@ -247,7 +247,7 @@ Partial Class frmSecondary
         Me.Controls.Add(Me.tlpPageContainer)
         Me.ForeColor = System.Drawing.Color.Black
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
-        Me.IsMdiContainer = True
+        Me.IsMdiContainer = False
         Me.Location = New System.Drawing.Point(1040, 0)
         Me.MaximizeBox = False
         Me.Name = "frmSecondary"
