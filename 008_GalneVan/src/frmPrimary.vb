@@ -808,7 +808,8 @@ Public Class frmPrimary
                     ' The previous form's merged menu items are removed from msMenu before that
                     ' form is closed. Without this, they would stay in the menu bar alongside the
                     ' items merged in for the new form below.
-                    ToolStripManager.RevertMerge(msMenu)
+                    ' Only a form with a menu strip was merged (Mono throws when nothing was).
+                    If m_frmDisplayedForm.MainMenuStrip IsNot Nothing Then ToolStripManager.RevertMerge(msMenu, m_frmDisplayedForm.MainMenuStrip)
 
                     Log.LogDebug("Screens", "Getting rid of current main form: " & m_frmDisplayedForm.Name)
 
