@@ -93,9 +93,10 @@ Public Class ScanReceiver
 
         AddReceiver(Me)
 
-        ' Events are raised on the constructing thread's dispatcher, so construct on the thread
-        ' that should handle scans.
-        m_dInvocationContext = System.Windows.Threading.Dispatcher.CurrentDispatcher
+        ' Events are raised through the constructing thread's synchronization context (its
+        ' Windows Forms message loop), so construct on the thread that should handle scans.
+        ' (Mono's WPF Dispatcher neither implements this BeginInvoke nor runs in a Windows Forms loop.)
+        m_dInvocationContext = If(System.Threading.SynchronizationContext.Current, New System.Threading.SynchronizationContext())
 
     End Sub
 
@@ -107,15 +108,15 @@ Public Class ScanReceiver
 
         If Not m_blnDisposed Then
             If Enabled Then
-                ' BeginInvoke returns at once, so the scan source never waits on handlers; handler
+                ' Post returns at once, so the scan source never waits on handlers; handler
                 ' exceptions are swallowed.
-                m_dInvocationContext.BeginInvoke(New Action(Sub()
+                m_dInvocationContext.Post(Sub(o)
                                                                 Try
                                                                     RaiseEvent OnScanEvent(Me, New modPosEventArgs.ScannerEventArgs(strBarcode, bcsType))
                                                                 Catch ex As Exception
 
                                                                 End Try
-                                                            End Sub), New Object() {})
+                                                            End Sub, Nothing)
             End If
         End If
 
@@ -143,7 +144,7 @@ Public Class ScanReceiver
 
 #Region "Private Variables"
 
-    Private ReadOnly m_dInvocationContext As System.Windows.Threading.Dispatcher
+    Private ReadOnly m_dInvocationContext As System.Threading.SynchronizationContext
     Private m_blnEnabled As Boolean = False
     Private m_blnDisposed As Boolean
 
