@@ -43,6 +43,16 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub TheLockScreenLogsTheLoggedInOperatorInAgain()
+        ' frmSaleLockScreen unlocks through OperatorLogin while the operator's log-in row still stands.
+        Assert.True(BusinessLogic.OperatorLogin("1", "1234"))
+        Assert.True(BusinessLogic.OperatorLogin("1", "1234"))
+        Assert.Equal(1, g_intOperatorCode)
+        BusinessLogic.OperatorLogout()
+        Assert.Empty(LoggedInRegisters(1))
+    End Sub
+
+    <Fact>
     Public Sub OperatorLogsInByBarcode()
         Assert.True(BusinessLogic.OperatorLogin("OP0001"))
         Assert.Equal(1, g_intOperatorCode)
