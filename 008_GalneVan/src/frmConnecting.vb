@@ -46,7 +46,8 @@ Public Class frmConnecting
 
     Private Sub butExit_Click(sender As Object, e As EventArgs) Handles butExit.Click
         m_drResult = DialogResult.Cancel
-        m_ctsCancelSource.Cancel()
+        ' The button's own DialogResult may already have closed the form (Mono closes it at once).
+        m_ctsCancelSource?.Cancel()
     End Sub
 
     Private Async Function RepeatedlyTestConnection(ctCancel As CancellationToken) As Task(Of Boolean)
