@@ -808,7 +808,8 @@ Public Class frmPrimary
                     ' The previous form's merged menu items are removed from msMenu before that
                     ' form is closed. Without this, they would stay in the menu bar alongside the
                     ' items merged in for the new form below.
-                    ToolStripManager.RevertMerge(msMenu)
+                    ' Only a form with a menu strip was merged (Mono throws when nothing was).
+                    If m_frmDisplayedForm.MainMenuStrip IsNot Nothing Then ToolStripManager.RevertMerge(msMenu, m_frmDisplayedForm.MainMenuStrip)
 
                     Log.LogDebug("Screens", "Getting rid of current main form: " & m_frmDisplayedForm.Name)
 
@@ -827,10 +828,10 @@ Public Class frmPrimary
 
                 'We now have a new form
                 m_frmDisplayedForm = frmForm
-                ' The form is made an MDI child of this window (IsMdiContainer is True in the
-                ' designer) and is then reparented into pnlFormContainer. This keeps it inside the
-                ' panel row, between the menu strip and the status strip.
-                m_frmDisplayedForm.MdiParent = Me
+                ' The form is made a child window (not top-level) and placed in pnlFormContainer.
+                ' This keeps it inside the panel row, between the menu strip and the status strip.
+                ' (No MDI: Mono refuses to reparent an MDI child out of its MDI client, whose grey area covers the window.)
+                m_frmDisplayedForm.TopLevel = False
                 m_frmDisplayedForm.Parent = pnlFormContainer
                 m_frmDisplayedForm.Dock = DockStyle.Fill
                 m_frmDisplayedForm.Show()
@@ -914,7 +915,7 @@ Public Class frmPrimary
 
             'Create the lock form
             m_frmLockForm = New frmSaleLockScreen
-            m_frmLockForm.MdiParent = Me
+            m_frmLockForm.TopLevel = False
             m_frmLockForm.Parent = pnlFormContainer
             m_frmLockForm.Dock = DockStyle.Fill
             m_frmLockForm.Show()
