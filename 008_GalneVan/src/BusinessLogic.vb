@@ -971,7 +971,7 @@ Retry:
                 If Not String.IsNullOrEmpty(strMessageBody) Then
                     Dim mmEmail = tplProcessor.AsMailMessage(Config.EmailReceiptFrom, strEmail, Nothing, Nothing)
                     If Not String.IsNullOrEmpty(strMessageBody) Then
-                        mmEmail.Attachments.Add(New Net.Mail.Attachment(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(strMessageBody)), $"Receipt {lngSaleID}.txt", "text/plain; charset=utf-8"))
+                        mmEmail.Attachments.Add(New Net.Mail.Attachment(New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(strMessageBody)), New Net.Mime.ContentType("text/plain; charset=utf-8") With {.Name = $"Receipt {lngSaleID}.txt"}))
                     End If
                     If ndReceiptMessage IsNot Nothing Then
                         mmEmail.Attachments.Add(New Net.Mail.Attachment(New IO.MemoryStream(ndReceiptMessage), $"Loyaltyapp Voucher {lngSaleID}.png", "image/png"))

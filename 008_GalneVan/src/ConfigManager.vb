@@ -2223,7 +2223,7 @@ Public Class ConfigManager
     ''' <summary>
     ''' Using the formula in the description, 1000 points at the default 0.005 redeem for $5.00.
     ''' </summary>
-    Private _LoyaltyRedeemRate As Decimal = 0.005F
+    Private _LoyaltyRedeemRate As Decimal = 0.005D
     <Category("Logic")>
     <Description("(Decimal) Multiplier to use when redeeming Valtatia loyalty points. dollars = points * rate")>
     <DefaultValue(0.005F)>

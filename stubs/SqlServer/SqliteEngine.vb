@@ -450,8 +450,10 @@ Public Class Engine
         Dim r As New List(Of Tok)
         For k = 0 To items.Count - 1
             Dim x = items(k)
-            If x.Is("INSERTED", "DELETED") AndAlso k + 1 < items.Count AndAlso items(k + 1).Is(".") Then
-                If (x.Is("INSERTED") AndAlso action = "DELETE") OrElse (x.Is("DELETED") AndAlso action = "INSERT") Then
+            ' INSERTED and DELETED may stand bracketed, as [INSERTED].[col].
+            Dim strRow = If(x.IsIdent, x.Text.ToUpperInvariant(), "")
+            If (strRow = "INSERTED" OrElse strRow = "DELETED") AndAlso k + 1 < items.Count AndAlso items(k + 1).Is(".") Then
+                If (strRow = "INSERTED" AndAlso action = "DELETE") OrElse (strRow = "DELETED" AndAlso action = "INSERT") Then
                     r.Add(New Tok(TokKind.Word, "NULL")) : k += 2 : Continue For
                 End If
                 If aliasName Is Nothing Then k += 1 : Continue For
