@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Windows.Forms
 
 Namespace Logging
-    ''' <summary>A window that shows the entries as they are written (the till's debug log window).</summary>
+    ''' <summary>A window that shows the entries as they are written, newest first (the till's debug log window).</summary>
     Public Class FormLogListener
         Inherits LogListenerBase
 
@@ -30,7 +30,7 @@ Namespace Logging
                 m_frmWindow.Controls.Add(m_lbLines)
                 AddHandler m_frmWindow.FormClosing, AddressOf Window_FormClosing
                 SyncLock m_lstPending
-                    m_lbLines.Items.AddRange(m_lstPending.ToArray())
+                    m_lbLines.Items.AddRange(Enumerable.Reverse(m_lstPending).ToArray())
                 End SyncLock
             End If
             m_frmWindow.Show()
@@ -57,10 +57,11 @@ Namespace Logging
             End SyncLock
             Dim lb As ListBox = m_lbLines
             If lb Is Nothing OrElse lb.IsDisposed OrElse Not lb.IsHandleCreated Then Return
+            ' The newest line goes on top, so the list never has to scroll to show it: under Mono a
+            ' scroll waits for an X event that the simulator's UI thread can take first, and hangs.
             lb.BeginInvoke(New Action(Sub()
-                                          lb.Items.Add(strLine)
-                                          If lb.Items.Count > MAX_LINES Then lb.Items.RemoveAt(0)
-                                          lb.TopIndex = lb.Items.Count - 1
+                                          lb.Items.Insert(0, strLine)
+                                          If lb.Items.Count > MAX_LINES Then lb.Items.RemoveAt(MAX_LINES)
                                       End Sub))
         End Sub
     End Class
