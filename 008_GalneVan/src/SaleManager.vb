@@ -195,13 +195,15 @@ Public Class SaleManager
     End Sub
 
     ''' <summary>
-    ''' Cancels the sale in the database and tells the displays and the other tills.
+    ''' Cancels the sale in the database and tells the displays and the other tills; no sale is left.
     ''' </summary>
     Public Sub CancelSale()
         If Sale Is Nothing Then Exit Sub
         BusinessLogic.CancelSale(Sale.fldSaleID)
         ApplicationMessager.OnSaleCancelled(Sale.fldSaleID)
         PosSync.OnSaleDeleted()
+        ' The sale is gone: the screen's unload that follows has nothing left to save.
+        Sale = Nothing
     End Sub
 
 #End Region
@@ -537,6 +539,15 @@ Public Class SaleManager
         Dim blnDiscount As Boolean
 
         If Sale Is Nothing Then
+            ' With no sale the summary is emptied, as the screen shows before the first sale.
+            If m_pbpButtons IsNot Nothing Then
+                m_pbpButtons.Item(PosButtonAction.SaleDiscount).Highlight = False
+                m_pbpButtons.ItemCount = Nothing
+                m_pbpButtons.SubTotal = Nothing
+                m_pbpButtons.Markdowns = Nothing
+                m_pbpButtons.Discounts = Nothing
+                m_pbpButtons.Total = Nothing
+            End If
             PosSync.SetTotal(0D)
             Return 0D
         End If

@@ -753,7 +753,7 @@ Partial Public Class frmSaleSalesScreen
 																	   bcData.Price.Value, False, prod.Taxable, pricePerUnitIncTax:=bcData.PricePerUnitIncTax)
 										ElseIf spec IsNot Nothing Then
 											m_smSaleManager.AddProduct(prod, Nothing, bcData.OriginalBarcode, Nothing, 1, prod.FixWeight,
-																	   spec.PriceIncTax, False, True, isBarcodeScan:=True, pricePerUnitIncTax:=bcData.PricePerUnitIncTax)
+																	   spec.PriceIncTax, False, True, isSpecial:=True, isBarcodeScan:=True, pricePerUnitIncTax:=bcData.PricePerUnitIncTax)
 										Else
 											m_smSaleManager.AddProduct(prod, Nothing, bcData.OriginalBarcode, Nothing, 1, prod.FixWeight,
 																	   prod.PricePerUnitExTax, False, pricePerUnitIncTax:=bcData.PricePerUnitIncTax)

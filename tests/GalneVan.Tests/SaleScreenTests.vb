@@ -1,0 +1,62 @@
+Imports System.Data.SqlClient
+Imports GalneVan
+
+''' <summary>
+''' Faults met running the sale screen on the till, driven through the classes that the screen
+''' joins: its SaleManager with the button panel, and the data layer beneath them.
+''' </summary>
+Public Class SaleScreenTests
+
+    ''' <summary>A till database with products A and B, and a sale holding one of each.</summary>
+    Private Shared Function SaleWithTwoLines(Optional blnButtons As Boolean = False) As SaleManager
+        Dim strConnection = TillDatabase.Create()
+        Config.LoadConfig(strConnection)
+        If Settings Is Nothing Then Settings = New clsSettings
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            For Each strCode In {"A", "B"}
+                Call New DbPcsProduct With {.fldProductCode = strCode, .fldProductEANBarcode = 9300000000000 + Asc(strCode), .fldProductDescription = strCode,
+                    .fldProductPrice = 10D, .fldProductTax = True, .fldProductWeightBase = False, .fldProductFixWeight = 0D, .fldProductActive = True,
+                    .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
+            Next
+        End Using
+        Cache.Refresh()
+        Dim smSale As New SaleManager(If(blnButtons, New PosButtonsPanel, Nothing), Nothing)
+        smSale.CreateSale()
+        For Each strCode In {"A", "B"}
+            Dim pProduct = Cache.GetProductByCode(strCode)
+            smSale.AddProduct(pProduct, Nothing, Nothing, Nothing, 1, 0D, pProduct.PricePerUnitExTax, False)
+        Next
+        smSale.UpdateSaleTotal()
+        smSale.SaveSale(True)
+        Return smSale
+    End Function
+
+    <Fact>
+    Public Sub CancelledSaleLeavesNoLinesBehind()
+        Dim smSale = SaleWithTwoLines()
+        Dim lngSaleID = smSale.Sale.fldSaleID
+        ' The screen's Cancel: the sale is cancelled, then unloaded, which saves a sale still loaded.
+        smSale.CancelSale()
+        smSale.SaveSale(True)
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Assert.Null(DbPcsSale.LoadByID(lngSaleID, scConnection))
+            Assert.Empty(DbPcsSaleProduct.LoadBySaleID(lngSaleID, scConnection))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SummaryIsEmptiedWhenTheSaleIsUnloaded()
+        Dim smSale = SaleWithTwoLines(True)
+        Dim pbpButtons = DirectCast(GetType(SaleManager).GetField("m_pbpButtons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(smSale), PosButtonsPanel)
+        Assert.Equal(22D, pbpButtons.Total.Value)
+        ' The screen's unload after a suspend or a cancel.
+        smSale.Sale = Nothing
+        smSale.DsSale.dtSaleLines.Clear()
+        smSale.UpdateSaleTotal()
+        Assert.Null(pbpButtons.Total)
+        Assert.Null(pbpButtons.ItemCount)
+    End Sub
+
+End Class
