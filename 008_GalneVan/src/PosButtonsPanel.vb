@@ -134,6 +134,19 @@ Public Class PosButtonsPanel
         If m_decDiscounts.HasValue AndAlso m_decDiscounts.Value <> 0D Then lstParts.Add($"Discounts: {m_decDiscounts.Value:C2}")
         If m_decTotal.HasValue Then lstParts.Add($"Total: {m_decTotal.Value:C2}")
         m_lblSummary.Text = String.Join("   ", lstParts)
+        FitSummary()
+    End Sub
+
+    ''' <summary>
+    ''' Shrinks the summary's font until the whole line fits, so that the total at its end stays in sight.
+    ''' </summary>
+    Private Sub FitSummary()
+        If m_lblSummary Is Nothing Then Exit Sub
+        Dim sngSize As Single = Font.Size
+        Do While sngSize > 6.0F AndAlso TextRenderer.MeasureText(m_lblSummary.Text, New Font(Font.FontFamily, sngSize, Font.Style)).Width > m_lblSummary.ClientSize.Width
+            sngSize -= 0.5F
+        Loop
+        If m_lblSummary.Font.Size <> sngSize Then m_lblSummary.Font = New Font(Font.FontFamily, sngSize, Font.Style)
     End Sub
 
     Private Sub Button_Click(sender As Object, e As EventArgs)
@@ -159,6 +172,7 @@ Public Class PosButtonsPanel
     Protected Overrides Sub OnResize(e As EventArgs)
         MyBase.OnResize(e)
         LayoutButtons()
+        FitSummary()
     End Sub
 
     ''' <summary>
