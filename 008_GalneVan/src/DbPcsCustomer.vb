@@ -285,8 +285,12 @@ Public Class DbPcsCustomer
 
 #Region "Constructors"
 
+    ''' <summary>
+    ''' A customer made at the till is active: its creators add it to the cache of active customers.
+    ''' </summary>
     Public Sub New()
         m_blnIsNew = True
+        m_blnfldCustomerActive = True
     End Sub
 
     ''' <summary>

@@ -59,4 +59,16 @@ Public Class SaleScreenTests
         Assert.Null(pbpButtons.ItemCount)
     End Sub
 
+    <Fact>
+    Public Sub CustomerCreatedAtTheTillIsThereAfterARestart()
+        SaleWithTwoLines()
+        ' As the customer create form saves it.
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Call New DbPcsCustomer With {.fldCustomerCode = "C2", .fldCustomerName = "Bob", .fldCustomerPostcode = "3121"}.Save(scConnection, Nothing)
+            ' The customer cache loads the active customers.
+            Assert.Equal({"Bob"}, DbPcsCustomer.LoadAllActive(scConnection).Select(Function(c) c.fldCustomerName))
+        End Using
+    End Sub
+
 End Class
