@@ -22,7 +22,13 @@ Public Class SimulatorManager
     Public Shared ReadOnly Property Simulator() As frmSimulator
         Get
             SyncLock ms_objSyncRoot
-                If ms_objSimulator Is Nothing Then
+                If ms_objSimulator Is Nothing AndAlso Type.GetType("Mono.Runtime") IsNot Nothing Then
+                    ' Mono's X11 driver shares one display connection among all message loops: a
+                    ' second loop takes the events that another thread waits for, and a scrolled
+                    ' TextBox then hangs the till. Under Mono the form runs on the caller's loop.
+                    ms_objSimulator = New frmSimulator
+                    ms_objSimulator.Show()
+                ElseIf ms_objSimulator Is Nothing Then
                     m_tSimulatorThread = New Threading.Thread(AddressOf SimulatorThread)
                     ' Background so the simulator thread does not keep the process alive.
                     m_tSimulatorThread.IsBackground = True
