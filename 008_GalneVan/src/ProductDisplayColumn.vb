@@ -280,7 +280,7 @@ Public Class ProductDisplayColumn
     ''' Called without an argument, strProperty receives the name of the calling property, for
     ''' example "Caption" from the Caption setter.
     ''' </summary>
-    Private Sub RaisePropertyChanged(<CallerMemberName()> Optional ByVal strProperty As String = Nothing)
+    Protected Sub RaisePropertyChanged(<CallerMemberName()> Optional ByVal strProperty As String = Nothing)
         RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(strProperty))
     End Sub
 
