@@ -1,0 +1,43 @@
+Imports System.ComponentModel
+Imports System.Drawing.Design
+Imports System.Windows.Forms
+Imports System.Windows.Forms.Design
+
+''' <summary>The configuration grid's connection-string property, edited as the grid edits it.</summary>
+Public Class ConfigScreenTests
+    ''' <summary>The grid's dialog service: it shows the dialog, edits the server in it and presses a button.</summary>
+    Private Class EditorService
+        Implements IServiceProvider, IWindowsFormsEditorService
+
+        Public Property Button As String
+
+        Public Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
+            Return If(serviceType Is GetType(IWindowsFormsEditorService), Me, Nothing)
+        End Function
+
+        Public Function ShowDialog(dialog As Form) As DialogResult Implements IWindowsFormsEditorService.ShowDialog
+            AddHandler dialog.Shown, Sub()
+                                         dialog.Controls.Find("cmbServer", True)(0).Text = "NEW"
+                                         DirectCast(dialog.Controls.Find(Button, True)(0), Button).PerformClick()
+                                     End Sub
+            Return dialog.ShowDialog()
+        End Function
+
+        Public Sub CloseDropDown() Implements IWindowsFormsEditorService.CloseDropDown
+        End Sub
+
+        Public Sub DropDownControl(control As Control) Implements IWindowsFormsEditorService.DropDownControl
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub SmsConnectionStringIsEditedInTheConnectionDialog()
+        Dim pdProperty As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(GalneVan.ConfigManager))("SQLConnectionSMS")
+        Dim uteEditor = DirectCast(pdProperty.GetEditor(GetType(UITypeEditor)), UITypeEditor)
+        Assert.Equal(UITypeEditorEditStyle.Modal, uteEditor.GetEditStyle(Nothing))
+        Const strOld As String = "Data Source=OLD;Initial Catalog=SMS;Integrated Security=True;Connect Timeout=5"
+        Assert.Equal("Data Source=NEW;Initial Catalog=SMS;Integrated Security=True;Connect Timeout=5",
+                     uteEditor.EditValue(Nothing, New EditorService With {.Button = "butOk"}, strOld))
+        Assert.Equal(strOld, uteEditor.EditValue(Nothing, New EditorService With {.Button = "butCancel"}, strOld))
+    End Sub
+End Class
