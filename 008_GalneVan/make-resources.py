@@ -58,7 +58,7 @@ resx(os.path.join(SRC, 'My', 'Resources', 'Resources.resx'), entries)
 # An ImageList's ImageStream is left out: its serialized form can't be written here, and a form
 # whose resx lacks it starts with an empty image list.
 forms = {}
-for f in glob.glob(os.path.join(SRC, '*.vb')):
+for f in glob.glob(os.path.join(SRC, '*.[vV][bB]')):
     text = open(f, encoding='utf-8-sig', errors='replace').read()
     m = re.search(r'ComponentResourceManager\(GetType\((\w+)\)\)', text)
     if not m:
