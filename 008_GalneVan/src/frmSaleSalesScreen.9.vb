@@ -122,6 +122,8 @@ Partial Public Class frmSaleSalesScreen
         pbpButtons.Item(PosButtonAction.SuspendResume).Text = If(blnSale, "Suspend Sale", "Resume Sale")
         pbpButtons.Item(PosButtonAction.CancelEntry).Enabled = Not String.IsNullOrEmpty(sdoSaleLines.Item(sdcBarcode))
         If Config.EnableRestarauntMode Then pbpButtons.Item(PosButtonAction.PrintLabel).Enabled = blnLines
+        rtiTables.SetTableEnabled = True
+        rtiTables.NewSaleEnabled = blnLines
         mnuSaleToWaste.Enabled = blnLines
     End Sub
 
