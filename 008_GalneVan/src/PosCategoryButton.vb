@@ -124,7 +124,7 @@ Public Class PosCategoryButton
 
     Private ReadOnly Property NormalForeColor() As Color
         Get
-            If (Me.m_pcProductCategory IsNot Nothing) AndAlso (Me.m_pcProductCategory.ProductCategoryForeColor.GetHashCode <> 0) Then
+            If (Me.m_pcProductCategory IsNot Nothing) AndAlso (Not String.IsNullOrEmpty(Me.m_pcProductCategory.ProductCategoryForeColor)) Then
                 ' The stored colour is a hex string, and alpha is forced to opaque. "FF0000"
                 ' parses to &H00FF0000, and Or &HFF000000 gives opaque red. A value that is not
                 ' hex throws during painting.
