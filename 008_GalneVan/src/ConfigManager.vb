@@ -261,10 +261,9 @@ Public Class ConfigManager
                     Return Decimal.TryParse(strValue, objValue)
                 Case GetType(List(Of String))
                     ' Items are split on commas and not trimmed: "CASH, EFTPOS" gives "CASH" and "
-                    ' EFTPOS". No item can contain a comma. An empty stored value gives a one-item
-                    ' list holding an empty string, not an empty list. An empty list saves as an
-                    ' empty string, so it reads back as that single blank item.
-                    objValue = New List(Of String)(strValue.Split(","))
+                    ' EFTPOS". No item can contain a comma. An empty stored value, which is how an
+                    ' empty list saves, reads back as an empty list.
+                    objValue = If(strValue = "", New List(Of String), New List(Of String)(strValue.Split(",")))
                     Return True
                 Case GetType(List(Of Integer))
                     Dim intValues As New List(Of Integer)
@@ -2870,8 +2869,7 @@ Public Class ConfigManager
     End Property
 
     ''' <summary>
-    ''' Empty by default, but an empty String list saves as "" and loads back as one blank item
-    ''' rather than an empty list.
+    ''' Empty by default: no filter.
     ''' </summary>
     Private _CategoryDisplayList As New List(Of String)
     <Category("Operational")>
