@@ -1922,7 +1922,7 @@ Public Class frmSaleSalesScreenMenu
             .PriceBreakPricePerUnitIncTax = drNewRow.PricePerUnitIncTax
             .PriceBreakTaxPerItem = drNewRow.TaxPerItem
             .Taxable = drNewRow.Taxable
-            .ProductPLU = Nothing
+            .ProductPLU = drNewRow.ProductCode
             .fldSaleProductCostPrice = decProductCostPrice
             .Printed = False
             .GiftCardCode = Nothing
