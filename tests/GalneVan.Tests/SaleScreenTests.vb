@@ -71,4 +71,13 @@ Public Class SaleScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EmptyCategoryFilterReadsBackEmptySoBoutiqueShowsEveryCategory()
+        Dim strConnection = TillDatabase.Create()
+        Call New ConfigManager().LoadConfig(strConnection) ' seeds the settings, the empty filter as ""
+        Dim cmLoaded As New ConfigManager()
+        cmLoaded.LoadConfig(strConnection)
+        Assert.Empty(cmLoaded.CategoryDisplayList)
+    End Sub
+
 End Class
