@@ -359,6 +359,31 @@ Public Class SaleManager
     End Function
 
     ''' <summary>
+    ''' Adds the lines of a stored sale as its refund (the sale screen's Refund Sale), each under the
+    ''' refund of its parent line, so that option, add-on and kit item lines are refunded with theirs.
+    ''' </summary>
+    Public Sub AddRefundLines(slcLines As SaleLineCollection, intParentIndex As Integer?)
+        Dim pRefundProduct As Product
+
+        For Each drLine As SaleLine In slcLines
+            If Cache.ProductsByCode.ContainsKey(drLine.ProductCode) Then
+                pRefundProduct = Cache.ProductsByCode(drLine.ProductCode)
+            Else
+                pRefundProduct = Nothing
+            End If
+
+            ' Each original line is added with its quantity, weight and line total
+            ' negated, so the refund sale totals come out negative. For example, 2 units
+            ' totalling 10.00 become -2 units totalling -10.00. Lines whose product code
+            ' is not in the cache are still added, with no product but the original
+            ' barcode and description.
+            Dim dr As dsSaleEntry.dtSaleLinesRow = AddProduct(pRefundProduct, Nothing, drLine.ScannedBarcode, drLine.Description, Pricing.FromLineTotal(-drLine.Quantity, -drLine.Weight, drLine.WeightBased, drLine.Taxable, -drLine.LineTotalIncTax, True), drLine.ManualWeight, drLine.ManualPrice, False, drLine.IsWeightCalculated, Nothing, drLine.IsSpecial)
+            If intParentIndex.HasValue Then dr.ParentIndex = intParentIndex.Value
+            AddRefundLines(drLine.SubItems, dr.Index)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Overwrites the line with this Index. Totals are price × quantity and tax × quantity.
     ''' </summary>
     Public Function SaleDisplayUpdateLine(intIndex As Integer,

@@ -450,22 +450,7 @@ Partial Public Class frmSaleSalesScreen
                 m_smSaleManager.Sale.fldDiscountResonID = scSale.DiscountReasonID
                 m_smSaleManager.Sale.fldDiscountTypeID = scSale.DiscountTypeID
 
-                Dim pRefundProduct As Product
-
-                For Each drLine As SaleLine In scSale.SaleLines
-                    If Cache.ProductsByCode.ContainsKey(drLine.ProductCode) Then
-                        pRefundProduct = Cache.ProductsByCode(drLine.ProductCode)
-                    Else
-                        pRefundProduct = Nothing
-                    End If
-
-                    ' Each original line is added with its quantity, weight and line total
-                    ' negated, so the refund sale totals come out negative. For example, 2 units
-                    ' totalling 10.00 become -2 units totalling -10.00. Lines whose product code
-                    ' is not in the cache are still added, with no product but the original
-                    ' barcode and description.
-                    m_smSaleManager.AddProduct(pRefundProduct, Nothing, drLine.ScannedBarcode, drLine.Description, Pricing.FromLineTotal(-drLine.Quantity, -drLine.Weight, drLine.WeightBased, drLine.Taxable, -drLine.LineTotalIncTax, True), drLine.ManualWeight, drLine.ManualPrice, False, drLine.IsWeightCalculated, Nothing, drLine.IsSpecial)
-                Next
+                m_smSaleManager.AddRefundLines(scSale.SaleLines, Nothing)
 
                 ClearInputs()
 

@@ -47,6 +47,33 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub RefundSaleRefundsOptionLinesUnderTheirLine()
+        Dim smSale = SaleWithTwoLines()
+        ' B as an add-on of A, as the options popup adds it (AddUpdateProductOptions).
+        Dim drA = smSale.DsSale.dtSaleLines(0), pB = Cache.GetProductByCode("B")
+        Dim lAddon As New frmPopupProductOptions.Line, drAddon = smSale.DsSale.dtSaleLines.NewdtSaleLinesRow
+        lAddon.UpdateSaleLine(pB, New Pricing(1, 0D, False, True, pB.PricePerUnitExTax), Nothing)
+        lAddon.UpdateSaleRow(smSale.Sale.fldSaleID, smSale.GetNextSaleRowIndex(), drA.Index, drAddon)
+        smSale.DsSale.dtSaleLines.AdddtSaleLinesRow(drAddon)
+        Dim decTotal = smSale.UpdateSaleTotal()
+        smSale.SaveSale(True)
+
+        ' Menu > Refund Sale: the stored sale's lines go into a new sale.
+        Dim smRefund As New SaleManager(Nothing, Nothing)
+        smRefund.CreateSale()
+        smRefund.AddRefundLines(Sale.Load(smSale.Sale.fldSaleID).SaleLines, Nothing)
+        Assert.Equal(-decTotal, smRefund.UpdateSaleTotal())
+        smRefund.SaveSale(True)
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Dim lstRows = DbPcsSaleProduct.LoadBySaleID(smRefund.Sale.fldSaleID, scConnection)
+            Assert.Equal({-1, -1, -1}, lstRows.Select(Function(r) CInt(r.fldSaleProductQuantity)))
+            Dim rA = lstRows.Single(Function(r) r.ProductPLU = "A")
+            Assert.Equal(rA.fldSaleProductID, lstRows.Single(Function(r) r.ParentSaleProductID.HasValue).ParentSaleProductID.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SummaryIsEmptiedWhenTheSaleIsUnloaded()
         Dim smSale = SaleWithTwoLines(True)
         Dim pbpButtons = DirectCast(GetType(SaleManager).GetField("m_pbpButtons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(smSale), PosButtonsPanel)
