@@ -11,9 +11,10 @@ Namespace ExLabel.SDK
     Public Class ExLabelPrinting
         Private Const LABEL_WIDTH_MM As Single = 72.0F
         Private Const DEFAULT_DPI As Integer = 203
+        Private Const DEFAULT_PRINTER As String = "(default)"
 
         Public Property ExLabelFilePath As String
-        ''' <summary>The Windows printer; Nothing or empty for the default one.</summary>
+        ''' <summary>The Windows printer; Nothing, empty or "(default)" (as the till's label settings name it) for the default one.</summary>
         Public Property PrinterName As String
         Public Property NumberOfCopies As Integer = 1
 
@@ -25,7 +26,7 @@ Namespace ExLabel.SDK
             Dim lstLabels As New List(Of Bitmap)
             Dim pdDocument As New PrintDocument()
             Try
-                If Not String.IsNullOrEmpty(PrinterName) Then pdDocument.PrinterSettings.PrinterName = PrinterName
+                If Not String.IsNullOrEmpty(PrinterName) AndAlso PrinterName <> DEFAULT_PRINTER Then pdDocument.PrinterSettings.PrinterName = PrinterName
                 pdDocument.PrinterSettings.Copies = CShort(Math.Max(1, NumberOfCopies))
                 Dim intDpi As Integer = If(blnUsePrinterResolution, Math.Max(pdDocument.DefaultPageSettings.PrinterResolution.X, DEFAULT_DPI), DEFAULT_DPI)
                 lstLabels.AddRange(SelectRows(dtData, strRowFilter).Select(Function(drRow) DrawLabel(drRow, intDpi)))
@@ -49,7 +50,7 @@ Namespace ExLabel.SDK
             Dim intDpi As Integer = DEFAULT_DPI
             If blnUsePrinterResolution Then
                 Using pdDocument As New PrintDocument()
-                    If Not String.IsNullOrEmpty(PrinterName) Then pdDocument.PrinterSettings.PrinterName = PrinterName
+                    If Not String.IsNullOrEmpty(PrinterName) AndAlso PrinterName <> DEFAULT_PRINTER Then pdDocument.PrinterSettings.PrinterName = PrinterName
                     intDpi = Math.Max(pdDocument.DefaultPageSettings.PrinterResolution.X, DEFAULT_DPI)
                 End Using
             End If
