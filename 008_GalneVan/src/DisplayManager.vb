@@ -203,6 +203,10 @@ Public Class DisplayManager
                 ' Forms are shown before full-screen is applied.
                 m_frmPrimary.Show()
                 If m_frmSecondary IsNot Nothing Then
+                    ' The customer form's handle is made before Show: its Load turns ShowInTaskbar on, and under
+                    ' Mono a window recreated inside its first creation is left with no handle for the advert
+                    ' thread to Invoke on.
+                    Dim hSecondary As IntPtr = m_frmSecondary.Handle
                     m_frmSecondary.Show()
                 End If
 
