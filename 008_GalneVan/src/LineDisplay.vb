@@ -43,7 +43,8 @@ Public Class LineDisplaySimulator
 
     Friend Overrides Sub SetDisplay(cbBuffer As CompositingBuffer)
         m_objSimulator.LineDisplayClear()
-        m_objSimulator.LineDisplaySetText(New List(Of String) From {String.Join(vbCrLf, cbBuffer.GetLines())})
+        ' Each row is exactly the display's width, and the simulator wraps to the next row at the width.
+        m_objSimulator.LineDisplaySetText(cbBuffer.GetLines())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -342,8 +342,8 @@ Public Class frmSimulator
     ''' </summary>
     Public Sub LineDisplayClear()
         Me.TryInvoke(Sub()
-                         For x As Integer = 0 To Me.ldcLineDisplay.DisplayWidth
-                             For y As Integer = 0 To Me.ldcLineDisplay.DisplayHeight
+                         For x As Integer = 0 To Me.ldcLineDisplay.DisplayWidth - 1
+                             For y As Integer = 0 To Me.ldcLineDisplay.DisplayHeight - 1
                                  Me.ldcLineDisplay(x, y) = " "c
                              Next
                          Next
