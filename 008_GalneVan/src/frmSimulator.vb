@@ -337,8 +337,7 @@ Public Class frmSimulator
     End Sub
 
     ''' <summary>
-    ''' Fills every cell with a space, using the inclusive bounds 0 to DisplayWidth and 0 to
-    ''' DisplayHeight.
+    ''' Fills every cell with a space.
     ''' </summary>
     Public Sub LineDisplayClear()
         Me.TryInvoke(Sub()
