@@ -1,0 +1,86 @@
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Windows.Forms
+Imports GalneVan
+
+''' <summary>
+''' The customer display (its adverts from [PosAdvert], its lines during a sale) and the label printed
+''' through the label SDK, as the till joins them.
+''' </summary>
+Public Class DisplayLabelTests
+
+    ''' <summary>Pumps the UI thread's messages until blnDone holds, for at most ten seconds.</summary>
+    Private Shared Function WaitFor(blnDone As Func(Of Boolean)) As Boolean
+        Dim swWait = Stopwatch.StartNew()
+        Do Until blnDone() OrElse swWait.ElapsedMilliseconds > 10000
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return blnDone()
+    End Function
+
+    <Fact>
+    Public Sub CustomerDisplayShowsAnImageAdvertFromPosAdvert()
+        Dim strConnection = TillDatabase.Create()
+        Config.LoadConfig(strConnection)
+        Dim strFolder = Path.Combine(Path.GetTempPath(), "galnevan-adverts-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strFolder)
+        Using bmpAdvert As New Drawing.Bitmap(40, 20)
+            bmpAdvert.Save(Path.Combine(strFolder, "advert.png"), Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Call New DbPcsPosAdvert With {.AdvertGuid = Guid.NewGuid(), .AdvertLength = New Date(1900, 1, 1, 0, 0, 3), .AdvertFrequency = 1,
+                .AdvertFileName = "advert.png", .AdvertEnabled = True}.Save(scConnection)
+        End Using
+        Settings = New clsSettings With {.TerminalName = "TILL1", .DisplaySecondaryMode = clsSettings.ScreenEnableMode.Enabled,
+            .EnableSecondaryScreenAdverts = True, .AdvertBasePath = strFolder}
+
+        Using dmDisplays As New DisplayManager()
+            dmDisplays.Initialize()
+            ' Showing an image advert hides the browser and the video, which the designer leaves visible.
+            Assert.True(WaitFor(Function() Not dmDisplays.SecondaryForm.wbAdvertBrowser.Visible))
+            Assert.False(dmDisplays.SecondaryForm.vcVideo.Visible)
+            Assert.True(dmDisplays.SecondaryForm.iaAdvertImage.Visible)
+            ' The advert thread invokes on the form for every later advert too.
+            Assert.True(dmDisplays.SecondaryForm.IsHandleCreated)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CustomerDisplayAddsTheLineWhenTheLineDisplaySimulatorIsOpen()
+        TillDatabase.Create()
+        Settings = New clsSettings With {.TerminalName = "TILL1", .DeviceLineDisplay = "Simulator"}
+        PosHardware.OpenLineDisplayDevice()
+        Try
+            Using lddLineDisplay As New clsLineDisplayDriver()
+                Using frmActive As New frmSecondaryActive(0)
+                    frmActive.Show()
+                    ' The line display's handler runs first: if it throws, the customer display never hears of the line.
+                    ApplicationMessager.OnSaleItemAdded(0, 1, "9300000000019", "Milk 1L", False, True, 1D, 0D, 2.2D, 0.2D, 2D, 0.2D, 2.2D,
+                                                        False, False, False, "", True, Nothing, False)
+                    Assert.Equal(2.2D.ToString("C2"), frmActive.lblSubTotal.Text)
+                    Assert.Contains("Milk 1L", New String(Enumerable.Range(0, SimulatorManager.Simulator.LineDisplayWidth).Select(Function(x) SimulatorManager.Simulator.ldcLineDisplay(x, 0)).ToArray()))
+                End Using
+            End Using
+        Finally
+            PosHardware.Unload()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LabelOnTheDefaultPrinterSettingPrintsAsOnNoPrinterName()
+        Settings = New clsSettings With {.TerminalName = "TILL1"}
+        Dim lpPrinter As New LabelPrinterExLabelSDK()
+        Using dtLabel As New DataTable("label")
+            dtLabel.Columns.Add("Product", GetType(String))
+            dtLabel.Rows.Add("Apple")
+            ' The settings' "(default)" names the default printer, as no name does; on a machine without
+            ' a printer both fail alike.
+            Dim exNoName = Record.Exception(Sub() lpPrinter.PrintLabelName("ProductLabelQuantity", dtLabel, Nothing))
+            Dim exDefault = Record.Exception(Sub() lpPrinter.PrintLabelName("ProductLabelQuantity", dtLabel, Settings.LabelPrintingPrinter))
+            Assert.Equal("(default)", Settings.LabelPrintingPrinter)
+            Assert.Equal(exNoName?.GetType(), exDefault?.GetType())
+        End Using
+    End Sub
+End Class
