@@ -337,13 +337,12 @@ Public Class frmSimulator
     End Sub
 
     ''' <summary>
-    ''' Fills every cell with a space, using the inclusive bounds 0 to DisplayWidth and 0 to
-    ''' DisplayHeight.
+    ''' Fills every cell with a space.
     ''' </summary>
     Public Sub LineDisplayClear()
         Me.TryInvoke(Sub()
-                         For x As Integer = 0 To Me.ldcLineDisplay.DisplayWidth
-                             For y As Integer = 0 To Me.ldcLineDisplay.DisplayHeight
+                         For x As Integer = 0 To Me.ldcLineDisplay.DisplayWidth - 1
+                             For y As Integer = 0 To Me.ldcLineDisplay.DisplayHeight - 1
                                  Me.ldcLineDisplay(x, y) = " "c
                              Next
                          Next
