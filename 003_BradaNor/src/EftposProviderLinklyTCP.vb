@@ -12,8 +12,8 @@ Public Class EftposProviderLinklyTCP
 
     Private Const TAG As String = "EftposProviderLinklyTCP"
 
-    ''' <summary>Where the Linkly client listens, as host:port.</summary>
-    Public Shared Property ClientAddress As String = "localhost:2011"
+    ''' <summary>Where the Linkly client listens, as host:port: LINKLY_CLIENT_ADDRESS when it is set, else port 2011 on this machine.</summary>
+    Public Shared Property ClientAddress As String = If(Environment.GetEnvironmentVariable("LINKLY_CLIENT_ADDRESS"), "localhost:2011")
 
     Private m_tcClient As TcpClient
     Private m_swOut As StreamWriter

@@ -66,6 +66,8 @@ Public Class LinklyServer
             Try
                 m_swClient?.WriteLine(String.Join("|", astrFields.Select(Function(f) Uri.EscapeDataString(If(f, "")))))
             Catch ex As IOException
+            Catch ex As ObjectDisposedException
+                ' The till went away (a power failure): the terminal still finishes, and LAST answers it later.
             End Try
         End SyncLock
     End Sub

@@ -3,6 +3,8 @@
 ' the totals of what it processed since the last settlement. Each call answers later, one step at a
 ' time, on the caller's synchronization context (the UI thread in a WinForms program), so a cancel
 ' can arrive between the prompt and the result. stubs/Linkly serves the same terminal over TCP.
+' TYRO_STEP_DELAY sets the delay between steps (milliseconds), and TYRO_TERMINAL_STATE names a file
+' that keeps the terminal's memory, so that it outlives a till that loses power, as a real terminal's does.
 
 Public Class TerminalResult
     ''' <summary>PURCHASE, REFUND or SETTLEMENT.</summary>
@@ -13,7 +15,14 @@ Public Class TerminalResult
     Public Property AuthCode As String = ""
     Public Property Amount As Decimal
     Public Property CashOut As Decimal
-    Friend Property Receipt As String
+    Public Property Receipt As String
+End Class
+
+''' <summary>What the terminal remembers: its last transaction and the batch not yet settled.</summary>
+Public Class TerminalMemory
+    Public Property Stan As Integer
+    Public Property Last As TerminalResult
+    Public Property Batch As New List(Of TerminalResult)
 End Class
 
 Public Class Terminal
@@ -22,12 +31,27 @@ Public Class Terminal
     Public Event Completed(objResult As TerminalResult)
 
     ''' <summary>Delay between two steps of an operation, in milliseconds.</summary>
-    Public Shared Property StepDelay As Integer = 50
+    Public Shared Property StepDelay As Integer = CInt(If(Environment.GetEnvironmentVariable("TYRO_STEP_DELAY"), "50"))
 
     Private m_blnCancelled As Boolean
-    Private m_intStan As Integer
-    Private m_objLast As TerminalResult
-    Private ReadOnly m_lstBatch As New List(Of TerminalResult)
+    Private ReadOnly m_strStateFile As String = Environment.GetEnvironmentVariable("TYRO_TERMINAL_STATE")
+    Private ReadOnly m_xsMemory As New Xml.Serialization.XmlSerializer(GetType(TerminalMemory))
+    Private m_objMemory As New TerminalMemory
+
+    Public Sub New()
+        If m_strStateFile <> "" AndAlso IO.File.Exists(m_strStateFile) Then
+            Using fs As IO.Stream = IO.File.OpenRead(m_strStateFile)
+                m_objMemory = CType(m_xsMemory.Deserialize(fs), TerminalMemory)
+            End Using
+        End If
+    End Sub
+
+    Private Sub Remember()
+        If m_strStateFile = "" Then Return
+        Using fs As IO.Stream = IO.File.Create(m_strStateFile)
+            m_xsMemory.Serialize(fs, m_objMemory)
+        End Using
+    End Sub
 
     Public Sub Purchase(decAmount As Decimal, decCashOut As Decimal, strReference As String)
         Transact(New TerminalResult With {.Kind = "PURCHASE", .Amount = decAmount, .CashOut = decCashOut, .Reference = strReference})
@@ -49,14 +73,15 @@ Public Class Terminal
                 objTxn.Approved = Not m_blnCancelled
                 objTxn.Text = If(m_blnCancelled, "CANCELLED", "APPROVED")
                 If objTxn.Approved Then
-                    m_intStan += 1
-                    objTxn.AuthCode = m_intStan.ToString("000000")
-                    m_lstBatch.Add(objTxn)
+                    m_objMemory.Stan += 1
+                    objTxn.AuthCode = m_objMemory.Stan.ToString("000000")
+                    m_objMemory.Batch.Add(objTxn)
                 End If
                 objTxn.Receipt = String.Join(vbCrLf,
                     Line(objTxn.Kind, objTxn.Amount), If(objTxn.CashOut <> 0, Line("CASH OUT", objTxn.CashOut) & vbCrLf, "") &
                     Line("TOTAL", objTxn.Amount + objTxn.CashOut), "REF " & objTxn.Reference, "AUTH " & objTxn.AuthCode, objTxn.Text)
-                m_objLast = objTxn
+                m_objMemory.Last = objTxn
+                Remember()
                 RaiseEvent Receipt(True, "MERCHANT COPY" & vbCrLf & objTxn.Receipt)
                 RaiseEvent Receipt(False, "CUSTOMER COPY" & vbCrLf & objTxn.Receipt)
             End Sub,
@@ -69,13 +94,14 @@ Public Class Terminal
             Sub()
                 Dim objSettle As New TerminalResult With {.Kind = "SETTLEMENT", .Approved = Not m_blnCancelled, .Text = If(m_blnCancelled, "CANCELLED", "SETTLED")}
                 If objSettle.Approved Then
-                    Dim decPurchases As Decimal = m_lstBatch.Where(Function(t) t.Kind = "PURCHASE").Sum(Function(t) t.Amount)
-                    Dim decRefunds As Decimal = m_lstBatch.Where(Function(t) t.Kind = "REFUND").Sum(Function(t) t.Amount)
+                    Dim decPurchases As Decimal = m_objMemory.Batch.Where(Function(t) t.Kind = "PURCHASE").Sum(Function(t) t.Amount)
+                    Dim decRefunds As Decimal = m_objMemory.Batch.Where(Function(t) t.Kind = "REFUND").Sum(Function(t) t.Amount)
                     objSettle.Amount = decPurchases - decRefunds
-                    objSettle.CashOut = m_lstBatch.Sum(Function(t) t.CashOut)
+                    objSettle.CashOut = m_objMemory.Batch.Sum(Function(t) t.CashOut)
                     RaiseEvent Receipt(True, String.Join(vbCrLf, "SETTLEMENT", Line("PURCHASES", decPurchases), Line("REFUNDS", decRefunds),
                                                          Line("CASH OUT", objSettle.CashOut), Line("NET", objSettle.Amount + objSettle.CashOut)))
-                    m_lstBatch.Clear()
+                    m_objMemory.Batch.Clear()
+                    Remember()
                 End If
                 RaiseEvent Completed(objSettle)
             End Sub)
@@ -84,19 +110,19 @@ Public Class Terminal
     ''' <summary>Answers the last transaction again, with its customer receipt; declined when there is none.</summary>
     Public Sub RecoverLast()
         Run(Sub()
-                If m_objLast Is Nothing Then
+                If m_objMemory.Last Is Nothing Then
                     RaiseEvent Completed(New TerminalResult With {.Kind = "PURCHASE", .Text = "NO LAST TRANSACTION"})
                 Else
-                    RaiseEvent Receipt(False, "CUSTOMER COPY" & vbCrLf & m_objLast.Receipt)
-                    RaiseEvent Completed(m_objLast)
+                    RaiseEvent Receipt(False, "CUSTOMER COPY" & vbCrLf & m_objMemory.Last.Receipt)
+                    RaiseEvent Completed(m_objMemory.Last)
                 End If
             End Sub)
     End Sub
 
     ''' <summary>The terminal's state, as its own menu shows it.</summary>
     Public Function Status() As String
-        Return "Last transaction: " & If(m_objLast Is Nothing, "none", m_objLast.Kind & " " & m_objLast.Reference & " " & m_objLast.Text) & vbCrLf &
-               "Unsettled transactions: " & m_lstBatch.Count
+        Return "Last transaction: " & If(m_objMemory.Last Is Nothing, "none", m_objMemory.Last.Kind & " " & m_objMemory.Last.Reference & " " & m_objMemory.Last.Text) & vbCrLf &
+               "Unsettled transactions: " & m_objMemory.Batch.Count
     End Function
 
     Private Shared Function Line(strLabel As String, decValue As Decimal) As String
