@@ -106,8 +106,7 @@ Friend Class frmPCEFTPOS
     ''' </summary>
     Private m_strNextReceiptType As String
     ''' <summary>
-    ''' Set by BeginSale and BeginRefund and cleared when their TransactionEvent arrives.
-    ''' CancelTransaction does nothing outside them.
+    ''' Set by BeginSale and BeginRefund. CancelTransaction does nothing until one of them has run.
     ''' </summary>
     Private m_blnInTransaction As Boolean
     Private m_strLastStatusText As String
@@ -404,7 +403,6 @@ Friend Class frmPCEFTPOS
 
     Private Sub axCsdEft_TransactionEvent(sender As Object, e As EventArgs) Handles axCsdEft.TransactionEvent
         Log.LogDebug("TransactionEvent")
-        m_blnInTransaction = False
 
         Dim decSurcharge As Decimal
 

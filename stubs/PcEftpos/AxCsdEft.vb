@@ -3,7 +3,9 @@
 ' what it is given, answers the last transaction and receipt from what it processed, and settles
 ' the totals of what it processed since the last settlement. Events are raised later on the thread
 ' that made the call (the UI thread), one step at a time, so that a cancel key can arrive between
-' the prompt and the result.
+' the prompt and the result. Like the real client, which runs beside the POS, it can keep its last
+' transaction and its unsettled batch across a restart of the POS: PCEFTPOS_STATE names the file
+' (else it keeps them in memory); PCEFTPOS_STEP_DELAY sets the delay between steps in milliseconds.
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
@@ -53,9 +55,9 @@ Namespace AxCSDEFTLib
         Public Property OcxState As AxHost.State
 
         ''' <summary>Delay between two steps of an operation, in milliseconds.</summary>
-        Public Shared Property StepDelay As Integer = 50
+        Public Shared Property StepDelay As Integer = CInt(If(Environment.GetEnvironmentVariable("PCEFTPOS_STEP_DELAY"), "50"))
 
-        Private Class Txn
+        Public Class Txn
             Public Type, Ref, Auth, Receipt As String
             Public Purchase, Cash As Decimal
             Public Approved As Boolean
@@ -67,6 +69,27 @@ Namespace AxCSDEFTLib
         Private m_intStan As Integer
         Private m_objLast As Txn
         Private ReadOnly m_lstBatch As New List(Of Txn)
+
+        ''' <summary>What the terminal keeps: its last transaction first, then the unsettled batch.</summary>
+        Private Shared ReadOnly m_xsState As New Xml.Serialization.XmlSerializer(GetType(List(Of Txn)))
+        Private ReadOnly m_strStateFile As String = Environment.GetEnvironmentVariable("PCEFTPOS_STATE")
+
+        Public Sub New()
+            If String.IsNullOrEmpty(m_strStateFile) OrElse Not IO.File.Exists(m_strStateFile) Then Return
+            Using srState As New IO.StreamReader(m_strStateFile)
+                Dim lstState = CType(m_xsState.Deserialize(srState), List(Of Txn))
+                m_objLast = lstState(0)
+                m_lstBatch.AddRange(lstState.Skip(1))
+                m_intStan = lstState.Max(Function(t) CInt(Val(t.Auth)))
+            End Using
+        End Sub
+
+        Private Sub SaveState()
+            If String.IsNullOrEmpty(m_strStateFile) OrElse m_objLast Is Nothing Then Return
+            Using swState As New IO.StreamWriter(m_strStateFile)
+                m_xsState.Serialize(swState, New List(Of Txn) From {m_objLast}.Concat(m_lstBatch).ToList())
+            End Using
+        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -93,6 +116,7 @@ Namespace AxCSDEFTLib
             objTxn.Receipt = MakeReceipt(objTxn, strResponse)
             m_objLast = objTxn
             If blnApproved Then m_lstBatch.Add(objTxn)
+            SaveState()
             Answer(objTxn, blnApproved, strResponse)
             For Each strCopy As String In {"M", "C"}
                 Dim strKind As String = strCopy
@@ -144,6 +168,7 @@ Namespace AxCSDEFTLib
                           "CASH".PadRight(20) & decCash.ToString("0.00").PadLeft(12) & vbCrLf &
                           "NET".PadRight(20) & (decPurchases + decCash - decRefunds).ToString("0.00").PadLeft(12)
                       m_lstBatch.Clear()
+                      SaveState()
                       PrintReceipt("S", strReceipt)
                       Queue(Sub()
                                 Success = True
