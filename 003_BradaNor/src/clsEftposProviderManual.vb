@@ -14,13 +14,13 @@ Public Class clsEftposProviderManual
     End Function
 
     Friend Overrides Sub StartTransaction(intType As TransactionType, decAmount As Decimal, decCashOut As Decimal, blnIsMoto As Boolean)
-        Dim strKind As String = If(intType = TransactionType.Refund, "Refund ", "Sale ") & decAmount.ToString("C") & If(decCashOut > 0, " + " & decCashOut.ToString("C") & " cash out", "")
-        Dim blnApproved As Boolean = Ask("Key the " & strKind & " into the EFTPOS terminal." & vbCrLf & "Was it approved?")
+        ' One line: the question's label shows no second line. The dialog behind it shows the amounts.
+        Dim blnApproved As Boolean = Ask("Approved on the EFTPOS terminal?")
         ReportComplete(intType, blnApproved, If(blnApproved, "Approved", "Declined"), decAmount, decCashOut, "", "")
     End Sub
 
     Friend Overrides Sub StartSettlement()
-        Dim blnSettled As Boolean = Ask("Settle on the EFTPOS terminal." & vbCrLf & "Did the settlement succeed?")
+        Dim blnSettled As Boolean = Ask("Settled on the EFTPOS terminal?")
         ReportComplete(TransactionType.Settlement, blnSettled, If(blnSettled, "Settled", "Settlement failed"), 0, 0, "", "")
     End Sub
 
