@@ -121,6 +121,13 @@ Public Class frmPopupShopifyPick
     End If
   End Sub
 
+  ''' <summary>
+  ''' Mono raises no RowStateChanged when a row is selected, only SelectionChanged.
+  ''' </summary>
+  Private Sub dgvOrders_SelectionChanged(sender As Object, e As EventArgs) Handles dgvOrders.SelectionChanged
+    SelectedRow = If(dgvOrders.SelectedRows.Count > 0, DirectCast(dgvOrders.SelectedRows(0).DataBoundItem, DisplayModel), Nothing)
+  End Sub
+
   Private Sub butClose_Click(sender As Object, e As EventArgs) Handles butClose.Click
     DialogResult = DialogResult.Cancel
     Close()
