@@ -105,7 +105,8 @@ Partial Public Class frmSaleSalesScreen
     End Sub
 
     ''' <summary>
-    ''' Line buttons need a selected line; tender, suspend, discount, notes and cancel need a sale.
+    ''' Line buttons need a selected line; tender, suspend, discount, notes and cancel need a sale;
+    ''' the invoice button needs none.
     ''' </summary>
     Private Sub UpdateFormState()
         Dim blnSale As Boolean = m_smSaleManager?.Sale IsNot Nothing
@@ -119,6 +120,8 @@ Partial Public Class frmSaleSalesScreen
             pbpButtons.Item(pbaAction).Enabled = blnSale
         Next
         pbpButtons.Item(PosButtonAction.Tender).Enabled = blnLines
+        ' An invoice is paid as a sale of its own (frmPopupProcessInvoice), so only between sales.
+        pbpButtons.Item(PosButtonAction.ProcessInvoice).Enabled = Not blnSale
         pbpButtons.Item(PosButtonAction.SuspendResume).Text = If(blnSale, "Suspend Sale", "Resume Sale")
         pbpButtons.Item(PosButtonAction.CancelEntry).Enabled = Not String.IsNullOrEmpty(sdoSaleLines.Item(sdcBarcode))
         If Config.EnableRestarauntMode Then pbpButtons.Item(PosButtonAction.PrintLabel).Enabled = blnLines
