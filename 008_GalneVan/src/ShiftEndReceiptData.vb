@@ -149,7 +149,7 @@ Public Class ShiftEndReceiptData
                 Dim pctCount As DbPcsPosTillCount
                 pctCount = dicCashCount(pcrDenomination.DenominationID)
 
-                Me.CashDenominations.Add(New ShiftEndReceiptCashDenominationEntry(pcrDenomination.Name, pctCount.Count, pctCount.Value))
+                Me.CashDenominations.Add(New ShiftEndReceiptCashDenominationEntry(pcrDenomination.Name, pctCount.Count, pctCount.TotalValue.GetValueOrDefault()))
             End If
         Next pcrDenomination
 
@@ -824,7 +824,7 @@ Public Class ShiftEndReceiptData
     End Class
 
     ''' <summary>
-    ''' One counted denomination: its name, the count and the value recorded with the count.
+    ''' One counted denomination: its name, the count and the total value counted.
     ''' </summary>
     <Serializable()> _
     <XmlRoot("denomination")> _
