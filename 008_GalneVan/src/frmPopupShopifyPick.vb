@@ -122,9 +122,10 @@ Public Class frmPopupShopifyPick
   End Sub
 
   ''' <summary>
-  ''' Mono raises no RowStateChanged when a row is selected, only SelectionChanged.
+  ''' Mono raises no RowStateChanged when a row is selected, only SelectionChanged, and neither when
+  ''' the row after a completed order takes the selection; a click on it then selects it.
   ''' </summary>
-  Private Sub dgvOrders_SelectionChanged(sender As Object, e As EventArgs) Handles dgvOrders.SelectionChanged
+  Private Sub dgvOrders_SelectionChanged(sender As Object, e As EventArgs) Handles dgvOrders.SelectionChanged, dgvOrders.CellClick
     SelectedRow = If(dgvOrders.SelectedRows.Count > 0, DirectCast(dgvOrders.SelectedRows(0).DataBoundItem, DisplayModel), Nothing)
   End Sub
 
