@@ -24,9 +24,8 @@ Namespace ExLabel.SDK
         ''' </summary>
         Public Sub PrintLabel(dtData As DataTable, strRowFilter As String, blnUsePrinterResolution As Boolean)
             Dim lstLabels As New List(Of Bitmap)
-            Dim pdDocument As New PrintDocument()
+            Dim pdDocument As PrintDocument = NewPrintDocument()
             Try
-                If Not String.IsNullOrEmpty(PrinterName) AndAlso PrinterName <> DEFAULT_PRINTER Then pdDocument.PrinterSettings.PrinterName = PrinterName
                 pdDocument.PrinterSettings.Copies = CShort(Math.Max(1, NumberOfCopies))
                 Dim intDpi As Integer = If(blnUsePrinterResolution, Math.Max(pdDocument.DefaultPageSettings.PrinterResolution.X, DEFAULT_DPI), DEFAULT_DPI)
                 lstLabels.AddRange(SelectRows(dtData, strRowFilter).Select(Function(drRow) DrawLabel(drRow, intDpi)))
@@ -49,8 +48,7 @@ Namespace ExLabel.SDK
         Public Sub ExportLabelToBitMap(aLabel As Action(Of Byte(), Integer), dtData As DataTable, strRowFilter As String, blnUsePrinterResolution As Boolean)
             Dim intDpi As Integer = DEFAULT_DPI
             If blnUsePrinterResolution Then
-                Using pdDocument As New PrintDocument()
-                    If Not String.IsNullOrEmpty(PrinterName) AndAlso PrinterName <> DEFAULT_PRINTER Then pdDocument.PrinterSettings.PrinterName = PrinterName
+                Using pdDocument As PrintDocument = NewPrintDocument()
                     intDpi = Math.Max(pdDocument.DefaultPageSettings.PrinterResolution.X, DEFAULT_DPI)
                 End Using
             End If
@@ -63,6 +61,13 @@ Namespace ExLabel.SDK
                 End Using
             Next
         End Sub
+
+        ''' <summary>A print document on PrinterName, or on the default printer.</summary>
+        Private Function NewPrintDocument() As PrintDocument
+            Dim pdDocument As New PrintDocument()
+            If Not String.IsNullOrEmpty(PrinterName) AndAlso PrinterName <> DEFAULT_PRINTER Then pdDocument.PrinterSettings.PrinterName = PrinterName
+            Return pdDocument
+        End Function
 
         Private Shared Function SelectRows(dtData As DataTable, strRowFilter As String) As DataRow()
             If dtData Is Nothing Then Return {}
