@@ -70,24 +70,30 @@ Namespace AxCSDEFTLib
         Private m_objLast As Txn
         Private ReadOnly m_lstBatch As New List(Of Txn)
 
-        ''' <summary>What the terminal keeps: its last transaction first, then the unsettled batch.</summary>
-        Private Shared ReadOnly m_xsState As New Xml.Serialization.XmlSerializer(GetType(List(Of Txn)))
+        ''' <summary>What the terminal keeps across a restart of the POS.</summary>
+        Public Class State
+            Public Stan As Integer
+            Public Last As Txn
+            Public Batch As List(Of Txn)
+        End Class
+
+        Private Shared ReadOnly m_xsState As New Xml.Serialization.XmlSerializer(GetType(State))
         Private ReadOnly m_strStateFile As String = Environment.GetEnvironmentVariable("PCEFTPOS_STATE")
 
         Public Sub New()
             If String.IsNullOrEmpty(m_strStateFile) OrElse Not IO.File.Exists(m_strStateFile) Then Return
             Using srState As New IO.StreamReader(m_strStateFile)
-                Dim lstState = CType(m_xsState.Deserialize(srState), List(Of Txn))
-                m_objLast = lstState(0)
-                m_lstBatch.AddRange(lstState.Skip(1))
-                m_intStan = lstState.Max(Function(t) CInt(Val(t.Auth)))
+                Dim stState = CType(m_xsState.Deserialize(srState), State)
+                m_intStan = stState.Stan
+                m_objLast = stState.Last
+                m_lstBatch.AddRange(stState.Batch)
             End Using
         End Sub
 
         Private Sub SaveState()
-            If String.IsNullOrEmpty(m_strStateFile) OrElse m_objLast Is Nothing Then Return
+            If String.IsNullOrEmpty(m_strStateFile) Then Return
             Using swState As New IO.StreamWriter(m_strStateFile)
-                m_xsState.Serialize(swState, New List(Of Txn) From {m_objLast}.Concat(m_lstBatch).ToList())
+                m_xsState.Serialize(swState, New State With {.Stan = m_intStan, .Last = m_objLast, .Batch = m_lstBatch})
             End Using
         End Sub
 
