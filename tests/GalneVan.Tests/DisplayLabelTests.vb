@@ -9,16 +9,6 @@ Imports GalneVan
 ''' </summary>
 Public Class DisplayLabelTests
 
-    ''' <summary>Pumps the UI thread's messages until blnDone holds, for at most ten seconds.</summary>
-    Private Shared Function WaitFor(blnDone As Func(Of Boolean)) As Boolean
-        Dim swWait = Stopwatch.StartNew()
-        Do Until blnDone() OrElse swWait.ElapsedMilliseconds > 10000
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Return blnDone()
-    End Function
-
     <Fact>
     Public Sub CustomerDisplayShowsAnImageAdvertFromPosAdvert()
         Dim strConnection = TillDatabase.Create()
@@ -39,7 +29,7 @@ Public Class DisplayLabelTests
         Using dmDisplays As New DisplayManager()
             dmDisplays.Initialize()
             ' Showing an image advert hides the browser and the video, which the designer leaves visible.
-            Assert.True(WaitFor(Function() Not dmDisplays.SecondaryForm.wbAdvertBrowser.Visible))
+            Assert.True(TillDatabase.WaitFor(Function() Not dmDisplays.SecondaryForm.wbAdvertBrowser.Visible))
             Assert.False(dmDisplays.SecondaryForm.vcVideo.Visible)
             Assert.True(dmDisplays.SecondaryForm.iaAdvertImage.Visible)
             ' The advert thread invokes on the form for every later advert too.

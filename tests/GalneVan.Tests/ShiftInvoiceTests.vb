@@ -25,16 +25,6 @@ Public Class ShiftInvoiceTests
         Return scConnection
     End Function
 
-    ''' <summary>Runs the form's message loop until the condition holds (the forms load asynchronously).</summary>
-    Private Shared Sub PumpUntil(fnDone As Func(Of Boolean))
-        Dim dtEnd = Now.AddSeconds(10)
-        While Not fnDone() AndAlso Now < dtEnd
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Assert.True(fnDone())
-    End Sub
-
     Private Shared Function NewPick(scConnection As SqlConnection, strOrderNo As String, dtCreated As Date, blnComplete As Boolean) As DbPcsPosShopifyOrderPick
         Dim psopPick As New DbPcsPosShopifyOrderPick With {.OrderPickID = Guid.NewGuid(), .OrderPickCreated = dtCreated, .OrderPickDownloaded = Now, .OrderPickShopifyOrderNo = strOrderNo,
             .OrderPickShopifyFirstName = "Jane", .OrderPickShopifyLastName = "Citizen", .OrderPickShopifyCompany = "", .OrderPickShopifyPhone = "0400111222", .OrderPickShopifyEmail = "jane@example.com",
@@ -94,7 +84,7 @@ Public Class ShiftInvoiceTests
             NewPick(scConnection, "#0900", Now.AddDays(-Config.ShopifyPickingDaysLimit - 1), False)
             Using frmPick As New frmPopupShopifyPick
                 frmPick.Show()
-                PumpUntil(Function() frmPick.Enabled AndAlso frmPick.dgvOrders.RowCount = 2)
+                Assert.True(TillDatabase.WaitFor(Function() frmPick.Enabled AndAlso frmPick.dgvOrders.RowCount = 2))
                 Assert.Equal({"#1001", "#1002"}, frmPick.dgvOrders.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("dgvcOrderNo").Value)))
                 frmPick.dgvOrders.Rows(1).Selected = True
                 Application.DoEvents()
@@ -153,7 +143,7 @@ Public Class ShiftInvoiceTests
             frmWeigh.Show()
             ' 27.5 g of $1 coins at 9 g each is three coins.
             ApplicationMessager.OnScaleGotWeight(New ScaleEventArgs(ScaleStatusEnum.Valid, 0D, 0.0275D, 0D))
-            PumpUntil(Function() frmWeigh.CoinCount = 3)
+            Assert.True(TillDatabase.WaitFor(Function() frmWeigh.CoinCount = 3))
         End Using
     End Sub
 
@@ -163,10 +153,10 @@ Public Class ShiftInvoiceTests
             ' Shift > Adjust Start Shift: the float becomes $150.
             Using frmFloat As New frmPopupEditStartShift With {.ShiftID = g_lngShiftID}
                 frmFloat.Show()
-                PumpUntil(Function() frmFloat.Enabled AndAlso frmFloat.txtAmount.Text <> "")
+                Assert.True(TillDatabase.WaitFor(Function() frmFloat.Enabled AndAlso frmFloat.txtAmount.Text <> ""))
                 frmFloat.txtAmount.Text = "150"
                 frmFloat.kpKeypad.butPickAmountEnter.PerformClick()
-                PumpUntil(Function() frmFloat.DialogResult = DialogResult.OK)
+                Assert.True(TillDatabase.WaitFor(Function() frmFloat.DialogResult = DialogResult.OK))
             End Using
             ' The till count as frmSaleShiftEndCount records it against the upgrade's denominations: two $100 notes and three $1 coins.
             For Each aCount In {({"$100 Notes", 100, 2}), ({"$1 Coins", 1, 3})}

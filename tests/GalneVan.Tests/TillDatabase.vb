@@ -36,4 +36,14 @@ Public NotInheritable Class TillDatabase
         GalneVan.modGlobals.g_strConnectionString = strConnection
         Return strConnection
     End Function
+
+    ''' <summary>Pumps the UI thread's messages until blnDone holds, for at most ten seconds (the forms load asynchronously).</summary>
+    Public Shared Function WaitFor(blnDone As Func(Of Boolean)) As Boolean
+        Dim swWait = Stopwatch.StartNew()
+        Do Until blnDone() OrElse swWait.ElapsedMilliseconds > 10000
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return blnDone()
+    End Function
 End Class
