@@ -20,6 +20,8 @@ Public Class frmConnecting
     End Sub
 
     Private Sub frmConnecting_Closed(sender As Object, e As EventArgs) Handles MyBase.Closed
+        ' Closing the form (Mono closes it at once on Exit's own DialogResult) stops the retry loop.
+        m_ctsCancelSource?.Cancel()
         m_ctsCancelSource?.Dispose()
         m_ctsCancelSource = Nothing
 
@@ -46,7 +48,7 @@ Public Class frmConnecting
 
     Private Sub butExit_Click(sender As Object, e As EventArgs) Handles butExit.Click
         m_drResult = DialogResult.Cancel
-        ' The button's own DialogResult may already have closed the form (Mono closes it at once).
+        ' The button's own DialogResult may already have closed the form, whose Closed handler cancels.
         m_ctsCancelSource?.Cancel()
     End Sub
 
