@@ -525,7 +525,7 @@ Public Class TdsSession
                 Case "dec"
                     Dim d = Math.Round(Convert.ToDecimal(v, inv), Math.Min(Scale, 28), MidpointRounding.AwayFromZero)
                     Dim bits = Decimal.GetBits(d)
-                    Dim mag = New BigInteger(CUInt(bits(0))) + (New BigInteger(CUInt(bits(1))) << 32) + (New BigInteger(CUInt(bits(2))) << 64)
+                    Dim mag = New BigInteger(CUInt(bits(0) And &HFFFFFFFFL)) + (New BigInteger(CUInt(bits(1) And &HFFFFFFFFL)) << 32) + (New BigInteger(CUInt(bits(2) And &HFFFFFFFFL)) << 64)
                     mag *= BigInteger.Pow(10, Scale - ((bits(3) >> 16) And &HFF))
                     Dim raw = mag.ToByteArray()
                     w.Write(CByte(17)) : w.Write(CByte(If(d < 0, 0, 1)))

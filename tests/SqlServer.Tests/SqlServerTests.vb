@@ -163,6 +163,17 @@ Public Class SqlServerTests
     End Sub
 
     <Fact>
+    Public Sub DecimalsWhoseLowWordHasTheTopBitSetComeBack()
+        Using cn = Open()
+            Exec(cn, "CREATE TABLE [Payment] ([PaymentID] INT NOT NULL, [Amount] DECIMAL(19,4) NULL)")
+            ' A sale and its refund; the sum, 214748.3648 at scale 4, is 0x80000000 in its low 32 bits.
+            Exec(cn, "INSERT INTO [Payment] VALUES (1, 300000.0000); INSERT INTO [Payment] VALUES (2, -85251.6352)")
+            Assert.Equal(214748.3648D, Scalar(cn, "SELECT SUM([Amount]) FROM [Payment]"))
+            Assert.Equal(-214748.3648D, Scalar(cn, "SELECT CAST(-214748.3648 AS DECIMAL(10,4))"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BulkCopyIntoSourceThenMergeReportsActions()
         Using cn = Open()
             Exec(cn, "CREATE TABLE [Addon] ([AddonID] UNIQUEIDENTIFIER NOT NULL, [Name] NVARCHAR(50) NULL, [Qty] DECIMAL(29,9) NULL, PRIMARY KEY ([AddonID]))")
