@@ -4,6 +4,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# No sound card: ALSA's default output goes to its null plugin, so each sound cue ends.
+if ! grep -qs '^ *[0-9]' /proc/asound/cards; then export ALSA_CONFIG_PATH="${ALSA_CONFIG_PATH:-$PWD/alsa-null.conf}"; fi
 dotnet build 008_GalneVan/src/GalneVan.vbproj -v q -nologo
 dotnet build stubs/SqlServer/SqlServer.vbproj -v q -nologo
 mono stubs/SqlServer/bin/Debug/net48/SqlServer.exe --port 14331 --data "${GALNEVAN_SQL_DATA:-/var/tmp/galnevan-sql}" &
