@@ -257,6 +257,8 @@ Partial Public Class frmSaleSalesScreen
 #Region "Hot cashier, dockets, transfer"
 
     Private Sub ActionHotCashier()
+        ' Logged off first, the leaving cashier keeps the sale and its total on the sync server.
+        PosSync.OnLogOffOperator()
         UnloadSale(True)
         DoHotCashierInternal()
     End Sub

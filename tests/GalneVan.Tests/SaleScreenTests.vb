@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Windows.Forms
 Imports GalneVan
 
 ''' <summary>
@@ -105,6 +106,69 @@ Public Class SaleScreenTests
         Dim cmLoaded As New ConfigManager()
         cmLoaded.LoadConfig(strConnection)
         Assert.Empty(cmLoaded.CategoryDisplayList)
+    End Sub
+
+    ''' <summary>Presses Cashier on the screen and picks the operator in the list; returns the sale total the list shows for them.</summary>
+    Private Shared Function PickCashier(frmSale As frmSaleSalesScreen, intOperatorCode As Integer) As Decimal?
+        Dim decShown As Decimal?
+        Using tmPick As New Timer With {.Interval = 100}
+            AddHandler tmPick.Tick, Sub()
+                                        Dim frmPopup = Application.OpenForms.OfType(Of frmPopupHotCashier).SingleOrDefault()
+                                        If frmPopup Is Nothing Then Exit Sub
+                                        tmPick.Stop()
+                                        Dim btnCashier = frmPopup.flpOperators.Controls.OfType(Of ucHotCashierButton).Single(Function(b) b.OperatorCode = intOperatorCode)
+                                        decShown = btnCashier.SaleTotal
+                                        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btnCashier, {EventArgs.Empty})
+                                    End Sub
+            tmPick.Start()
+            frmSale.pbpButtons.Controls(0).Controls.OfType(Of Button).Single(Function(b) b.Text = "Cashier").PerformClick()
+        End Using
+        Return decShown
+    End Function
+
+    <Fact>
+    Public Sub HotCashierOnOneTillKeepsTheLeavingCashiersSaleForTheirReturn()
+        Settings = New clsSettings With {.TerminalName = "TILL1"}
+        g_intOperatorCode = 1
+        SaleWithTwoLines() ' for its till database and products
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            For intCode As Short = 1 To 2
+                Call New DbPcsOperator With {.fldOperatorCode = intCode, .fldOperatorName = "Op" & intCode, .fldOperatorPassword = "1", .fldOperatorActive = True, .OperatorTimeout = TimeSpan.Zero}.Save(scConnection)
+                Call New DbPcsPosHotCashier With {.OperatorCode = intCode, .HotCashierSortOrder = intCode}.Save(scConnection)
+            Next
+        End Using
+        Dim tlProbe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        tlProbe.Start()
+        Config.SyncServer = "127.0.0.1"
+        Config.SyncPort = CType(tlProbe.LocalEndpoint, Net.IPEndPoint).Port
+        tlProbe.Stop()
+        Using pshHost As New Valtatia.PosSync.Server.PosSyncHost(Config.SyncPort)
+            Try
+                PosSync.UpdateConnection()
+                g_objDisplayManager.Initialize()
+                Dim frmSale As New frmSaleSalesScreen
+                g_objDisplayManager.ShowPrimaryForm(frmSale)
+                ' Operator 1 rings up A and B on the screen's sale, as its scan does.
+                Dim smSale = DirectCast(GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmSale), SaleManager)
+                smSale.CreateSale()
+                For Each strCode In {"A", "B"}
+                    Dim pProduct = Cache.GetProductByCode(strCode)
+                    smSale.AddProduct(pProduct, Nothing, Nothing, Nothing, 1, 0D, pProduct.PricePerUnitExTax, False)
+                Next
+                smSale.UpdateSaleTotal()
+                Dim lngSaleID = smSale.Sale.fldSaleID
+
+                PickCashier(frmSale, 2)
+                Assert.Null(smSale.Sale)
+                Assert.Equal(22D, PickCashier(frmSale, 1).Value)
+                Assert.Equal(lngSaleID, smSale.Sale.fldSaleID)
+                Assert.Equal(2, smSale.DsSale.dtSaleLines.Count)
+            Finally
+                g_objDisplayManager.Dispose()
+                PosSync.Close()
+            End Try
+        End Using
     End Sub
 
 End Class
