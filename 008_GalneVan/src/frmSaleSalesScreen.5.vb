@@ -296,7 +296,7 @@ Partial Public Class frmSaleSalesScreen
                     Else
 
                         ' Cancelling the weight dialog still returns True, so the product menu
-                        ' treats it as handled and runs DoEberRedeem.
+                        ' treats it as handled.
                         Return True
 
                     End If
@@ -574,14 +574,11 @@ Partial Public Class frmSaleSalesScreen
 
     Private Sub ActionProductMenu()
 
-        Dim blnProductAdded As Boolean = False
-
         Dim phProductSelected As EventHandler(Of ProductMenuProductSelectedEventArgs) =
             Sub(sender As Object, e As ProductMenuProductSelectedEventArgs)
 
-                ' Each ProductSelected event overwrites the flag, so only the result of the last
-                ' selection decides whether DoEberRedeem runs.
-                blnProductAdded = PerformProductSaleEntry(e.Window, e.Product, e.Special, e.DoQuantityEntry, e.PriceIncTaxFromProductMenu)
+                ' The Eber product (EBERREDEEM) opens its redeem popup from ProductBarcodeEntered.
+                PerformProductSaleEntry(e.Window, e.Product, e.Special, e.DoQuantityEntry, e.PriceIncTaxFromProductMenu)
 
             End Sub
 
@@ -600,19 +597,10 @@ Partial Public Class frmSaleSalesScreen
                     frm.ShowDialog(g_objDisplayManager.PrimaryForm)
 
                     ' The handler is detached after the dialog closes so the form's event no
-                    ' longer refers to this method's local flag.
+                    ' longer refers to this method.
                     RemoveHandler frm.ProductSelected, phProductSelected
 
                 End Using
-
-                'if a product was added check to see if it was the membership product
-                'so we can auto trigger eber
-                If blnProductAdded Then
-
-                    ' This runs once, after the menu has closed, not once per selection.
-                    DoEberRedeem()
-
-                End If
 
             Catch ex As Exception
 
