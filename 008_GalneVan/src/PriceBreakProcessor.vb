@@ -215,7 +215,7 @@ Public Class PriceBreakProcessor
                 Dim decQuantityRemaining As Decimal = pPriceBreakUsage.TotalQuantity 'total quantity
                 For j As Integer = 0 To pPriceBreakUsage.SaleLines.Count - 1
                     Dim pSaleLine As SaleLineEntry = pPriceBreakUsage.SaleLines(j)
-                    Dim decQuantityForProduct As Decimal = Math.Min(decQuantityRemaining, pSaleLine.SaleLineUnitQuantity) 'amount of quantity we are using for this pricebreak provided we have less than we need
+                    Dim decQuantityForProduct As Decimal = If(decQuantityRemaining < 0, Math.Max(decQuantityRemaining, pSaleLine.SaleLineUnitQuantity), Math.Min(decQuantityRemaining, pSaleLine.SaleLineUnitQuantity)) 'amount of quantity we are using for this pricebreak provided we have less than we need (a refund's quantities are negative)
                     Dim decNewPriceIncTax As Decimal 'newPriceInTax we will be updating
                     If j < pPriceBreakUsage.SaleLines.Count - 1 Then
                         decNewPriceIncTax = pBestTier.PriceEachIncGst
