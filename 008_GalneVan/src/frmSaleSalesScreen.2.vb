@@ -400,7 +400,7 @@ Partial Public Class frmSaleSalesScreen
     End Function
 
     ''' <summary>
-    ''' Percentage-off rewards are accepted by the popup but add nothing here. Dollar-off rewards
+    ''' Percentage-off rewards set the sale discount of that percentage. Dollar-off rewards
     ''' add the configured product at quantity -1 with the reward value, so the line reduces the
     ''' sale. Product rewards add the chosen product at zero value. A missing or unknown dollar-off
     ''' PLU shows an error and creates no sale.
@@ -412,6 +412,18 @@ Partial Public Class frmSaleSalesScreen
 
                     Select Case frmEberRedeem.RewardType
                         Case frmPopupEberRedeem.RewardTypeEnum.PercentageOffReward
+
+                            ' The sale discount of the reward's percentage takes it off the sale
+                            Dim dtpType As DbPcsDiscountType = Cache.DiscountTypes.FirstOrDefault(Function(t) t.fldDiscountTypePercentage.GetValueOrDefault() * 100D = frmEberRedeem.RewardValue)
+                            If dtpType IsNot Nothing Then
+                                MakeSureSaleExists()
+                                m_smSaleManager.Sale.fldDiscountTypeID = dtpType.fldDiscountTypeID
+                                m_smSaleManager.UpdateSaleTotal()
+                                m_smSaleManager.SaveSale(True)
+                                UpdateFormState()
+                            Else
+                                MessageBox.Show(g_objDisplayManager.PrimaryForm, $"There is no sale discount of {frmEberRedeem.RewardValue}%. Please ask your manager to add one.", "Eber Redeem", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            End If
 
                         Case frmPopupEberRedeem.RewardTypeEnum.DollarOffReward
 
