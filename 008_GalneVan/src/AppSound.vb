@@ -54,6 +54,10 @@ Public Class AppSound
         EmitInvalidInput()
     End Sub
 
+    Private Shared Sub m_amMessenger_SaleScanProductNotOnFile() Handles m_amMessenger.SaleScanProductNotOnFile
+        EmitProductNotFound()
+    End Sub
+
     Public Shared Sub EmitProductNotFound()
         Dim strFilename As String = IO.Path.Combine(AppPath, "Sounds\NotOnFile.wav")
         ' Background mode returns at once so the sale is not held up while the sound plays.
