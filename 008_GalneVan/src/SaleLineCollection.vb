@@ -474,7 +474,7 @@ Public Class SaleLineCollection
                 cmdInsert.Parameters("@fldSaleProductPrice").Value = sdd.LineTotalExTax
                 cmdInsert.Parameters("@fldSaleProductQuantity").Value = sdd.Quantity
                 cmdInsert.Parameters("@fldSaleProductDescription").Value = sdd.Description
-                cmdInsert.Parameters("@fldSaleProductTax").Value = sdd.LineTotalIncTax
+                cmdInsert.Parameters("@fldSaleProductTax").Value = sdd.LineTotalTax
                 cmdInsert.Parameters("@fldSaleProductPriceOrg").Value = sdd.OrigPricePerItemExTax
                 cmdInsert.Parameters("@fldSaleProductPricePerUnit").Value = sdd.PricePerUnitIncTax
                 cmdInsert.Parameters("@fldSaleProductManualWeight").Value = sdd.ManualWeight
@@ -523,7 +523,7 @@ Public Class SaleLineCollection
                 cmdUpdate.Parameters("@fldSaleProductPrice").Value = sdd.LineTotalExTax
                 cmdUpdate.Parameters("@fldSaleProductQuantity").Value = sdd.Quantity
                 cmdUpdate.Parameters("@fldSaleProductDescription").Value = sdd.Description
-                cmdUpdate.Parameters("@fldSaleProductTax").Value = sdd.LineTotalIncTax
+                cmdUpdate.Parameters("@fldSaleProductTax").Value = sdd.LineTotalTax
                 cmdUpdate.Parameters("@fldSaleProductPriceOrg").Value = sdd.OrigPricePerItemExTax
                 cmdUpdate.Parameters("@fldSaleProductPricePerUnit").Value = sdd.PricePerUnitIncTax
                 cmdUpdate.Parameters("@fldSaleProductManualWeight").Value = sdd.ManualWeight
