@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports GalneVan
 
 ''' <summary>
-''' Faults met running the sale screen on the till, driven through the classes that the screen
+''' Faults met running the sale screen on the till, driven through the screen's actions or the classes that it
 ''' joins: its SaleManager with the button panel, and the data layer beneath them.
 ''' </summary>
 Public Class SaleScreenTests
@@ -15,7 +15,7 @@ Public Class SaleScreenTests
         Using scConnection As New SqlConnection(strConnection)
             scConnection.Open()
             For Each strCode In {"A", "B"}
-                Call New DbPcsProduct With {.fldProductCode = strCode, .fldProductEANBarcode = 9300000000000 + Asc(strCode), .fldProductDescription = strCode,
+                Call New DbPcsProduct With {.fldProductCode = strCode, .fldProductEANBarcode = 9300000000000 + Asc(strCode), .fldProductDescription = strCode, .fldProductCategoryID = 5,
                     .fldProductPrice = 10D, .fldProductTax = True, .fldProductWeightBase = False, .fldProductFixWeight = 0D, .fldProductActive = True,
                     .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
             Next
@@ -70,6 +70,87 @@ Public Class SaleScreenTests
             Assert.Equal({-1, -1, -1}, lstRows.Select(Function(r) CInt(r.fldSaleProductQuantity)))
             Dim rA = lstRows.Single(Function(r) r.ProductPLU = "A")
             Assert.Equal(rA.fldSaleProductID, lstRows.Single(Function(r) r.ParentSaleProductID.HasValue).ParentSaleProductID.Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RefundSaleOfPriceBreakLinesRefundsEachLineAtItsBreakPrice()
+        Dim smSale = SaleWithTwoLines()
+        ' A and B (category 5) on one price break: 2 or more at $5.00 each.
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Dim ppbBreak As New DbPcsPosPriceBreak With {.PriceBreakID = Guid.NewGuid(), .Name = "2 for $10", .CategoryID = 5, .AvailableDays = "1234567", .Active = True}
+            ppbBreak.Save(scConnection)
+            Call New DbPcsPosPriceBreakQuantity With {.PriceBreakQuantityID = Guid.NewGuid(), .PriceBreakID = ppbBreak.PriceBreakID, .BreakQuantity = 2, .PriceEachIncGst = 5D, .Active = True}.Save(scConnection)
+        End Using
+        Cache.Refresh()
+        smSale.UpdatePriceBreaks()
+        smSale.UpdateSaleRowTotals()
+        Assert.Equal(10D, smSale.UpdateSaleTotal())
+        smSale.SaveSale(True)
+
+        ' Menu > Refund Sale, as mnuMenuRefundSale_Click builds it.
+        Dim smRefund As New SaleManager(Nothing, Nothing)
+        smRefund.CreateSale()
+        smRefund.AddRefundLines(Sale.Load(smSale.Sale.fldSaleID).SaleLines, Nothing)
+        smRefund.UpdatePriceBreaks()
+        smRefund.UpdateSaleRowTotals()
+        Assert.Equal(-10D, smRefund.UpdateSaleTotal())
+        Assert.Equal({-5D, -5D}, smRefund.DsSale.dtSaleLines.Select(Function(r) r.GrandTotal))
+    End Sub
+
+    <Fact>
+    Public Sub ProductMenuOpensTheEberPopupForTheEberProductOnly()
+        SaleWithTwoLines()
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Call New DbPcsProduct With {.fldProductCode = "EBERREDEEM", .fldProductEANBarcode = 9300000000099, .fldProductDescription = "Eber", .fldProductPrice = 0D,
+                .fldProductWeightBase = False, .fldProductFixWeight = 0D, .fldProductActive = True, .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
+            For Each strCode In {"A", "EBERREDEEM"}
+                Call New DbPcsPosProductMenu With {.ProductMenuGuid = Guid.NewGuid(), .ProductMenuXPos = If(strCode = "A", 0, 1), .ProductMenuWidth = 1, .ProductMenuHeight = 1,
+                    .ProductMenuText = strCode, .ProductMenuProductCode = strCode}.Save(scConnection)
+            Next
+        End Using
+        Cache.Refresh()
+
+        Using frmSale As New frmSaleSalesScreen
+            Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
+            GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSale, smSale)
+            Dim hsEberPopups As New HashSet(Of Windows.Forms.Form), intButton As Integer, blnPicked, blnDone As Boolean
+            ' The operator: presses the menu's button intButton once, then closes the menu; an Eber member popup is counted and cancelled.
+            Dim tmOperator As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler tmOperator.Tick,
+                Sub()
+                    For Each frmOpen In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.Visible).ToList()
+                        Dim frmMenu = TryCast(frmOpen, frmPopupProductMenu)
+                        If TypeOf frmOpen Is frmPopupEberIdentify Then
+                            If hsEberPopups.Add(frmOpen) Then frmOpen.Close()
+                        ElseIf frmMenu IsNot Nothing AndAlso Not blnPicked Then
+                            blnPicked = True
+                            frmMenu.BeginInvoke(Sub()
+                                                    GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
+                                                        If(intButton = 1, frmMenu.abButton1, frmMenu.abButton2), {EventArgs.Empty})
+                                                    blnDone = True
+                                                End Sub)
+                        ElseIf frmMenu IsNot Nothing AndAlso blnDone Then
+                            frmMenu.Close()
+                        End If
+                    Next
+                End Sub
+            tmOperator.Start()
+            Dim miMenu = GetType(frmSaleSalesScreen).GetMethod("ActionProductMenu", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+            ' Prod. Menu > A: the line is added and no Eber popup follows.
+            intButton = 1
+            miMenu.Invoke(frmSale, Nothing)
+            Assert.Equal(1, smSale.DsSale.dtSaleLines.Count)
+            Assert.Empty(hsEberPopups)
+
+            ' Prod. Menu > the Eber product: its redeem popup opens, once.
+            intButton = 2 : blnPicked = False : blnDone = False
+            miMenu.Invoke(frmSale, Nothing)
+            tmOperator.Dispose()
+            Assert.Single(hsEberPopups)
         End Using
     End Sub
 
