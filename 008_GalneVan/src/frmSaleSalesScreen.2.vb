@@ -400,10 +400,10 @@ Partial Public Class frmSaleSalesScreen
     End Function
 
     ''' <summary>
-    ''' Percentage-off rewards set the sale discount of that percentage. Dollar-off rewards
-    ''' add the configured product at quantity -1 with the reward value, so the line reduces the
-    ''' sale. Product rewards add the chosen product at zero value. A missing or unknown dollar-off
-    ''' PLU shows an error and creates no sale.
+    ''' Percentage-off rewards set the sale discount (DiscountType) of that percentage. Dollar-off
+    ''' rewards add the configured product at quantity -1 with the reward value, so the line reduces
+    ''' the sale. Product rewards add the chosen product at zero value. A missing or unknown
+    ''' dollar-off PLU, or no sale discount of the percentage, shows an error and creates no sale.
     ''' </summary>
     Private Sub DoEberRedeem()
         Using frmEberRedeem As New frmPopupEberRedeem
