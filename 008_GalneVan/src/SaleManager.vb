@@ -301,7 +301,7 @@ Public Class SaleManager
         dr.IsDiscountable = True
         If Not String.IsNullOrEmpty(strScannedBarcode) Then dr.ScannedBarcode = strScannedBarcode
         If gcGiftCard IsNot Nothing Then
-            dr.MetaGiftCardID = gcGiftCard.GiftCardID
+            If gcGiftCard.GiftCardID <> 0 Then dr.MetaGiftCardID = gcGiftCard.GiftCardID
             dr.MetaGiftCardCode = gcGiftCard.Code
         End If
 
