@@ -121,6 +121,36 @@ Public Class TenderExtrasTests
     End Sub
 
     <Fact>
+    Public Sub NewGiftCardSoldOnTheSaleScreenIsMadeAndActivatedAtTender()
+        Dim lngCashID As Long
+        Using scConnection = OpenTill("CASH", lngCashID)
+            For Each strCode In {"GIFTCARD", "RETURN"}
+                Call New DbPcsProduct With {.fldProductCode = strCode, .fldProductEANBarcode = 9300000000000 + strCode.Length, .fldProductDescription = strCode, .fldProductPrice = 50D, .fldProductTax = False,
+                    .fldProductWeightBase = False, .fldProductFixWeight = 0D, .fldProductActive = True, .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
+            Next
+            Cache.Refresh()
+            Using frmSale As New frmSaleSalesScreen, timAccept As New Windows.Forms.Timer With {.Interval = 100}
+                ' The sale screen adds the new card that frmPopupGiftCard hands it; a $50 item returned pays for it (the $0 tender).
+                Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
+                smSale.CreateSale()
+                smSale.AddProduct(Cache.GetProductByCode("GIFTCARD"), Nothing, Nothing, "Gift Card (5001001)", 1, 0D, 50D, False, gcGiftCard:=GiftCard.CreateTemporaryGiftCardContainer("5001001", 50D, Nothing))
+                smSale.AddProduct(Cache.GetProductByCode("RETURN"), Nothing, Nothing, Nothing, -1, 0D, 50D, False)
+                Dim lngSaleID = smSale.Sale.fldSaleID
+                GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSale, smSale)
+                ' Each popup of the tender (complete sale, give the card, receipt) is accepted.
+                AddHandler timAccept.Tick, Sub() Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = Windows.Forms.DialogResult.OK)
+                timAccept.Start()
+                GetType(frmSaleSalesScreen).GetMethod("DoTender", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale, Nothing)
+
+                Assert.True(DbPcsSale.LoadByID(lngSaleID, scConnection).fldSaleComplete.Value)
+                Dim gcSold = GiftCard.LoadCode("5001001")
+                Assert.True(gcSold?.Active)
+                Assert.Equal({50D, 50D}, {gcSold.InitialValue, gcSold.CurrentValue})
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoyaltyCardIssuedEarnsOnASaleAndPaysForAnother()
         Dim lngLoyaltyID As Long
         Using scConnection = OpenTill("VALTATIA LOYALTY", lngLoyaltyID)
