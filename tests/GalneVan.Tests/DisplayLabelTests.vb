@@ -59,6 +59,23 @@ Public Class DisplayLabelTests
     End Sub
 
     <Fact>
+    Public Sub InPaymentScreenDrawsTheTotalCaptionAndAmount()
+        Dim frmInPayment As New frmSecondaryInPayment(0, 12.5D)
+        frmInPayment.Show()
+        Try
+            For Each lblLabel In {frmInPayment.lblTotalLabel, frmInPayment.lblTotal}
+                Using bmpLabel As New Drawing.Bitmap(lblLabel.Width, lblLabel.Height)
+                    lblLabel.DrawToBitmap(bmpLabel, New Drawing.Rectangle(Drawing.Point.Empty, lblLabel.Size))
+                    ' Black text on white: a label too low for one line of its font draws none under Mono.
+                    Assert.Contains(Enumerable.Range(0, bmpLabel.Width * bmpLabel.Height), Function(i) bmpLabel.GetPixel(i Mod bmpLabel.Width, i \ bmpLabel.Width).R < 128)
+                End Using
+            Next
+        Finally
+            frmInPayment.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LabelOnTheDefaultPrinterSettingPrintsAsOnNoPrinterName()
         Settings = New clsSettings With {.TerminalName = "TILL1"}
         Dim lpPrinter As New LabelPrinterExLabelSDK()
