@@ -62,7 +62,7 @@ Public Class ReceiptPreview
     ''' </summary>
     Private Sub DisplayBitmap(ByVal bBitmap As Drawing.Bitmap)
 
-        Dim bBitmapScaled As Bitmap = New Bitmap(CInt(bBitmap.Width / RECEIPT_SCALE), CInt(bBitmap.Height / RECEIPT_SCALE), Imaging.PixelFormat.Format24bppRgb)
+        Dim bBitmapScaled As Bitmap = New Bitmap(CInt(bBitmap.Width / RECEIPT_SCALE), CInt(bBitmap.Height / RECEIPT_SCALE), Imaging.PixelFormat.Format32bppRgb)
         Using g As Graphics = Graphics.FromImage(bBitmapScaled)
             g.DrawImage(bBitmap, New Rectangle(0, 0, bBitmapScaled.Width, bBitmapScaled.Height), New Rectangle(0, 0, bBitmap.Width, bBitmap.Height), GraphicsUnit.Pixel)
             g.Flush()
