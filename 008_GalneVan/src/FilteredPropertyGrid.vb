@@ -259,8 +259,9 @@ Public Class FilteredPropertyGrid
                 Me.m_owWrapper.PropertyFilter = value
             End If
 
-            ' Makes the grid read the wrapper's filtered list again.
-            Me.Refresh()
+            ' A new wrapper makes the grid read the filtered list again (Mono's Refresh selects again what
+            ' the grid holds, which its entries have swapped for the wrapped object).
+            Me.SelectedObject = Me.SelectedObject
         End Set
 
     End Property

@@ -40,4 +40,17 @@ Public Class ConfigScreenTests
                      uteEditor.EditValue(Nothing, New EditorService With {.Button = "butOk"}, strOld))
         Assert.Equal(strOld, uteEditor.EditValue(Nothing, New EditorService With {.Button = "butCancel"}, strOld))
     End Sub
+
+    <Fact>
+    Public Sub TableEditorFilterLeavesOnlyTheMatchingSettingsInTheGrid()
+        Using fpgConfig As New GalneVan.FilteredPropertyGrid With {.SelectedObject = New GalneVan.ConfigManager()}
+            fpgConfig.PropertyFilter = "Eber"
+            Dim giRoot As GridItem = fpgConfig.SelectedGridItem
+            Do While giRoot.Parent IsNot Nothing
+                giRoot = giRoot.Parent
+            Loop
+            Assert.Equal({"EberApiKey", "EberBaseUrl", "EberCategorySource", "EberDollarOffPLU", "EberUseCustomer", "EberUseCustomerAutoAdd", "ForceEber"},
+                         giRoot.GridItems.Cast(Of GridItem).SelectMany(Function(giCategory) giCategory.GridItems.Cast(Of GridItem)).Select(Function(gi) gi.Label))
+        End Using
+    End Sub
 End Class
