@@ -116,7 +116,7 @@ Public Class SaleScreenTests
 
         Using frmSale As New frmSaleSalesScreen
             Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
-            GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSale, smSale)
+            TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
             Dim hsEberPopups As New HashSet(Of Windows.Forms.Form), intButton As Integer, blnPicked, blnDone As Boolean
             ' The operator: presses the menu's button intButton once, then closes the menu; an Eber member popup is counted and cancelled.
             Dim tmOperator As New Windows.Forms.Timer With {.Interval = 50}
@@ -129,8 +129,7 @@ Public Class SaleScreenTests
                         ElseIf frmMenu IsNot Nothing AndAlso Not blnPicked Then
                             blnPicked = True
                             frmMenu.BeginInvoke(Sub()
-                                                    GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(
-                                                        If(intButton = 1, frmMenu.abButton1, frmMenu.abButton2), {EventArgs.Empty})
+                                                    TillDatabase.Click(If(intButton = 1, frmMenu.abButton1, frmMenu.abButton2))
                                                     blnDone = True
                                                 End Sub)
                         ElseIf frmMenu IsNot Nothing AndAlso blnDone Then
@@ -199,7 +198,7 @@ Public Class SaleScreenTests
                                         tmPick.Stop()
                                         Dim btnCashier = frmPopup.flpOperators.Controls.OfType(Of ucHotCashierButton).Single(Function(b) b.OperatorCode = intOperatorCode)
                                         decShown = btnCashier.SaleTotal
-                                        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btnCashier, {EventArgs.Empty})
+                                        TillDatabase.Click(btnCashier)
                                     End Sub
             tmPick.Start()
             frmSale.pbpButtons.Controls(0).Controls.OfType(Of Button).Single(Function(b) b.Text = "Cashier").PerformClick()
@@ -231,7 +230,7 @@ Public Class SaleScreenTests
                 Dim frmSale As New frmSaleSalesScreen
                 g_objDisplayManager.ShowPrimaryForm(frmSale)
                 ' Operator 1 rings up A and B on the screen's sale, as its scan does.
-                Dim smSale = DirectCast(GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frmSale), SaleManager)
+                Dim smSale = DirectCast(TillDatabase.ScreenSaleManager.GetValue(frmSale), SaleManager)
                 smSale.CreateSale()
                 For Each strCode In {"A", "B"}
                     Dim pProduct = Cache.GetProductByCode(strCode)

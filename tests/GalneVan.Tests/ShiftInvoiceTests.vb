@@ -69,7 +69,7 @@ Public Class ShiftInvoiceTests
             ' An invoice is paid as a sale of its own, so not while a sale is on the screen.
             Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
             smSale.CreateSale()
-            GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSale, smSale)
+            TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
             miUpdate.Invoke(frmSale, Nothing)
             Assert.False(frmSale.pbpButtons(PosButtonAction.ProcessInvoice).Enabled)
         End Using

@@ -136,7 +136,7 @@ Public Class TenderExtrasTests
                 smSale.AddProduct(Cache.GetProductByCode("GIFTCARD"), Nothing, Nothing, "Gift Card (5001001)", 1, 0D, 50D, False, gcGiftCard:=GiftCard.CreateTemporaryGiftCardContainer("5001001", 50D, Nothing))
                 smSale.AddProduct(Cache.GetProductByCode("RETURN"), Nothing, Nothing, Nothing, -1, 0D, 50D, False)
                 Dim lngSaleID = smSale.Sale.fldSaleID
-                GetType(frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSale, smSale)
+                TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
                 ' Each popup of the tender (complete sale, give the card, receipt) is accepted.
                 AddHandler timAccept.Tick, Sub() Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = Windows.Forms.DialogResult.OK)
                 timAccept.Start()

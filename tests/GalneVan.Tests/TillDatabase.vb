@@ -37,6 +37,14 @@ Public NotInheritable Class TillDatabase
         Return strConnection
     End Function
 
+    ''' <summary>The sale screen's own (private) SaleManager, which its actions run through: set or read by the tests.</summary>
+    Public Shared ReadOnly ScreenSaleManager As Reflection.PropertyInfo = GetType(GalneVan.frmSaleSalesScreen).GetProperty("m_smSaleManager", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+    ''' <summary>Raises a control's Click as a press of it does (for controls without PerformClick).</summary>
+    Public Shared Sub Click(cControl As Windows.Forms.Control)
+        GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cControl, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>Pumps the UI thread's messages until blnDone holds, for at most ten seconds (the forms load asynchronously).</summary>
     Public Shared Function WaitFor(blnDone As Func(Of Boolean)) As Boolean
         Dim swWait = Stopwatch.StartNew()
