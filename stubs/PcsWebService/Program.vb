@@ -3,9 +3,10 @@
 '   About, GetDateTime; QueryProduct (from a tab-separated products file: code, description, weight based, price ex
 '   tax, price inc tax, cost, taxable, quantity, weight); and the gift-card calls QueryGiftCardByID/ByCode,
 '   CreateGiftCard(WithExpiry), ActivateGiftCard(WithValue), DeductValueFromGiftCard, AddValueToGiftCard and
-'   SetGiftCardExpiry, keeping the cards in memory. Gift-card calls need an auth key made from the site password
-'   (checked with 008's Security.Validate); refusals come back as SOAP faults "Server error: <reason>".
-' Usage: mono PcsWebService.exe <port> <password> [products.tsv]
+'   SetGiftCardExpiry, keeping the cards in memory, starting from the head office's stock of inactive cards in an
+'   optional tab-separated file (code, value; no value: a variable card). Gift-card calls need an auth key made from
+'   the site password (checked with 008's Security.Validate); refusals come back as SOAP faults "Server error: <reason>".
+' Usage: mono PcsWebService.exe <port> <password> [products.tsv|"" [giftcards.tsv]]
 Imports System.Net
 Imports System.Text
 Imports System.Xml
@@ -35,14 +36,22 @@ Module Program
 
     Function Main(args As String()) As Integer
         If args.Length < 2 Then
-            Console.Error.WriteLine("usage: PcsWebService.exe <port> <password> [products.tsv]")
+            Console.Error.WriteLine("usage: PcsWebService.exe <port> <password> [products.tsv| [giftcards.tsv]]")
             Return 2
         End If
         m_strPassword = args(1)
-        If args.Length > 2 Then
+        If args.Length > 2 AndAlso args(2) <> "" Then
             For Each strLine In IO.File.ReadAllLines(args(2))
                 Dim astrFields = strLine.Split(ControlChars.Tab)
                 If astrFields.Length >= 9 AndAlso Not strLine.StartsWith("#") Then m_dicProducts(astrFields(0)) = astrFields
+            Next
+        End If
+        If args.Length > 3 Then
+            For Each strLine In IO.File.ReadAllLines(args(3))
+                Dim astrFields = strLine.Split(ControlChars.Tab)
+                If astrFields(0) = "" OrElse strLine.StartsWith("#") Then Continue For
+                Dim decValue As Decimal? = If(astrFields.Length > 1 AndAlso astrFields(1) <> "", XmlConvert.ToDecimal(astrFields(1)), CType(Nothing, Decimal?))
+                m_dicCards.Add(m_dicCards.Count + 1, New Card With {.GiftCardID = m_dicCards.Count + 1, .Code = astrFields(0), .Created = Date.Now, .InitialValue = decValue, .CurrentValue = decValue.GetValueOrDefault()})
             Next
         End If
         Dim hlListener As New HttpListener
