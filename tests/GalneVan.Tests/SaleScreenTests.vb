@@ -210,11 +210,12 @@ Public Class SaleScreenTests
     Public Sub HotCashierOnOneTillKeepsTheLeavingCashiersSaleForTheirReturn()
         Settings = New clsSettings With {.TerminalName = "TILL1"}
         g_intOperatorCode = 1
+        g_blnOperatorExpiryEnabled = False ' an earlier test's zero timeout would log the screen off
         SaleWithTwoLines() ' for its till database and products
         Using scConnection As New SqlConnection(g_strConnectionString)
             scConnection.Open()
             For intCode As Short = 1 To 2
-                Call New DbPcsOperator With {.fldOperatorCode = intCode, .fldOperatorName = "Op" & intCode, .fldOperatorPassword = "1", .fldOperatorActive = True, .OperatorTimeout = TimeSpan.Zero}.Save(scConnection)
+                Call New DbPcsOperator With {.fldOperatorCode = intCode, .fldOperatorName = "Op" & intCode, .fldOperatorPassword = "1", .fldOperatorActive = True, .OperatorTimeout = TimeSpan.FromMinutes(15)}.Save(scConnection)
                 Call New DbPcsPosHotCashier With {.OperatorCode = intCode, .HotCashierSortOrder = intCode}.Save(scConnection)
             Next
         End Using
