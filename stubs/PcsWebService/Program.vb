@@ -36,7 +36,7 @@ Module Program
 
     Function Main(args As String()) As Integer
         If args.Length < 2 Then
-            Console.Error.WriteLine("usage: PcsWebService.exe <port> <password> [products.tsv| [giftcards.tsv]]")
+            Console.Error.WriteLine("usage: PcsWebService.exe <port> <password> [products.tsv|"""" [giftcards.tsv]]")
             Return 2
         End If
         m_strPassword = args(1)
@@ -51,7 +51,8 @@ Module Program
                 Dim astrFields = strLine.Split(ControlChars.Tab)
                 If astrFields(0) = "" OrElse strLine.StartsWith("#") Then Continue For
                 Dim decValue As Decimal? = If(astrFields.Length > 1 AndAlso astrFields(1) <> "", XmlConvert.ToDecimal(astrFields(1)), CType(Nothing, Decimal?))
-                m_dicCards.Add(m_dicCards.Count + 1, New Card With {.GiftCardID = m_dicCards.Count + 1, .Code = astrFields(0), .Created = Date.Now, .InitialValue = decValue, .CurrentValue = decValue.GetValueOrDefault()})
+                Dim cCard As New Card With {.GiftCardID = m_dicCards.Count + 1, .Code = astrFields(0), .Created = Date.Now, .InitialValue = decValue, .CurrentValue = decValue.GetValueOrDefault()}
+                m_dicCards.Add(cCard.GiftCardID, cCard)
             Next
         End If
         Dim hlListener As New HttpListener
