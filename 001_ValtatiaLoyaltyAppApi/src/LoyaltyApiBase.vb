@@ -606,7 +606,7 @@ Public MustInherit Class LoyaltyApiBase
                 Else
 
                     ' Sleep for one second to throttle requests.
-                    Threading.Thread.Sleep(1000)
+                    Await Task.Delay(1000)
 
                     ' A rejected pin takes at least one second before False is returned, as in
                     ' VerifyPinCode.
