@@ -65,10 +65,10 @@ Public Class LoyaltyAppLayout
         ''' </summary>
         Public Sub New(ByVal strValue As String)
             If strValue.Trim.EndsWith("%") Then
-                Value = Single.Parse(strValue.Substring(0, strValue.Length - 1))
+                Value = Single.Parse(strValue.Trim.Substring(0, strValue.Trim.Length - 1))
                 Unit = UnitSizeEnum.Percentage
             ElseIf strValue.Trim.EndsWith("px") Then
-                Value = Single.Parse(strValue.Substring(0, strValue.Length - 2))
+                Value = Single.Parse(strValue.Trim.Substring(0, strValue.Trim.Length - 2))
                 Unit = UnitSizeEnum.Pixel
             Else
                 Value = Single.Parse(strValue)
@@ -422,11 +422,12 @@ Public Class LoyaltyAppLayout
                     ' Matrix33 scales alpha so the overlay is drawn at 20 % opacity over the
                     ' content.
                     Dim cmFrame As New ColorMatrix
-                    Dim iaFrame As New ImageAttributes
+                    Using iaFrame As New ImageAttributes
 
-                    cmFrame.Matrix33 = 0.2
-                    iaFrame.SetColorMatrix(cmFrame, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
-                    gGraphics.DrawImage(bmpFrame, rOutsideArea, 0, 0, bmpFrame.Width, bmpFrame.Height, GraphicsUnit.Pixel, iaFrame)
+                        cmFrame.Matrix33 = 0.2
+                        iaFrame.SetColorMatrix(cmFrame, ColorMatrixFlag.Default, ColorAdjustType.Bitmap)
+                        gGraphics.DrawImage(bmpFrame, rOutsideArea, 0, 0, bmpFrame.Width, bmpFrame.Height, GraphicsUnit.Pixel, iaFrame)
+                    End Using
 
                     Using pFrame As New Pen(Color.Yellow)
                         gGraphics.DrawRectangle(pFrame, rOutsideArea)
@@ -600,7 +601,7 @@ Public Class LoyaltyAppLayout
                         ' Measuring against the area width lets the text wrap. The measured height
                         ' is what the cursor advances by.
                         szText = gGraphics.MeasureString(strText, fntMain,
-                           lpNewParams.AreaWidth, fmtMain)
+                           New SizeF(lpNewParams.AreaWidth, Single.MaxValue), fmtMain)
 
                         gGraphics.DrawString(strText, fntMain, Brushes.Black,
                            New RectangleF(lpNewParams.AreaStartX, lpNewParams.AreaStartY, lpNewParams.AreaWidth, szText.Height), fmtMain)
@@ -694,7 +695,7 @@ Public Class LoyaltyAppLayout
                 ElseIf TypeOf objValue Is String Then
                     Return DirectCast(objValue, String)
                 Else
-                    Return dicSource(Source).ToString.Chars(Format)
+                    Return dicSource(Source).ToString
                 End If
             Else
                 Return dicSource(Source).ToString
