@@ -355,6 +355,7 @@ Friend Class WebRequestor
         wrqRequest.Headers.Add("Accept-Charset", "utf-8")
         If intTimeout.HasValue Then
             wrqRequest.Timeout = intTimeout.Value
+            AbortAfterTimeout(wrqRequest, intTimeout.Value)
         End If
 
         Try
@@ -398,6 +399,7 @@ Friend Class WebRequestor
 
         If intTimeout.HasValue Then
             wrqRequest.Timeout = intTimeout.Value
+            AbortAfterTimeout(wrqRequest, intTimeout.Value)
         End If
 
         bytRequest = ms_eEncoding.GetBytes(JsonConvert.SerializeObject(objBody, ms_jssSettings))
@@ -444,6 +446,7 @@ Friend Class WebRequestor
 
         If intTimeout.HasValue Then
             wrqRequest.Timeout = intTimeout.Value
+            AbortAfterTimeout(wrqRequest, intTimeout.Value)
         End If
 
         bytRequest = ms_eEncoding.GetBytes(JsonConvert.SerializeObject(objBody, ms_jssSettings))
@@ -489,6 +492,7 @@ Friend Class WebRequestor
 
         If intTimeout.HasValue Then
             wrqRequest.Timeout = intTimeout.Value
+            AbortAfterTimeout(wrqRequest, intTimeout.Value)
         End If
 
         bytRequest = ms_eEncoding.GetBytes(JsonConvert.SerializeObject(objBody, ms_jssSettings))
@@ -535,6 +539,7 @@ Friend Class WebRequestor
 
         If intTimeout.HasValue Then
             wrqRequest.Timeout = intTimeout.Value
+            AbortAfterTimeout(wrqRequest, intTimeout.Value)
         End If
 
         If objBody IsNot Nothing Then
@@ -587,4 +592,13 @@ Friend Class WebRequestor
             End If
         End Try
     End Function
+
+    ''' <summary>
+    ''' Aborts the request once the timeout in milliseconds elapses, since HttpWebRequest.Timeout
+    ''' does not apply to the async calls.
+    ''' </summary>
+    Private Shared Sub AbortAfterTimeout(wrqRequest As HttpWebRequest, intTimeout As Integer)
+        Dim ctsTimeout As New System.Threading.CancellationTokenSource(intTimeout)
+        ctsTimeout.Token.Register(Sub() wrqRequest.Abort())
+    End Sub
 End Class
