@@ -88,8 +88,10 @@ Public Class NetworkStreamBinary
         Dim intMinor As Integer = System.BitConverter.ToInt32(Me.ReadBytes(4), 0)
         Dim intBuild As Integer = System.BitConverter.ToInt32(Me.ReadBytes(4), 0)
         Dim intRevision As Integer = System.BitConverter.ToInt32(Me.ReadBytes(4), 0)
-        ' System.Version rejects negative parts. A sent version whose build or revision was
-        ' unset (-1) therefore throws ArgumentOutOfRangeException here.
+        ' System.Version rejects negative parts, so a build or revision that was sent unset
+        ' (-1) is left unset here.
+        If intBuild < 0 Then Return New System.Version(intMajor, intMinor)
+        If intRevision < 0 Then Return New System.Version(intMajor, intMinor, intBuild)
         Return New System.Version(intMajor, intMinor, intBuild, intRevision)
     End Function
 
