@@ -279,13 +279,18 @@ Public Class PosDevice
         Public Function Process() As SyncPacket
             Dim objSyncRoot As Object = m_pdDevice.RegisterCommand(Me)
 
-            Dim abytPacket As Byte() = m_spRequest.Compile
-            Dim abytLength As Byte() = BitConverter.GetBytes(abytPacket.Length)
+            Try
+                Dim abytPacket As Byte() = m_spRequest.Compile
+                Dim abytLength As Byte() = BitConverter.GetBytes(abytPacket.Length)
 
-            SyncLock objSyncRoot
-                m_pdDevice.m_nsStream.Write(abytLength, 0, abytLength.Length)
-                m_pdDevice.m_nsStream.Write(abytPacket, 0, abytPacket.Length)
-            End SyncLock
+                SyncLock objSyncRoot
+                    m_pdDevice.m_nsStream.Write(abytLength, 0, abytLength.Length)
+                    m_pdDevice.m_nsStream.Write(abytPacket, 0, abytPacket.Length)
+                End SyncLock
+            Catch
+                m_pdDevice.UnregisterCommand(Me)
+                Throw
+            End Try
 
             'Wait for a response flag, timeouts etc.
             Dim intWait As Integer = Threading.WaitHandle.WaitAny(New Threading.WaitHandle() {m_mreComplete}, TIMEOUT_MILLIS)
