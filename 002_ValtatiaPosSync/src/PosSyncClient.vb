@@ -67,10 +67,16 @@ Public Class PosSyncClient
 
          ' Both writes sit under the same lock as server-request replies, so two frames never
          ' interleave on the stream.
-         SyncLock objSyncRoot
-            Me.m_pscClient.m_nsStream.Write(bytLength, 0, bytLength.Length)
-            Me.m_pscClient.m_nsStream.Write(bytResponse, 0, bytResponse.Length)
-         End SyncLock
+         Try
+            SyncLock objSyncRoot
+               Me.m_pscClient.m_nsStream.Write(bytLength, 0, bytLength.Length)
+               Me.m_pscClient.m_nsStream.Write(bytResponse, 0, bytResponse.Length)
+            End SyncLock
+         Catch
+            ' Unregister ourselves before passing the failure on
+            Me.m_pscClient.UnregisterCommand(Me)
+            Throw
+         End Try
 
          ' With one handle, WaitAny returns 0 when SetResponse signals and WaitHandle.WaitTimeout
          ' otherwise. The 15000 ms count only after both writes finish, and each write may block
@@ -208,7 +214,7 @@ Public Class PosSyncClient
          Me.m_nsStream.WriteTimeout = NETWORK_WRITE_TIMEOUT
 
          ' Hook the stream to the network receive callback
-         Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Nothing)
+         Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Me.m_nsStream)
       Catch
          ' We failed to reconnect and/or set things up
          Me.Disconnect()
@@ -230,8 +236,8 @@ Public Class PosSyncClient
 
    ''' <summary>
    ''' NotifyClientOffline is attempted only while a stream exists. Its failure is ignored because
-   ''' the teardown follows regardless; a successful reply also makes the receive loop stop and tear
-   ''' down by itself.
+   ''' the teardown follows regardless; a successful reply also makes the receive loop stop and close
+   ''' its stream.
    ''' </summary>
    Public Sub Disconnect()
       ' Sets a flag that we don't want to be connected, and flags any unexpected
@@ -300,7 +306,7 @@ Public Class PosSyncClient
 
 
          ' Hook the stream to the network receive callback
-         Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Nothing)
+         Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Me.m_nsStream)
 
          Try
             ' Connection worked, although connection may have just dropped since,
@@ -802,9 +808,26 @@ ReconnectOkay:
       Static siState As Integer = 0
       Static bbBuffer As New ByteBuffer()
       Static intPacketLength As Integer
+      Static nsParseStream As NetworkStream = Nothing
+
+      ' The stream this read was started on
+      Dim nsStream As NetworkStream = CType(ar.AsyncState, NetworkStream)
 
       Try
-         Dim intBytesReceived As Integer = Me.m_nsStream.EndRead(ar)
+         Dim intBytesReceived As Integer = nsStream.EndRead(ar)
+
+         ' A read from a stream that has since been replaced is ignored
+         If Not nsStream Is Me.m_nsStream AndAlso Not Me.m_nsStream Is Nothing Then
+            Exit Sub
+         End If
+
+         ' A new stream starts with a fresh parse state
+         If Not nsStream Is nsParseStream Then
+            nsParseStream = nsStream
+            siState = 0
+            bbBuffer = New ByteBuffer()
+            intPacketLength = 0
+         End If
 
          ' A zero-length read means the server has closed the connection
          If intBytesReceived = 0 Then
@@ -873,11 +896,11 @@ ReconnectOkay:
 
          ' Start receiving again
          If Not blnEndLoop Then
-            Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Nothing)
+            Me.m_nsStream.BeginRead(Me.m_abytReceiveBuffer, 0, Me.m_abytReceiveBuffer.Length, AddressOf ReceiveCallback, Me.m_nsStream)
          Else
-            ' Either we received a socket close packet, or a zero packet, so in either
-            ' case, just disconnect
-            Me.TearDownConnection()
+            ' The reply to NotifyClientOffline ends the loop. Disconnect or Reconnect, which sent it,
+            ' tears the connection down, so only this read's own stream is closed here
+            nsStream.Close()
          End If
       Catch ex As Exception
          ' TearDownConnection and Disconnect clear m_blnShouldBeConnected. Errors after a
@@ -892,7 +915,7 @@ ReconnectOkay:
 
          ' If we got disconnected unexpectedly, and we should be connected, dispose of the connection
          ' but don't delete the state
-         If blnShouldBeConnected Then
+         If blnShouldBeConnected AndAlso (nsStream Is Me.m_nsStream OrElse Me.m_nsStream Is Nothing) Then
             Me.TearDownConnection()
 
             ' Trigger our event
