@@ -595,6 +595,20 @@ Public Class PosSyncServer
                     m_tlListener = Nothing
                 End If
 
+                'dispose of the registered devices
+                Dim lstDevices As New List(Of PosDevice)
+                SyncLock m_objSyncRoot
+                    lstDevices.AddRange(m_lstDevices)
+                    m_lstDevices.Clear()
+                End SyncLock
+                For Each pdDevice As PosDevice In lstDevices
+                    Try
+                        pdDevice.Dispose()
+                    Catch
+
+                    End Try
+                Next
+
             End If
 
 
