@@ -473,8 +473,8 @@ Public Class clsEftposProviderPCEFTPOS : Implements IEftposProvider, IDisposable
     Private Sub m_objPCEFTPOS_QuestionAsked(ByVal sender As Object, ByVal e As QuestionAskedEventArgs) Handles m_objPCEFTPOS.QuestionAsked
         Log.LogDebug("m_objPCEFTPOS.QuestionAsked " & Null(e.Question))
 
-        ' Responses are joined with comma, space, apostrophe: {"YES","NO"} becomes YES, 'NO.
-        RaiseEvent TransactionDisplay(Me, New TransactionDisplayEventArgs(New String() {e.Question, String.Join(", '", e.Responses)}))
+        ' Responses are joined with comma, space: {"YES","NO"} becomes YES, NO.
+        RaiseEvent TransactionDisplay(Me, New TransactionDisplayEventArgs(New String() {e.Question, String.Join(", ", e.Responses)}))
 
         ' Only the most recent question form is tracked; QuestionAnswered and Destructor act on
         ' this reference.
