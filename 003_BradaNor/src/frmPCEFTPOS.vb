@@ -120,6 +120,10 @@ Friend Class frmPCEFTPOS
     ''' </summary>
     Private m_strLastReceipt As String
     Private m_strLastTransactionRef As String
+    ''' <summary>
+    ''' The control's own PanSource, read before any sale sets it to keyed entry.
+    ''' </summary>
+    Private m_strDefaultPanSource As String
 
     ''' <summary>
     ''' TransactionEvent reports these rather than the control's amounts. For a refund, m_decCashOut
@@ -159,8 +163,13 @@ Friend Class frmPCEFTPOS
         axCsdEft.EnableErrorDialog = False
         axCsdEft.EnableTopmost = False
 
+        If m_strDefaultPanSource Is Nothing Then
+            m_strDefaultPanSource = axCsdEft.PanSource
+        End If
         If blnIsMoto Then
             axCsdEft.PanSource = "K"
+        Else
+            axCsdEft.PanSource = m_strDefaultPanSource
         End If
 
         Log.LogDebug("DoTransaction")
@@ -191,6 +200,10 @@ Friend Class frmPCEFTPOS
         ' but TransactionComplete reports the 5.00 from m_decCashOut.
         axCsdEft.AmtPurchase = decRefundAmount + decCashIn
         axCsdEft.AmtCash = 0
+        If m_strDefaultPanSource Is Nothing Then
+            m_strDefaultPanSource = axCsdEft.PanSource
+        End If
+        axCsdEft.PanSource = m_strDefaultPanSource
         axCsdEft.PrinterName = ""
         axCsdEft.ReceiptAutoPrint = False
         axCsdEft.EnableErrorDialog = False
