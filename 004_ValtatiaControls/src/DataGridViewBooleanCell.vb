@@ -79,7 +79,7 @@ Public Class DataGridViewBooleanCell
             Dim brushColor As Color
             ' Selected cells use the selection colour to stay readable on the selection
             ' background.
-            If Me.Selected Then
+            If (cellState And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected Then
                 brushColor = cellStyle.SelectionForeColor
             Else
                 brushColor = cellStyle.ForeColor
