@@ -62,7 +62,17 @@ Public Class LoadingAnimation
     End Sub
 
     Private Sub TimerExpire(ByVal state As Object)
-        ' Keeps the step in the range 0 to NumBars - 1. The callback runs on a thread-pool thread.
+        ' The callback runs on a thread-pool thread, so the step advances on the UI thread.
+        If IsHandleCreated AndAlso Not IsDisposed Then
+            Try
+                BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf AdvanceStep))
+            Catch ex As InvalidOperationException
+            End Try
+        End If
+    End Sub
+
+    Private Sub AdvanceStep()
+        ' Keeps the step in the range 0 to NumBars - 1.
         m_intAnimationStep = (m_intAnimationStep + 1) Mod m_intPropNumBars
         Invalidate()
     End Sub
@@ -106,7 +116,10 @@ Public Class LoadingAnimation
             If ClientSize.Width <> m_bBackBuffer.Width Or ClientSize.Height <> m_bBackBuffer.Height Then
                 blnNeedRepaint = True
                 m_bBackBuffer.Dispose()
-                m_bBackBuffer = New Bitmap(ClientSize.Width, ClientSize.Height, Imaging.PixelFormat.Format24bppRgb)
+                m_bBackBuffer = Nothing
+                If ClientSize.Width > 0 AndAlso ClientSize.Height > 0 Then
+                    m_bBackBuffer = New Bitmap(ClientSize.Width, ClientSize.Height, Imaging.PixelFormat.Format24bppRgb)
+                End If
             ElseIf LastAnimationStep <> m_intAnimationStep Then
                 blnNeedRepaint = True
                 LastAnimationStep = m_intAnimationStep
@@ -146,6 +159,7 @@ Public Class LoadingAnimation
                         Using brush As New SolidBrush(Color.FromArgb(CInt(Int(CSng(i) / m_intPropNumBars * 255)), ForeColor))
                             ' Maps the unit square onto the whole bitmap, so the spinner stretches
                             ' with the control's aspect ratio.
+                            transform.Dispose()
                             transform = New Drawing2D.Matrix(New RectangleF(-1, -1, 2, 2), _
                                 New PointF() {New PointF(0, 0), New PointF(m_bBackBuffer.Width, 0), New PointF(0, m_bBackBuffer.Height)})
                             ' The rotation is prepended, so it turns about the square's centre.
@@ -159,6 +173,8 @@ Public Class LoadingAnimation
                     Next i
                 End Using
             End If
+            transform.Dispose()
+            pen.Dispose()
         End If
     End Sub
 
