@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Linq
 
 Namespace MultiPageContainer.MultiPage
 ''' <summary>
@@ -47,7 +48,17 @@ Public Class MultiPaneControlSwitcher
             If m_mpcControl IsNot value Then
 
                 m_mpcControl = value
+                Dim rdoOldButtons As List(Of RadioButton) = Controls.OfType(Of RadioButton)().ToList()
                 Controls.Clear()
+                For Each rdoOldButton As RadioButton In rdoOldButtons
+                    RemoveHandler rdoOldButton.CheckedChanged, AddressOf RadioButtons_CheckedChanged
+                    Dim mppOldPage As MultiPanePage = TryCast(rdoOldButton.Tag, MultiPanePage)
+                    If mppOldPage IsNot Nothing Then
+                        RemoveHandler mppOldPage.TextChanged, AddressOf Page_TextChanged
+                        RemoveHandler mppOldPage.EnabledChanged, AddressOf Page_EnabledChanged
+                    End If
+                    rdoOldButton.Dispose()
+                Next
 
                 If m_mpcControl IsNot Nothing Then
                     ' Every child of the control must be a MultiPanePage; any other child type
@@ -211,6 +222,7 @@ Public Class MultiPaneControlSwitcher
                     RemoveHandler rdoPageButton.CheckedChanged, AddressOf RadioButtons_CheckedChanged
                     RemoveHandler mppPage.TextChanged, AddressOf Page_TextChanged
                     Controls.Remove(rdoPageButton)
+                    rdoPageButton.Dispose()
                     Exit For
                 End If
 
