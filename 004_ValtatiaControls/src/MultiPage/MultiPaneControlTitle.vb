@@ -12,6 +12,10 @@ Public Class MultiPaneControlTitle : Inherits Control
     Private m_blnBorder As Boolean = True
     Private m_caTextAlign As ContentAlignment = ContentAlignment.MiddleCenter
 
+    Public Sub New()
+        ResizeRedraw = True
+    End Sub
+
     <DefaultValue(True)> _
     Public Property Border As Boolean
         Get
