@@ -158,6 +158,12 @@ Namespace MultiPageContainer.MultiPage
             Set(ByVal value As MultiPaneControl)
                 ' Assigning the same instance again skips the rebuild and repaint.
                 If Me.m_mpcControl IsNot value Then
+                    If Me.m_mpcControl IsNot Nothing Then
+                        For Each ctrlPage As Control In Me.m_mpcControl.Controls
+                            RemoveHandler ctrlPage.TextChanged, AddressOf Me.Page_TextChanged
+                            RemoveHandler ctrlPage.EnabledChanged, AddressOf Me.Page_EnabledChanged
+                        Next
+                    End If
                     Me.m_mpcControl = value
                     If value IsNot Nothing Then
                         For Each page As MultiPanePage In value.Controls
@@ -231,6 +237,20 @@ Namespace MultiPageContainer.MultiPage
             MyBase.OnResize(e)
             Me.RefreshControl()
             Me.Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnFontChanged(ByVal e As EventArgs)
+            MyBase.OnFontChanged(e)
+            Me.RefreshControl()
+            Me.Invalidate()
+        End Sub
+
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing AndAlso Me.m_bBackBuffer IsNot Nothing Then
+                Me.m_bBackBuffer.Dispose()
+                Me.m_bBackBuffer = Nothing
+            End If
+            MyBase.Dispose(disposing)
         End Sub
 
         ''' <summary>
