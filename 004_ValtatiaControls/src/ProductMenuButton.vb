@@ -547,9 +547,11 @@ Public Class ProductMenuButton
 
             Using gBuffer As Graphics = Graphics.FromImage(pbMasterBuffer)
 
-                gBuffer.FillRectangle(New SolidBrush(m_cPropBackColor), _
-                                      New Rectangle(New Point(0, 0), _
-                                                    New Size(Me.Width, Me.Height)))
+                Using sbBackBrush As New SolidBrush(m_cPropBackColor)
+                    gBuffer.FillRectangle(sbBackBrush, _
+                                          New Rectangle(New Point(0, 0), _
+                                                        New Size(Me.Width, Me.Height)))
+                End Using
 
                 gBuffer.TextRenderingHint = TextRenderingHint.AntiAlias
                 gBuffer.SmoothingMode = SmoothingMode.AntiAlias
