@@ -54,9 +54,9 @@ Friend Class SqlServerDiscovery
     End Sub
 
     Public Sub AbortProbe()
-        If Not Me.m_tProbeTimeoutTimer Is Nothing Then
-            Me.m_tProbeTimeoutTimer.Dispose()
-            Me.m_tProbeTimeoutTimer = Nothing
+        Dim tTimer As System.Threading.Timer = Interlocked.Exchange(Me.m_tProbeTimeoutTimer, Nothing)
+        If Not tTimer Is Nothing Then
+            tTimer.Dispose()
 
             StopAllProbeClients()
             RaiseEvent ProbeComplete(Me, EventArgs.Empty)
@@ -93,9 +93,9 @@ Friend Class SqlServerDiscovery
     End Sub
 
     Private Sub ProbeTimeoutCallback(ByVal state As Object)
-        If Not Me.m_tProbeTimeoutTimer Is Nothing Then
-            Me.m_tProbeTimeoutTimer.Dispose()
-            Me.m_tProbeTimeoutTimer = Nothing
+        Dim tTimer As System.Threading.Timer = Interlocked.Exchange(Me.m_tProbeTimeoutTimer, Nothing)
+        If Not tTimer Is Nothing Then
+            tTimer.Dispose()
 
             StopAllProbeClients()
             RaiseEvent ProbeComplete(Me, EventArgs.Empty)
