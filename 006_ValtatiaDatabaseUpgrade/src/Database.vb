@@ -6,7 +6,7 @@ Public Class ForeignKey
     Public ReadOnly Property References As New List(Of ForeignKeyReference)
 
     ''' <summary>
-    ''' Set only by the private constructor used for database reads. Save never writes it,
+    ''' Set by the private constructor used for database reads and by Load. Save never writes it,
     ''' because the enclosing Table element carries the table name.
     ''' </summary>
     Private Property TableName As String
@@ -70,6 +70,7 @@ Public Class ForeignKey
     ''' </summary>
     Friend Shared Function Load(ByVal xeElement As Xml.XmlElement, ByVal strTableName As String) As ForeignKey
         Dim fkResult As New ForeignKey
+        fkResult.TableName = strTableName
 
         'config:
         For Each xaAttribute As Xml.XmlAttribute In xeElement.Attributes
