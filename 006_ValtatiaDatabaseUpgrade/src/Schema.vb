@@ -304,6 +304,20 @@ Public MustInherit Class Schema
 
         Next
 
+        'Add the tables that are only in Database2
+        For Each tOnly2 In dDatabase2.Tables
+            blnMatched = False
+            For Each tIn1 In dDatabase1.Tables
+                If tIn1.TableName.Equals(tOnly2.TableName, StringComparison.OrdinalIgnoreCase) Then
+                    blnMatched = True
+                    Exit For
+                End If
+            Next
+            If Not blnMatched Then
+                dResult.Tables.Add(tOnly2)
+            End If
+        Next
+
         Return dResult
 
     End Function
