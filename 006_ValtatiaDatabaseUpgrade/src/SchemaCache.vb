@@ -38,8 +38,9 @@ Friend Class SchemaCache
 			Dim objList As New List(Of PKConstraint)
 			Dim strSQL As String = "SELECT tc.[TABLE_NAME], tc.[CONSTRAINT_NAME], ccu.[COLUMN_NAME]" & vbNewLine _
 					& "FROM information_schema.table_constraints tc" & vbNewLine _
-					& "INNER JOIN information_schema.constraint_column_usage ccu ON ccu.[CONSTRAINT_NAME] = tc.[CONSTRAINT_NAME] AND ccu.[TABLE_NAME] = tc.[TABLE_NAME] AND ccu.[TABLE_SCHEMA] = tc.[TABLE_SCHEMA]" & vbNewLine _
-					& "WHERE tc.[CONSTRAINT_TYPE] = 'PRIMARY KEY' AND tc.[TABLE_SCHEMA] = 'dbo'"
+					& "INNER JOIN information_schema.key_column_usage ccu ON ccu.[CONSTRAINT_NAME] = tc.[CONSTRAINT_NAME] AND ccu.[TABLE_NAME] = tc.[TABLE_NAME] AND ccu.[TABLE_SCHEMA] = tc.[TABLE_SCHEMA]" & vbNewLine _
+					& "WHERE tc.[CONSTRAINT_TYPE] = 'PRIMARY KEY' AND tc.[TABLE_SCHEMA] = 'dbo'" & vbNewLine _
+					& "ORDER BY tc.[TABLE_NAME], ccu.[ORDINAL_POSITION]"
 			Dim obj As PKConstraint = Nothing
 			Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 				scCommand.CommandTimeout = 15
@@ -150,6 +151,7 @@ Friend Class SchemaCache
 		strSQL = "SELECT c.[object_id], ic.[index_id], c.[name]" & _
 			vbNewLine & "FROM sys.columns c" & _
 			vbNewLine & "INNER JOIN sys.index_columns ic ON ic.[column_id] = c.[column_id] AND ic.[object_id] = c.[object_id]" & _
+			vbNewLine & "WHERE ic.[is_included_column] = 0" & _
 			vbNewLine & "ORDER BY c.[object_id], ic.[key_ordinal]"
 		Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 			scCommand.CommandTimeout = 15
