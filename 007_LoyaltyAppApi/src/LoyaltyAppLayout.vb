@@ -421,11 +421,12 @@ Public Class LoyaltyAppLayout
                     End Using
 
                     Dim cmEffect As New Drawing.Imaging.ColorMatrix
-                    Dim iaEffect As New Drawing.Imaging.ImageAttributes
+                    Using iaEffect As New Drawing.Imaging.ImageAttributes
                     ' Matrix33 scales alpha, so 0.2 draws the overlay at one fifth opacity.
                     cmEffect.Matrix33 = 0.2F
                     iaEffect.SetColorMatrix(cmEffect, Drawing.Imaging.ColorMatrixFlag.Default, Drawing.Imaging.ColorAdjustType.Bitmap)
                     gGraphics.DrawImage(bmpAreas, rMargin, 0, 0, bmpAreas.Width, bmpAreas.Height, GraphicsUnit.Pixel, iaEffect)
+                    End Using
 
                     Using pyTemp As New Pen(Color.Yellow)
                         gGraphics.DrawRectangle(pyTemp, rMargin)
@@ -586,10 +587,10 @@ Public Class LoyaltyAppLayout
                         ' character, so an empty value leaves a blank line.
                         szfText = gGraphics.MeasureString("#", ftFont, CInt(lpNewParams.AreaWidth), sfFormat)
                     Else
-                        ' The text wraps at the area width truncated to an Integer. The
+                        ' The text wraps at the same area width it is drawn at. The
                         ' measured height is used both for the draw rectangle and for how far
                         ' the element advances.
-                        szfText = gGraphics.MeasureString(strText, ftFont, CInt(lpNewParams.AreaWidth), sfFormat)
+                        szfText = gGraphics.MeasureString(strText, ftFont, New SizeF(lpNewParams.AreaWidth, Single.MaxValue), sfFormat)
                         gGraphics.DrawString(strText, ftFont, Brushes.Black, New RectangleF(lpNewParams.AreaStartX, lpNewParams.AreaStartY, lpNewParams.AreaWidth, szfText.Height), sfFormat)
                     End If
                 End Using
@@ -1048,6 +1049,7 @@ Public Class LoyaltyAppLayout
         ''' reads the number using the current culture.
         ''' </summary>
         Public Sub New(ByVal strValue As String)
+            strValue = strValue.Trim
             If strValue.Trim.EndsWith("%") Then
                 _Value = Single.Parse(strValue.Substring(0, strValue.Length - 1))
                 _Unit = UnitSizeEnum.Percentage
