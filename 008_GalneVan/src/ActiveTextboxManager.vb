@@ -253,11 +253,15 @@ Public Class ActiveTextboxManager
     End Sub
 
     Private Sub Textbox_KeyPress(sender As Object, e As KeyPressEventArgs)
-        ' A physical Enter key goes through the keypad's OnInputEnter, so it takes the same path
-        ' as the keypad Enter. Setting Handled stops the carriage return from reaching the
-        ' textbox.
+        ' A physical Enter key goes through the keypad's OnInputEnter when a keypad is assigned,
+        ' so it takes the same path as the keypad Enter. Setting Handled stops the carriage
+        ' return from reaching the textbox.
         If CType(sender, TextBox) Is m_txtActiveTextbox AndAlso e.KeyChar = vbCr Then
-            m_kiKeyInput.OnInputEnter()
+            If m_kiKeyInput IsNot Nothing Then
+                m_kiKeyInput.OnInputEnter()
+            Else
+                m_kiKeyInput_InputEnter()
+            End If
             e.Handled = True
         End If
     End Sub
