@@ -270,7 +270,9 @@ Public Class AnimateButton
         Using bBuffer = New Bitmap(Me.Width, Me.Height, gCanvas)
             Using gGraphic = Graphics.FromImage(bBuffer)
 
-                gGraphic.FillRectangle(New SolidBrush(Me.BackColor), New Rectangle(New Point(0, 0), New Size(Me.Width, Me.Height)))
+                Using bBack As New SolidBrush(Me.BackColor)
+                    gGraphic.FillRectangle(bBack, New Rectangle(New Point(0, 0), New Size(Me.Width, Me.Height)))
+                End Using
 
                 ' New code to calculate the flip
                 gGraphic.TextRenderingHint = TextRenderingHint.AntiAlias
@@ -375,8 +377,6 @@ Public Class AnimateButton
             Me.BorderColor = m_cNewBorderColor
             MyBase.Visible = m_blnNewVisible
 
-            m_imgNewImage = Nothing
-
             ' A hidden control paints nothing, so a flip to hidden stops at the midpoint.
             ' Resetting the stopwatch makes elapsed time 0, so later paints work out progress 0
             ' and draw full size.
@@ -389,6 +389,7 @@ Public Class AnimateButton
 
         ' Stop once the full duration has passed, so the clock no longer drives repaints.
         If lCurrentTime >= m_intAnimateStart + Me.m_intAnimateTarget Then
+            m_imgNewImage = Nothing
             timAnimation.Enabled = False
             swTimer.Stop()
             swTimer.Reset()
