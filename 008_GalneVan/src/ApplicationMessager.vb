@@ -77,9 +77,19 @@ Public Class ApplicationMessager
     Public Shared Sub OnApplicationStartup()
         Try
             ' Handlers run one at a time on the caller's thread, in the order they were added. If
-            ' one throws, the handlers after it are not called for this raise, and the Catch hides
-            ' that from the caller. Every On method below follows the same pattern.
-            RaiseEvent ApplicationStartup()
+            ' one throws, it is passed to OnApplicationError and the handlers after it still run.
+            ' Most On methods below instead stop at the first handler that throws, and the Catch
+            ' hides that from the caller.
+            Dim dlgList As ApplicationStartupEventHandler = ApplicationStartupEvent
+            If dlgList IsNot Nothing Then
+                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
+                    Try
+                        DirectCast(dlgHandler, ApplicationStartupEventHandler).Invoke()
+                    Catch exListener As Exception
+                        OnApplicationError(exListener)
+                    End Try
+                Next
+            End If
         Catch ex As Exception
         End Try
     End Sub
@@ -205,7 +215,16 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnSaleComplete(lngSaleID As Long, decTotal As Decimal, decPaid As Decimal, decCashOut As Decimal, decChange As Decimal)
         Try
-            RaiseEvent SaleComplete(lngSaleID, decTotal, decPaid, decCashOut, decChange)
+            Dim dlgList As SaleCompleteEventHandler = SaleCompleteEvent
+            If dlgList IsNot Nothing Then
+                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
+                    Try
+                        DirectCast(dlgHandler, SaleCompleteEventHandler).Invoke(lngSaleID, decTotal, decPaid, decCashOut, decChange)
+                    Catch exListener As Exception
+                        OnApplicationError(exListener)
+                    End Try
+                Next
+            End If
         Catch ex As Exception
         End Try
     End Sub
@@ -291,7 +310,16 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnEftposSuccess(decSale As Decimal, decCash As Decimal)
         Try
-            RaiseEvent EftposSuccess(decSale, decCash)
+            Dim dlgList As EftposSuccessEventHandler = EftposSuccessEvent
+            If dlgList IsNot Nothing Then
+                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
+                    Try
+                        DirectCast(dlgHandler, EftposSuccessEventHandler).Invoke(decSale, decCash)
+                    Catch exListener As Exception
+                        OnApplicationError(exListener)
+                    End Try
+                Next
+            End If
         Catch ex As Exception
         End Try
     End Sub
@@ -335,7 +363,16 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnSafeDrop(lngShiftID As Long, decAmount As Decimal)
         Try
-            RaiseEvent SafeDrop(lngShiftID, decAmount)
+            Dim dlgList As SafeDropEventHandler = SafeDropEvent
+            If dlgList IsNot Nothing Then
+                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
+                    Try
+                        DirectCast(dlgHandler, SafeDropEventHandler).Invoke(lngShiftID, decAmount)
+                    Catch exListener As Exception
+                        OnApplicationError(exListener)
+                    End Try
+                Next
+            End If
         Catch ex As Exception
         End Try
     End Sub
