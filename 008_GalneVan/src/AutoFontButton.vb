@@ -138,7 +138,8 @@ Public Class AutoFontButton
         Me.SetStyle(ControlStyles.Opaque _
                     Or ControlStyles.ResizeRedraw _
                     Or ControlStyles.StandardClick _
-                    Or ControlStyles.OptimizedDoubleBuffer, True)
+                    Or ControlStyles.OptimizedDoubleBuffer _
+                    Or ControlStyles.SupportsTransparentBackColor, True)
 
     End Sub
 
