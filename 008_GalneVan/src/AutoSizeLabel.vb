@@ -155,7 +155,7 @@ Public Class AutoSizeLabel
                     cp.Style = cp.Style Or &H800000
 
                 Case BorderStyle.Fixed3D
-                    cp.Style = cp.Style Or &H1000
+                    cp.ExStyle = cp.ExStyle Or &H200
 
             End Select
 
@@ -189,9 +189,9 @@ Public Class AutoSizeLabel
 
     Protected Overrides Sub Redraw(gGraphics As Graphics)
 
-        ' Read on every redraw, even for blank text, so FontSizeMin must not be Nothing here;
-        ' .Value on an empty Integer? throws InvalidOperationException.
-        Dim intFontSize As Integer = m_intFontSizeMin.Value
+        ' Read on every redraw, even for blank text; a FontSizeMin of Nothing starts the
+        ' search from zero.
+        Dim intFontSize As Integer = m_intFontSizeMin.GetValueOrDefault()
 
         'Only attempt to draw the text if a value exist in the text property
         If Not String.IsNullOrWhiteSpace(Me.Text) Then
@@ -229,7 +229,7 @@ Public Class AutoSizeLabel
                     'Attempting to avoid unnecessary loop iterations
                     If sizeText.Width >= Me.ClientSize.Width - MARGIN_H _
                         OrElse sizeText.Height >= Me.ClientSize.Height - MARGIN_V _
-                        OrElse intFontSize > m_intFontSizeMax Then
+                        OrElse intFontSize + 1 > m_intFontSizeMax Then
 
                         'reduce the font size to prevent overrun
                         intFontSize -= 1
