@@ -71,6 +71,7 @@ Public Class BarcodeData
 			If Config.EnableVariableCodeExtractOnGTIN AndAlso DecodeVariableMeasure(ean128.GTIN, bdReturnData) Then
 				' Variable measure
 				bdReturnData.Price = Nothing
+				bdReturnData.PricePerUnitIncTax = Nothing
 			Else
 				' The product search restarts from the GTIN barcode, dropping any match on the raw
 				' scan.
