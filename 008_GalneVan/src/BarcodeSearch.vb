@@ -29,9 +29,9 @@ Public Class BarcodeSearch
 		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) Then prodOutput = GetProduct(strBarcode.Substring(0, strBarcode.Length - 1)) ' Minus the checksum digit because extracted barcode needs that due to additional 0 sa start for checksum check
 		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("0") Then prodOutput = GetProduct(strBarcode.Substring(1, strBarcode.Length - 1)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13
 		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("0") Then prodOutput = GetProduct(strBarcode.Substring(1, strBarcode.Length - 2)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13, minus checksum digit
-		' Drops two leading characters although only the first is checked to be "0".
-		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("0") Then prodOutput = GetProduct(strBarcode.Substring(2, strBarcode.Length - 2)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13, minus checksum digit
-		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("0") Then prodOutput = GetProduct(strBarcode.Substring(2, strBarcode.Length - 3)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13, minus checksum digit
+		' Drops the two leading characters when both are "0".
+		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("00") Then prodOutput = GetProduct(strBarcode.Substring(2, strBarcode.Length - 2)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13, minus checksum digit
+		If prodOutput Is Nothing AndAlso Not String.IsNullOrEmpty(strBarcode) AndAlso strBarcode.StartsWith("00") Then prodOutput = GetProduct(strBarcode.Substring(2, strBarcode.Length - 3)) ' Minus the starting 0 usually added to extracted UPC to check EAN-13, minus checksum digit
 		Return prodOutput
 	End Function
 
