@@ -232,7 +232,7 @@ Public Class BusinessLogic
                         decDropTotal = DbPcsPosSafeDrop.GetShiftSafeDropTotal(lngShiftID, scConnection, stTransaction)
 
                         'calculate expected till total => openpayment + currentpaymenttotal - change - closingpayment
-                        decExpectedAmount = sspCurrent.fldSalesShiftPaymentAmount + decPaymentTotal - decShiftCashTotal - decDropTotal
+                        decExpectedAmount = sspCurrent.fldSalesShiftPaymentAmount + decPaymentTotal - decShiftCashTotal - decDropTotal - DbPcsPosCashAdjustment.GetShiftCashAdjustmentTotal(lngShiftID, scConnection, stTransaction)
                     End If
                 Next
 
@@ -359,6 +359,8 @@ Retry:
 
                 scConnection.Close()
             End Using
+
+            Return sdDrop.SafeDropGuid
         End Using
     End Function
 
@@ -494,7 +496,7 @@ Retry:
             .fldSaleProductPricePerUnit = decPricePerUnit,
             .fldSaleProductManualWeight = False,
             .fldSaleProductManualPrice = False,
-            .fldSaleProductWeightBased = False,
+            .fldSaleProductWeightBased = blnWeightBased,
             .IsWeightCalculated = False,
             .Notes = String.Empty,
             .IsSpecial = False,
@@ -897,7 +899,7 @@ Retry:
                                 End If
                             Case SecondReceiptPrintModeEnum.Never
                         End Select
-                        If blnPrintReceipt Then PosHardware.ReceiptPrint2(ReceiptProcessor.Process(srdReceiptData, scConnection, "Serial Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher, wwWindow)
+                        If blnPrintReceipt Then PosHardware.ReceiptPrint2(ReceiptProcessor.Process(New SaleReceiptData(scConnection, slSale, "Sale Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault), scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher, wwWindow)
                     End If
                 Catch ex As Exception
                     objTrace.Exception(ex)
