@@ -153,6 +153,7 @@ Public Class CacheAccessManager
             Log.LogDebug("Data cache complete: " & m_strName)
         Catch ex As Exception
             Log.LogError("Error caching data: " & m_strName, ex)
+            Throw
         End Try
     End Sub
 
