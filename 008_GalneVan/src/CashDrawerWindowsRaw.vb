@@ -79,15 +79,15 @@ Public Class CashDrawerWindowsRaw
                     Dim intErrorCode As Integer = Marshal.GetLastWin32Error
                     EndDocPrinter(hPrinter)
                     ClosePrinter(hPrinter)
-                    Marshal.ThrowExceptionForHR(intErrorCode)
+                    Throw New System.ComponentModel.Win32Exception(intErrorCode)
                 End If
             Else
                 Dim intErrorCode As Integer = Marshal.GetLastWin32Error
                 ClosePrinter(hPrinter)
-                Marshal.ThrowExceptionForHR(intErrorCode)
+                Throw New System.ComponentModel.Win32Exception(intErrorCode)
             End If
         Else
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error)
         End If
         Try
             ' Times are halved before building the kick sequence, and CByte rounds halves to even.
@@ -96,6 +96,7 @@ Public Class CashDrawerWindowsRaw
             WriteBytes(hPrinter, m_pcsControl.KickDrawer(CByte(m_intPinIndex), CByte(m_intOnTime / 2), CByte(m_intOffTime / 2)))
         Finally
             ' Runs even if the write throws, so the job is always ended and the handle closed.
+            EndPagePrinter(hPrinter)
             EndDocPrinter(hPrinter)
             ClosePrinter(hPrinter)
         End Try
@@ -115,6 +116,6 @@ Public Class CashDrawerWindowsRaw
         Dim blnReturn As Boolean = WritePrinter(ipHPrinter, ipBytes, abytData.Length, intWritten)
         ' Freed before the result is checked, so the buffer is also released when the write fails.
         Marshal.FreeCoTaskMem(ipBytes)
-        If Not blnReturn Then Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+        If Not blnReturn Then Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error)
     End Sub
 End Class
