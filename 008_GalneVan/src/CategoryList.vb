@@ -122,6 +122,7 @@ Public Class CategoryList
         Dim pcProductCategory As DbPcsProductCategory = CType(posButton.Tag, DbPcsProductCategory)
 
         If posButton.Checked AndAlso pcProductCategory IsNot Nothing Then
+            m_pcSelectedProductCategory = pcProductCategory
             RaiseEvent CategoryClicked(Me, New CategoryClickedEventArgs(pcProductCategory))
             RaiseEvent CategoryChanged(Me, New CategoryChangedEventArgs(pcProductCategory))
         End If
@@ -163,6 +164,7 @@ Public Class CategoryList
 
     Private Sub LoadControls()
         ClearControls()
+        m_pcSelectedProductCategory = Nothing
 
         If m_lstProductCategories IsNot Nothing Then
             Dim blnFirstButtonLoaded As Boolean = False
@@ -173,6 +175,7 @@ Public Class CategoryList
                 ' for it.
                 If Not blnFirstButtonLoaded Then
                     blnFirstButtonLoaded = True
+                    m_pcSelectedProductCategory = pcProductCategory
                     AddControl(pcProductCategory, True)
                     RaiseEvent CategoryClicked(Me, New CategoryClickedEventArgs(pcProductCategory))
                 Else
@@ -209,7 +212,13 @@ Public Class CategoryList
             End If
         Next
 
+        Dim arrRemovedControls(Me.Controls.Count - 1) As System.Windows.Forms.Control
+        Me.Controls.CopyTo(arrRemovedControls, 0)
         Me.Controls.Clear()
+
+        For Each removedControl As System.Windows.Forms.Control In arrRemovedControls
+            removedControl.Dispose()
+        Next
     End Sub
 
 End Class
