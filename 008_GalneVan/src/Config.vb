@@ -509,6 +509,7 @@ Public Class MulticastManager
 
             m_ucClient =
                 New Net.Sockets.UdpClient(Net.Sockets.AddressFamily.InterNetwork)
+            Try
             ' Exclusive use is turned off and ReuseAddress is turned on before Bind. Without
             ' them, binding a second socket to the same port, from another adapter or another
             ' process, would fail.
@@ -529,6 +530,10 @@ Public Class MulticastManager
             ' This starts the receive loop. Each Receive call re-arms it, and the loop runs
             ' until the client is closed.
             m_ucClient.BeginReceive(AddressOf Receive, Nothing)
+            Catch
+                m_ucClient.Close()
+                Throw
+            End Try
 
         End Sub
 
