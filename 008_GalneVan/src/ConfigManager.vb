@@ -420,7 +420,7 @@ Public Class ConfigManager
         End Set
     End Property
 
-    Private _DatabaseLogLevel As LogLevel = CType(0, LogLevel)
+    Private _DatabaseLogLevel As LogLevel = LogLevel.Info
     <Category("Debugging")>
     <Description("(Enum) Specifies the minimum log level to store in the database.")>
     <DefaultValue(LogLevel.Info)>
@@ -2208,7 +2208,7 @@ Public Class ConfigManager
     Private _LoyaltyEarnRate As Decimal = 1F
     <Category("Logic")>
     <Description("(Decimal) Multiplier to use whem earning Valtatia loyalty points. points = dollars * rate")>
-    <DefaultValue(1F)>
+    <DefaultValue(GetType(Decimal), "1")>
     <ConfigEntry("POSLoyaltyEarnRate", True, True)>
     Public Property LoyaltyEarnRate() As [Decimal]
         Get
@@ -2225,7 +2225,7 @@ Public Class ConfigManager
     Private _LoyaltyRedeemRate As Decimal = 0.005D
     <Category("Logic")>
     <Description("(Decimal) Multiplier to use when redeeming Valtatia loyalty points. dollars = points * rate")>
-    <DefaultValue(0.005F)>
+    <DefaultValue(GetType(Decimal), "0.005")>
     <ConfigEntry("POSLoyaltyRedeemRate", True, True)>
     Public Property LoyaltyRedeemRate() As Decimal
         Get
@@ -2436,7 +2436,7 @@ Public Class ConfigManager
         End Set
     End Property
 
-    Private _AllowStockAdjust As Boolean = False
+    Private _AllowStockAdjust As Boolean = True
     <Category("Operational")>
     <Description("(Boolean) When True, operators may perform stock adjustments from the POS.")>
     <DefaultValue(True)>
@@ -2930,7 +2930,7 @@ Public Class ConfigManager
     Private _ManualWeightEntryWarnLevel As Decimal = 0
     <Category("Operational")>
     <Description("(Decimal) When > 0, the POS will pop up a warning to the operator when a manual weight entry is above this amount.")>
-    <DefaultValue(0F)>
+    <DefaultValue(GetType(Decimal), "0")>
     <ConfigEntry("POSManualWeightEntryWarnLevel", True, True)>
     Public Property ManualWeightEntryWarnLevel() As Decimal
         Get
