@@ -119,6 +119,14 @@ Public MustInherit Class ControlBase
         Me.Invalidate()
     End Sub
 
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing AndAlso m_bBackBuffer IsNot Nothing Then
+            m_bBackBuffer.Dispose()
+            m_bBackBuffer = Nothing
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
 #End Region
 
 #Region "OnEvent"
