@@ -298,6 +298,7 @@ Public Class CoolLogoGenerator
                         ' path. Under the clip, the outer half of the 27 px outline would be cut
                         ' away.
                         gCanvas.Clip = rgnPrevClip
+                        rgnPrevClip.Dispose()
                         gCanvas.DrawPath(penLogoOuterLine, pthRoundedRect)
                     End Using
                 End Using
