@@ -33,6 +33,14 @@ Public Class CustomOptionButton
         SetStyle(ControlStyles.UserPaint, True)
     End Sub
 
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If (disposing AndAlso m_bBackBuffer IsNot Nothing) Then
+            m_bBackBuffer.Dispose()
+            m_bBackBuffer = Nothing
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
     'Back Buffer will need to be redrawn
     Protected Overrides Sub OnMouseEnter(e As EventArgs)
         MyBase.OnMouseEnter(e)
@@ -92,8 +100,31 @@ Public Class CustomOptionButton
         End If
 
         'Creates the back buffer at the new size and redraws it
-        m_bBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+        If (Me.ClientSize.Width > 0 AndAlso Me.ClientSize.Height > 0) Then
+            m_bBackBuffer = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+            RedrawBackBuffer()
+        End If
+    End Sub
+
+    'Back Buffer will need to be redrawn
+    Protected Overrides Sub OnTextChanged(e As EventArgs)
+        MyBase.OnTextChanged(e)
         RedrawBackBuffer()
+        Invalidate()
+    End Sub
+
+    'Back Buffer will need to be redrawn
+    Protected Overrides Sub OnForeColorChanged(e As EventArgs)
+        MyBase.OnForeColorChanged(e)
+        RedrawBackBuffer()
+        Invalidate()
+    End Sub
+
+    'Back Buffer will need to be redrawn
+    Protected Overrides Sub OnFontChanged(e As EventArgs)
+        MyBase.OnFontChanged(e)
+        RedrawBackBuffer()
+        Invalidate()
     End Sub
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
@@ -107,6 +138,10 @@ Public Class CustomOptionButton
     End Sub
 
     Private Sub RedrawBackBuffer()
+        If (m_bBackBuffer Is Nothing) Then
+            Exit Sub
+        End If
+
         Dim rect As New Rectangle(New Point(0, 0), m_bBackBuffer.Size)
 
         Using g As Graphics = Graphics.FromImage(m_bBackBuffer)
