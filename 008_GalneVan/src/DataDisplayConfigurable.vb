@@ -30,13 +30,12 @@
     ''' so that the row is painted as being selected.
     ''' </summary>
     Public Sub SelectLastLine()
-        ' When DataList is Nothing, the null-conditional yields Nothing and the selection is
-        ' cleared. With an empty list the index is -1 and the indexer throws
-        ' ArgumentOutOfRangeException.
-        Dim objRow As Object = CType(m_lstDataList?(m_lstDataList.Count - 1), Object)
+        ' When DataList is Nothing or empty, the selection is cleared.
+        Dim objRow As Object = If(m_lstDataList Is Nothing OrElse m_lstDataList.Count = 0, Nothing, m_lstDataList(m_lstDataList.Count - 1))
         m_objSelectedRow = objRow
         ScrollToSelected
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(objRow))
+        Invalidate
     End Sub
 
 #Region "Members"
@@ -173,9 +172,9 @@
             Return m_intPropRowHeight
         End Get
         Set(value As Integer)
-            ' As with RowSeparatorHeight, the scroll extent is not recalculated here, and the
-            ' header band grows with this value.
+            ' The scroll extent is recalculated here, and the header band grows with this value.
             m_intPropRowHeight = value
+            AdjustSize
             Invalidate
         End Set
     End Property
@@ -274,7 +273,7 @@
         End Set
     End Property
 
-    <System.ComponentModel.DefaultValue(GetType(Color), "Window"),
+    <System.ComponentModel.DefaultValue(GetType(Color), "Highlight"),
     System.ComponentModel.Category("Appearance"),
     System.ComponentModel.Description("The background color to use for selected item.")>
     Public Property SelectedItemBackColor As Color
@@ -289,7 +288,7 @@
         End Set
     End Property
 
-    <System.ComponentModel.DefaultValue(GetType(Color), "WindowText"),
+    <System.ComponentModel.DefaultValue(GetType(Color), "HighlightText"),
     System.ComponentModel.Category("Appearance"),
     System.ComponentModel.Description("The text color to use for selected item.")>
     Public Property SelectedItemForeColor As Color
@@ -606,10 +605,10 @@
     Private Function HitTest(intX As Integer, intY As Integer) As Object
         ' Rows are tested in list order from the scrolled top, and both bounds are inclusive, so a
         ' click on the first pixel of a separator selects the row above. With RowHeight 32,
-        ' separator 1, headers shown and a scroll position of -66, the first row starts at -33 and
-        ' the third row covers y 33 to 65.
+        ' separator 1, headers shown and a scroll position of -66, the first row starts at -34 and
+        ' the third row covers y 32 to 64.
         Dim intRowTop As Integer = AutoScrollPosition.Y
-        If m_blnShowHeaders Then intRowTop += (m_intPropRowHeight + m_intPropRowSeparatorHeight)
+        If m_blnShowHeaders Then intRowTop += HeaderHeight
         If m_lstDataList IsNot Nothing Then
             For Each objRow As Object In m_lstDataList
                 If intY >= intRowTop AndAlso intY <= intRowTop + m_intPropRowHeight Then Return objRow
@@ -656,6 +655,7 @@
             SendMessage(Me.Handle, WM_SETREDRAW, 1, 0)
             Invalidate
         End If
+        MyBase.OnScroll(se)
     End Sub
 
     Protected Overrides Sub OnSizeChanged(e As System.EventArgs)
@@ -845,7 +845,7 @@
                                     gCanvas.FillRectangle(sbItemBack, New Rectangle(0, intYPos, ClientWidth, m_intPropRowHeight))
 
                                     ' Text.
-                                    For intColumnCounter = 0 To m_ddccColumns.Count - 1
+                                    For intColumnCounter = 0 To If(m_ddccColumns Is Nothing, 0, m_ddccColumns.Count) - 1
                                         If m_ddccColumns(intColumnCounter).Visible Then
                                             Using sfAlignment As New StringFormat
                                                 sfAlignment.Alignment = m_ddccColumns(intColumnCounter).Alignment
