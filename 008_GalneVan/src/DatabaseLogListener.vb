@@ -120,9 +120,11 @@ Public Class DatabaseLogListener : Implements ILogListener, IDisposable
                 m_mreExiting.Set()
                 m_mreExited.WaitOne()
                 m_tLogThread.Join()
-                m_tLogThread = Nothing
-                m_areLogWaiting.Dispose()
-                m_areLogWaiting = Nothing
+                SyncLock m_objSyncRoot
+                    m_tLogThread = Nothing
+                    m_areLogWaiting.Dispose()
+                    m_areLogWaiting = Nothing
+                End SyncLock
                 m_mreExiting.Dispose()
                 m_mreExiting = Nothing
                 m_mreExited.Dispose()
