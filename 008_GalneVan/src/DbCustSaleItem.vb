@@ -43,7 +43,7 @@ Public Class DbCustSaleItem
     Private Sub New(drReader As SqlDataReader, oOrds As Ordinals)
         _fldSaleID = drReader(oOrds.fldSaleID)
         _fldSaleProductID = drReader(oOrds.fldSaleProductID)
-        _fldProductEANBarcode = drReader(oOrds.fldProductEANBarcode)
+        _fldProductEANBarcode = If(drReader.IsDBNull(oOrds.fldProductEANBarcode), Nothing, drReader(oOrds.fldProductEANBarcode))
         ' A NULL string column is mapped to Nothing here. Assigning DBNull.Value directly to a
         ' String throws an invalid cast.
         _fldSaleProductCode = If(drReader.IsDBNull(oOrds.fldSaleProductCode), Nothing, drReader(oOrds.fldSaleProductCode))
@@ -60,6 +60,7 @@ Public Class DbCustSaleItem
         _fldSaleProductPricePerUnit = If(drReader.IsDBNull(oOrds.fldSaleProductPricePerUnit), Nothing, CType(drReader(oOrds.fldSaleProductPricePerUnit), Decimal?))
         _fldSaleProductManualWeight = If(drReader.IsDBNull(oOrds.fldSaleProductManualWeight), Nothing, CType(drReader(oOrds.fldSaleProductManualWeight), Boolean?))
         _fldSaleProductManualPrice = drReader(oOrds.fldSaleProductManualPrice)
+        _fldProductTax = If(drReader.IsDBNull(oOrds.fldProductTax), False, CBool(drReader(oOrds.fldProductTax)))
         _fldSaleProductWeightBased = If(drReader.IsDBNull(oOrds.fldSaleProductWeightBased), Nothing, CType(drReader(oOrds.fldSaleProductWeightBased), Boolean?))
         _fldSaleProductCostPrice = If(drReader.IsDBNull(oOrds.fldSaleProductCostPrice), Nothing, CType(drReader(oOrds.fldSaleProductCostPrice), Decimal?))
         _GiftCardID = If(drReader.IsDBNull(oOrds.GiftCardID), Nothing, CType(drReader(oOrds.GiftCardID), Integer?))
