@@ -9,9 +9,9 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
 
 #Region "Constants"
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 means 30000 s, about 8 hours 20 minutes, per command.
+    ''' CommandTimeout is in seconds, so 30 means 30 s per command.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This must equal the column name in the #Source CREATE TABLE text and in
     ''' CreateBulkMergeTable, because the upload maps columns by name and the MERGE tests this flag.
@@ -189,8 +189,8 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
     'Sets the insert params for this object.
     Protected Sub SetParamsInsert(ByVal scCommand As SqlClient.SqlCommand)
         scCommand.Parameters(0).Value = Me.m_gEmailTemplateID
-        scCommand.Parameters(1).Value = Me.m_strEmailTemplateName
-        scCommand.Parameters(2).Value = Me.m_strEmailTemplateXslt
+        scCommand.Parameters(1).Value = If(CObj(Me.m_strEmailTemplateName), DBNull.Value)
+        scCommand.Parameters(2).Value = If(CObj(Me.m_strEmailTemplateXslt), DBNull.Value)
         scCommand.Parameters(3).Value = Me.m_blnEmailTemplateActive
     End Sub
 
@@ -474,7 +474,7 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
                     ' case-insensitive. Any other text is ignored and counted nowhere. For
                     ' example, output rows INSERT, INSERT, UPDATE give 2 inserted, 1 updated and 0
                     ' deleted.
-                    Select Case CStr(srReader(0)).ToLower
+                    Select Case CStr(srReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1047,7 +1047,7 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
             Try
                 'Read the action from the result of the merge.
                 Do While Await srReader.ReadAsync
-                    Select Case CStr(srReader(0)).ToLower
+                    Select Case CStr(srReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
