@@ -12,7 +12,7 @@ Public Class DbPcsGiftCard
     ''' SqlCommand.CommandTimeout is read in seconds, and this value is applied to every command
     ''' built in this class.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' The same name is used as the DataTable column, the #Source column and the MERGE update
@@ -625,7 +625,7 @@ Public Class DbPcsGiftCard
 
                     ' $action returns INSERT, UPDATE or DELETE in upper case. Comparing in lower
                     ' case keeps the match independent of that.
-                    Select Case CType(drReader(1), String).ToLower
+                    Select Case CType(drReader(1), String).ToLowerInvariant
 
                         Case "insert"
                             sInserts += 1
@@ -1426,7 +1426,7 @@ Public Class DbPcsGiftCard
 
                     End If
 
-                    Select Case CType(drReader(1), String).ToLower
+                    Select Case CType(drReader(1), String).ToLowerInvariant
 
                         Case "insert"
                             sInserts += 1
