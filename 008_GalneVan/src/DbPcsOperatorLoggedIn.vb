@@ -11,9 +11,9 @@ Public Class DbPcsOperatorLoggedIn
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so this allows 30000 s, a little over 8 hours and 20 minutes.
+    ''' CommandTimeout is in seconds, so this allows 30 s.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Must match the BIT column in the #Source CREATE statements and the DataTable column, since
@@ -161,6 +161,8 @@ Public Class DbPcsOperatorLoggedIn
     End Sub
 
     Protected Sub SetParamsDelete(ByVal scCommand As SqlClient.SqlCommand)
+        scCommand.Parameters(0).Value = m_shtOperatorCode
+        scCommand.Parameters(1).Value = m_strRegister
     End Sub
 
     Protected Sub SetRowMerge(ByVal drRow As DataRow)
@@ -174,6 +176,8 @@ Public Class DbPcsOperatorLoggedIn
     End Sub
 
     Protected Sub SetRowDelete(ByVal drRow As DataRow)
+        drRow(0) = m_shtOperatorCode
+        drRow(1) = m_strRegister
     End Sub
 
     Public Shared Function GetCount(ByVal scConnection As SqlClient.SqlConnection, Optional ByVal stTransaction As SqlClient.SqlTransaction = Nothing) As Integer
@@ -344,7 +348,7 @@ Public Class DbPcsOperatorLoggedIn
                     ' $action yields upper-case INSERT, UPDATE or DELETE, hence ToLower. There is
                     ' one output row per affected target row: outputs INSERT, INSERT, UPDATE give
                     ' Changes(2, 1, 0) with Total 3.
-                    Select Case CStr(drReader(0)).ToLower()
+                    Select Case CStr(drReader(0)).ToLowerInvariant()
                         Case "insert" : intInserted = intInserted + 1
                         Case "update" : intUpdated = intUpdated + 1
                         Case "delete" : intDeleted = intDeleted + 1
@@ -398,7 +402,7 @@ Public Class DbPcsOperatorLoggedIn
     End Sub
 
     Protected Shared Sub CreateDeleteSourceTempTable(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction)
-        Dim strSQL As String = "CREATE TABLE [#Source] ()"
+        Dim strSQL As String = "CREATE TABLE [#Source] ([OperatorCode] SMALLINT, [Register] NVARCHAR(MAX))"
 
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
             scCommand.CommandTimeout = SQLTIMEOUT
@@ -429,7 +433,12 @@ Public Class DbPcsOperatorLoggedIn
     End Function
 
     Protected Shared Function CreateBulkDeleteTable() As DataTable
-        Return New DataTable("OperatorLoggedIn")
+        Dim dtTable As New DataTable("OperatorLoggedIn")
+
+        dtTable.Columns.Add("OperatorCode", GetType(Short))
+        dtTable.Columns.Add("Register", GetType(String))
+
+        Return dtTable
     End Function
 
     Protected Shared Function LoadFromScalar(ByVal scCommand As SqlClient.SqlCommand) As Object
@@ -550,7 +559,7 @@ Public Class DbPcsOperatorLoggedIn
     Protected Shared Function CreateUpdate(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
         Dim strSQL As String = "UPDATE [OperatorLoggedIn]" & vbNewLine &
             "SET [OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC" & vbNewLine &
-            "WHERE ()"
+            "WHERE ([OperatorCode] = @OperatorCode) AND ([Register] = @Register)"
 
         Dim scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
         scCommand.Parameters.Add("@OperatorCode", SqlDbType.SmallInt)
@@ -562,9 +571,13 @@ Public Class DbPcsOperatorLoggedIn
 
     Protected Shared Function CreateDelete(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
         Dim strSQL As String = "DELETE FROM [OperatorLoggedIn]" & vbNewLine &
-            "WHERE "
+            "WHERE ([OperatorCode] = @OperatorCode) AND ([Register] = @Register)"
 
-        Return New SqlClient.SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+        Dim scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+        scCommand.Parameters.Add("@OperatorCode", SqlDbType.SmallInt)
+        scCommand.Parameters.Add("@Register", SqlDbType.NVarChar)
+
+        Return scCommand
     End Function
 
     Protected Shared Function CreateBulkMerge(ByVal blnInsert As Boolean, ByVal blnUpdate As Boolean, ByVal blnDelete As Boolean, ByVal astrPartitionFields As String(), ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
@@ -573,7 +586,7 @@ Public Class DbPcsOperatorLoggedIn
         Dim strSQL As String = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbNewLine &
             "MERGE INTO [OperatorLoggedIn] AS d" & vbNewLine &
             "USING [#Source] AS s" & vbNewLine &
-            "ON ()" & vbNewLine
+            "ON (d.[OperatorCode] = s.[OperatorCode] AND d.[Register] = s.[Register])" & vbNewLine
 
         If (Not (astrPartitionFields Is Nothing OrElse astrPartitionFields.Length = 0)) Then
             ' Each partition field adds an equality between target and source columns to the
@@ -617,7 +630,7 @@ Public Class DbPcsOperatorLoggedIn
     Protected Shared Function CreateBulkDelete(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
         Dim strSQL As String = "DELETE d" & vbNewLine &
             "FROM [OperatorLoggedIn] d" & vbNewLine &
-            "INNER JOIN [#Source] s ON ()"
+            "INNER JOIN [#Source] s ON (d.[OperatorCode] = s.[OperatorCode] AND d.[Register] = s.[Register])"
 
         Return New SqlClient.SqlCommand(strSQL, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
     End Function
@@ -928,7 +941,7 @@ Public Class DbPcsOperatorLoggedIn
         Using drReader As SqlClient.SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drReader.ReadAsync()
-                    Select Case CStr(drReader(0)).ToLower()
+                    Select Case CStr(drReader(0)).ToLowerInvariant()
                         Case "insert" : intInserted = intInserted + 1
                         Case "update" : intUpdated = intUpdated + 1
                         Case "delete" : intDeleted = intDeleted + 1
@@ -975,7 +988,7 @@ Public Class DbPcsOperatorLoggedIn
     End Function
 
     Protected Shared Async Function CreateDeleteSourceTempTableAsync(ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As Task
-        Dim strSQL As String = "CREATE TABLE [#Source] ()"
+        Dim strSQL As String = "CREATE TABLE [#Source] ([OperatorCode] SMALLINT, [Register] NVARCHAR(MAX))"
 
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
             scCommand.CommandTimeout = SQLTIMEOUT
