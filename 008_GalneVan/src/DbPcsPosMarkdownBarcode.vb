@@ -143,7 +143,7 @@ Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPr
 	'End Generated Methods
 
     'Command timeout in seconds
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     Public Shared ReadOnly EscapedSelectFields As String() = New String() {"[ID]", "[Barcode]", "[Amount]", "[Enabled]"}
 
@@ -358,7 +358,7 @@ Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPr
                     End If
                     ' $action comes back as INSERT, UPDATE or DELETE. Lowercasing makes the match
                     ' independent of case.
-                    Select Case CStr(drMerge(1)).ToLower 'Column $action
+                    Select Case CStr(drMerge(1)).ToLowerInvariant 'Column $action
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -909,7 +909,7 @@ Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPr
                     If Not drMerge.IsDBNull(2) Then 'Column __RecordIndex__
                         atRecords(drMerge(2)).ID = drMerge(0) 'Column ID
                     End If
-                    Select Case CStr(drMerge(1)).ToLower 'Column $action
+                    Select Case CStr(drMerge(1)).ToLowerInvariant 'Column $action
                         Case "insert"
                             intInserted += 1
                         Case "update"
