@@ -12,7 +12,7 @@ Public Class DbPcsPosPaymentsTransaction
   ''' <summary>
   ''' Assigned to SqlCommand.CommandTimeout, which counts seconds.
   ''' </summary>
-  Public Const SQLTIMEOUT As Integer = 30000
+  Public Const SQLTIMEOUT As Integer = 30
   ''' <summary>
   ''' Must equal the #Source column name. Both CreateBulkMergeTable and the MERGE update condition
   ''' use it.
@@ -659,7 +659,7 @@ Public Class DbPcsPosPaymentsTransaction
         Do While drReader.Read()
           ' $action yields INSERT, UPDATE or DELETE. Lower-casing makes the comparison independent
           ' of case, and any other value is ignored.
-          Select Case CStr(drReader(0)).ToLower()
+          Select Case CStr(drReader(0)).ToLowerInvariant()
             Case "insert" : intInserted = intInserted + 1
             Case "update" : intUpdated = intUpdated + 1
             Case "delete" : intDeleted = intDeleted + 1
@@ -1096,7 +1096,7 @@ INNER JOIN [#Source] s ON (((d.[TransactionGuid] IS NOT NULL AND s.[TransactionG
     Using drReader As SqlDataReader = Await scMerge.ExecuteReaderAsync()
       Try
         Do While Await drReader.ReadAsync()
-          Select Case CStr(drReader(0)).ToLower()
+          Select Case CStr(drReader(0)).ToLowerInvariant()
             Case "insert" : intInserted = intInserted + 1
             Case "update" : intUpdated = intUpdated + 1
             Case "delete" : intDeleted = intDeleted + 1
@@ -1347,10 +1347,10 @@ AND s.[fldSalesShiftID] = @fldSalesShiftID"
       cmdSelect.Parameters.AddWithValue("@fldSalesShiftID", lngShiftID)
       Using drReader As SqlDataReader = cmdSelect.ExecuteReader
         Do While drReader.Read
-          ' A cash row whose TransactionAmountRounded is NULL cannot be assigned to a Decimal and
-          ' throws. A NULL TransactionAmount on a non-cash row does the same.
+          ' A cash row whose TransactionAmountRounded is NULL uses its TransactionAmount instead.
+          ' A NULL TransactionAmount cannot be assigned to a Decimal and throws.
           If cashIds.Contains(drReader(0)) Then
-            paidAmount = drReader(2)
+            paidAmount = If(drReader.IsDBNull(2), drReader(1), drReader(2))
           Else
             paidAmount = drReader(1)
           End If
