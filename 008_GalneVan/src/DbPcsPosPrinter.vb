@@ -4,10 +4,9 @@ Imports System.ComponentModel
 Public Class DbPcsPosPrinter
     Implements INotifyPropertyChanged
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 gives 500 minutes, about 8 hours 20 minutes, per
-    ''' command.
+    ''' CommandTimeout is in seconds, so 30 gives 30 seconds per command.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
 #Region "Class Data"
     ''' <summary>
@@ -366,7 +365,7 @@ Public Class DbPcsPosPrinter
                 While drMerge.Read()
                     ' $action comes back upper-case; lowering it keeps the match case-independent.
                     ' Any other value is not counted.
-                    Select Case CStr(drMerge(0)).ToLower()
+                    Select Case CStr(drMerge(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -975,7 +974,7 @@ Public Class DbPcsPosPrinter
         Using drMerge As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drMerge.ReadAsync()
-                    Select Case CStr(drMerge(0)).ToLower()
+                    Select Case CStr(drMerge(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
