@@ -13,10 +13,10 @@ Public Class DbPcsPosShopifyOrderPick
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout counts seconds, so 30000 is 8 hours 20 minutes. The SqlBulkCopy instances
-    ''' keep their own timeout and do not use this value.
+    ''' CommandTimeout counts seconds, so 30 is 30 seconds. The SqlBulkCopy instances keep their
+    ''' own timeout and do not use this value.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Must match the column name in both CREATE TABLE [#Source] texts and the last column added in
     ''' CreateBulkMergeTable.
@@ -627,7 +627,7 @@ Public Class DbPcsPosShopifyOrderPick
                     ' $action yields INSERT, UPDATE or DELETE, and ToLower lets the lowercase
                     ' cases match. There is one output row per affected table row, so the counts
                     ' are per row.
-                    Select Case CType(drReader(0), String).ToLower
+                    Select Case CType(drReader(0), String).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -986,7 +986,7 @@ Public Class DbPcsPosShopifyOrderPick
             Dim lstFieldNames As New List(Of String)
 
             For intField As Integer = 0 To drReader.FieldCount - 1
-                lstFieldNames.Add(drReader.GetName(intField).ToLower)
+                lstFieldNames.Add(drReader.GetName(intField))
             Next
 
             ' A null prefix counts as none, so the name searched for is the plain column name.
@@ -1147,7 +1147,7 @@ Public Class DbPcsPosShopifyOrderPick
             Try
                 While Await drReader.ReadAsync
                     ' Same per-row counting as ProcessMerge.
-                    Select Case CType(drReader(0), String).ToLower
+                    Select Case CType(drReader(0), String).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
