@@ -44,7 +44,7 @@ Public Class DeviationMeter
   Private m_decAcceptableDeviation As Decimal = 0.2D
 
   <Description("The deviation area on the graph to show as the green ""acceptable"" area.")>
-  <DefaultValue(0.0F)>
+  <DefaultValue(GetType(Decimal), "0.2")>
   <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)>
   Public Property AcceptableDeviation As Decimal
     Get
@@ -199,9 +199,11 @@ Public Class DeviationMeter
 
     Using g As Graphics = Graphics.FromImage(m_bBackBuffer)
       rct = New Rectangle(0, 0, intWidth, m_bBackBuffer.Height)
-      Using b As New LinearGradientBrush(rct, m_cUnacceptableColor, m_cAcceptableColor, LinearGradientMode.Horizontal)
-        g.FillRectangle(b, rct)
-      End Using
+      If intWidth > 0 Then
+        Using b As New LinearGradientBrush(rct, m_cUnacceptableColor, m_cAcceptableColor, LinearGradientMode.Horizontal)
+          g.FillRectangle(b, rct)
+        End Using
+      End If
 
       ' This mirrors the left gradient, so the unacceptable colour reaches the last pixel
       ' column.
