@@ -52,6 +52,7 @@ Public Class EmailManager
             End If
             db.Close()
         End Using
+        Return dbQueueRow.EmailQueueID
     End Function
 
     Public Shared Function QueueEmailForSend(ByVal strFrom As String, ByVal strTo As String, ByVal strSubject As String, ByVal strBody As String) As Guid
@@ -68,6 +69,7 @@ Public Class EmailManager
             dbQueueRow.Save(db, Nothing)
             db.Close()
         End Using
+        Return dbQueueRow.EmailQueueID
     End Function
 
     ''' <summary>
