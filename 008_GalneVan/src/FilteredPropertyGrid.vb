@@ -139,7 +139,7 @@ Public Class FilteredPropertyGrid
 #Region "ICustomTypeDescriptor.GetEditor"
 
         Public Function GetEditor(editorBaseType As Type) As Object Implements ICustomTypeDescriptor.GetEditor
-            Return TypeDescriptor.GetEditor(Me, editorBaseType, True)
+            Return TypeDescriptor.GetEditor(Me.m_objSelectedObject, editorBaseType, True)
         End Function
 
 #End Region
@@ -191,7 +191,7 @@ Public Class FilteredPropertyGrid
 
                         Me.m_lstPropertyDescriptors.Add(pd)
 
-                    ElseIf Me.FilterDescription(pd, Me.m_strPropertyFilter, True) Then
+                    ElseIf Me.FilterDescription(pd, Me.m_strPropertyFilter, False) Then
 
                         Me.m_lstPropertyDescriptors.Add(pd)
 
@@ -214,9 +214,8 @@ Public Class FilteredPropertyGrid
 
             For Each att In pdProperty.Attributes
 
-                ' Exact type match, so attributes derived from DescriptionAttribute are not looked
-                ' at.
-                If att.GetType.Equals(GetType(DescriptionAttribute)) Then
+                ' Attributes derived from DescriptionAttribute are looked at as well.
+                If TypeOf att Is DescriptionAttribute Then
 
                     If DirectCast(att, DescriptionAttribute).Description.ToLower.Contains(strText.ToLower) Then
 
