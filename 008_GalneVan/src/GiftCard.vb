@@ -291,6 +291,8 @@ Public Class GiftCard
                 gcGiftCard.m_dtCreated = Date.Now
                 gcGiftCard.m_decCurrentValue = decAmount
                 gcGiftCard.m_decInitialValue = decAmount
+                gcGiftCard.m_blnIsVariable = False
+                gcGiftCard.m_dExpiry = dExpiry
 
                 strQuery = "UPDATE [GiftCard] SET [Created] = @Now, [InitialValue] = @Value, [CurrentValue] = @Value, [Expiry] = @Expiry WHERE [GiftCardID] = @GiftCardID"
                 Using scCommand As New SqlClient.SqlCommand(strQuery, scConnection)
