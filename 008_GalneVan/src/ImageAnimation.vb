@@ -55,9 +55,9 @@ Public Class ImageAnimation
                 ' and frames without a delay, leaves the timer stopped.
                 If Me.m_lstFrameTimes.Count > 0 AndAlso Me.m_lstFrameTimes.Item(0).TotalMilliseconds < UInt32.MaxValue - 1 Then
 
-                    ' Fires at once. The callback then re-arms the timer one-shot with the next
-                    ' frame's delay, replacing this period.
-                    Me.m_tTimer.Change(TimeSpan.Zero, Me.m_lstFrameTimes.Item(0))
+                    ' Fires after frame 0's delay. The callback then re-arms the timer one-shot
+                    ' with the next frame's delay, replacing this period.
+                    Me.m_tTimer.Change(Me.m_lstFrameTimes.Item(0), Me.m_lstFrameTimes.Item(0))
 
                 Else
 
@@ -101,11 +101,22 @@ Public Class ImageAnimation
 
         Private Sub FrameTimerCallback(ByVal state As Object)
 
-            If Not Me.m_mMutex.WaitOne Then
+            ' Dispose can release the mutex while a callback is already queued.
+            Dim mMutex As Threading.Mutex = Me.m_mMutex
+
+            Try
+
+                If mMutex Is Nothing OrElse Not mMutex.WaitOne Then
+
+                    Return
+
+                End If
+
+            Catch
 
                 Return
 
-            End If
+            End Try
 
             Try
 
@@ -191,7 +202,7 @@ Public Class ImageAnimation
     End Class
 
     ''' <summary>
-    ''' 24bpp copies owned by this control; they are disposed whenever an image is opened or closed.
+    ''' 32bpp ARGB copies owned by this control; they are disposed whenever an image is opened or closed.
     ''' </summary>
     Private ReadOnly m_lstFrames As New List(Of Bitmap)
 
@@ -320,7 +331,7 @@ Public Class ImageAnimation
 
                         ' Each frame is copied to its own bitmap because the source image and its
                         ' stream are disposed when the Using blocks end.
-                        Dim bmNewBitmap As Bitmap = New System.Drawing.Bitmap(imgImage.Width, imgImage.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+                        Dim bmNewBitmap As Bitmap = New System.Drawing.Bitmap(imgImage.Width, imgImage.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
                         Using grGraphics As Graphics = Graphics.FromImage(bmNewBitmap)
 
@@ -428,6 +439,16 @@ Public Class ImageAnimation
 
             Me.m_asSchedule?.Dispose()
             Me.m_asSchedule = Nothing
+
+            Dim bmBitmap As Bitmap
+
+            For Each bmBitmap In Me.m_lstFrames
+
+                bmBitmap.Dispose()
+
+            Next bmBitmap
+
+            Me.m_lstFrames.Clear()
 
         End If
 
