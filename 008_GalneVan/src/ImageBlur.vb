@@ -115,11 +115,11 @@ Public Class ImageBlur
                     sglB += 0.5 / sglBlurSize
                 End If
 
-                If j - intBlurSize >= 0 Then
-                    sglA -= abytSource(i, j - intBlurSize, 0) / sglBlurSize
-                    sglR -= abytSource(i, j - intBlurSize, 1) / sglBlurSize
-                    sglG -= abytSource(i, j - intBlurSize, 2) / sglBlurSize
-                    sglB -= abytSource(i, j - intBlurSize, 3) / sglBlurSize
+                If j - intBlurSize - 1 >= 0 Then
+                    sglA -= abytSource(i, j - intBlurSize - 1, 0) / sglBlurSize
+                    sglR -= abytSource(i, j - intBlurSize - 1, 1) / sglBlurSize
+                    sglG -= abytSource(i, j - intBlurSize - 1, 2) / sglBlurSize
+                    sglB -= abytSource(i, j - intBlurSize - 1, 3) / sglBlurSize
                 Else : sglA -= 0.5 / sglBlurSize
                     sglR -= 0.5 / sglBlurSize
                     sglG -= 0.5 / sglBlurSize
@@ -179,11 +179,11 @@ Public Class ImageBlur
                     sglB += 0.5 / sglBlurSize
                 End If
 
-                If i - intBlurSize >= 0 Then
-                    sglA -= abytSource(i - intBlurSize, j, 0) / sglBlurSize
-                    sglR -= abytSource(i - intBlurSize, j, 1) / sglBlurSize
-                    sglG -= abytSource(i - intBlurSize, j, 2) / sglBlurSize
-                    sglB -= abytSource(i - intBlurSize, j, 3) / sglBlurSize
+                If i - intBlurSize - 1 >= 0 Then
+                    sglA -= abytSource(i - intBlurSize - 1, j, 0) / sglBlurSize
+                    sglR -= abytSource(i - intBlurSize - 1, j, 1) / sglBlurSize
+                    sglG -= abytSource(i - intBlurSize - 1, j, 2) / sglBlurSize
+                    sglB -= abytSource(i - intBlurSize - 1, j, 3) / sglBlurSize
                 Else : sglA -= 0.5 / sglBlurSize
                     sglR -= 0.5 / sglBlurSize
                     sglG -= 0.5 / sglBlurSize
