@@ -184,7 +184,9 @@ Public Class KitItemSelector
             lstAllowedProductIDs.Add(pcikAllowedProduct.ProductCode)
         Next
 
-        If lstParams.Count > 0 Then
+        ' Only a kit item with a category, location, type or grade offers a choice; one with none set
+        ' would list every product.
+        If pkiPosKitItem.ProductCategoryID.HasValue OrElse pkiPosKitItem.ProductLocationID.HasValue OrElse pkiPosKitItem.ProductTypeID.HasValue OrElse Not String.IsNullOrEmpty(pkiPosKitItem.ProductGrade) Then
             For Each pProduct As DbPcsProduct In DbPcsProduct.LoadAllActiveFiltered(pkiPosKitItem.ProductCategoryID, pkiPosKitItem.ProductLocationID, pkiPosKitItem.ProductTypeID, pkiPosKitItem.ProductGrade, scConnection, Nothing)
                 If Not lstAllowedProductIDs.Contains(pProduct.fldProductCode) Then
                     lstRetVal.Add(pProduct)
