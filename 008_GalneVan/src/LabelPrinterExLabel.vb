@@ -61,7 +61,7 @@ Public Class LabelPrinterExLabel
         Dim lstParams As New List(Of String)
         Call SaveLastPrintedLabelData(dtTable)
 
-        ' Always the same data.csv in the user's temp folder, overwritten on each print.
+        ' A separate data file in the user's temp folder for each print.
         Dim strPathToCreatedDataFile As String = SaveDataFile(dtTable)
 
         lstParams.Add("/F=""" & EscapeCommandLineArg(strFileName) & """")
@@ -92,7 +92,7 @@ Public Class LabelPrinterExLabel
         If Not IO.Directory.Exists(strDirectoryPath) Then
             IO.Directory.CreateDirectory(strDirectoryPath)
         End If
-        Dim strFilePath As String = IO.Path.Combine(strDirectoryPath, "data.csv")
+        Dim strFilePath As String = IO.Path.Combine(strDirectoryPath, "data_" & Guid.NewGuid().ToString("N") & ".csv")
         WriteDataTableToCsv(dtTable, strFilePath)
         Return strFilePath
     End Function
