@@ -142,7 +142,7 @@ Public Class LoadingAnimation
     End Sub
 
     Private Sub UpdateBackBuffer()
-        Dim mTranform As New System.Drawing.Drawing2D.Matrix
+        Dim mTranform As System.Drawing.Drawing2D.Matrix = Nothing
         Dim gpSeg As Drawing2D.GraphicsPath
         Dim oDrawBrush As Brush
         Dim oBackBufferG As Graphics
@@ -194,12 +194,17 @@ Public Class LoadingAnimation
                         oBackBufferG.FillPath(oDrawBrush, gpSeg)
                     Finally
                         oDrawBrush.Dispose()
+                        If mTranform IsNot Nothing Then
+                            mTranform.Dispose()
+                            mTranform = Nothing
+                        End If
                     End Try
                 Next
             Finally
                 oBackBufferG.Dispose()
             End Try
         End If
+        gpSeg.Dispose()
     End Sub
 
     Private Function GetBackColor() As Color
