@@ -145,9 +145,11 @@ Public Class LoyaltyAppFile
     ''' </summary>
     Public Shared Sub Save(scConnection As SqlConnection, blList As BindingList(Of LoyaltyAppFile))
         Dim lstExisting As New List(Of Guid)
+        Dim lstInserted As New List(Of LoyaltyAppFile)
 
         ' The connection must already be open. If anything throws before Commit, disposing the
         ' uncommitted transaction rolls back every change.
+        Try
         Using tTransaction As SqlTransaction = scConnection.BeginTransaction
             Dim strSQL As String
 
@@ -189,6 +191,7 @@ Public Class LoyaltyAppFile
                         For Each oObject As LoyaltyAppFile In blList
                             If oObject.m_gPosLoyaltyAppFileID Is Nothing Then
                                 oObject.m_gPosLoyaltyAppFileID = Guid.NewGuid()
+                                lstInserted.Add(oObject)
 
                                 cmdInsert.Parameters(0).Value = oObject.m_gPosLoyaltyAppFileID
                                 cmdInsert.Parameters(1).Value = oObject.FileName
@@ -225,5 +228,12 @@ Public Class LoyaltyAppFile
 
             tTransaction.Commit()
         End Using
+        Catch
+            For Each oInserted As LoyaltyAppFile In lstInserted
+                oInserted.m_gPosLoyaltyAppFileID = Nothing
+                oInserted.OnPropertyChanged("PosLoyaltyAppFileID")
+            Next
+            Throw
+        End Try
     End Sub
 End Class
