@@ -62,9 +62,9 @@ Public Class NamedPipeClient
 
         ' The pipe is passed as state so a callback still has it after Disconnect clears the
         ' field.
-        m_npcsPipe.BeginRead(m_abytBuffer, 0, READ_BUFFER_SIZE, m_acReadCallback, m_npcsPipe)
-
         m_blnConnected = True
+
+        m_npcsPipe.BeginRead(m_abytBuffer, 0, READ_BUFFER_SIZE, m_acReadCallback, m_npcsPipe)
     End Sub
 
     Public Sub Disconnect()
@@ -119,7 +119,11 @@ Public Class NamedPipeClient
 
         Catch 'Ignore
         Finally
-            m_areWriteCompleted.Set()
+            Try
+                m_areWriteCompleted?.Set()
+            Catch ex As ObjectDisposedException
+                ' Disposed while the write was pending; nobody waits for it any more.
+            End Try
         End Try
 
     End Sub
@@ -149,7 +153,11 @@ Public Class NamedPipeClient
             Finally
                 ' Re-arms the read only after success, keeping at most one read pending.
                 If pipe IsNot Nothing Then
-                    pipe.BeginRead(m_abytBuffer, 0, READ_BUFFER_SIZE, m_acReadCallback, pipe)
+                    Try
+                        pipe.BeginRead(m_abytBuffer, 0, READ_BUFFER_SIZE, m_acReadCallback, pipe)
+                    Catch ex As ObjectDisposedException
+                        ' The pipe was closed by Disconnect or Dispose in the meantime.
+                    End Try
                 End If
             End Try
         End If
