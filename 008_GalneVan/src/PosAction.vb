@@ -180,7 +180,7 @@ Public Class PosAction
             {PosButtonAction.ChangePrice, New PosAction(PosButtonAction.ChangePrice, "Price Change", False, True, GetButtonColor(Config.ButtonHighlightPriceChange), Color.Red, Color.Empty, Color.Empty)},
             {PosButtonAction.HotCashier, New PosAction(PosButtonAction.HotCashier, "Cashier", True, True, GetButtonColor(Config.ButtonHighlightCashier), Color.Red, Color.Empty, Color.Empty)},
             {PosButtonAction.Tender, New PosAction(PosButtonAction.Tender, "Tender", True, True, GetButtonColor(Config.ButtonHighlightTender), Color.Red, Color.Empty, Color.Empty)},
-            {PosButtonAction.SafeDrop, New PosAction(PosButtonAction.SafeDrop, "Safe Drop", True, True, Color.Empty, Color.Empty, Color.Empty, Color.Red)},
+            {PosButtonAction.SafeDrop, New PosAction(PosButtonAction.SafeDrop, "Safe Drop", True, True, Color.Empty, Color.Red, Color.Empty, Color.Empty)},
             {PosButtonAction.CashDrawer, New PosAction(PosButtonAction.CashDrawer, "...", True, True, GetButtonColor(Config.ButtonHighlightNoSale), Color.Red, Color.Empty, Color.Empty)},
             {PosButtonAction.ProcessInvoice, New PosAction(PosButtonAction.ProcessInvoice, "Invoice", False, True, GetButtonColor(Config.ButtonHighlightInvoice), Color.Red, Color.Empty, Color.Empty)},
             {PosButtonAction.AddAmount, New PosAction(PosButtonAction.AddAmount, "Pick", False, False, GetButtonColor(Config.ButtonHighlightAddAmount), Color.Green, Color.Empty, Color.Empty)},
