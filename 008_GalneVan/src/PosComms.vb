@@ -42,7 +42,7 @@ Public Class PosComms
         Public Property TerminalName As String
         Public Property Version As Version
         Public Property UserID As Integer?
-        Public Property SaleID As Integer?
+        Public Property SaleID As Long?
         Public Property InTender As Boolean
 
         ''' <summary>Creates a new instance of <see cref="PosComms.StatusPacket"></see>.</summary>
@@ -65,8 +65,8 @@ Public Class PosComms
             Me.TerminalName = strTerminalName
             Me.Version = vVersion
             Me.UserID = intUserID
-            ' The Long sale ID is narrowed to Integer here and widened back to Long when written.
-            Me.SaleID = If(lngSaleID Is Nothing, CType(Nothing, Integer?), CType(lngSaleID, Integer))
+            ' The Long sale ID is kept as Long here and written as Long.
+            Me.SaleID = lngSaleID
             Me.InTender = blnInTender
         End Sub
 
@@ -105,8 +105,7 @@ Public Class PosComms
                 pcdData.WriteString(Me.TerminalName)
                 pcdData.WriteVersion(Me.Version)
                 pcdData.WriteIntegerNullable(Me.UserID)
-                ' On the wire the sale ID is a nullable Long, although the packet holds it as
-                ' Integer?.
+                ' On the wire the sale ID is a nullable Long, as the packet holds it.
                 pcdData.WriteLongNullable(If(Me.SaleID Is Nothing, CType(Nothing, Long?), Me.SaleID))
                 pcdData.WriteBoolean(Me.InTender)
             End If
@@ -271,7 +270,10 @@ Public Class PosComms
 
     ''' <summary>Sends the current status of this POS.</summary>
     Private Sub SendCurrentStatus()
-        Me.Send(PacketTypes.CurrentStatus)
+        ' Before an endpoint is set there is no manager, so nothing is sent.
+        If Me.m_mmManager IsNot Nothing Then
+            Me.Send(PacketTypes.CurrentStatus)
+        End If
     End Sub
 
     ''' <summary>Broadcasts the specified packet type.</summary>
@@ -412,8 +414,9 @@ Public Class PosComms
     Private Sub AddPeer(ByVal spPacket As StatusPacket)
         Dim ppPeer As New PosPeer(spPacket.ClientID, spPacket.SequenceNumber, spPacket.TerminalName, spPacket.Version)
         ppPeer.UserID = spPacket.UserID
-        ' Widened back to Long? because PosPeer holds the sale ID as Long?.
+        ' Kept as Long? because PosPeer holds the sale ID as Long?.
         ppPeer.SaleID = If(spPacket.SaleID Is Nothing, CType(Nothing, Long?), CType(spPacket.SaleID, Long))
+        ppPeer.InTender = spPacket.InTender
         ppPeer.LastSeenUtc = Date.UtcNow
 
         Me.m_lstPeers.Add(ppPeer)
