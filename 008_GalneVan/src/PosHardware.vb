@@ -301,6 +301,19 @@ Public Class PosHardware
             Call ms_mreWatchdogExited?.Set()
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Disposes a device that implements IDisposable. Errors are ignored so the caller goes on.
+    ''' </summary>
+    Private Shared Sub DisposeDevice(objDevice As Object)
+        Try
+            If (TypeOf objDevice Is IDisposable) Then
+                DirectCast(objDevice, IDisposable).Dispose()
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
 #End Region
 
 #Region "Scanner"
@@ -414,6 +427,7 @@ Public Class PosHardware
                 Throw
             Catch ex As Exception
                 ' Dropping the reference makes the next round, 2 s later, build a new scanner.
+                DisposeDevice(ms_sScanner1)
                 ms_sScanner1 = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in scanner #1 watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -523,6 +537,7 @@ Public Class PosHardware
             Catch ex As ThreadAbortException
                 Throw
             Catch ex As Exception
+                DisposeDevice(ms_sScanner2)
                 ms_sScanner2 = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in scanner #2 watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -677,6 +692,7 @@ Public Class PosHardware
             Catch ex As ThreadAbortException
                 Throw
             Catch ex As Exception
+                DisposeDevice(ms_sScale)
                 ms_sScale = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in scale watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -687,25 +703,43 @@ Public Class PosHardware
 
     ''' <summary>
     ''' Sends a tare and a price per unit, both including tax, to the scale. It does nothing when
-    ''' there is no scale. It takes no mutex.
+    ''' there is no scale. It takes the scale mutex.
     ''' </summary>
     Public Shared Sub ScaleSetParams(decTareKg As Decimal, decPricePerUnitIncTax As Decimal)
-        If (ms_sScale Is Nothing) Then Exit Sub
+        If (ms_mScaleMutex.WaitOne) Then
+            Try
+                If (ms_sScale Is Nothing) Then Exit Sub
 
-        ms_sScale.SetParams(decTareKg, decPricePerUnitIncTax)
+                ms_sScale.SetParams(decTareKg, decPricePerUnitIncTax)
+            Finally
+                ms_mScaleMutex.ReleaseMutex()
+            End Try
+        End If
     End Sub
 
     Public Shared Sub ScaleResetParams()
-        If (ms_sScale Is Nothing) Then Exit Sub
+        If (ms_mScaleMutex.WaitOne) Then
+            Try
+                If (ms_sScale Is Nothing) Then Exit Sub
 
-        ' Zero tare and zero price.
-        ms_sScale.SetParams(0, 0)
+                ' Zero tare and zero price.
+                ms_sScale.SetParams(0, 0)
+            Finally
+                ms_mScaleMutex.ReleaseMutex()
+            End Try
+        End If
     End Sub
 
     Public Shared Sub ScalePerformZero()
-        If (ms_sScale Is Nothing) Then Exit Sub
+        If (ms_mScaleMutex.WaitOne) Then
+            Try
+                If (ms_sScale Is Nothing) Then Exit Sub
 
-        ms_sScale.PerformZero()
+                ms_sScale.PerformZero()
+            Finally
+                ms_mScaleMutex.ReleaseMutex()
+            End Try
+        End If
     End Sub
 
     ''' <summary>
@@ -877,6 +911,7 @@ Public Class PosHardware
             Catch ex As ThreadAbortException
                 Throw
             Catch ex As Exception
+                DisposeDevice(ms_cdCashDrawer)
                 ms_cdCashDrawer = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in cash drawer watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -897,10 +932,14 @@ Public Class PosHardware
                     If (Settings.DeviceCashDrawerAutoClose) Then
                         ms_cdCashDrawer.Open()
                     End If
-                    Dim blnResult As Boolean = ms_cdCashDrawer.Pop()
-                    If (Settings.DeviceCashDrawerAutoClose) Then
-                        ms_cdCashDrawer.Close()
-                    End If
+                    Dim blnResult As Boolean
+                    Try
+                        blnResult = ms_cdCashDrawer.Pop()
+                    Finally
+                        If (Settings.DeviceCashDrawerAutoClose) Then
+                            ms_cdCashDrawer.Close()
+                        End If
+                    End Try
                     Return blnResult
                 Else
                     If (String.IsNullOrEmpty(Settings.DeviceCashDrawer)) Then
@@ -1088,6 +1127,7 @@ Public Class PosHardware
             Catch ex As ThreadAbortException
                 Throw
             Catch ex As Exception
+                DisposeDevice(ms_pPrinter1)
                 ms_pPrinter1 = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in printer #1 watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -1272,6 +1312,7 @@ Public Class PosHardware
             Catch ex As ThreadAbortException
                 Throw
             Catch ex As Exception
+                DisposeDevice(ms_pPrinter2)
                 ms_pPrinter2 = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in printer #2 watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -1305,11 +1346,13 @@ Public Class PosHardware
                                 pPrinter.Open()
                             End If
 
-                            pPrinter.Print(lstReceipt, lavVoucher, wwWindow)
-
-                            If (Settings.DevicePrinterAutoClose) Then
-                                pPrinter.Close()
-                            End If
+                            Try
+                                pPrinter.Print(lstReceipt, lavVoucher, wwWindow)
+                            Finally
+                                If (Settings.DevicePrinterAutoClose) Then
+                                    pPrinter.Close()
+                                End If
+                            End Try
                         End If
                     Finally
                         ' This Finally runs before the outer Catch, so the mutex is free while the
@@ -1346,11 +1389,13 @@ Public Class PosHardware
                                 pPrinter.Open()
                             End If
 
-                            pPrinter.PrintBitmap(bBitmap, wwWindow)
-
-                            If (Settings.DevicePrinterAutoClose) Then
-                                pPrinter.Close()
-                            End If
+                            Try
+                                pPrinter.PrintBitmap(bBitmap, wwWindow)
+                            Finally
+                                If (Settings.DevicePrinterAutoClose) Then
+                                    pPrinter.Close()
+                                End If
+                            End Try
                         End If
                     Finally
                         mPrinterMutex.ReleaseMutex()
@@ -1449,6 +1494,7 @@ Public Class PosHardware
                     End If
                 End If
             Catch ex As Exception
+                DisposeDevice(ms_crSerialReceipt)
                 ms_crSerialReceipt = Nothing
                 Log.LogWarning(LOG_TAG, String.Format("Error in serial receipt watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
             Finally
@@ -1553,6 +1599,7 @@ Public Class PosHardware
                 Catch ex As ThreadAbortException
                     Throw
                 Catch ex As Exception
+                    DisposeDevice(ms_ldLineDisplay)
                     ms_ldLineDisplay = Nothing
                     Log.LogWarning(LOG_TAG, String.Format("Error in line display watchdog: {0} - {1}", ex.GetType().Name, ex.Message))
                 Finally
