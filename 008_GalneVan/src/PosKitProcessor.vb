@@ -26,7 +26,7 @@ Friend Class PosKitProcessor
             Dim pkBestKit As PosKitUsageEntry = Nothing
             Dim decBestSaving As Decimal
             For i As Integer = 0 To lstPotentialKits.Count - 1
-                If pkBestKit Is Nothing OrElse decBestSaving > lstKitSavings(i) Then
+                If pkBestKit Is Nothing OrElse decBestSaving < lstKitSavings(i) Then
                     pkBestKit = lstPotentialKits(i)
                     decBestSaving = lstKitSavings(i)
                 End If
@@ -137,19 +137,21 @@ Friend Class PosKitProcessor
                         ' weighed quantities do not make empty usages.
                         If decMinQty >= 0.0001D Then
                             dicRequiredQuantities(pkiItem.ID) -= decMinQty
+                            decLineItemQuantityLeft -= decMinQty
                             lstInPrelimKit.Add(New PosKitItemUsageEntry(pkiItem, plePosKitLineItem, decMinQty))
                             ' Once an item is covered it is removed. An empty dictionary means the
                             ' kit is complete.
                             If dicRequiredQuantities(pkiItem.ID) < 0.0001D Then
                                 dicRequiredQuantities.Remove(pkiItem.ID)
-                                Exit For
+                                If decLineItemQuantityLeft < 0.0001D Then Exit For
                             End If
                         End If
                     End If
                 Next
             Next
 
-            If dicRequiredQuantities.Count = 0 Then lstPreliminaryKits.Add(New PosKitUsageEntry(kitItem) With {.Items = lstInPrelimKit, .KitQuantity = 1})
+            ' A kit with no active items takes nothing, so it would be committed on every pass.
+            If dicRequiredQuantities.Count = 0 AndAlso lstInPrelimKit.Count > 0 Then lstPreliminaryKits.Add(New PosKitUsageEntry(kitItem) With {.Items = lstInPrelimKit, .KitQuantity = 1})
         Next
 
         Return lstPreliminaryKits
