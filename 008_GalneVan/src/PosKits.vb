@@ -251,6 +251,9 @@ Public Class PosKits
         ''' </summary>
         Public Function GetMatch(dicLineItems As Dictionary(Of String, PosKitLineItemQuantity)) As KitSearchMatch
             '
+            'A kit that takes no quantity could match without end
+            If Not Me.lstKitItems.Any(Function(ki) ki.Quantity > 0) Then Return Nothing
+            '
             'Temporary list holding matching kit items
             Dim lstMatch As New List(Of KitSearchMatchItem)
             '
