@@ -297,7 +297,8 @@ Public Class PosLoyaltyCard
 
             ' Goes through the property, so the record becomes dirty and raises PropertyChanged,
             ' and a later Save runs the full update with this balance.
-            Me.CardBalance = CLng(scCommand.ExecuteScalar())
+            Dim oResult As Object = scCommand.ExecuteScalar()
+            If oResult IsNot Nothing Then Me.CardBalance = CLng(oResult)
 
         End Using
 
