@@ -12,11 +12,11 @@ Public Class PosShopifyOrderPickItem
 
 #Region " ENUMS & Members "
     ''' <summary>
-    ''' CommandTimeout is measured in seconds, so 30000 is 500 minutes. It is a shared, writable
+    ''' CommandTimeout is measured in seconds, so 30 is 30 seconds. It is a shared, writable
     ''' field, and changing it affects every command this class builds afterwards. The SqlBulkCopy
     ''' calls below do not use it and keep their own timeout.
     ''' </summary>
-    Public Shared SQLTIMEOUT As Integer = 30000
+    Public Shared SQLTIMEOUT As Integer = 30
 
     Private m_gOrderPickItemID As Guid
     Private m_gOrderPickID As Guid
@@ -578,7 +578,7 @@ Public Class PosShopifyOrderPickItem
                     Using scMerge As SqlCommand = CreateBulkMerge(blnInsert, blnUpdate, blnDelete, scConnection, stTransaction)
                         ' ExecuteNonQuery runs the whole batch, the MERGE and the SELECT from
                         ' #Output. The selected rows are not read here.
-                        scMerge.ExecuteNonQuery()
+                        lngResult = scMerge.ExecuteNonQuery()
                     End Using
 
                 Finally
@@ -1143,7 +1143,7 @@ Public Class PosShopifyOrderPickItem
 
                     'Merge the records
                     Using scMerge As SqlCommand = CreateBulkMerge(blnInsert, blnUpdate, blnDelete, scConnection, stTransaction)
-                        Await scMerge.ExecuteNonQueryAsync
+                        lngResult = Await scMerge.ExecuteNonQueryAsync
                     End Using
 
                 Finally
