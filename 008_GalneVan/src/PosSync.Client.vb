@@ -41,11 +41,18 @@ Partial Public Class PosSync
       Reconnect()
     End Try
     ' A period of -1 ms keeps the timer one-shot, and the delay counts from the end of this run.
-    ms_tWatchdog.Change(TimeSpan.FromSeconds(5), TimeSpan.FromMilliseconds(-1))
+    Dim tWatchdog As Threading.Timer = ms_tWatchdog
+    If (tWatchdog Is Nothing = False) Then
+      Try
+        tWatchdog.Change(TimeSpan.FromSeconds(5), TimeSpan.FromMilliseconds(-1))
+      Catch ex As ObjectDisposedException
+      End Try
+    End If
   End Sub
   Public Shared Sub Connect()
     ' The flag is set first so the watchdog keeps the connection up from now on.
     ms_blnShouldBeConnected = True
+    If (ms_tWatchdog Is Nothing = True) Then ms_tWatchdog = New Threading.Timer(Sub(objState) WatchdogTimer(), Nothing, TimeSpan.FromSeconds(5), Timeout.InfiniteTimeSpan)
     Reconnect()
   End Sub
   Public Shared Sub Close()
@@ -64,7 +71,7 @@ Partial Public Class PosSync
 					RefreshOperators()
 					SendCurrentStatus()
 				Catch
-					ms_pscClient.Dispose()
+					If (ms_pscClient Is Nothing = False) Then ms_pscClient.Dispose()
 					ms_pscClient = Nothing
 				End Try
 			ElseIf (ms_pscClient Is Nothing = False) Then
@@ -128,7 +135,7 @@ Partial Public Class PosSync
 					SendCurrentStatus()
 					Return True
 				Catch
-					ms_pscClient.Dispose()
+					If (ms_pscClient Is Nothing = False) Then ms_pscClient.Dispose()
 					ms_pscClient = Nothing
 					Return False
 				End Try
@@ -466,7 +473,7 @@ End If
         ms_pscClient.NotifySaleInTender(ms_lngSaleID, ms_blnInTender)
       End If
     End If
-    If (ms_intOperatorCode Is Nothing = False) Then
+    If (ms_pscClient Is Nothing = False AndAlso ms_intOperatorCode Is Nothing = False) Then
       ms_pscClient.NotifyOperatorUpdated(ms_intOperatorCode, Settings.TerminalName, ms_lngSaleID, ms_decTotal, ms_blnInTender)
     End If
   End Sub
