@@ -80,7 +80,7 @@ Public Class PosTillCount
             If Not Equals(m_decValue, value) Then
                 m_decValue = value
                 m_blnIsDirty = True
-                RaisePropertyChanged("value")
+                RaisePropertyChanged("Value")
             End If
         End Set
     End Property
