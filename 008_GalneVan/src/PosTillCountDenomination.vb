@@ -56,7 +56,7 @@ Public Class PosTillCountDenomination
             If Not Equals(m_decValue, value) Then
                 m_decValue = value
                 m_blnIsDirty = True
-                RaisePropertyChanged("value")
+                RaisePropertyChanged("Value")
             End If
         End Set
     End Property
