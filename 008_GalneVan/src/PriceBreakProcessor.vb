@@ -79,13 +79,13 @@ Public Class PriceBreakProcessor
                 ' Only complete kits are priced. For example, a tier of Quantity 3 at
                 ' TotalPriceIncTax 10 with 7 units in the group gives 2 kits, so 20 is spread over
                 ' 6 units and the 7th unit keeps its normal price.
-                Dim iPriceBreakUpdates As Integer = CInt(Math.Floor(pPriceBreakUsage.TotalQuantity / pBestTier.Quantity)) 'number of complete kits
+                Dim iPriceBreakUpdates As Integer = CInt(Math.Truncate(pPriceBreakUsage.TotalQuantity / pBestTier.Quantity)) 'number of complete kits
                 Dim decNewTotalPriceIncTaxRemaining As Decimal = pBestTier.TotalPriceIncTax * iPriceBreakUpdates 'total price left to be deducted when calculating the cost of remaining products
                 Dim decQuantityToApplyPriceBreak As Decimal = pBestTier.Quantity * iPriceBreakUpdates 'total Quantity of items going on price break
                 For j As Integer = 0 To pPriceBreakUsage.SaleLines.Count - 1
                     Dim pSaleLine As SaleLineEntry = pPriceBreakUsage.SaleLines(j)
-                    Dim decQuantityForProduct As Decimal = Math.Min(decQuantityToApplyPriceBreak, pSaleLine.SaleLineUnitQuantity) 'amount of quantity we are using for this pricebreak provided we have less than we need
-                    Dim decPercentage As Decimal = Math.Min(decQuantityToApplyPriceBreak, pSaleLine.SaleLineUnitQuantity) / pSaleLine.SaleLineUnitQuantity 'share of this line's quantity going on the price break
+                    Dim decQuantityForProduct As Decimal = If(decQuantityToApplyPriceBreak < 0, Math.Max(decQuantityToApplyPriceBreak, pSaleLine.SaleLineUnitQuantity), Math.Min(decQuantityToApplyPriceBreak, pSaleLine.SaleLineUnitQuantity)) 'amount of quantity we are using for this pricebreak provided we have less than we need
+                    Dim decPercentage As Decimal = decQuantityForProduct / pSaleLine.SaleLineUnitQuantity 'share of this line's quantity going on the price break
                     Dim decNewPriceIncTax As Decimal 'newPriceInTax we will be updating
                     If j < pPriceBreakUsage.SaleLines.Count - 1 Then
                         ' This blends kit price and normal price by the share of the line that is
@@ -113,7 +113,7 @@ Public Class PriceBreakProcessor
                     ' Non-taxable products always get zero break tax.
                     If pSaleLine.Product.Taxable = True Then
                         If pSaleLine.Product.WeightBased Then
-                            decNewTaxPerItem = CDbl(decNewPriceIncTax) - (CDbl(decNewPriceIncTax) / 1.1 * CDbl(pSaleLine.SaleLine.Weight))
+                            decNewTaxPerItem = (CDbl(decNewPriceIncTax) - CDbl(decNewPriceIncTax) / 1.1) * CDbl(pSaleLine.SaleLine.Weight)
                         Else
                             decNewTaxPerItem = CDbl(decNewPriceIncTax) - (CDbl(decNewPriceIncTax) / 1.1)
                         End If
@@ -229,7 +229,7 @@ Public Class PriceBreakProcessor
                     Dim decNewTaxPerItem As Decimal
                     If pSaleLine.Product.Taxable = True Then
                         If pSaleLine.Product.WeightBased Then
-                            decNewTaxPerItem = CDbl(decNewPriceIncTax) - (CDbl(decNewPriceIncTax) / 1.1 * CDbl(pSaleLine.SaleLine.Weight))
+                            decNewTaxPerItem = (CDbl(decNewPriceIncTax) - CDbl(decNewPriceIncTax) / 1.1) * CDbl(pSaleLine.SaleLine.Weight)
                         Else
                             decNewTaxPerItem = CDbl(decNewPriceIncTax) - (CDbl(decNewPriceIncTax) / 1.1)
                         End If
