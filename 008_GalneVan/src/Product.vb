@@ -110,7 +110,7 @@ Public Class Product
         Me.ProductCode = ItemIfNull(drReader, oOrds.fldProductCode, String.Empty)
         m_strBarcode = ItemIfNull(drReader, oOrds.fldProductEANBarcode, String.Empty)
         m_strCustCode = ItemIfNull(drReader, oOrds.fldProductCustCode, Nothing)
-        Me.PricePerUnitExTax = ItemIfNull(drReader, oOrds.fldProductPrice, 0D)
+        m_decPricePerUnit = ItemIfNull(drReader, oOrds.fldProductPrice, 0D)
         m_decProductCostPrice = ItemIfNull(drReader, oOrds.fldProductValue, 0D)
         m_strDescription = ItemIfNull(drReader, oOrds.fldProductDescription, String.Empty)
         m_blnWeightBased = ItemIfNull(drReader, oOrds.fldProductWeightBase, False)
@@ -325,7 +325,10 @@ Public Class Product
             Return m_blnWeightBased
         End Get
         Set(value As Boolean)
-            SetValue(Of Boolean)(m_blnWeightBased, value)
+            If SetValue(Of Boolean)(m_blnWeightBased, value) Then
+                m_decStockLevel = If(m_blnWeightBased, m_decStockLevelWeight, m_decStockLevelCount)
+                RaisePropertyChanged("StockLevel")
+            End If
         End Set
     End Property
 
@@ -365,8 +368,11 @@ Public Class Product
             ' name too.
             If SetValue(Of Integer?)(m_intCategoryID, value) Then
                 If value.HasValue Then
-                    If m_dicCategories.ContainsKey(value.Value) Then
+                    If m_dicCategories IsNot Nothing AndAlso m_dicCategories.ContainsKey(value.Value) Then
                         m_strCategory = m_dicCategories(value.Value)
+                        RaisePropertyChanged("Category")
+                    Else
+                        m_strCategory = Nothing
                         RaisePropertyChanged("Category")
                     End If
                 Else
@@ -392,8 +398,11 @@ Public Class Product
         Set(value As Integer?)
             If SetValue(Of Integer?)(m_intTypeID, value) Then
                 If value.HasValue Then
-                    If m_dicTypes.ContainsKey(value.Value) Then
+                    If m_dicTypes IsNot Nothing AndAlso m_dicTypes.ContainsKey(value.Value) Then
                         m_strType = m_dicTypes(value.Value)
+                        RaisePropertyChanged("Type")
+                    Else
+                        m_strType = Nothing
                         RaisePropertyChanged("Type")
                     End If
                 Else
@@ -417,8 +426,11 @@ Public Class Product
         Set(value As Integer?)
             If SetValue(Of Integer?)(m_intLocationID, value) Then
                 If value.HasValue Then
-                    If m_dicLocations.ContainsKey(value.Value) Then
+                    If m_dicLocations IsNot Nothing AndAlso m_dicLocations.ContainsKey(value.Value) Then
                         m_strLocation = m_dicLocations(value.Value)
+                        RaisePropertyChanged("Location")
+                    Else
+                        m_strLocation = Nothing
                         RaisePropertyChanged("Location")
                     End If
                 Else
@@ -772,11 +784,11 @@ Public Class Product
     ''' </summary>
     Private Sub SetParams(scCommand As SqlClient.SqlCommand)
         scCommand.Parameters("@fldProductCode").Value = Me.ProductCode
-        scCommand.Parameters("@fldProductEANBarcode").Value = m_strBarcode
-        scCommand.Parameters("@fldProductCustCode").Value = m_strCustCode
+        scCommand.Parameters("@fldProductEANBarcode").Value = If(m_strBarcode, CType(DBNull.Value, Object))
+        scCommand.Parameters("@fldProductCustCode").Value = If(m_strCustCode, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductPrice").Value = m_decPricePerUnit
         scCommand.Parameters("@fldProductValue").Value = m_decProductCostPrice
-        scCommand.Parameters("@fldProductDescription").Value = m_strDescription
+        scCommand.Parameters("@fldProductDescription").Value = If(m_strDescription, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductWeightBase").Value = m_blnWeightBased
         scCommand.Parameters("@fldProductFixWeight").Value = m_decFixWeight
         scCommand.Parameters("@fldProductTax").Value = m_blnTaxable
@@ -785,8 +797,8 @@ Public Class Product
         scCommand.Parameters("@fldProductCategoryID").Value = If(m_intCategoryID, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductTypeID").Value = If(m_intTypeID, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductLocationID").Value = If(m_intLocationID, CType(DBNull.Value, Object))
-        scCommand.Parameters("@fldProductGrade").Value = m_strGrade
-        scCommand.Parameters("@fldProductPackage").Value = m_strPackage
+        scCommand.Parameters("@fldProductGrade").Value = If(m_strGrade, CType(DBNull.Value, Object))
+        scCommand.Parameters("@fldProductPackage").Value = If(m_strPackage, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductShelfSize").Value = If(m_intShelfSize, CType(DBNull.Value, Object))
         scCommand.Parameters("@fldProductLevelWeight").Value = m_decStockLevelWeight
         scCommand.Parameters("@fldProductLevel").Value = m_decStockLevelCount
