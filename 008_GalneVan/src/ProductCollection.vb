@@ -9,7 +9,7 @@ Public Class ProductOptionItem
     Public ReadOnly Property ProductCode As String
 
     Public Sub New(ppoiPosProductOptionItem As DbPcsPosProductOptionItem)
-        _ID = ppoiPosProductOptionItem.PosProductOptionID
+        _ID = ppoiPosProductOptionItem.PosProductOptionItemID
         _Order = ppoiPosProductOptionItem.PosProductOptionItemOrder
         _Name = ppoiPosProductOptionItem.PosProductOptionItemName
         _ProductCode = ppoiPosProductOptionItem.ProductCode
