@@ -260,13 +260,14 @@ Public Class ProductDisplayColumn
     ''' </summary>
     Public Sub Dispose() Implements IComponent.Dispose
         ' Removing itself from the site's container detaches the column from the designer. With no
-        ' site or no container, nothing happens.
+        ' site or no container, nothing is removed.
         SyncLock Me
             ' Here is our "removal" from the parent container
             If Not (Site Is Nothing) AndAlso Not (Site.Container Is Nothing) Then
                 Site.Container.Remove(Me)
             End If
         End SyncLock
+        RaiseEvent Disposed(Me, EventArgs.Empty)
     End Sub
 
     Public Overrides Function ToString() As String
