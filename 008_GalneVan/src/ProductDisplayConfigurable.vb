@@ -183,7 +183,7 @@ Public Class ProductDisplayConfigurable
         End Set
     End Property
 
-    <DefaultValue(GetType(Color), "Window")>
+    <DefaultValue(GetType(Color), "Highlight")>
     <Category("Appearance")>
     <Description("The background color to use for selected item.")>
     Public Property SelectedItemBackColor As Color
@@ -198,7 +198,7 @@ Public Class ProductDisplayConfigurable
         End Set
     End Property
 
-    <DefaultValue(GetType(Color), "WindowText")>
+    <DefaultValue(GetType(Color), "HighlightText")>
     <Category("Appearance")>
     <Description("The text color to use for selected item.")>
     Public Property SelectedItemForeColor As Color
@@ -397,13 +397,14 @@ Public Class ProductDisplayConfigurable
     End Sub
 
     Public Sub SelectLastLine()
-        ' With no list, the null-conditional skips the lookup, so Nothing is selected and still
+        ' With no list or an empty list, the lookup is skipped, so Nothing is selected and still
         ' reported. This bypasses the SelectedProduct setter, so the event fires even when the
         ' last row was already selected.
-        Dim spItem = m_pcProducts?.Item(m_pcProducts.Count - 1)
+        Dim spItem = If(m_pcProducts IsNot Nothing AndAlso m_pcProducts.Count > 0, m_pcProducts.Item(m_pcProducts.Count - 1), Nothing)
         m_pSelectedProduct = spItem
         ScrollToSelected()
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(spItem))
+        Invalidate()
     End Sub
 
     Private Sub m_sdccColumns_CollectionChanged(sender As Object, e As EventArgs) Handles m_pdccColumns.CollectionChanged
@@ -790,6 +791,7 @@ Public Class ProductDisplayConfigurable
             SendMessage(Handle, WM_SETREDRAW, 1, Nothing)
             Invalidate()
         End If
+        MyBase.OnScroll(se)
     End Sub
 
     Protected Overrides Sub OnSizeChanged(e As EventArgs)
@@ -920,7 +922,7 @@ Public Class ProductDisplayConfigurable
                                                       fmHeaderStringFormat = New StringFormat() With {.Alignment = StringAlignment.Near, .LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter, .FormatFlags = (StringFormatFlags.NoWrap)}
             gCanvas.FillRectangle(brushBackground, New Rectangle(0, intYPos, ClientWidth, m_intPropRowHeight))
 
-            For i = 0 To m_pdccColumns.Count - 1
+            For i = 0 To dsMetrics.Count - 1
                 If (m_pdccColumns.Item(i).Visible) Then
                     Using fmColumnFormat = New StringFormat With {.Alignment = m_pdccColumns(i).Alignment, .LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.Character, .FormatFlags = StringFormatFlags.NoWrap}
                         gCanvas.DrawString(GetDisplayText(pProduct, i), Font, brushForeground, dsMetrics.GetRect(i, intYPos, m_intPropRowHeight), fmColumnFormat)
