@@ -133,7 +133,7 @@ Public Class ProductDisplayConfigurableEntry
 		End Set
 	End Property
 
-	<Category("Appearance"), Description("The background color to use for selected item."), DefaultValue(GetType(Color), "Window")> _
+	<Category("Appearance"), Description("The background color to use for selected item."), DefaultValue(GetType(Color), "Highlight")> _
 	Public Property SelectedItemBackColor() As Color
 		Get
 			Return pdcDisplay.SelectedItemBackColor
@@ -143,7 +143,7 @@ Public Class ProductDisplayConfigurableEntry
 		End Set
 	End Property
 
-	<Category("Appearance"), Description("The text color to use for selected item."), DefaultValue(GetType(Color), "WindowText")> _
+	<Category("Appearance"), Description("The text color to use for selected item."), DefaultValue(GetType(Color), "HighlightText")> _
 	Public Property SelectedItemForeColor() As Color
 		Get
 			Return pdcDisplay.SelectedItemForeColor
@@ -359,7 +359,7 @@ Public Class ProductDisplayConfigurableEntry
 		tbEntry.Visible = e.Column.Visible
 
 		pnlEditors.Controls.Add(tbEntry)
-		m_lstEditorControls.Add(tbEntry)
+		m_lstEditorControls.Insert(e.Index, tbEntry)
 		If m_atmManager IsNot Nothing Then
 			If Not m_atmManager.EnrolledTextboxes.Contains(tbEntry) Then
 				m_atmManager.EnrolledTextboxes.Add(tbEntry)
@@ -383,6 +383,7 @@ Public Class ProductDisplayConfigurableEntry
 			If m_atmManager IsNot Nothing AndAlso m_atmManager.EnrolledTextboxes.Contains(tbEntry) Then
 				m_atmManager.EnrolledTextboxes.Remove(tbEntry)
 			End If
+			tbEntry.Dispose()
 		End If
 	End Sub
 
