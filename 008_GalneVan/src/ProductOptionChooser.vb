@@ -10,7 +10,7 @@ Public Class ProductOptionChooser
     Private m_poProductOption As ProductOption
     Private m_poiSelectedProductOptionItem As ProductOptionItem
     Private m_strTitle As String = String.Empty
-    Private m_lstOptions As List(Of OptionEntry)
+    Private m_lstOptions As New List(Of OptionEntry)
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     <Browsable(False)>
@@ -113,6 +113,7 @@ Public Class ProductOptionChooser
 
     Private Sub LoadProductOptionItems()
         m_lstOptions = New List(Of OptionEntry)
+        If Me.ProductOption Is Nothing Then Return
         ' Buttons follow ascending Order and are created new on every load.
         For Each poiProductOptionItem As ProductOptionItem In Me.ProductOption.Items.OrderBy(Function(poi) poi.Order)
             Dim cobButton As CustomOptionButton = CreateOptionButton(poiProductOptionItem)
