@@ -200,19 +200,19 @@ Public Class ProductPrinter
                             ' We're done writing data, so gracefully close everything up.
                             EndPagePrinter(hPrinter)
                         Else
-                            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' StartPagePrinter
+                            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())    ' StartPagePrinter
                         End If
                     Finally
                         EndDocPrinter(hPrinter)
                     End Try
                 Else
-                    Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' StartDocPrinter
+                    Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())    ' StartDocPrinter
                 End If
             Finally
                 ClosePrinter(hPrinter)
             End Try
         Else
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' OpenPrinter
+            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())    ' OpenPrinter
         End If
 
     End Sub
@@ -233,7 +233,7 @@ Public Class ProductPrinter
         ' Free the unmanaged memory that you allocated earlier.
         Marshal.FreeCoTaskMem(ipUnmanagedBytes)
         If Not blnWritten Then
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' WritePrinter
+            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error())    ' WritePrinter
         End If
     End Sub
 
@@ -271,7 +271,7 @@ Public Class ProductPrinter
                 If Cache.ProductsByCode.ContainsKey(selectedLine.ProductCode) Then
                     productResult = Cache.ProductsByCode.Item(selectedLine.ProductCode)
 
-                    If Me.Categories.Contains(productResult.CategoryID.Value) Then
+                    If productResult.CategoryID.HasValue AndAlso Me.Categories.Contains(productResult.CategoryID.Value) Then
                         lstResult.Add(selectedLine)
                     End If
 
