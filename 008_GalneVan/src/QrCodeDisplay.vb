@@ -22,6 +22,7 @@ Public Class QrCodeDisplay
             m_strQrCodeData = Value
             If m_bBackBuffer IsNot Nothing Then
                 m_bBackBuffer.Dispose()
+                m_bBackBuffer = Nothing
             End If
             m_bBackBuffer = CreateBitmap()
             Invalidate()
