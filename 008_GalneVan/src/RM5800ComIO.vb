@@ -116,7 +116,12 @@ Public Class RM5800ComIO
 
         If Not m_sfhDeviceHandle.IsInvalid Then
             Buffer.BlockCopy(abytData, intOffset, abytWriteBuffer, 0, intLength)
-            WriteFile(m_sfhDeviceHandle, abytWriteBuffer, intLength, dwBytesWritten, IntPtr.Zero)
+            If Not WriteFile(m_sfhDeviceHandle, abytWriteBuffer, intLength, dwBytesWritten, IntPtr.Zero) Then
+                ThrowExceptionForFail(System.Runtime.InteropServices.Marshal.GetLastWin32Error,
+                                      String.Format("Failed to write to COM port ""{0}""", _Port))
+            ElseIf dwBytesWritten <> intLength Then
+                Throw New System.IO.IOException(String.Format("Wrote {0} of {1} bytes to COM port ""{2}""", dwBytesWritten, intLength, _Port))
+            End If
         End If
 
     End Sub
