@@ -29,6 +29,7 @@ Public Class RM5800CommsTimeoutHandler
     Private m_areCommandWaiting As AutoResetEvent
     Private m_areCommandTick As AutoResetEvent
     Private m_blnDisposed As Boolean
+    Private m_blnStopRequested As Boolean
 #End Region
 
 #Region "Construction, Run, Finally"
@@ -47,9 +48,9 @@ Public Class RM5800CommsTimeoutHandler
 
     Private Sub ProcessingThread()
         Try
-            ' This loop has no exit of its own. Only an exception reaching the outer Catch ends
-            ' the thread, and that exception is swallowed.
-            Do While True
+            ' This loop ends once Dispose requests a stop. An exception reaching the outer Catch
+            ' also ends the thread, and that exception is swallowed.
+            Do While Not m_blnStopRequested
                 If m_areCommandWaiting.WaitOne Then
                     Dim ccCommand As CommsCommand
 
@@ -130,7 +131,11 @@ Public Class RM5800CommsTimeoutHandler
                             ccCommand.Exception = x
                         End Try
                         If Not ccCommand.CommandComplete Is Nothing Then
-                            ccCommand.CommandComplete.Set()
+                            Try
+                                ccCommand.CommandComplete.Set()
+                            Catch exDisposed As ObjectDisposedException
+                                ' The caller has already stopped waiting for this command.
+                            End Try
                         End If
                     End If
                 End If
@@ -251,6 +256,14 @@ Public Class RM5800CommsTimeoutHandler
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not m_blnDisposed Then
             If disposing Then
+                m_blnStopRequested = True
+                If Not m_areCommandWaiting Is Nothing Then
+                    m_areCommandWaiting.Set()
+                End If
+                If Not m_tProcessingThread Is Nothing Then
+                    ' Bounded: a worker stuck in a read on a silent device must not hang Dispose.
+                    m_tProcessingThread.Join(500)
+                End If
                 If Not m_areCommandWaiting Is Nothing Then
                     m_areCommandWaiting.Dispose()
                 End If
