@@ -81,8 +81,8 @@ Public Class RM5800Printer
     Public Function ConfigureForReceipt() As List(Of PrinterErrorEnum)
         SyncLock ms_objUnitOfWorkSyncRoot ' Lock is for the whole unit of work operation
             ' Paper type sensor is not reliable.  If configured, just turn off the paper type check (can't turn off the top of foil sensor).
-            If m_blnIgnorePaperType Then
-                ' With the paper-type check ignored, nothing is sent and no status is read. The
+            If Not m_blnIgnorePaperType Then
+                ' With the paper-type check in use, nothing is sent and no status is read. The
                 ' empty list is returned at once.
                 Return New List(Of PrinterErrorEnum)
             End If
