@@ -23,13 +23,17 @@ Public Class ReceiptDataDictionary
 
         If Not wasEmpty Then
 
-            reader.ReadStartElement()
-
-            Dim keyVal As String = (reader.GetAttribute("value"))
-
             reader.MoveToContent()
 
-            Add(reader.Name, reader.Value)
+            While reader.NodeType = System.Xml.XmlNodeType.Element
+
+                Dim keyVal As String = (reader.GetAttribute("name"))
+
+                Add(keyVal, reader.ReadElementContentAsString())
+
+                reader.MoveToContent()
+
+            End While
 
             reader.ReadEndElement()
 
