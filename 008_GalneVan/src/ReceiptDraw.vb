@@ -34,6 +34,7 @@ Public MustInherit Class ReceiptDraw
                     ' Reset drops every line made so far and restores default style and a barcode
                     ' height of zero.
                     lstLines.Clear()
+                    lstCharacters = New List(Of Character)
                     intCharOffset = 0
                     blnWide = False
                     blnHigh = False
@@ -161,6 +162,10 @@ Public MustInherit Class ReceiptDraw
 
         For intLine As Integer = 0 To intBarcodeHeight - 1
             Dim bytLine(0 To intWidthDots - 1) As Byte
+
+            For i = 0 To bytLine.Length - 1
+                bytLine(i) = &HFF
+            Next
 
             intIndex = 0
             intBarcodePosition = 0
