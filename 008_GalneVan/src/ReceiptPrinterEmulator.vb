@@ -13,7 +13,7 @@ Partial Public Class ReceiptPrinterEmulator
         ' left blank.
         Dim intFullHeight As Integer = MeasureHeight(lstDraw, rfFont.CharHeight)
 
-        Dim bmpResult As New Bitmap(intWidthDots, intFullHeight, Imaging.PixelFormat.Format24bppRgb)
+        Dim bmpResult As New Bitmap(intWidthDots, Math.Max(intFullHeight, 1), Imaging.PixelFormat.Format24bppRgb)
 
         Using gCanvas As Graphics = Graphics.FromImage(bmpResult)
             ' Areas no item draws on, such as the space to the right of short text, must show as
