@@ -124,8 +124,9 @@ Public Class ReceiptPrinterOpos
                 If Not String.IsNullOrEmpty(Settings.DevicePrinter) Then
                     If (m_ppPrinter Is Nothing) Then
                         Try
-                            m_ppPrinter = FindPrinter()
+                            Open()
                         Catch ex As Exception
+                            Close()
                             m_ppPrinter = Nothing
                         End Try
                     End If
@@ -144,79 +145,117 @@ Public Class ReceiptPrinterOpos
                                   ByVal wwWindow As IWin32Window)
 
         OnWatchdog()
-        If Not (m_ppPrinter Is Nothing) Then
-            If m_ppPrinter.Claimed Then
-                ' Where transactions are supported, output is buffered from here until the Normal
-                ' call after the cut, so the receipt goes out as one job.
-                m_ppPrinter.AsyncMode = True
+        Dim blnAsyncMode As Boolean = False
+        Dim blnTransaction As Boolean = False
+        Try
+            If Not (m_ppPrinter Is Nothing) Then
+                If m_ppPrinter.Claimed Then
+                    ' Where transactions are supported, output is buffered from here until the Normal
+                    ' call after the cut, so the receipt goes out as one job.
+                    m_ppPrinter.AsyncMode = True
+                    blnAsyncMode = True
 
-                If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Transaction)
+                    If m_ppPrinter.CapTransaction Then
+                        m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Transaction)
+                        blnTransaction = True
+                    End If
 
-                'Print
-                PrintEntities(lstReceiptEntities)
-                If (Not lavVoucher Is Nothing) AndAlso (WidthPixels > 0) Then
-                    ' Two blank lines separate the voucher from the receipt body.
-                    m_ppPrinter.PrintNormal(PrinterStation.Receipt, vbCrLf + vbCrLf)
-                    Using bVoucher As Bitmap = lavVoucher.RenderReceptBitmap(WidthPixels)
-                        Using bmpBW As Bitmap = PrinterControlSequences.GetBitmapBlackWhite(bVoucher)
-                            ' An alignment of 0 places the bitmap zero dots from the left edge.
-                            m_ppPrinter.PrintBitmap(PrinterStation.Receipt, SaveBitmap(bmpBW), bVoucher.Width, 0)
+                    'Print
+                    PrintEntities(lstReceiptEntities)
+                    If (Not lavVoucher Is Nothing) AndAlso (WidthPixels > 0) Then
+                        ' Two blank lines separate the voucher from the receipt body.
+                        m_ppPrinter.PrintNormal(PrinterStation.Receipt, vbCrLf + vbCrLf)
+                        Using bVoucher As Bitmap = lavVoucher.RenderReceptBitmap(WidthPixels)
+                            Using bmpBW As Bitmap = PrinterControlSequences.GetBitmapBlackWhite(bVoucher)
+                                ' An alignment of 0 places the bitmap zero dots from the left edge.
+                                m_ppPrinter.PrintBitmap(PrinterStation.Receipt, SaveBitmap(bmpBW), bVoucher.Width, 0)
+                            End Using
                         End Using
-                    End Using
-                End If
-                If Settings.ExtraLinesBeforeReceiptCut > 0 Then
-                    m_ppPrinter.PrintNormal(PrinterStation.Receipt, ReceiptPrinter.RepeatString(vbCrLf, Settings.ExtraLinesBeforeReceiptCut))
-                End If
-                ' 95 asks for a 95 percent partial cut rather than a full cut.
-                m_ppPrinter.CutPaper(95)
+                    End If
+                    If Settings.ExtraLinesBeforeReceiptCut > 0 Then
+                        m_ppPrinter.PrintNormal(PrinterStation.Receipt, ReceiptPrinter.RepeatString(vbCrLf, Settings.ExtraLinesBeforeReceiptCut))
+                    End If
+                    ' 95 asks for a 95 percent partial cut rather than a full cut.
+                    m_ppPrinter.CutPaper(95)
 
-                If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
-                m_ppPrinter.AsyncMode = False
+                    If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
+                    blnTransaction = False
+                    m_ppPrinter.AsyncMode = False
+                    blnAsyncMode = False
+                End If
             End If
-        End If
+        Finally
+            Try
+                If blnTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
+            Catch ex As Exception
+            End Try
+            Try
+                If blnAsyncMode Then m_ppPrinter.AsyncMode = False
+            Catch ex As Exception
+            End Try
 
-        ' The service object reads bitmaps by path, so files are removed only after all print
-        ' calls have been issued.
-        For Each strPathName As String In m_lstFilesToDelete
-            File.Delete(strPathName)
-        Next
-        m_lstFilesToDelete.Clear()
+            ' The service object reads bitmaps by path, so files are removed only after all print
+            ' calls have been issued.
+            For Each strPathName As String In m_lstFilesToDelete
+                File.Delete(strPathName)
+            Next
+            m_lstFilesToDelete.Clear()
+        End Try
     End Sub
 
     Public Overrides Sub PrintBitmap(ByVal bBitmap As Bitmap,
                                      ByVal wwWindow As IWin32Window)
 
         OnWatchdog()
-        If Not (m_ppPrinter Is Nothing) Then
-            If m_ppPrinter.Claimed Then
-                m_ppPrinter.AsyncMode = True
+        Dim blnAsyncMode As Boolean = False
+        Dim blnTransaction As Boolean = False
+        Try
+            If Not (m_ppPrinter Is Nothing) Then
+                If m_ppPrinter.Claimed Then
+                    m_ppPrinter.AsyncMode = True
+                    blnAsyncMode = True
 
-                If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Transaction)
+                    If m_ppPrinter.CapTransaction Then
+                        m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Transaction)
+                        blnTransaction = True
+                    End If
 
-                'Print
-                Using bmpBW As Bitmap = PrinterControlSequences.GetBitmapBlackWhite(bBitmap)
-                    m_ppPrinter.PrintBitmap(PrinterStation.Receipt, SaveBitmap(bmpBW), bBitmap.Width, 0)
-                End Using
+                    'Print
+                    Using bmpBW As Bitmap = PrinterControlSequences.GetBitmapBlackWhite(bBitmap)
+                        m_ppPrinter.PrintBitmap(PrinterStation.Receipt, SaveBitmap(bmpBW), bBitmap.Width, 0)
+                    End Using
 
-                Dim strFooter As String = String.Empty
-                ' Feeds enough lines to bring the end of the image past the cutter, plus the
-                ' configured extra, e.g. 4 + 2 gives 6 line feeds.
-                For intIndex As Integer = 1 To m_ppPrinter.RecLinesToPaperCut + Settings.ExtraLinesBeforeReceiptCut
-                    strFooter += vbCrLf
-                Next
-                m_ppPrinter.PrintNormal(PrinterStation.Receipt, strFooter)
+                    Dim strFooter As String = String.Empty
+                    ' Feeds enough lines to bring the end of the image past the cutter, plus the
+                    ' configured extra, e.g. 4 + 2 gives 6 line feeds.
+                    For intIndex As Integer = 1 To m_ppPrinter.RecLinesToPaperCut + Settings.ExtraLinesBeforeReceiptCut
+                        strFooter += vbCrLf
+                    Next
+                    m_ppPrinter.PrintNormal(PrinterStation.Receipt, strFooter)
 
-                m_ppPrinter.CutPaper(95)
+                    m_ppPrinter.CutPaper(95)
 
-                If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
-                m_ppPrinter.AsyncMode = False
+                    If m_ppPrinter.CapTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
+                    blnTransaction = False
+                    m_ppPrinter.AsyncMode = False
+                    blnAsyncMode = False
+                End If
             End If
-        End If
+        Finally
+            Try
+                If blnTransaction Then m_ppPrinter.TransactionPrint(PrinterStation.Receipt, PrinterTransactionControl.Normal)
+            Catch ex As Exception
+            End Try
+            Try
+                If blnAsyncMode Then m_ppPrinter.AsyncMode = False
+            Catch ex As Exception
+            End Try
 
-        For Each strPathName As String In m_lstFilesToDelete
-            File.Delete(strPathName)
-        Next
-        m_lstFilesToDelete.Clear()
+            For Each strPathName As String In m_lstFilesToDelete
+                File.Delete(strPathName)
+            Next
+            m_lstFilesToDelete.Clear()
+        End Try
     End Sub
 
     ''' <summary>
