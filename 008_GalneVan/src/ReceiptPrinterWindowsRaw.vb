@@ -255,19 +255,19 @@ Public Class ReceiptPrinterWindowsRaw
                             ' We're done writing data, so gracefully close everything up.
                             EndPagePrinter(hPrinter)
                         Else
-                            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' StartPagePrinter
+                            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())    ' StartPagePrinter
                         End If
                     Finally
                         EndDocPrinter(hPrinter)
                     End Try
                 Else
-                    Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' StartDocPrinter
+                    Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())    ' StartDocPrinter
                 End If
             Finally
                 ClosePrinter(hPrinter)
             End Try
         Else
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' OpenPrinter
+            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())    ' OpenPrinter
         End If
 
     End Sub
@@ -292,7 +292,7 @@ Public Class ReceiptPrinterWindowsRaw
         ' The result is checked only after the buffer is freed, so a failed write does not keep
         ' the memory.
         If Not blnWritten Then
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error())    ' WritePrinter
+            Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())    ' WritePrinter
         End If
     End Sub
 
