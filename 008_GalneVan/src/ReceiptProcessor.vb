@@ -29,7 +29,7 @@ Public Class ReceiptProcessor
     Public Shared Function Process(rdsData As IReceiptDataSource, prReceiptFormat As DbPcsPosReceipt, intReceiptWidthChars As Integer, intWeightDecimalPlaces As Integer, blnReprint As Boolean) As List(Of String)
         Dim xct As XslCompiledTransform
 
-        Using s As New IO.MemoryStream(System.Text.Encoding.Default.GetBytes(prReceiptFormat.ReceiptXslt))
+        Using s As New IO.StringReader(prReceiptFormat.ReceiptXslt)
             Using r As New XmlTextReader(s)
                 ' The reader does not resolve external DTDs or entities.
                 r.XmlResolver = Nothing
