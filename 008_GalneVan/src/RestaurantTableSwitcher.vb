@@ -297,8 +297,8 @@ Imports System.Windows.Forms.Design
                 intXOffset = 0
                 intYOffset = m_intButtonSize
         End Select
-        intX = 0
-        intY = 0
+        intX = Me.AutoScrollPosition.X
+        intY = Me.AutoScrollPosition.Y
         ' Everything is drawn into an offscreen bitmap and then copied in one call, so the screen
         ' never shows a half-drawn list.
         Using bmpDB As New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height, Imaging.PixelFormat.Format32bppArgb)
@@ -336,27 +336,27 @@ Imports System.Windows.Forms.Design
     End Sub
     ''' <summary>
     ''' The scroll extent is the shown button count times ButtonSize along the orientation axis, and
-    ''' the client size across it. Example: four tables with a sale, hiding on, vertical, ButtonSize
+    ''' zero across it. Example: four tables with a sale, hiding on, vertical, ButtonSize
     ''' 25 gives a height of 100. An empty list gives 0, so there is no scrolling.
     ''' </summary>
     Private Sub AdjustSize()
         If m_blnHideTablesWithoutSale Then
             Select Case m_rtsoeOrientation
                 Case RestaurantTableSwitcherOrientationEnum.Vertical
-                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.ClientSize.Width, Me.NumberOfActiveTables * m_intButtonSize)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(0, Me.NumberOfActiveTables * m_intButtonSize)
                 Case RestaurantTableSwitcherOrientationEnum.Horizontal
-                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.NumberOfActiveTables * m_intButtonSize, Me.ClientSize.Height)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.NumberOfActiveTables * m_intButtonSize, 0)
                 Case Else
-                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.ClientSize.Width, Me.NumberOfActiveTables * m_intButtonSize)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(0, Me.NumberOfActiveTables * m_intButtonSize)
             End Select
         Else
             Select Case m_rtsoeOrientation
                 Case RestaurantTableSwitcherOrientationEnum.Vertical
-                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.ClientSize.Width, m_rtcTables.Count * m_intButtonSize)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(0, m_rtcTables.Count * m_intButtonSize)
                 Case RestaurantTableSwitcherOrientationEnum.Horizontal
-                    Me.AutoScrollMinSize = New System.Drawing.Size(m_rtcTables.Count * m_intButtonSize, Me.ClientSize.Height)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(m_rtcTables.Count * m_intButtonSize, 0)
                 Case Else
-                    Me.AutoScrollMinSize = New System.Drawing.Size(Me.ClientSize.Width, m_rtcTables.Count * m_intButtonSize)
+                    Me.AutoScrollMinSize = New System.Drawing.Size(0, m_rtcTables.Count * m_intButtonSize)
             End Select
         End If
         Call Me.Invalidate()
@@ -385,8 +385,8 @@ Imports System.Windows.Forms.Design
                 intXOffset = 0
                 intYOffset = m_intButtonSize
         End Select
-        intPosX = 0
-        intPosY = 0
+        intPosX = Me.AutoScrollPosition.X
+        intPosY = Me.AutoScrollPosition.Y
         For Each rtCurTable In Me.Tables
             If rtCurTable.HasSale OrElse m_blnHideTablesWithoutSale = False Then
                 ' Bounds use the same layout as OnPaint, in collection order, with only shown
@@ -419,7 +419,13 @@ Imports System.Windows.Forms.Design
         Dim rtCurTable As RestaurantTable
         intButtonWidth = Me.ButtonWidth
         intButtonHeight = Me.ButtonHeight
-        If m_blnHideTablesWithoutSale Then
+        Select Case m_rtsoeOrientation
+            Case RestaurantTableSwitcherOrientationEnum.Horizontal
+                intOffsetX = m_intButtonSize
+            Case Else
+                intOffsetY = m_intButtonSize
+        End Select
+        If Not m_blnHideTablesWithoutSale Then
             For Each rtCurTable In Me.Tables
                 If rtCurTable Is rtTable Then
                     rcBoundries = New Rectangle(intPosX, intPosY, intButtonWidth, intButtonHeight) : blnFound = True : Exit For
@@ -442,25 +448,25 @@ Imports System.Windows.Forms.Design
         If blnFound = True Then
             Select Case m_rtsoeOrientation
                 Case RestaurantTableSwitcherOrientationEnum.Vertical
-                    If rcBoundries.Y < Me.AutoScrollPosition.Y Then
+                    If rcBoundries.Y < -Me.AutoScrollPosition.Y Then
                         Me.AutoScrollPosition = New Point(0, rcBoundries.Y)
                     Else
-                        If rcBoundries.Y + rcBoundries.Height >= Me.AutoScrollPosition.Y + Me.ClientSize.Height Then Return
-                        Me.AutoScrollPosition = New Point(0, rcBoundries.Y + Me.ClientSize.Height - rcBoundries.Height)
+                        If rcBoundries.Y + rcBoundries.Height <= -Me.AutoScrollPosition.Y + Me.ClientSize.Height Then Return
+                        Me.AutoScrollPosition = New Point(0, rcBoundries.Y + rcBoundries.Height - Me.ClientSize.Height)
                     End If
                 Case RestaurantTableSwitcherOrientationEnum.Horizontal
-                    If rcBoundries.X < Me.AutoScrollPosition.X Then
+                    If rcBoundries.X < -Me.AutoScrollPosition.X Then
                         Me.AutoScrollPosition = New Point(rcBoundries.X, 0)
                     Else
-                        If rcBoundries.X + rcBoundries.Width >= Me.AutoScrollPosition.X + Me.ClientSize.Width Then Return
-                        Me.AutoScrollPosition = New Point(rcBoundries.X + Me.ClientSize.Width - rcBoundries.Width, 0)
+                        If rcBoundries.X + rcBoundries.Width <= -Me.AutoScrollPosition.X + Me.ClientSize.Width Then Return
+                        Me.AutoScrollPosition = New Point(rcBoundries.X + rcBoundries.Width - Me.ClientSize.Width, 0)
                     End If
                 Case Else
-                    If rcBoundries.Y < Me.AutoScrollPosition.Y Then
+                    If rcBoundries.Y < -Me.AutoScrollPosition.Y Then
                         Me.AutoScrollPosition = New Point(0, rcBoundries.Y)
                     Else
-                        If rcBoundries.Y + rcBoundries.Height >= Me.AutoScrollPosition.Y + Me.ClientSize.Height Then Return
-                        Me.AutoScrollPosition = New Point(0, rcBoundries.Y + Me.ClientSize.Height - rcBoundries.Height)
+                        If rcBoundries.Y + rcBoundries.Height <= -Me.AutoScrollPosition.Y + Me.ClientSize.Height Then Return
+                        Me.AutoScrollPosition = New Point(0, rcBoundries.Y + rcBoundries.Height - Me.ClientSize.Height)
                     End If
             End Select
         End If
