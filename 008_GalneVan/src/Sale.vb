@@ -735,7 +735,7 @@ Public Class Sale
             scReturn = New SqlClient.SqlCommand(sQuery, scConnection)
         End If
         With scReturn.Parameters
-            .Add("@fldSaleDateTime", SqlDbType.Date)
+            .Add("@fldSaleDateTime", SqlDbType.DateTime)
             ' Values outside the SmallInt range fail when the command runs.
             .Add("@fldOperatorCode", SqlDbType.SmallInt)
             .Add("@fldCustomerID", SqlDbType.BigInt)
@@ -780,7 +780,7 @@ Public Class Sale
         End If
         With scReturn.Parameters
             .Add("@fldSaleID", SqlDbType.BigInt)
-            .Add("@fldSaleDateTime", SqlDbType.Date)
+            .Add("@fldSaleDateTime", SqlDbType.DateTime)
             .Add("@fldOperatorCode", SqlDbType.SmallInt)
             .Add("@fldCustomerID", SqlDbType.BigInt)
             .Add("@fldSaleMoneyReceived", SqlDbType.Money)
@@ -1083,8 +1083,9 @@ Public Class Sale
         Me.m_gTableID = New Guid?
         Me.m_gLoyaltyCardID = New Guid?
 
-        ' Both flags end False, so the reset itself does not count as an unsaved change.
-        Me.IsNew = False
+        ' The sale ends new and clean, so the reset itself does not count as an unsaved change
+        ' and the next Save inserts it.
+        Me.IsNew = True
         Me.IsDirty = False
     End Sub
 
