@@ -734,9 +734,9 @@ Public Class SaleDisplayConfigurableEntry
 
         ' Add to the list
         pnlEditors.Controls.Add(txtNew)
-        ' The box is appended, so the two lists stay in step only while each added column arrives
-        ' at the end of the collection.
-        m_lstEditorControls.Add(txtNew)
+        ' The box is inserted at the column's index, so the two lists stay in step wherever the
+        ' column arrives in the collection.
+        m_lstEditorControls.Insert(e.Index, txtNew)
         ' Enrolling lets atmManager make this box the active textbox and route keypad input to it.
         atmManager.EnrolledTextboxes.Add(txtNew)
 
@@ -756,6 +756,7 @@ Public Class SaleDisplayConfigurableEntry
         ' With the handler detached, the removed box can no longer raise EntryChanged, even if its
         ' text is set later.
         RemoveHandler txtBox.TextChanged, AddressOf Textbox_TextChanged
+        txtBox.Dispose()
 
     End Sub
 
