@@ -86,6 +86,7 @@ Public Class SaleDisplayConfigurableNew
         ScrollToSelected()
 
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(slHighest))
+        Invalidate()
     End Sub
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Content), _
@@ -267,7 +268,7 @@ Public Class SaleDisplayConfigurableNew
     End Property
 
     <DefaultValue(GetType(Color), _
-     "Window"), _
+     "Highlight"), _
      Category("Appearance"), _
      Description("The background color to use for selected item.")> _
     Public Property SelectedItemBackColor As Color
@@ -282,7 +283,7 @@ Public Class SaleDisplayConfigurableNew
         End Set
     End Property
     <DefaultValue(GetType(Color), _
-     "WindowText"), _
+     "HighlightText"), _
      Category("Appearance"), _
      Description("The text color to use for selected item.")> _
     Public Property SelectedItemForeColor As Color
@@ -532,6 +533,7 @@ Public Class SaleDisplayConfigurableNew
     ''' </summary>
     Private Sub m_sSale_ItemAdded(ByVal sender As Object, ByVal e As SaleLineAddedEventArgs) Handles m_sSale.ItemAdded
         m_slSelectedRow = e.SaleLine
+        AdjustSize()
         ScrollToSelected()
 
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(m_slSelectedRow))
@@ -675,6 +677,7 @@ Public Class SaleDisplayConfigurableNew
             SendMessage(Handle, WM_SETREDRAW, 1, 0)
             Invalidate()
         End If
+        MyBase.OnScroll(se)
     End Sub
     ''' <summary>
     ''' OnPaint covers the rows, the area below them and the header, so no separate background pass
@@ -685,7 +688,7 @@ Public Class SaleDisplayConfigurableNew
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim slRoot As SaleLine = SelectedRootRow
-        Dim dsMetrics As DisplaySizing = New DisplaySizing(m_sdccColumns, m_intPropColumnSeparatorWidth, m_intPropRowSeparatorHeight, ClientSize.Width, VerticalScroll.Visible)
+        Dim dsMetrics As DisplaySizing = New DisplaySizing(Columns, m_intPropColumnSeparatorWidth, m_intPropRowSeparatorHeight, ClientSize.Width, VerticalScroll.Visible)
         Dim intClientWidth As Integer = ClientWidth
         Dim intYPos As Integer = 0
         Dim intScrollAdjustedPos As Integer
@@ -970,7 +973,7 @@ Public Class SaleDisplayConfigurableNew
         End If
 
         ' AutoScrollPosition is set with positive values although it reads back negative.
-        If blnScroll Then AutoScrollPosition = New Point(0, intStart + HeaderHeight)
+        If blnScroll Then AutoScrollPosition = New Point(0, intStart)
     End Sub
 
     Private Function GetDisplayList() As List(Of DisplayItem)
