@@ -248,7 +248,7 @@ Public Class SaleDisplayMultipart
     End Property
 
     Private m_cSelectedItemBackColor As Color = Color.FromKnownColor(KnownColor.Highlight)
-    <DefaultValue(GetType(Color), "Window"),
+    <DefaultValue(GetType(Color), "Highlight"),
      Category("Appearance"),
      Description("The background color to use for selected item.")>
     Public Property SelectedItemBackColor() As Color
@@ -264,7 +264,7 @@ Public Class SaleDisplayMultipart
     End Property
 
     Private m_cSelectedItemForeColor As Color = Color.FromKnownColor(KnownColor.HighlightText)
-    <DefaultValue(GetType(Color), "WindowText"),
+    <DefaultValue(GetType(Color), "HighlightText"),
      Category("Appearance"),
      Description("The text color to use for selected item.")>
     Public Property SelectedItemForeColor() As Color
@@ -366,13 +366,13 @@ Public Class SaleDisplayMultipart
             Return m_drSelectedRow
         End Get
         Set(ByVal value As dsSaleEntry.dtSaleLinesRow)
-            ' Assignments equal to the current row, and values that the table's Rows.Contains
-            ' does not accept, are ignored without raising SelectedRowChanged. The table
+            ' Assignments equal to the current row, and values that are not rows of the
+            ' table, are ignored without raising SelectedRowChanged. The table
             ' events and mouse clicks write m_drSelectedRow directly and always raise the
             ' event.
             If (Not m_drSelectedRow Is value) AndAlso
                (Not m_dtSaleLinesTable Is Nothing AndAlso
-               m_dtSaleLinesTable.Rows.Contains(value)) Then
+               m_dtSaleLinesTable.Rows.IndexOf(value) >= 0) Then
                 m_drSelectedRow = value
                 RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(m_drSelectedRow))
                 Me.Invalidate()
@@ -393,7 +393,7 @@ Public Class SaleDisplayMultipart
                 Do Until drRoot.IsParentIndexNull()
                     Dim blnFound As Boolean = False
                     For Each dataRow As dsSaleEntry.dtSaleLinesRow In m_dtSaleLinesTable
-                        If (dataRow.Index = drRoot.ParentIndex AndAlso Not drRoot.Index = dataRow.Index) Then
+                        If (dataRow.RowState <> DataRowState.Deleted AndAlso dataRow.Index = drRoot.ParentIndex AndAlso Not drRoot.Index = dataRow.Index) Then
                             drRoot = dataRow
                             blnFound = True
                             Exit For
@@ -440,18 +440,26 @@ Public Class SaleDisplayMultipart
 
     Private Sub m_dtSaleLinesTable_RowDeleting(ByVal sender As Object, ByVal e As System.Data.DataRowChangeEventArgs) Handles m_dtSaleLinesTable.RowDeleting
         ' RowDeleting runs before the row is marked deleted, so the replacement is chosen by
-        ' table position while the row is still counted. It is the next row if there is one,
-        ' the previous row if the deleted row is last, and Nothing if it is the only row.
+        ' table position while the row is still counted. It is the next row not already
+        ' deleted if there is one, else the nearest earlier such row, and Nothing if none.
         ' Example: with five rows, deleting the fifth selects the fourth.
         If (Object.Equals(e.Row, m_drSelectedRow)) Then
             Dim intIndex As Integer = m_dtSaleLinesTable.Rows.IndexOf(e.Row)
             If (intIndex >= 0) Then
-                If (intIndex < m_dtSaleLinesTable.Rows.Count - 1) Then
-                    m_drSelectedRow = m_dtSaleLinesTable.Rows(intIndex + 1)
-                ElseIf (m_dtSaleLinesTable.Rows.Count = 1) Then
+                Dim intNext As Integer = intIndex + 1
+                Do While intNext < m_dtSaleLinesTable.Rows.Count AndAlso m_dtSaleLinesTable.Rows(intNext).RowState = DataRowState.Deleted
+                    intNext += 1
+                Loop
+                Dim intPrev As Integer = intIndex - 1
+                Do While intPrev >= 0 AndAlso m_dtSaleLinesTable.Rows(intPrev).RowState = DataRowState.Deleted
+                    intPrev -= 1
+                Loop
+                If (intNext < m_dtSaleLinesTable.Rows.Count) Then
+                    m_drSelectedRow = m_dtSaleLinesTable.Rows(intNext)
+                ElseIf (intPrev < 0) Then
                     m_drSelectedRow = Nothing
                 Else
-                    m_drSelectedRow = m_dtSaleLinesTable.Rows(intIndex - 1)
+                    m_drSelectedRow = m_dtSaleLinesTable.Rows(intPrev)
                 End If
                 ' The display list still contains the row being deleted at this point.
                 ' RowDeleted calls AdjustSize once it is gone.
@@ -551,7 +559,7 @@ Public Class SaleDisplayMultipart
                 ' The hit item is mapped back to its row by Index with a linear scan. Clicking
                 ' the already selected row still raises SelectedRowChanged.
                 For Each drItem As dsSaleEntry.dtSaleLinesRow In m_dtSaleLinesTable.Rows
-                    If (drItem.Index = diHit.ItemIndex) Then
+                    If (drItem.RowState <> DataRowState.Deleted AndAlso drItem.Index = diHit.ItemIndex) Then
 
                         m_drSelectedRow = drItem
                         ScrollToSelected()
@@ -590,6 +598,7 @@ Public Class SaleDisplayMultipart
             SendMessage(Me.Handle, WM_SETREDRAW, 1, 0)
             Me.Invalidate()
         End If
+        MyBase.OnScroll(se)
     End Sub
 
     ''' <summary>
@@ -867,7 +876,7 @@ Public Class SaleDisplayMultipart
         If (Not drRoot Is Nothing) Then
             ' Offsets are counted per top-level block, with one separator pixel each, matching
             ' AdjustSize. The root's whole block is brought into view. The header height is
-            ' left out here and added by ScrollToArea.
+            ' left out, as the header stays fixed above the scrolled items.
             For Each diItem As DisplayItem In GetDisplayList()
                 intHeight = diItem.ItemHeight
                 If (diItem.ItemIndex = drRoot.Index) Then
@@ -889,10 +898,10 @@ Public Class SaleDisplayMultipart
             blnChangeScrollPos = True
         Else
             'Can entirely fit, check to see if its already visible
-            Dim intTop As Integer = intStart
-            Dim intBottom As Integer = intStart + intHeight
+            Dim intTop As Integer = intStart + AutoScrollPosition.Y
+            Dim intBottom As Integer = intTop + intHeight
 
-            If (intBottom > ItemsHeight) Then
+            If (intTop < 0 OrElse intBottom > ItemsHeight) Then
                 Dim intAmount As Integer
                 intAmount = ItemsHeight - (intStart + intHeight)
                 'Partially visible, scroll into view
@@ -904,7 +913,7 @@ Public Class SaleDisplayMultipart
 
         ' Setting AutoScrollPosition takes a positive offset, even though reading it returns a
         ' negative one.
-        If (blnChangeScrollPos) Then AutoScrollPosition = New Point(0, intStart + HeaderHeight)
+        If (blnChangeScrollPos) Then AutoScrollPosition = New Point(0, intStart)
     End Sub
 
     Private ReadOnly Property ClientWidth As Integer
