@@ -228,6 +228,10 @@ Public Class SaleLine
 		End Get
 		Set(ByVal value As Boolean)
 			If SetValue(m_blnWeightBased, value, "WeightBased") Then
+				NotifyChanged("OrigPricePerItemExTax")
+				NotifyChanged("OrigPricePerItemIncTax")
+				NotifyChanged("Markdown")
+
 				UpdateCalculatedFields()
 			End If
 		End Set
@@ -498,16 +502,16 @@ Public Class SaleLine
 			If m_blnWeightBased Then
 				If m_intQuantity = 0 Then Return 0
 				If m_blnTaxable Then
-					Return (((m_decBreakPricePerUnitIncTax * Math.Abs(m_decWeight)) / CDec(m_intQuantity)) / (1 + Config.TaxRate))
+					Return ((((m_decBreakPricePerUnitIncTax * Math.Abs(m_decWeight)) / CDec(m_intQuantity)) / (1 + Config.TaxRate)) * Config.TaxRate)
 				Else
-					Return ((m_decBreakPricePerUnitIncTax * Math.Abs(m_decWeight)) / CDec(m_intQuantity))
+					Return 0D
 				End If
 			Else
 				If m_intQuantity = 0 Then Return 0
 				If m_blnTaxable Then
-					Return ((m_decBreakPricePerUnitIncTax / CDec(m_intQuantity)) / (1 + Config.TaxRate))
+					Return (((m_decBreakPricePerUnitIncTax / CDec(m_intQuantity)) / (1 + Config.TaxRate)) * Config.TaxRate)
 				Else
-					Return (m_decBreakPricePerUnitIncTax / m_intQuantity)
+					Return 0D
 				End If
 			End If
 		End Get
