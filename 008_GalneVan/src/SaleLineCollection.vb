@@ -375,7 +375,7 @@ Public Class SaleLineCollection
         End If
 
         cmdReturn.Parameters.Add("@fldSaleID", SqlDbType.BigInt)
-        cmdReturn.Parameters.Add("@fldSaleProductID", SqlDbType.Int)
+        cmdReturn.Parameters.Add("@fldSaleProductID", SqlDbType.Int).Value = DBNull.Value
 
         Return cmdReturn
     End Function
@@ -443,13 +443,13 @@ Public Class SaleLineCollection
         Dim lstDeleted As List(Of SaleLine) = GetLinesToDelete()
 
         ' The count covers deleted sub items and deleted lines inside nested collections. The
-        ' statements below run only for this level's deleted list.
+        ' statements below run for every line in that list.
         If lstDeleted.Count > 0 Then
             'Delete all items in the deleted items collection
             Using cmdDelete As SqlCommand = CreateSaleItemDelete(scConnection, stTransaction)
                 cmdDelete.Parameters("@fldSaleID").Value = lngSaleID
 
-                For Each slDeleted As SaleLine In m_lstDeletedItems
+                For Each slDeleted As SaleLine In lstDeleted
                     cmdDelete.Parameters("@fldSaleProductID").Value = slDeleted.Index
                     cmdDelete.ExecuteNonQuery()
                 Next
@@ -459,6 +459,7 @@ Public Class SaleLineCollection
         'Clear out the deleted item collections
         ClearDeletedCascade()
         'Save all dirty and new items
+        Try
         For Each sdd As SaleLine In GetLinesToSave
             ' IsNew is tested first, so a new line that is also dirty is inserted, not updated.
             If sdd.IsNew Then
@@ -558,9 +559,10 @@ Public Class SaleLineCollection
                 sdd.AcceptChanges()
             End If
         Next
-
+        Finally
         If cmdInsert IsNot Nothing Then cmdInsert.Dispose()
         If cmdUpdate IsNot Nothing Then cmdUpdate.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -602,6 +604,10 @@ Public Class SaleLineCollection
 
     Private Sub ClearDeletedCascade()
         For Each sdd As SaleLine In m_lstDeletedItems
+            sdd.SubItems.ClearDeletedCascade()
+        Next
+
+        For Each sdd As SaleLine In m_lstItems
             sdd.SubItems.ClearDeletedCascade()
         Next
 
