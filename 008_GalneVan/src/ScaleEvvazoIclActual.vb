@@ -200,7 +200,13 @@ Public Class ScaleEvvazoIclActual
 
                 Catch ex As Exception
                     'Deal with read/write errors
-                    Threading.Thread.Sleep(100)
+                    Log.LogDebug("Evvazo scale port error: " & ex.Message)
+                    Dim decTareKg As Decimal
+                    SyncLock m_objParamsSyncRoot
+                        decTareKg = m_decTareKg
+                    End SyncLock
+                    OnWeightObtained(ScaleStatusEnum.Offline, decTareKg, 0D, 0D)
+                    If m_mreRequestQuit.WaitOne(100) Then blnExit = True
                 Finally
                     Try
                         If m_spPort IsNot Nothing Then
