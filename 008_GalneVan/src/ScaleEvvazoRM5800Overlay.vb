@@ -291,6 +291,9 @@ Public Class ScaleEvvazoRM5800Overlay
                     'checksum value response, not implemented
                     Throw New ApplicationException("Scale requested checksum value, not implemented")
                 End If
+                If pktResponse.Fields Is Nothing OrElse pktResponse.Fields.Length = 0 Then
+                    Return "99"
+                End If
                 Return pktResponse.Fields(0)
             Else
                 'Valid response not received
@@ -303,12 +306,16 @@ Public Class ScaleEvvazoRM5800Overlay
             'Attempt reconnection if requested
             If m_blnReconnect Then
                 m_npcPipe?.Disconnect()
+                m_npcPipe?.Dispose()
                 m_npcPipe = Nothing
                 ' Reconnect failures are swallowed here. Connected then stays False and OnWatchdog
                 ' rebuilds the whole connection.
                 Try
                     m_npcPipe = New NamedPipeClient(m_strPipeName)
                     m_npcPipe.Connect(CONNECT_TIMEOUT_MS)
+                    Dim cdpOld As CheckoutDialogPacketizer = m_cdpProtocol
+                    m_cdpProtocol = New CheckoutDialogPacketizer(m_npcPipe)
+                    cdpOld?.Dispose()
                 Catch
 
                 End Try
@@ -706,6 +713,8 @@ Public Class ScaleEvvazoRM5800Overlay
         End Try
         ' The mutex and timer are created only after a successful connect, so polling never starts
         ' against a missing driver.
+        m_tEnquireTimer?.Dispose()
+        m_mEnquireMutex?.Dispose()
         m_mEnquireMutex = New Threading.Mutex(False)
         m_tEnquireTimer = New Threading.Timer(New Threading.TimerCallback(AddressOf OnEnquireTimer), Nothing, READ_TIMER_MS, READ_TIMER_MS)
     End Sub
@@ -745,12 +754,12 @@ Public Class ScaleEvvazoRM5800Overlay
                         decWeight = 0
                         decTotalPrice = 0
                         ssntStatus = ScaleStatusEnum.Overflow
-                    ' Unstable is reported as Valid, so the checkout keeps receiving readings
-                    ' while the load settles.
+                    ' Unstable readings carry no weight or price, so they are not reported as
+                    ' Valid while the load settles.
                     Case RM5800StatusEnum.Unstable
-                        decWeight = rdRM5800ScaleData.Weight
-                        decTotalPrice = rdRM5800ScaleData.TotalPrice
-                        ssntStatus = ScaleStatusEnum.Valid
+                        decWeight = 0
+                        decTotalPrice = 0
+                        ssntStatus = ScaleStatusEnum.Offline
                 End Select
             Catch
                 decWeight = 0
