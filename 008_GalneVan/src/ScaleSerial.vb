@@ -41,6 +41,7 @@ Public Class ScaleSerial
     Private m_tEnquiryTimer As Threading.Timer
 
     Private ReadOnly m_objParamsSyncRoot As New Object
+    Private ReadOnly m_objWriteSyncRoot As New Object
     Private m_decTareKg As Decimal
     Private m_decPricePerUnitIncTax As Decimal
 
@@ -154,6 +155,7 @@ Public Class ScaleSerial
 
         Dim lstBuffer As New List(Of Byte)
 
+        SyncLock m_objWriteSyncRoot
         If (m_spPort IsNot Nothing AndAlso m_spPort.IsOpen) Then
             For Each intByte As Integer In aintCommand
                 ' Only 0–255 is sent and -1 pauses, so any other value is skipped.
@@ -176,6 +178,7 @@ Public Class ScaleSerial
             End If
 
         End If
+        End SyncLock
 
     End Sub
 
@@ -311,8 +314,12 @@ Public Class ScaleSerial
                     End If
 
                     ' Something just to prevent looping
-                    If (intBodyOffset < 0 OrElse intEndOffset < 0 OrElse intEndOffset - intBodyOffset <= 0) Then
+                    If (intBodyOffset < 0 OrElse intEndOffset < 0) Then
                         Exit While
+                    End If
+                    If (intEndOffset - intBodyOffset <= 0) Then
+                        m_babBuffer.Remove(intEndOffset + m_aintTrailing.Length)
+                        Continue While
                     End If
 
                     ' Strip from the buffer
@@ -405,7 +412,7 @@ Public Class ScaleSerial
 
         strWeightCandidate = Encoding.ASCII.GetString(abytBody)
 
-        If (Decimal.TryParse(strWeightCandidate, decWeight)) Then
+        If (Decimal.TryParse(strWeightCandidate, Globalization.NumberStyles.Number, Globalization.CultureInfo.InvariantCulture, decWeight)) Then
 
             ' If the value string does not have a decimal point, assume the value is grams, and convert to kilograms.
             If (Not strWeightCandidate.Contains(".")) Then
