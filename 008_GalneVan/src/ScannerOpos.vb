@@ -28,7 +28,18 @@ Public Class ScannerOpos
                     m_sScanner.DeviceEnabled = False
                     Exit For
                 Catch ex As Exception
-
+                    ' A partly set up device is let go so the next match, or the check below, sees none.
+                    If Not m_sScanner Is Nothing Then
+                        Try
+                            If m_sScanner.Claimed = True Then m_sScanner.Release()
+                        Catch
+                        End Try
+                        Try
+                            m_sScanner.Close()
+                        Catch
+                        End Try
+                        m_sScanner = Nothing
+                    End If
                 End Try
             End If
         Next
