@@ -33,8 +33,8 @@ Public Class ScannerSerial
         Me.OpenPort()
 
         ' Starts the read chain; each OnRead starts the next read, so the chain stops only when
-        ' the port is Nothing or BeginRead throws.
-        m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, Nothing)
+        ' the port is Nothing or has been replaced, or BeginRead throws.
+        m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, m_spPort)
 
     End Sub
 
@@ -54,12 +54,12 @@ Public Class ScannerSerial
 
         If m_spPort Is Nothing Then
             Me.OpenPort()
-            m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, Nothing)
+            m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, m_spPort)
         ElseIf m_spPort.IsOpen = False Then
             m_spPort.Dispose()
             m_spPort = Nothing
             Me.OpenPort()
-            m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, Nothing)
+            m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, m_spPort)
         End If
 
     End Sub
@@ -165,11 +165,15 @@ Public Class ScannerSerial
     Private Sub OnRead(ByVal ar As System.IAsyncResult)
 
         Dim intResult As Integer
+        Dim spPort As SerialPort = TryCast(ar.AsyncState, SerialPort)
+
+        ' A read started on a port that has since been replaced ends its chain here.
+        If spPort Is Nothing OrElse spPort IsNot m_spPort Then
+            Return
+        End If
 
         Try
-            If Not m_spPort Is Nothing Then
-                intResult = m_spPort.BaseStream.EndRead(ar)
-            End If
+            intResult = spPort.BaseStream.EndRead(ar)
         Catch
         End Try
 
@@ -213,7 +217,7 @@ Public Class ScannerSerial
 
         Try
             If Not m_spPort Is Nothing Then
-                m_spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, Nothing)
+                spPort.BaseStream.BeginRead(m_abytBuffer, 0, m_abytBuffer.Length, AddressOf OnRead, spPort)
             End If
         Catch
         End Try
