@@ -73,9 +73,10 @@ Public Class ScannerSimulator
 
         If Not m_blnDisposed Then
             If disposing Then
-                ' Only marks the form closed; the shared form and its thread stay for later
-                ' instances.
+                ' Marks the form closed and detaches from it; the shared form and its thread stay
+                ' for later instances.
                 m_ssSimulator.ScannerOpen = False
+                m_ssSimulator = Nothing
             End If
         End If
 
