@@ -54,6 +54,7 @@ Public Class ScannerValtatia
 
         m_bScanner = [Interface].GetScanner(strDeviceName)
         m_bScanner.Enable()
+        m_blnEnabled = True
     End Sub
 
 #End Region
