@@ -166,10 +166,10 @@ Public Class SecondaryScreemImageDisplay
 
                 'Blur the portion outside
                 Using bBlurred As Bitmap = ImageBlur.BlurImage(iTempImage, BLUR_SIZE)
-                    ' Drawn at the origin at the temp size, so the extra 2 * BLUR_SIZE pixels fall
-                    ' past the right and bottom edges and are clipped.
+                    ' Drawn offset by -BLUR_SIZE at the temp size, so the BLUR_SIZE margin on each
+                    ' side falls past the client edges and is clipped.
                     gGraphics.DrawImage(bBlurred, _
-                                        New Rectangle(0, 0, iTempImage.Width, iTempImage.Height), _
+                                        New Rectangle(-BLUR_SIZE, -BLUR_SIZE, iTempImage.Width, iTempImage.Height), _
                                         0, _
                                         0, _
                                         iTempImage.Width, _
