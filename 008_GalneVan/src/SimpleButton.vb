@@ -140,7 +140,7 @@ Public Class SimpleButton
     End Property
 
     ''' <inheritdoc/>
-    <DefaultValue(GetType(Color), "Control")>
+    <DefaultValue("")>
     <Category("Appearance")>
     <Description("The text associated with the control.")>
     Public Overrides Property Text As String
@@ -171,6 +171,14 @@ Public Class SimpleButton
             m_bBackBuffer = New Bitmap(MyClass.ClientSize.Width, MyClass.ClientSize.Height, PixelFormat.Format24bppRgb)
             m_blnNeedRedraw = True
         End If
+    End Sub
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        If disposing AndAlso m_bBackBuffer IsNot Nothing Then
+            m_bBackBuffer.Dispose()
+            m_bBackBuffer = Nothing
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
 #End Region
