@@ -33,6 +33,7 @@ Public Class SimulatorManager
                     ' Background so the simulator thread does not keep the process alive.
                     m_tSimulatorThread.IsBackground = True
                     m_tSimulatorThread.Name = "Simulator Thread"
+                    m_mreSimulatorReady.Reset()
                     m_tSimulatorThread.Start()
                     ' Waiting inside the lock keeps concurrent callers from starting a second
                     ' thread.
@@ -58,10 +59,15 @@ Public Class SimulatorManager
             Try
                 System.Windows.Forms.Application.Run(ms_objSimulator)
             Catch ex As Exception
-
+                System.Diagnostics.Debug.WriteLine(ex.ToString())
+                SyncLock ms_objSyncRoot
+                    ms_objSimulator = Nothing
+                End SyncLock
             End Try
         Catch ex As Exception
-
+            System.Diagnostics.Debug.WriteLine(ex.ToString())
+            ms_objSimulator = Nothing
+            m_mreSimulatorReady.Set()
         End Try
 
     End Sub
