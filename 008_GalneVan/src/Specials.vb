@@ -53,8 +53,8 @@ Public Class PosPriceBreak
         If FilterCategoryID.HasValue AndAlso Not Equals(FilterCategoryID, pProduct.CategoryID) Then Return False
         If FilterTypeID.HasValue AndAlso Not Equals(FilterTypeID, pProduct.TypeID) Then Return False
         If FilterLocationID.HasValue AndAlso Not Equals(FilterLocationID, pProduct.LocationID) Then Return False
-        If FilterGrade IsNot Nothing AndAlso Not Equals(FilterGrade, pProduct.Grade) Then Return False
-        If FilterPackage IsNot Nothing AndAlso Not Equals(FilterPackage, pProduct.Package) Then Return False
+        If Not String.IsNullOrEmpty(FilterGrade) AndAlso Not Equals(FilterGrade, pProduct.Grade) Then Return False
+        If Not String.IsNullOrEmpty(FilterPackage) AndAlso Not Equals(FilterPackage, pProduct.Package) Then Return False
         If FilterShelfSize.HasValue AndAlso Not Equals(FilterShelfSize, pProduct.ShelfSize) Then Return False
 
         Return True
