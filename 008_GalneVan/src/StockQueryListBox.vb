@@ -40,7 +40,9 @@ Public Class StockQueryListBox
     Private Sub m_ppqcQueries_ContainedItemChanged(sender As Object, e As ContainedItemChangedEventArgs) Handles m_ppqcQueries.ContainedItemChanged
         Dim intIndex As Integer = m_ppqcQueries.IndexOf(DirectCast(e.Item, PcsProductQuery))
         ' Only the changed row's area is invalidated, not the whole control.
-        Invalidate(GetItemRectangle(intIndex))
+        Dim rItem As Rectangle = DirectCast(GetItemRectangle(intIndex), Rectangle)
+        rItem.Offset(0, AutoScrollPosition.Y)
+        Invalidate(rItem)
     End Sub
 
     Public ReadOnly Property Queries As PcsProductQueryCollection
