@@ -104,15 +104,19 @@ Public Class ThreadedEventLoop
 
                 ' Waits up to 500 ms for the thread to confirm exit, then up to 500 ms more on
                 ' Join.
-                If Not m_mreThreadExited.WaitOne(500) Then
-                    m_tThread.Join(500)
+                Dim blnExited As Boolean = m_mreThreadExited.WaitOne(500)
+                If Not blnExited Then
+                    blnExited = m_tThread.Join(500)
                 End If
 
-                m_mreThreadExit.Dispose()
-                m_mreThreadExit = Nothing
+                ' A thread still inside a handler keeps its handles and exits on its next pass.
+                If blnExited Then
+                    m_mreThreadExit.Dispose()
+                    m_mreThreadExit = Nothing
 
-                m_mreThreadExited.Dispose()
-                m_mreThreadExited = Nothing
+                    m_mreThreadExited.Dispose()
+                    m_mreThreadExited = Nothing
+                End If
 
                 m_tThread = Nothing
             End If
