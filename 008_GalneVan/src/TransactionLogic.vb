@@ -282,8 +282,9 @@ Public Class TransactionLogic
                         ProcessBarcodeWithOutSerialNo(prodProduct, sorRequest, scConnection, stTransaction)
                     End If
                 Else
-                    ' In stock-check mode NonTraceableSubOp lowers Count by what it consumed, so
-                    ' the default location only gets the remainder.
+
+                    ' NonTraceableSubOp lowers Count by what it consumed, so the default location
+                    ' only gets the remainder.
                     If sorRequest.Count > 0 AndAlso Settings.RegisterLocationID IsNot Nothing Then
                         NonTraceableSubOp(prodProduct, Settings.RegisterLocationID.Value, sorRequest, scConnection, stTransaction)
                     End If
@@ -415,6 +416,8 @@ AND t.[fldTransactionSold] = 0"
             Else
                 lstTransactions = DbPcsTransaction.GetOldestSerials(pProduct.ProductCode, lngFromPalletLocationID, sorRequest.Count, scConnection, stTransaction)
             End If
+            ' Each row taken counts as one unit.
+            intSubOpQty = 1
             For Each tTransaction In lstTransactions
                 intSubOpID = InsertRecord(pProduct, intSubOpQty, sorRequest.Weight, sorRequest.SerialNo, sorRequest.SubOpType, sorRequest.OperatorCode, False, scConnection, stTransaction)
                 tTransaction.fldTransactionSold = True
@@ -426,6 +429,7 @@ AND t.[fldTransactionSold] = 0"
 
                 UpdatePalletForTransactionID(tTransaction.fldTransactionID, scConnection, stTransaction)
             Next
+            sorRequest.Count -= lstTransactions.Count
         End If
     End Sub
 
@@ -724,7 +728,7 @@ INNER JOIN [ctePalletData] pd ON pd.[fldPalletID] = p.[fldPalletID]"
         Public Sub New(tTransaction As DbPcsTransaction)
             _Transaction = tTransaction
             _TransactionID = tTransaction.fldTransactionID
-            StockQty = Convert.ToInt32(tTransaction.StockQty.GetValueOrDefault)
+            StockQty = Convert.ToInt32(If(tTransaction.StockQty, tTransaction.fldTransactionPieces))
             StockConsumed = Convert.ToInt32(tTransaction.StockConsumed.GetValueOrDefault)
             _TransactionDateTime = tTransaction.fldTransactionDateTime
             ' An empty note starts as a new, empty CartonNote.
