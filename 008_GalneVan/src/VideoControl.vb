@@ -70,7 +70,7 @@ Public Class VideoControl
 
         ' A fresh control starts as Stopped, so the first Open also runs Close. That is harmless
         ' because every interface is still Nothing.
-        If m_psCurrentState <> PlayState.Init Then
+        If m_psCurrentState <> PlayState.Init OrElse m_gbGraphBuilder IsNot Nothing Then
             Close()
         End If
 
@@ -155,11 +155,12 @@ Public Class VideoControl
             ' This statement is a kludge to ignore the crash when run on Windows 9x
             ' and the VideoRenderer hasn't been initialized yet.
             SyncLock Me
-                If Not m_blnIsAudioOnly AndAlso m_vwVideoWindow IsNot Nothing Then
-                    DsError.ThrowExceptionForHR(m_vwVideoWindow.put_Visible(OABool.False))
-                    DsError.ThrowExceptionForHR(m_vwVideoWindow.put_Owner(IntPtr.Zero))
-                End If
-
+                Try
+                    If Not m_blnIsAudioOnly AndAlso m_vwVideoWindow IsNot Nothing Then
+                        DsError.ThrowExceptionForHR(m_vwVideoWindow.put_Visible(OABool.False))
+                        DsError.ThrowExceptionForHR(m_vwVideoWindow.put_Owner(IntPtr.Zero))
+                    End If
+                Finally
                 If m_meeMediaEventEx IsNot Nothing Then
                     ' Detaching the notify window first means no graph event targets this control
                     ' once the interfaces are released.
@@ -178,6 +179,7 @@ Public Class VideoControl
                     System.Runtime.InteropServices.Marshal.ReleaseComObject(m_gbGraphBuilder)
                     m_gbGraphBuilder = Nothing
                 End If
+                End Try
             End SyncLock
             GC.Collect()
         Catch
@@ -246,8 +248,8 @@ Public Class VideoControl
 
         ' Read the initial video height
         intResult = m_bcBasicVideo.GetVideoSize(intVideoWidth, intVideoHeight)
-        ' If the method fails with this error then do nothing.
-        If intResult <> &H80040215 Then
+        ' If the method fails or reports no width then do nothing.
+        If intResult >= 0 AndAlso intVideoWidth > 0 Then
             'Determine the aspect ratio of the video and keep it even as the window size is changed.
             sngAspectRatio = Me.ClientSize.Width / intVideoWidth
 
