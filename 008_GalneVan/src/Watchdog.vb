@@ -60,6 +60,7 @@ Public Class Watchdog
                             End If
                     End Select
                 Catch
+                    If m_blnDisposed Then Exit Do
                 End Try
             Loop
         Catch
