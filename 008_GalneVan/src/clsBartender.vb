@@ -82,7 +82,7 @@ Public Class clsBartender
                 Dim strDataFile As String = SaveDataFile(dtTable)
 
                 ' Print the specified label file.
-                Shell("""" & ms_strBarTenderPath & """ /F=""" & EscapeCommandLineArg(strFileName) & """ /D=""" & EscapeCommandLineArg(strDataFile) & """ /C=" & intQuantity & " /P" & IIf(Not String.IsNullOrEmpty(strPrinter) AndAlso strPrinter <> "(default)", " /PRN=""" & EscapeCommandLineArg(strPrinter) & """", ""), AppWinStyle.MinimizedFocus)
+                Shell("""" & ms_strBarTenderPath & """ /F=""" & EscapeCommandLineArg(strFileName) & """ /D=""" & EscapeCommandLineArg(strDataFile) & """ /C=" & intQuantity & " /P" & If(Not String.IsNullOrEmpty(strPrinter) AndAlso strPrinter <> "(default)", " /PRN=""" & EscapeCommandLineArg(strPrinter) & """", ""), AppWinStyle.MinimizedFocus)
 
                 ' Sleep to allow time for BarTender to print.
                 Thread.Sleep(Settings.LabelPrintingBarTenderTimeout)
@@ -178,6 +178,10 @@ Public Class clsBartender
         ' The flag makes repeated Dispose calls close BarTender only once.
         If (Not m_blnDisposed) Then
             Destructor()
+
+            If (disposing AndAlso m_pBarTenderProcess IsNot Nothing) Then
+                m_pBarTenderProcess.Dispose()
+            End If
 
             m_blnDisposed = True
         End If
