@@ -420,6 +420,8 @@ Public Class clsBusinessLogic
 
                 scConnection.Close()
             End Using
+
+            Return dboSafeDrop.SafeDropGuid
         End Using
     End Function
 
@@ -581,7 +583,7 @@ Public Class clsBusinessLogic
         dboSaleProduct.fldSaleProductPricePerUnit = decPricePerUnit
         dboSaleProduct.fldSaleProductManualWeight = False
         dboSaleProduct.fldSaleProductManualPrice = False
-        dboSaleProduct.fldSaleProductWeightBased = False
+        dboSaleProduct.fldSaleProductWeightBased = blnWeightBased
         dboSaleProduct.IsWeightCalculated = False
         dboSaleProduct.Notes = String.Empty
         dboSaleProduct.IsSpecial = False
@@ -1012,9 +1014,8 @@ Public Class clsBusinessLogic
                         End Select
 
                         If blnPrintReceipt2 Then
-                            ' The second printer always uses the "Serial Receipt" layout. It is
-                            ' fed the serial data when that was built and the sale data otherwise.
-                            PosHardware.ReceiptPrint2(ReceiptProcessor.Process(rdReceiptData, scConnection, "Serial Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher)
+                            ' The second printer gets the sale receipt, as the first does.
+                            PosHardware.ReceiptPrint2(ReceiptProcessor.Process(New SaleReceiptData(scConnection, dboSale, "Sale Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault()), scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher)
                         End If
                     End If
 
@@ -1368,7 +1369,7 @@ Public Class clsBusinessLogic
 
             For Each drSpecial As clsDbPosOnSpecial.clsDrPosOnSpecial In dtSpecials.Rows
                 'For PosOnSpecial items, date start & end are optional. All specials will be found even if dates are set as null.
-                If (Not drSpecial.IsDateStartNull AndAlso Not drSpecial.IsDateEndNull) AndAlso (dtTimestamp.Date < drSpecial.DateStart.Date OrElse dtTimestamp.Date > drSpecial.DateEnd.Date) Then
+                If (Not drSpecial.IsDateStartNull AndAlso dtTimestamp.Date < drSpecial.DateStart.Date) OrElse (Not drSpecial.IsDateEndNull AndAlso dtTimestamp.Date > drSpecial.DateEnd.Date) Then
                     Continue For
                 End If
 
@@ -1393,7 +1394,7 @@ Public Class clsBusinessLogic
 
             For Each drSpecial As clsDbPosOnSpecial.clsDrPosOnSpecial In dtSpecials.Rows
                 'For PosOnSpecial items, date start & end are optional. All specials will be found even if dates are set as null.
-                If (Not drSpecial.IsDateStartNull AndAlso Not drSpecial.IsDateEndNull) AndAlso (dtTimestamp.Date < drSpecial.DateStart.Date OrElse dtTimestamp.Date > drSpecial.DateEnd.Date) Then
+                If (Not drSpecial.IsDateStartNull AndAlso dtTimestamp.Date < drSpecial.DateStart.Date) OrElse (Not drSpecial.IsDateEndNull AndAlso dtTimestamp.Date > drSpecial.DateEnd.Date) Then
                     Continue For
                 End If
 
