@@ -12,12 +12,12 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
     ''' <summary>
     ''' Only letters, digits, underscores, square brackets, whitespace, commas and dots may pass, so
     ''' "[BreakQuantity] DESC, PriceBreakID" is accepted while anything containing a quote,
-    ''' semicolon, parenthesis or dash is rejected; Nothing is turned into an empty string, which
-    ''' passes.
+    ''' semicolon, parenthesis or dash is rejected; Nothing, an empty string or a clause of only
+    ''' whitespace is rejected as well.
     ''' </summary>
     Private Shared Function CheckedOrderByPriceBreakQuantity(strOrderBy As String) As String
         Dim strValue As String = If(strOrderBy, "")
-        If Not Regex.IsMatch(strValue, "^[\w\[\]\s,\.]*$") Then
+        If strValue.Trim().Length = 0 OrElse Not Regex.IsMatch(strValue, "^[\w\[\]\s,\.]*$") Then
             ' This is thrown inside the callers' Try blocks, so callers receive it wrapped again
             ' in the general ApplicationException, with this message as the InnerException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strValue)
