@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
 
 Partial Public NotInheritable Class clsDbACCESS
 #Region "Data Access - Select"
@@ -525,15 +526,21 @@ Partial Public NotInheritable Class clsDbACCESS
 #End Region
 #End Region
 
+    'One ORDER BY item: a column name, optionally bracketed or table-qualified, with optional ASC or DESC
+    Private Const ORDER_ITEM As String = "(?:(?:\w+|\[\w+\])\.)?(?:\w+|\[\w+\])(?:\s+(?:ASC|DESC))?"
+
     'Rejects ORDER BY text that could end the statement or start a comment or string
     Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
         ' Nothing and an empty string both pass this check. The callers then append nothing after
         ' ORDER BY, so the server rejects the statement and the caller gets the wrapped
         ' ApplicationException.
         If strOrderBy Is Nothing Then Exit Sub
-        ' Only these four substrings are rejected. Column names, commas and ASC/DESC pass through
-        ' as written, so the text must name columns that ACCESS has.
+        ' These four substrings are rejected, and beyond that only column names, commas and
+        ' ASC/DESC pass through as written, so the text must name columns that ACCESS has.
         If strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*") Then
+            Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+        End If
+        If Not Regex.IsMatch(strOrderBy, "^\s*(?:" & ORDER_ITEM & "(?:\s*,\s*" & ORDER_ITEM & ")*)?\s*$", RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
     End Sub
