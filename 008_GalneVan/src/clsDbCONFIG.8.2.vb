@@ -649,10 +649,10 @@ Partial Public NotInheritable Class clsDbCONFIG
 
         spParam.ParameterName = "@fldConfigKey"
         spParam.SqlDbType = Data.SqlDbType.VarChar
-        ' Only "%" is escaped, as "[%]"; "_" and "[" still act as pattern characters. For example,
+        ' "[", "%" and "_" are escaped in brackets, so they match literally. For example,
         ' "50%" becomes "%50[%]%", which matches any key containing "50%". A Nothing argument
         ' throws NullReferenceException.
-        spParam.Value = "%" & strfldConfigKey.Replace("%", "[%]") & "%"
+        spParam.Value = "%" & strfldConfigKey.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return spParam
     End Function
@@ -687,8 +687,9 @@ Partial Public NotInheritable Class clsDbCONFIG
 
         spParam.ParameterName = "@fldConfigValue"
         spParam.SqlDbType = Data.SqlDbType.VarChar
-        ' "%" is escaped the same way, and a Nothing argument throws NullReferenceException.
-        spParam.Value = "%" & strfldConfigValue.Replace("%", "[%]") & "%"
+        ' "[", "%" and "_" are escaped the same way, and a Nothing argument throws
+        ' NullReferenceException.
+        spParam.Value = "%" & strfldConfigValue.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return spParam
     End Function
@@ -721,8 +722,9 @@ Partial Public NotInheritable Class clsDbCONFIG
 
         spParam.ParameterName = "@ConfigDescription"
         spParam.SqlDbType = Data.SqlDbType.VarChar
-        ' "%" is escaped the same way, and a Nothing argument throws NullReferenceException.
-        spParam.Value = "%" & strConfigDescription.Replace("%", "[%]") & "%"
+        ' "[", "%" and "_" are escaped the same way, and a Nothing argument throws
+        ' NullReferenceException.
+        spParam.Value = "%" & strConfigDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return spParam
     End Function
@@ -800,10 +802,9 @@ Partial Public NotInheritable Class clsDbCONFIG
                     cmdToExecute.Parameters.AddWithValue("@fldConfigKey", strKey)
 
                     Using drReader As SqlDataReader = cmdToExecute.ExecuteReader
-                        ' Only the first row is read. A stored NULL makes CStr throw
-                        ' InvalidCastException, which is wrapped below, and the default is not
-                        ' inserted.
-                        If drReader.Read Then strOutput = CStr(drReader(0))
+                        ' Only the first row is read. A stored NULL returns strDefault, and the
+                        ' default is not inserted.
+                        If drReader.Read Then strOutput = If(drReader.IsDBNull(0), strDefault, CStr(drReader(0)))
 
                         drReader.Close()
                     End Using
