@@ -115,4 +115,16 @@ Public Class MultiPaneTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WizardStepRedrawsWhenItsFontChanges()
+        Using mpc As New MultiPaneControl()
+            mpc.Controls.AddRange({NewPage("Welcome"), NewPage("Details")})
+            Using wiz As New MultiPaneControlWizardStep() With {.Size = New Size(150, 100), .MultiPaneControl = mpc}
+                Dim bmpBefore As Bitmap = Render(wiz)
+                wiz.Font = New Font(wiz.Font.FontFamily, wiz.Font.Size * 2)
+                Assert.False(SameImage(bmpBefore, Render(wiz)))
+            End Using
+        End Using
+    End Sub
 End Class
