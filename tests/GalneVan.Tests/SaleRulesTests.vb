@@ -175,6 +175,52 @@ Public Class SaleRulesTests
         Assert.Equal(1D, New PosKitProcessor().PerformSearch(smSale.DsSale.dtSaleLines).Single.KitQuantity)
     End Sub
 
+    Private Shared Sub SaveKit(scConnection As SqlConnection, strKitCode As String, decCost As Decimal, ParamArray arrItemCodes As String())
+        Dim dbk As New DbPcsPosKit With {.PosKitID = Guid.NewGuid, .ProductCode = strKitCode, .PosKitDescription = "Kit " & strKitCode, .PosKitAltDescription = "", .PosKitCost = decCost, .PosKitIsActive = True, .PosKitCreated = Date.Now, .PosKitModified = Date.Now}
+        dbk.Save(scConnection)
+        For Each strCode In arrItemCodes
+            Call New DbPcsPosKitItem With {.PosKitItemID = Guid.NewGuid, .PosKitID = dbk.PosKitID, .ProductCode = strCode, .PosKitItemQty = 1D, .PosKitItemIsActive = True, .PosKitItemCreated = Date.Now, .PosKitItemModified = Date.Now}.Save(scConnection)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub KitThatSavesMostTakesTheSharedLine()
+        Using scConnection As New SqlConnection(OpenTill())
+            scConnection.Open()
+            SaveProduct(scConnection, "K1", "9300000000080", 0D)
+            SaveProduct(scConnection, "K2", "9300000000097", 0D)
+            SaveProduct(scConnection, "A", "9300000000028", 4D)
+            SaveProduct(scConnection, "B", "9300000000035", 3D)
+            SaveProduct(scConnection, "C", "9300000000042", 3D)
+            SaveKit(scConnection, "K1", 6.5D, "A", "B")
+            SaveKit(scConnection, "K2", 5D, "A", "C")
+        End Using
+        Cache.Refresh()
+
+        Dim smSale = NewSale()
+        Scan(smSale, "A")
+        Scan(smSale, "B")
+        Scan(smSale, "C")
+        Assert.Equal("K2", New PosKitProcessor().PerformSearch(smSale.DsSale.dtSaleLines).Single.PosKit.KitProductCode)
+    End Sub
+
+    <Fact>
+    Public Sub KitWithNoItemsDoesNotHoldUpTheSale()
+        Using scConnection As New SqlConnection(OpenTill())
+            scConnection.Open()
+            SaveProduct(scConnection, "K", "9300000000059", 0D)
+            SaveProduct(scConnection, "A", "9300000000028", 4D)
+            SaveKit(scConnection, "K", 6D)
+        End Using
+        Cache.Refresh()
+
+        Dim smSale = NewSale()
+        Scan(smSale, "A")
+        Dim tSearch = Task.Run(Function() New PosKitProcessor().PerformSearch(smSale.DsSale.dtSaleLines))
+        Assert.True(tSearch.Wait(TimeSpan.FromSeconds(10)), "The kit search never ended.")
+        Assert.Empty(tSearch.Result)
+    End Sub
+
 #End Region
 
 #Region "The sale's lines and totals"
