@@ -153,6 +153,37 @@ Public Class TenderTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReceiptKeepsTheCurrencySignOfItsLayout()
+        Dim prLayout As New DbPcsPosReceipt With {.ReceiptName = "Sale Receipt", .ReceiptXslt = "<?xml version=""1.0"" encoding=""ISO-8859-1""?>" &
+            "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:output method=""text""/><xsl:template match=""/"">Total £ 5.00</xsl:template></xsl:stylesheet>"}
+        Dim lstLines = ReceiptProcessor.Process(New EmptyReceipt, prLayout, 40, 3, False)
+        Assert.Equal("Total £ 5.00", lstLines(0))
+    End Sub
+
+    <Fact>
+    Public Sub SaleCompleteReachesEveryListenerWhenOneFails()
+        Dim decSeen As Decimal
+        Dim ehFails As ApplicationMessager.SaleCompleteEventHandler = Sub(lngSaleID, decTotal, decPaid, decCashOut, decChange) Throw New InvalidOperationException("display offline")
+        Dim ehRecords As ApplicationMessager.SaleCompleteEventHandler = Sub(lngSaleID, decTotal, decPaid, decCashOut, decChange) decSeen = decTotal
+        AddHandler ApplicationMessager.SaleComplete, ehFails
+        AddHandler ApplicationMessager.SaleComplete, ehRecords
+        Try
+            ApplicationMessager.OnSaleComplete(1, 17.48D, 20D, 0D, 2.52D)
+        Finally
+            RemoveHandler ApplicationMessager.SaleComplete, ehFails
+            RemoveHandler ApplicationMessager.SaleComplete, ehRecords
+        End Try
+        Assert.Equal(17.48D, decSeen)
+    End Sub
+
+    Private Class EmptyReceipt
+        Implements IReceiptDataSource
+        Public Function Serialize() As XDocument Implements IReceiptDataSource.Serialize
+            Return XDocument.Parse("<receipt/>")
+        End Function
+    End Class
+
     ''' <summary>A plain text layout in [PosReceipts]: a bold title, the lines, the payments.</summary>
     Private Shared Sub SaveLayout(scConnection As SqlConnection, strName As String)
         Dim strXslt = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"">" &
