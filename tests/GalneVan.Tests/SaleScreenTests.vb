@@ -252,4 +252,28 @@ Public Class SaleScreenTests
         End Using
     End Sub
 
+    ''' <summary>Clicks the table switcher as the mouse does, at a point of its client area.</summary>
+    Private Class ClickedTableSwitcher
+        Inherits RestaurantTableSwitcher
+        Public Sub ClickAt(intX As Integer, intY As Integer)
+            OnMouseClick(New MouseEventArgs(MouseButtons.Left, 1, intX, intY, 0))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub TableSwitcherScrolledDownSelectsTheTableUnderTheClick()
+        Using frmHost As New Form With {.ClientSize = New Drawing.Size(120, 100)}
+            Dim rtsSwitcher As New ClickedTableSwitcher With {.Dock = DockStyle.Fill, .HideTablesWithoutSale = False}
+            For intTable = 1 To 10
+                rtsSwitcher.Tables.Add(New RestaurantTable(New DbPcsPosTable With {.Name = "T" & intTable}))
+            Next
+            frmHost.Controls.Add(rtsSwitcher)
+            frmHost.Show()
+            rtsSwitcher.AutoScrollPosition = New Drawing.Point(0, 100)
+            ' 25-pixel buttons: 100 scrolled plus 10 down the view is the fifth table.
+            rtsSwitcher.ClickAt(10, 10)
+            Assert.Equal("T5", rtsSwitcher.SelectedTable.Name)
+        End Using
+    End Sub
+
 End Class
