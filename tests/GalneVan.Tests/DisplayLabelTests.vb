@@ -90,4 +90,16 @@ Public Class DisplayLabelTests
             Assert.Equal(exNoName?.GetType(), exDefault?.GetType())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AdvertBackgroundBlurKeepsAPlainWhiteImageWhite()
+        Using bmpWhite As New Drawing.Bitmap(20, 20)
+            Using gWhite = Drawing.Graphics.FromImage(bmpWhite)
+                gWhite.Clear(Drawing.Color.White)
+            End Using
+            Using bmpBlurred = ImageBlur.BlurImage(bmpWhite, 2)
+                Assert.Equal(Drawing.Color.White.ToArgb(), bmpBlurred.GetPixel(10, 10).ToArgb())
+            End Using
+        End Using
+    End Sub
 End Class
