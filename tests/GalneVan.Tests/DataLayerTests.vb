@@ -268,4 +268,19 @@ Public Class DataLayerTests
             Assert.Equal(19.75D, DbPcsPosPaymentsTransaction.GetSaleTotal(42, scConnection))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SaleLinesAreLoadedWithTheirProductsTaxAndWithoutAProduct()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Call New DbPcsProduct() With {.fldProductCode = "P1", .fldProductEANBarcode = 111, .fldProductDescription = "Beef", .fldProductGeneralStatement = "", .fldProductActive = True, .fldProductTax = True}.Save(scConnection)
+            For Each strPLU In {"P1", "GONE"}
+                Call New DbPcsSaleProduct With {.fldSaleID = 5, .fldSaleProductID = If(strPLU = "P1", 1, 2), .fldSaleProductCode = "111", .ProductPLU = strPLU, .fldSaleProductDescription = "Beef", .fldSaleProductQuantity = 1, .fldSaleProductPrice = 10D}.Save(scConnection)
+            Next
+            Dim lstItems = DbCustSaleItem.LoadBySaleID(5, scConnection)
+            Assert.Equal({True, False}, lstItems.Select(Function(si) si.fldProductTax).ToArray())
+            Assert.Equal({"111", Nothing}, lstItems.Select(Function(si) si.fldProductEANBarcode).ToArray())
+        End Using
+    End Sub
 End Class
