@@ -93,6 +93,25 @@ Public Class TenderExtrasTests
     End Sub
 
     <Fact>
+    Public Sub AnUnsoldVariableCardIsCreatedAgainAtItsNewValueAndExpiryAndActivated()
+        Dim lngGiftID As Long
+        Using scConnection = OpenTill("GIFT CARD", lngGiftID)
+            Using scCommand As New SqlCommand("INSERT INTO [GiftCard] ([Code], [Created], [Active], [Expiry]) VALUES (@Code, @Created, 0, @Expiry)", scConnection)
+                scCommand.Parameters.AddWithValue("@Code", "GC-2001")
+                scCommand.Parameters.AddWithValue("@Created", New Date(2024, 1, 1))
+                scCommand.Parameters.AddWithValue("@Expiry", New Date(2025, 1, 1))
+                scCommand.ExecuteNonQuery()
+            End Using
+            Dim gcSold = GiftCard.CreateGiftCard("GC-2001", 30D, New Date(2031, 6, 30))
+            Assert.Equal(New Date(2031, 6, 30), gcSold.Expiry.Value)
+            gcSold.Activate()
+            Dim gcChecked = GiftCard.LoadCode("GC-2001")
+            Assert.True(gcChecked.Active)
+            Assert.Equal({30D, 30D}, {gcChecked.InitialValue, gcChecked.CurrentValue})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HeadOfficeGiftCardSoldToppedUpPaidWithAndCheckedThroughTheWebService()
         Dim tlFree As New TcpListener(IPAddress.Loopback, 0)
         tlFree.Start()
