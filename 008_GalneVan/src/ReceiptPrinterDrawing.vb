@@ -31,6 +31,7 @@ Partial Public Class ReceiptPrinterEmulator
                         ' A reset drops every line generated so far, so only output after the last
                         ' reset is drawn. Style flags and barcode height return to their defaults.
                         lstResult.Clear()
+                        lstCharacters = New List(Of Character)()
 
                         intCurrentX = 0
                         blnCurrentWide = False
@@ -177,6 +178,10 @@ Partial Public Class ReceiptPrinterEmulator
             ' Every row of the barcode is identical; the same pattern is written once per row.
             For intLine As Integer = 0 To (intBarcodeHeight - 1)
                 Dim abytLine(0 To intWidthDots - 1) As Byte
+
+                For intLinePos As Integer = 0 To (abytLine.Length - 1)
+                    abytLine(intLinePos) = &HFF
+                Next intLinePos
 
                 Dim intPos As Integer = 0
                 Dim intBarcodeBit As Integer = 0
