@@ -80,6 +80,7 @@ Public Class SaleDisplayConfigurable
         ScrollToSelected()
 
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(slHighest))
+        Invalidate()
     End Sub
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Content), _
@@ -312,7 +313,7 @@ Public Class SaleDisplayConfigurable
     End Property
 
     <DefaultValue(GetType(Color), _
-     "Window"), _
+     "Highlight"), _
      Category("Appearance"), _
      Description("The background color to use for selected item.")> _
     Public Property SelectedItemBackColor As Color
@@ -327,7 +328,7 @@ Public Class SaleDisplayConfigurable
         End Set
     End Property
     <DefaultValue(GetType(Color), _
-     "WindowText"), _
+     "HighlightText"), _
      Category("Appearance"), _
      Description("The text color to use for selected item.")> _
     Public Property SelectedItemForeColor As Color
@@ -1005,7 +1006,7 @@ Public Class SaleDisplayConfigurable
         End If
 
         ' AutoScrollPosition is set with positive values although it reads back negative.
-        If blnScroll Then AutoScrollPosition = New Point(0, intStart + HeaderHeight)
+        If blnScroll Then AutoScrollPosition = New Point(0, intStart)
     End Sub
 
     Private Function GetDisplayList() As List(Of DisplayItem)
