@@ -75,6 +75,7 @@ Public Class SaleDisplayOriginal
         m_drSelectedRow = drMax
         ScrollToSelected()
         RaiseEvent SelectedRowChanged(Me, New SelectedRowChangedEventArgs(drMax))
+        Invalidate()
     End Sub
 
     ''' <summary>
@@ -202,9 +203,8 @@ Public Class SaleDisplayOriginal
         End If
 
         If blnShowCompleteItem Then
-            ' Setting AutoScrollPosition takes a positive offset. The header height is added to
-            ' intStart here.
-            MyBase.AutoScrollPosition = New Point(0, intStart + Me.HeaderHeight)
+            ' Setting AutoScrollPosition takes a positive offset.
+            MyBase.AutoScrollPosition = New Point(0, intStart)
         End If
     End Sub
 
@@ -349,7 +349,6 @@ Public Class SaleDisplayOriginal
     ''' <summary>
     ''' During a thumb drag, redraw is turned on only long enough for one synchronous Refresh and
     ''' then turned off again. Any other scroll event type turns it back on and queues a repaint.
-    ''' MyBase.OnScroll is not called, so the Scroll event is not raised from here.
     ''' </summary>
     Protected Overrides Sub OnScroll(ByVal se As System.Windows.Forms.ScrollEventArgs)
         If se.Type = ScrollEventType.ThumbTrack Then
@@ -360,6 +359,7 @@ Public Class SaleDisplayOriginal
             SendMessage(Me.Handle, WM_SETREDRAW, 1, 0)
             Invalidate()
         End If
+        MyBase.OnScroll(se)
     End Sub
 
     ''' <summary>
@@ -609,7 +609,7 @@ Public Class SaleDisplayOriginal
         End Set
     End Property
 
-    <DefaultValue(GetType(Color), "Window"), Category("Appearance")> _
+    <DefaultValue(GetType(Color), "Highlight"), Category("Appearance")> _
     <Description("The background color to use for selected item.")> _
     Public Property SelectedItemBackColor() As Color
         Get
@@ -623,7 +623,7 @@ Public Class SaleDisplayOriginal
         End Set
     End Property
 
-    <DefaultValue(GetType(Color), "WindowText"), Category("Appearance")> _
+    <DefaultValue(GetType(Color), "HighlightText"), Category("Appearance")> _
     <Description("The text color to use for selected item.")> _
     Public Property SelectedItemForeColor() As Color
         Get
