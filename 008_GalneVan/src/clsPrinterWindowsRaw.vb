@@ -141,19 +141,19 @@ Public Class clsPrinterWindowsRaw
                             WriteBytes(ipHPrinter, abytData)
                             EndPagePrinter(ipHPrinter)
                         Else
-                            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+                            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error)
                         End If
                     Finally
                         EndDocPrinter(ipHPrinter)
                     End Try
                 Else
-                    Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+                    Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error)
                 End If
             Finally
                 ClosePrinter(ipHPrinter)
             End Try
         Else
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error)
         End If
     End Sub
 
@@ -171,7 +171,7 @@ Public Class clsPrinterWindowsRaw
         Dim blnResult As Boolean = WritePrinter(ipHPrinter, ipUnmanagedData, abytData.Length, intWritten)
         Marshal.FreeCoTaskMem(ipUnmanagedData)
         If Not blnResult Then
-            Marshal.ThrowExceptionForHR(Marshal.GetLastWin32Error)
+            Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error)
         End If
     End Sub
 
