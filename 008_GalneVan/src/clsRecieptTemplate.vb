@@ -59,8 +59,8 @@ Public Class clsRecieptTemplate
 	Public Sub New(ByVal strReceiptName As String)
 		Dim drReceiptTemplate As DataRow = clsDbPosReceipts.GetDataRow(New SqlClient.SqlParameter("@ReceiptName", strReceiptName))
 		m_dtReceiptOptions = clsDbPosReceiptOptions.GetDataTable(New SqlClient.SqlParameter("@ReceiptName", strReceiptName))
-		Using msXslt As MemoryStream = New MemoryStream(System.Text.Encoding.Default.GetBytes(CStr(drReceiptTemplate("ReceiptXslt"))))
-			Using xr As XmlTextReader = New XmlTextReader(msXslt)
+		Using srXslt As StringReader = New StringReader(CStr(drReceiptTemplate("ReceiptXslt")))
+			Using xr As XmlTextReader = New XmlTextReader(srXslt)
 				' With no resolver, the reader does not fetch external DTDs or entities referenced
 				' by the stored template.
 				xr.XmlResolver = Nothing
@@ -81,8 +81,8 @@ Public Class clsRecieptTemplate
 	Public Sub New(ByVal strReceiptName As String, ByVal dtReceiptOptions As DataTable)
 		Dim drReceiptTemplate As DataRow = clsDbPosReceipts.GetDataRow(New SqlClient.SqlParameter("@ReceiptName", strReceiptName))
 		m_dtReceiptOptions = dtReceiptOptions
-		Using msXslt As MemoryStream = New MemoryStream(System.Text.Encoding.Default.GetBytes(CStr(drReceiptTemplate("ReceiptXslt"))))
-			Using xr As XmlTextReader = New XmlTextReader(msXslt)
+		Using srXslt As StringReader = New StringReader(CStr(drReceiptTemplate("ReceiptXslt")))
+			Using xr As XmlTextReader = New XmlTextReader(srXslt)
 				xr.XmlResolver = Nothing
 				m_xctTranslator = New XslCompiledTransform()
 				m_xctTranslator.Load(xr, XsltSettings.TrustedXslt, Nothing)
@@ -107,8 +107,8 @@ Public Class clsRecieptTemplate
 			retVal.m_dtReceiptOptions.Rows.Add(drReceiptOptions)
 		Next
 
-		Using memStream As MemoryStream = New MemoryStream(System.Text.Encoding.Default.GetBytes(strXslt))
-			Using xtrReader As XmlTextReader = New XmlTextReader(memStream)
+		Using srXslt As StringReader = New StringReader(strXslt)
+			Using xtrReader As XmlTextReader = New XmlTextReader(srXslt)
 				xtrReader.XmlResolver = Nothing
 				retVal.m_xctTranslator = New XslCompiledTransform()
 				retVal.m_xctTranslator.Load(xtrReader, XsltSettings.TrustedXslt, Nothing)
