@@ -175,8 +175,8 @@ Public Class ScaleEvvazoRM5800
         Select Case pktResponse.PacketType
             Case PacketTypeEnum.Nak
                 Select Case ReadStatus()
-                    ' Unstable is reported as Valid with no weight, as the overlay scale does.
-                    Case "20" : ssStatus = ScaleStatusEnum.Valid
+                    ' Unstable carries no weight, so it is not reported as Valid.
+                    Case "20" : ssStatus = ScaleStatusEnum.Offline
                     Case "31" : ssStatus = ScaleStatusEnum.Underflow
                     Case "32" : ssStatus = ScaleStatusEnum.Overflow
                 End Select
