@@ -92,7 +92,7 @@ Public Class LabelPrinterBartender
               "/D=""" & EscapeCommandLineArg(strPathToCreatedDataFile) & """ " &
               "/C=" & CStr(If(intQuantity > 0, intQuantity, 1)) &
               " /P" &
-              IIf(Not String.IsNullOrEmpty(strPrinter) AndAlso strPrinter <> "(default)", " /PRN=""" & EscapeCommandLineArg(strPrinter) & """", "")
+              If(Not String.IsNullOrEmpty(strPrinter) AndAlso strPrinter <> "(default)", " /PRN=""" & EscapeCommandLineArg(strPrinter) & """", "")
             )
             ' Shell returns without waiting. The sleep holds the caller for the configured time
             ' before another print can overwrite data.csv.
