@@ -74,6 +74,14 @@ Public Class SyncServerTests
     End Sub
 
     <Fact>
+    Public Sub TillWithTwoPartVersionConnects()
+        Using pscT3 As New PosSyncClient("127.0.0.1", m_intPort)
+            pscT3.Connect("T3", New Version(2, 9))
+            Assert.True(pscT3.Ping())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SaleOwnedElsewhereIsUnloadedThereBeforeItIsGranted()
         m_pscT1.NotifySaleCreated(100)
         Assert.True(m_pscT1.RequestSaleOwnership(100))
