@@ -48,4 +48,12 @@ Public Class LayoutTests
             Assert.Equal(tTransaction.Token, New ZXing.BarcodeReader().Decode(bmpVoucher).Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub Load_SizeWithSpaceAfterPercentRenders()
+        Dim lalLayout As LoyaltyAppLayout = LoyaltyAppLayout.Load(Encoding.UTF8.GetBytes("<voucher><text size=""80% "">Thank you</text></voucher>"))
+        Using bmpVoucher As Bitmap = lalLayout.Render(384, New Dictionary(Of String, Object))
+            Assert.Equal(384, bmpVoucher.Width)
+        End Using
+    End Sub
 End Class
