@@ -82,6 +82,15 @@ Public Class SyncServerTests
     End Sub
 
     <Fact>
+    Public Sub TillReconnectsRightAfterDisconnecting()
+        For intI As Integer = 1 To 5
+            m_pscT1.Disconnect()
+            m_pscT1.Connect("T1", New Version(2023, 7, 1001, 0))
+            Assert.True(m_pscT1.Ping())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SaleOwnedElsewhereIsUnloadedThereBeforeItIsGranted()
         m_pscT1.NotifySaleCreated(100)
         Assert.True(m_pscT1.RequestSaleOwnership(100))
