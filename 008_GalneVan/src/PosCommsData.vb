@@ -435,6 +435,8 @@ Friend Class PosCommsData
         m_msStream.Read(abytData, 0, 4)
         Dim intRevision As Integer = BitConverter.ToInt32(abytData, 0)
 
+        If intBuild < 0 Then Return New Version(intMajor, intMinor)
+        If intRevision < 0 Then Return New Version(intMajor, intMinor, intBuild)
         Return New Version(intMajor, intMinor, intBuild, intRevision)
     End Function
 
@@ -457,6 +459,8 @@ Friend Class PosCommsData
             m_msStream.Read(abytData, 0, 4)
             Dim intRevision As Integer = BitConverter.ToInt32(abytData, 0)
 
+            If intBuild < 0 Then Return New Version(intMajor, intMinor)
+            If intRevision < 0 Then Return New Version(intMajor, intMinor, intBuild)
             Return New Version(intMajor, intMinor, intBuild, intRevision)
         Else
             Return Nothing
