@@ -11,7 +11,7 @@ Imports Valtatia.Logging
 Public Class DbPcsCalendar
     Implements INotifyPropertyChanged
     '
-    Public Const SQLTIMEOUT As Integer = 30000 'Timeout in sec
+    Public Const SQLTIMEOUT As Integer = 30 'Timeout in sec
     '
     Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__" ' If this string occurs at in a field name, it will conflict.
     '
@@ -356,7 +356,7 @@ Public Class DbPcsCalendar
                     ' $action comes back as INSERT, UPDATE or DELETE, and lowering it makes the
                     ' match ignore case. Matched rows that were not modified produce no OUTPUT
                     ' row, so they count in none of the totals.
-                    Select Case CStr(drMerge(1)).ToLower
+                    Select Case CStr(drMerge(1)).ToLowerInvariant
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1
@@ -870,7 +870,7 @@ Public Class DbPcsCalendar
                         ' atRecords, as in ProcessMerge.
                         atRecords(CInt(drMerge(2))).CalendarID = CInt(drMerge(0))
                     End If
-                    Select Case CStr(drMerge(1)).ToLower
+                    Select Case CStr(drMerge(1)).ToLowerInvariant
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1

@@ -8,7 +8,7 @@ Imports System.ComponentModel
 Public Class DbPcsCustomer
     Implements INotifyPropertyChanged
 
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
@@ -581,7 +581,7 @@ Public Class DbPcsCustomer
                 While drChanges.Read()
                     ' A deleted row has no source row, so its index is NULL.
                     If Not drChanges.IsDBNull(2) Then atRecords(CInt(drChanges(2))).fldCustomerID = drChanges(0)
-                    Select Case CStr(drChanges(1)).ToLower()
+                    Select Case CStr(drChanges(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -9,10 +9,9 @@ Public Class DbPcsGiftCardLog
     Implements ComponentModel.INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is measured in seconds, so 30000 allows about 8 hours 20 minutes per command
-    ''' (30000 / 3600 ≈ 8.3).
+    ''' CommandTimeout is measured in seconds, so 30 allows 30 seconds per command.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Must equal the [__MODIFIED__] column written into the temp table's CREATE statement. The
@@ -545,7 +544,7 @@ Public Class DbPcsGiftCardLog
                 While drReader.Read()
                     ' $action yields INSERT, UPDATE or DELETE in upper case, hence ToLower. Any
                     ' other value is not counted.
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 
@@ -1108,7 +1107,7 @@ Public Class DbPcsGiftCardLog
         Using drReader As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drReader.ReadAsync()
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 

@@ -8,9 +8,9 @@ Public Class DbPcsLogSale
 #Region " Constants "
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows 8 hours 20 minutes per command.
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	''' <summary>
 	''' Names the flag column shared by the upload DataTable and #Source. The merge updates a
 	''' matched row only where this flag is 1.

@@ -276,7 +276,7 @@ Partial Public Class DbPcsLogSaleProduct
         Using drChanges As SqlClient.SqlDataReader = scMerge.ExecuteReader
             Try
                 While drChanges.Read
-                    Select Case CStr(drChanges(0)).ToLower
+                    Select Case CStr(drChanges(0)).ToLowerInvariant
                         Case "insert"
                             intInserts += 1
                         Case "update"

@@ -140,7 +140,7 @@ Partial Public Class DbPcsLogSaleProduct
                     ' The first column holds the action name, compared without regard to case. Any
                     ' other value is not counted. For example, rows "INSERT", "update", "INSERT"
                     ' give Changes(2, 1, 0).
-                    Select Case CStr(sdrResults(0)).ToLower()
+                    Select Case CStr(sdrResults(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

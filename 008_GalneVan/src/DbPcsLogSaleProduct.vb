@@ -14,7 +14,7 @@ Partial Public Class DbPcsLogSaleProduct
     ''' <summary>
     ''' Declared without an explicit type, so this constant is an Integer.
     ''' </summary>
-    Public Const SQLTIMEOUT = 30000
+    Public Const SQLTIMEOUT = 30
 
     ' Flag has to be hardcoded with identical value on database side. 
     ' This value cannot be changed or should be used to create a second version of temp type & procedure to use.

@@ -15,9 +15,9 @@ Public Class DbPcsOperator
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
     ''' <summary>
-    ''' CommandTimeout counts seconds, so 30000 lets each command run up to 8 hours 20 minutes.
+    ''' CommandTimeout counts seconds, so 30 lets each command run up to 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Must match the last column name in the #Source CREATE TABLE statement, because the merge
     ''' tests this column.
@@ -616,7 +616,7 @@ Public Class DbPcsOperator
                 Do While datReader.Read
                     ' Column 0 is __Action__. $action arrives in upper case, hence the lower-case
                     ' comparison. Only the counts are kept; __RecordIndex__ is not read.
-                    Select Case CType(datReader(0), String).ToLower()
+                    Select Case CType(datReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1321,7 +1321,7 @@ Public Class DbPcsOperator
         Using datReader As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 Do While Await datReader.ReadAsync()
-                    Select Case CType(datReader(0), String).ToLower()
+                    Select Case CType(datReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -4,7 +4,7 @@ Public Class DbPcsPackage
 	Implements System.ComponentModel.INotifyPropertyChanged
 
 	' Constants
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	''' <summary>
 	''' Used as the column name in the DataTable, in #Source and in the MERGE condition, so all
 	''' three must agree.
@@ -415,7 +415,7 @@ Public Class DbPcsPackage
 			Try
 				While oReader.Read()
 
-					Select Case CStr(oReader(0)).ToLower()
+					Select Case CStr(oReader(0)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 
@@ -951,7 +951,7 @@ Public Class DbPcsPackage
 			Try
 				While Await oReader.ReadAsync()
 
-					Select Case CStr(oReader(0)).ToLower()
+					Select Case CStr(oReader(0)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 

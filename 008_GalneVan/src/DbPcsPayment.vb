@@ -9,11 +9,11 @@ Public Class DbPcsPayment
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' SqlCommand.CommandTimeout is measured in seconds, so this value allows 30000 seconds, a
-    ''' little over eight hours. Commands built in GetPaymentsDictionary and GetPaymentID do not use
+    ''' SqlCommand.CommandTimeout is measured in seconds, so this value allows 30 seconds.
+    ''' Commands built in GetPaymentsDictionary and GetPaymentID do not use
     ''' it.
     ''' </summary>
-    Public Const SQLTIMEOUT as Integer = 30000
+    Public Const SQLTIMEOUT as Integer = 30
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
@@ -611,7 +611,7 @@ public shared ReadOnly EscapedSelectFields() As String =New string(){"[fldPaymen
                         atRecords(intIndex).fldPaymentID = drChanges(0)
                     End If
 
-                    Select Case CStr(drChanges(1)).ToLower()
+                    Select Case CStr(drChanges(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1188,7 +1188,7 @@ public shared ReadOnly EscapedSelectFields() As String =New string(){"[fldPaymen
                         atRecords(intIndex).fldPaymentID = drChanges(0)
                     End If
 
-                    Select Case CStr(drChanges(1)).ToLower()
+                    Select Case CStr(drChanges(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -12,10 +12,10 @@ Public Class DbPcsPosAdvert
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 is 8 h 20 min (30000 / 3600 ≈ 8.33 h).
+    ''' CommandTimeout is in seconds, so 30 is 30 seconds.
     ''' IncrementDisplayCount does not set it and keeps the SqlClient default of 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT = 30000
+    Public Const SQLTIMEOUT = 30
 
     ''' <summary>
     ''' Must match the BIT NOT NULL column spelled out in CreateMergeSourceTempTable and its Async
@@ -379,7 +379,7 @@ Public Class DbPcsPosAdvert
                 While drReader.Read
                     ' $action comes back in upper case, and ToLower lets the lowercase cases
                     ' match. Rows with any other action are ignored.
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -829,7 +829,7 @@ Public Class DbPcsPosAdvert
         Using drReader = Await scMerge.ExecuteReaderAsync
             Try
                 While Await drReader.ReadAsync
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -7,9 +7,9 @@ Public Class DbPcsPosBarcodeFormat
 #Region "Constants"
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so this allows 30000 s, about 8 h 20 min, per command.
+    ''' CommandTimeout is in seconds, so this allows 30 s per command.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' This column exists only in #Source and must match the name in CreateMergeSourceTempTable.
@@ -356,7 +356,7 @@ Public Class DbPcsPosBarcodeFormat
 
                     ' SQL Server reports $action in upper case (INSERT, UPDATE, DELETE), hence the
                     ' lower-case comparison.
-                    Select Case CStr(drReader(1)).ToLower()
+                    Select Case CStr(drReader(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -858,7 +858,7 @@ Public Class DbPcsPosBarcodeFormat
                 While Await drReader.ReadAsync()
                     If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).ID = CInt(drReader(0))
 
-                    Select Case CStr(drReader(1)).ToLower()
+                    Select Case CStr(drReader(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

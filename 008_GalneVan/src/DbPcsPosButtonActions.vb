@@ -15,9 +15,9 @@ Public Class DbPcsPosButtonActions
 	Implements ComponentModel.INotifyPropertyChanged
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command.
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 
 	''' <summary>
 	''' Name of the column in #Source that tells the MERGE which matched rows to update.
@@ -414,7 +414,7 @@ Public Class DbPcsPosButtonActions
 						While srResults.Read()
 							' $action returns upper-case words such as "INSERT", so the value
 							' is lowered before matching. Any other value is ignored.
-							Select Case CStr(srResults(0)).ToLower()
+							Select Case CStr(srResults(0)).ToLowerInvariant()
 								Case "insert" : intInserted += 1
 								Case "update" : intUpdated += 1
 								Case "delete" : intDeleted += 1
@@ -921,7 +921,7 @@ Public Class DbPcsPosButtonActions
 				Using srResults As SqlDataReader = Await scMerge.ExecuteReaderAsync()
 					Try
 						While Await srResults.ReadAsync()
-							Select Case CStr(srResults(0)).ToLower()
+							Select Case CStr(srResults(0)).ToLowerInvariant()
 								Case "insert" : intInserted += 1
 								Case "update" : intUpdated += 1
 								Case "delete" : intDeleted += 1

@@ -10,10 +10,10 @@ Public Class DbPcsPosButtons
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so this is 30000 s, about 8 h 20 min. SqlBulkCopy does not
+    ''' CommandTimeout is in seconds, so this is 30 s. SqlBulkCopy does not
     ''' use it and keeps its own BulkCopyTimeout.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Column name shared by the merge DataTable, the #Source DDL and the MERGE's update
@@ -486,7 +486,7 @@ Public Class DbPcsPosButtons
                 Do While drMerge.Read
                     ' $action yields INSERT, UPDATE or DELETE. Lower-casing makes the match
                     ' independent of case.
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         Case "insert"
                             intInsert += 1
                         Case "update"
@@ -1036,7 +1036,7 @@ Public Class DbPcsPosButtons
         Using drMerge As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 Do While Await drMerge.ReadAsync()
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         Case "insert"
                             intInsert += 1
                         Case "update"

@@ -2,11 +2,11 @@ Public Class DbPcsPosCashAdjustment
 	Implements ComponentModel.INotifyPropertyChanged
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per statement. Bulk
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds per statement. Bulk
 	''' copies use SqlBulkCopy's own timeout, and the shift total query keeps the 30 second default,
 	''' so neither follows this value.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000	' If all statements need a longer time to complete increase timeout here.
+	Public Const SQLTIMEOUT As Integer = 30	' If all statements need a longer time to complete increase timeout here.
 
 	Public Event PropertyChanged As ComponentModel.PropertyChangedEventHandler Implements ComponentModel.INotifyPropertyChanged.PropertyChanged
 
@@ -405,7 +405,7 @@ Public Class DbPcsPosCashAdjustment
 					' $action comes back as INSERT, UPDATE or DELETE in upper case, hence the
 					' lower-casing. Only the counts are kept; the __RecordIndex__ column of each
 					' row is not read.
-					Select Case CStr(drReader(0)).ToLower
+					Select Case CStr(drReader(0)).ToLowerInvariant
 						Case "insert"
 							intInserted += 1
 						Case "update"
@@ -986,7 +986,7 @@ Public Class DbPcsPosCashAdjustment
 		Using drReader = Await scMerge.ExecuteReaderAsync
 			Try
 				Do While (Await drReader.ReadAsync)
-					Select Case CStr(drReader(0)).ToLower
+					Select Case CStr(drReader(0)).ToLowerInvariant
 						Case "insert"
 							intInserted += 1
 						Case "update"

@@ -4,10 +4,10 @@ Public Class DbPcsPosHotCashier
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is counted in seconds, so these commands may run for 30000 s, about 8 h 20
-    ''' min. SqlBulkCopy uploads do not use this value; they keep the copier's own BulkCopyTimeout.
+    ''' CommandTimeout is counted in seconds, so these commands may run for 30 s.
+    ''' SqlBulkCopy uploads do not use this value; they keep the copier's own BulkCopyTimeout.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Name of the per-row flag column in #Source. A matched row is updated by the merge only when
     ''' this is 1.
@@ -471,7 +471,7 @@ Public Class DbPcsPosHotCashier
                     ' Check for inserted identity and assign
                     If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).HotCashierID = CLng(drReader(0))
                     ' Count the action types
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1234,7 +1234,7 @@ Public Class DbPcsPosHotCashier
                     ' Check for inserted identity and assign
                     If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).HotCashierID = CLng(drReader(0))
                     ' Count the action types
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

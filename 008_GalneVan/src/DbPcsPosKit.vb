@@ -19,10 +19,10 @@ Public Class DbPcsPosKit
 #End Region
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 allows 8 hours 20 minutes per command.
+    ''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
     ''' SqlBulkCopy is not given this value and keeps its own default of 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' This name is used by the temp table, the DataTable and the WHEN MATCHED condition, and
@@ -679,7 +679,7 @@ Public Class DbPcsPosKit
                     ' $action yields INSERT, UPDATE or DELETE in upper case, and lowering
                     ' keeps the match independent of case. Each output row is counted once, so
                     ' Total equals the number of rows MERGE acted on.
-                    Select Case CStr(dr(0)).ToLower()
+                    Select Case CStr(dr(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1049,7 +1049,7 @@ Public Class DbPcsPosKit
         Using dr = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await dr.ReadAsync()
-                    Select Case CStr(dr(0)).ToLower()
+                    Select Case CStr(dr(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -17,7 +17,7 @@ Public Class DbPcsPosKitItem
 	''' <summary>
 	''' Timeout to use on SQL commands.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Name of extra field to use to mark records to update in bulk merge temp table.
@@ -900,7 +900,7 @@ Public Class DbPcsPosKitItem
                     Do While drResults.Read()
                         ' The action values are lowered before matching. Any value other than the
                         ' three actions is not counted.
-                        Select Case CStr(drResults(0)).ToLower()
+                        Select Case CStr(drResults(0)).ToLowerInvariant()
                             Case "insert"
                                 intRowInserted += 1
                             Case "update"
@@ -1744,7 +1744,7 @@ Public Class DbPcsPosKitItem
             Using drResults As SqlDataReader = Await scMerge.ExecuteReaderAsync()
                 Try
                     Do While Await drResults.ReadAsync()
-                        Select Case CStr(drResults(0)).ToLower()
+                        Select Case CStr(drResults(0)).ToLowerInvariant()
                             Case "insert"
                                 intRowInserted += 1
                             Case "update"

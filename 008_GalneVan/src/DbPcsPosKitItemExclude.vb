@@ -12,10 +12,10 @@ Imports System.Data.SqlClient
 Public Class DbPcsPosKitItemExclude
     Implements ComponentModel.INotifyPropertyChanged
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command.
+    ''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
     ''' SqlBulkCopy uploads do not use this value; they keep their own BulkCopyTimeout.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This name is used for the DataTable column, the #Source column and the MERGE update
     ''' condition. It must not equal any real column name of the table.
@@ -473,7 +473,7 @@ Public Class DbPcsPosKitItemExclude
         Using drResults As SqlDataReader = scMerge.ExecuteReader
             Try
                 While drResults.Read
-                    Select Case CType(drResults(0), String).ToLower
+                    Select Case CType(drResults(0), String).ToLowerInvariant
                         Case "insert"
                             intInserts += 1
                         Case "update"
@@ -1105,7 +1105,7 @@ Public Class DbPcsPosKitItemExclude
         Using drResults As SqlDataReader = Await scMerge.ExecuteReaderAsync
             Try
                 While Await drResults.ReadAsync
-                    Select Case CType(drResults(0), String).ToLower
+                    Select Case CType(drResults(0), String).ToLowerInvariant
                         Case "insert"
                             intInserts += 1
                         Case "update"

@@ -13,7 +13,7 @@ Public Class DbPcsPosLog
     ''' <summary>
     ''' This is a haxx
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     '''     Provides member ordinals based on a data reader.
@@ -536,7 +536,7 @@ Public Class DbPcsPosLog
                         atRecords(CInt(drChanges(2))).PosLogID = CLng(drChanges(0))
                     End If
                     ' Actions are compared lower-cased. Any other value is counted nowhere.
-                    Select Case CStr(drChanges(1)).ToLower()
+                    Select Case CStr(drChanges(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -588,8 +588,8 @@ Public Class DbPcsPosLog
         ' every uploaded row must carry the dirty flag.
         Dim strSql As String = "CREATE TABLE [#Source] ([PosLogID] BIGINT, [PosLogTimestamp] DATETIME2(7), [PosLogSource] NVARCHAR(MAX), [PosLogLevel] INT, [PosLogMessage] NVARCHAR(MAX), [PosLogTag] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
         Using scCreate As New SqlCommand(strSql, scConnection, stTransaction)
-            ' CommandTimeout is counted in seconds, so 30000 lets a command run about 8 hours 20
-            ' minutes (30000 / 3600 ≈ 8.3). Every SqlCommand built in this class uses this value.
+            ' CommandTimeout is counted in seconds, so 30 lets a command run 30 seconds.
+            ' Every SqlCommand built in this class uses this value.
             scCreate.CommandTimeout = SQLTIMEOUT
             scCreate.ExecuteNonQuery()
         End Using
@@ -1153,7 +1153,7 @@ Public Class DbPcsPosLog
                         ' the array.
                         atRecords(CInt(drChanges(2))).PosLogID = CLng(drChanges(0))
                     End If
-                    Select Case CStr(drChanges(1)).ToLower()
+                    Select Case CStr(drChanges(1)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

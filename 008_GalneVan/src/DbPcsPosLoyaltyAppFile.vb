@@ -8,10 +8,9 @@ Imports System.Data.SqlClient
 Public Class DbPcsPosLoyaltyAppFile
     Implements INotifyPropertyChanged
     ''' <summary>
-    ''' CommandTimeout is in seconds, so every command built here may run for 30000 seconds, a
-    ''' little over eight hours.
+    ''' CommandTimeout is in seconds, so every command built here may run for 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>Name of the source column that marks modified records in bulk merge. Only marked records are updated.</summary>
     Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
@@ -427,7 +426,7 @@ Public Class DbPcsPosLoyaltyAppFile
                     ' $action yields INSERT, UPDATE or DELETE. Lower-casing makes the match
                     ' independent of case, and other values are ignored. Counts come from output
                     ' rows only, so records that matched without a change are counted nowhere.
-                    Select Case CStr(drResult(0)).ToLower()
+                    Select Case CStr(drResult(0)).ToLowerInvariant()
                         Case "insert"
                             intInsertCount += 1
                         Case "update"
@@ -990,7 +989,7 @@ Public Class DbPcsPosLoyaltyAppFile
         Using drResult As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drResult.ReadAsync()
-                    Select Case CStr(drResult(0)).ToLower()
+                    Select Case CStr(drResult(0)).ToLowerInvariant()
                         Case "insert"
                             intInsertCount += 1
                         Case "update"

@@ -14,10 +14,10 @@ Public Class DbPcsPosLoyaltyCard
 	Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows 8 hours 20 minutes for each command that
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds for each command that
 	''' uses it.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 
 	'************************************************************************************
 	'	Constants	
@@ -432,7 +432,7 @@ Public Class DbPcsPosLoyaltyCard
 		Using drResults As SqlClient.SqlDataReader = scMerge.ExecuteReader()
 			Try
 				Do While drResults.Read()
-					Select Case CType(drResults.Item(0), String).ToLower()
+					Select Case CType(drResults.Item(0), String).ToLowerInvariant()
 						Case "insert" : intInserted += 1
 						Case "update" : intUpdated += 1
 						Case "delete" : intDeleted += 1
@@ -913,7 +913,7 @@ Public Class DbPcsPosLoyaltyCard
 		Using drResults As SqlClient.SqlDataReader = Await scMerge.ExecuteReaderAsync()
 			Try
 				Do While Await drResults.ReadAsync()
-					Select Case CType(drResults.Item(0), String).ToLower()
+					Select Case CType(drResults.Item(0), String).ToLowerInvariant()
 						Case "insert" : intInserted += 1
 						Case "update" : intUpdated += 1
 						Case "delete" : intDeleted += 1

@@ -12,10 +12,10 @@ Public Class DbPcsPosLoyaltyCardLog
 	Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 is 500 minutes. Every SqlCommand built in this class
+	''' CommandTimeout is in seconds, so 30 is 30 seconds. Every SqlCommand built in this class
 	''' uses it.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000				'timeout value for all the sql commands
+	Public Const SQLTIMEOUT As Integer = 30				'timeout value for all the sql commands
 	''' <summary>
 	''' Names the bit column that tells the merge which uploaded rows to rewrite.
 	''' </summary>
@@ -471,7 +471,7 @@ Public Class DbPcsPosLoyaltyCardLog
 					' $action gives INSERT, UPDATE or DELETE in upper case, hence ToLower. There
 					' is one output row per affected target row, so each count equals rows
 					' changed. The record index column is returned but not read.
-					Select Case CStr(drStatus(0)).ToLower
+					Select Case CStr(drStatus(0)).ToLowerInvariant
 						Case "insert"
 							intInserted += 1
 						Case "update"
@@ -1054,7 +1054,7 @@ Public Class DbPcsPosLoyaltyCardLog
 		Using drStatus As SqlDataReader = Await scMerge.ExecuteReaderAsync
 			Try
 				While Await drStatus.ReadAsync
-					Select Case CStr(drStatus(0)).ToLower
+					Select Case CStr(drStatus(0)).ToLowerInvariant
 						Case "insert"
 							intInserted += 1
 						Case "update"

@@ -17,7 +17,7 @@ Public Class DbPcsPosOnSpecial
 	''' <summary>
 	''' SQL command timeout default value.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 
 	''' <summary>
 	''' The column name of the bit column that determines whether a row is new/changed or not.
@@ -513,7 +513,7 @@ Public Class DbPcsPosOnSpecial
 					'Assign Ids to the records inserted.
 					If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).ID = CInt(drReader(0))
 					'Count by actions.
-					Select Case CStr(drReader(1)).ToLower
+					Select Case CStr(drReader(1)).ToLowerInvariant
 						' $action yields INSERT, UPDATE or DELETE, lower-cased here before the
 						' comparison.
 						Case "insert" : intInserted += 1
@@ -570,7 +570,7 @@ Public Class DbPcsPosOnSpecial
 		' and 20 integer digits.
 		Dim strSql As String = "CREATE TABLE [#Source] ([ID] INT, [ProductCode] VARCHAR(MAX), [DateStart] DATE, [DateEnd] DATE, [PriceIncTax] DECIMAL(29,9), [Enabled] BIT, [IsDeleted] BIT, [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
 		Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
-			' CommandTimeout is in seconds, so 30000 allows about 8.3 hours per command.
+			' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
 			scCommand.CommandTimeout = SQLTIMEOUT
 			scCommand.ExecuteNonQuery()
 		End Using
@@ -1231,7 +1231,7 @@ Public Class DbPcsPosOnSpecial
 					If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).ID = CInt(drReader(0))
 
 					'Count by actions.
-					Select Case CStr(drReader(1)).ToLower
+					Select Case CStr(drReader(1)).ToLowerInvariant
 						Case "insert" : intInserted += 1
 						Case "update" : intUpdated += 1
 						Case "delete" : intDeleted += 1

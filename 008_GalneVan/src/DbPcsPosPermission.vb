@@ -5,9 +5,9 @@ Public Class DbPcsPosPermission
 	Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 
 	''' <summary>
-	''' CommandTimeout counts seconds, so 30000 allows about 8 hours 20 minutes per command.
+	''' CommandTimeout counts seconds, so 30 allows 30 seconds per command.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
 	Private m_gPosPermissionID As Guid
 	Private m_gPrivilegeID As Guid
@@ -341,7 +341,7 @@ Public Class DbPcsPosPermission
  					' $action yields "INSERT", "UPDATE" or "DELETE", and lowercasing makes the
  					' match case-insensitive. Matched rows that were not modified yield no row, so
  					' Changes counts only rows actually written.
- 					Select Case CStr(drReader(0)).ToLower()
+ 					Select Case CStr(drReader(0)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 						Case "update"
@@ -841,7 +841,7 @@ Public Class DbPcsPosPermission
 		Using drReader As SqlClient.SqlDataReader = Await scMerge.ExecuteReaderAsync()
 			Try
 				 While Await drReader.ReadAsync()
- 					Select Case CStr(drReader(0)).ToLower()
+ 					Select Case CStr(drReader(0)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 						Case "update"

@@ -10,10 +10,10 @@ Public Class DbPcsPosPriceBreak
 #Region " CLASS CONSTANTS "
 
     ''' <summary>
-    ''' CommandTimeout is measured in seconds, so 30000 lets a command run about 8 hours 20 minutes
+    ''' CommandTimeout is measured in seconds, so 30 lets a command run 30 seconds
     ''' before it is cancelled.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This is the #Source column that carries each record's dirty flag; the merge updates only
     ''' rows where it is 1.
@@ -604,7 +604,7 @@ Public Class DbPcsPosPriceBreak
                 Do While drReader.Read
                     ' MERGE reports $action as INSERT, UPDATE or DELETE, and lower-casing makes
                     ' the match case-insensitive. Any other value is not counted.
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -1214,7 +1214,7 @@ Public Class DbPcsPosPriceBreak
         Using drReader As SqlDataReader = Await scMerge.ExecuteReaderAsync
             Try
                 Do While Await drReader.ReadAsync
-                    Select Case CStr(drReader(0)).ToLower
+                    Select Case CStr(drReader(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -12,10 +12,10 @@ Partial Public Class DbPcsPosPriceBreakQuantity
     Implements System.ComponentModel.INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is measured in seconds, so 30000 allows each command about 8 hours 20 minutes
+    ''' CommandTimeout is measured in seconds, so 30 allows each command 30 seconds
     ''' before it times out.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This name must be identical in the temp table DDL, the upload DataTable and the MERGE
     ''' condition. The SQL uses the bracketed form, and the DataTable uses it as written.
@@ -403,7 +403,7 @@ Partial Public Class DbPcsPosPriceBreakQuantity
         Using drChanges As SqlDataReader = scMerge.ExecuteReader()
             Try
                 While (drChanges.Read())
-                    Select Case CStr(drChanges(0)).ToLower()
+                    Select Case CStr(drChanges(0)).ToLowerInvariant()
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1
@@ -905,7 +905,7 @@ Partial Public Class DbPcsPosPriceBreakQuantity
         Using drChanges As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While (Await drChanges.ReadAsync())
-                    Select Case CStr(drChanges(0)).ToLower()
+                    Select Case CStr(drChanges(0)).ToLowerInvariant()
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1

@@ -7,7 +7,7 @@ Public Class DbPcsPosProductAddon
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ' Constants
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' The name must stay equal to the [__MODIFIED__] column in the merge temp table, since the
     ''' DataTable column, the bulk-copy mapping and the MERGE condition all use it.
@@ -346,7 +346,7 @@ Public Class DbPcsPosProductAddon
                     ' $action comes back upper case; lower-casing lets the cases match it. The
                     ' counts are the rows the MERGE touched, not the length of the record array.
                     ' For example, 3 inserts, 2 updates and 1 delete give Total 6.
-                    Select Case CStr(drResults(0)).ToLower()
+                    Select Case CStr(drResults(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -839,7 +839,7 @@ Public Class DbPcsPosProductAddon
         Using drResults As SqlClient.SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drResults.ReadAsync()
-                    Select Case CStr(drResults(0)).ToLower()
+                    Select Case CStr(drResults(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -17,10 +17,10 @@ Public Class DbPcsPosProductMenu
 #Region "Constants"
 
 	''' <summary>
-	''' CommandTimeout counts seconds, so every command built here may run for up to 30000 seconds,
-	''' which is 500 minutes, before SqlClient gives up.
+	''' CommandTimeout counts seconds, so every command built here may run for up to 30 seconds,
+	''' before SqlClient gives up.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	''' <summary>
 	''' Name of the extra BIT column in #Source. The merge only updates a matched row when this
 	''' column is 1. SetRowMerge fills it from m_blnIsDirty, and the name must match in the temp

@@ -5,11 +5,11 @@ Public Class DbPcsPosProductOption
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command.
+    ''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
     ''' SqlBulkCopy has its own BulkCopyTimeout, which is not set here, so its 30-second default
     ''' applies to uploads.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
@@ -379,7 +379,7 @@ Public Class DbPcsPosProductOption
             Try
                 While drMerge.Read
                     'Process merge result action
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         ' $action yields upper-case INSERT, UPDATE or DELETE, and lower-casing
                         ' makes these cases match. Any other value is not counted.
                         Case "insert"
@@ -863,7 +863,7 @@ Public Class DbPcsPosProductOption
             Try
                 While Await drMerge.ReadAsync
                     'Process merge result action
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 

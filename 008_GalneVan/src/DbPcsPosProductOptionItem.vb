@@ -10,10 +10,10 @@ Partial Public Class DbPcsPosProductOptionItem
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout counts seconds, so 30000 allows each command 500 minutes before it is
+    ''' CommandTimeout counts seconds, so 30 allows each command 30 seconds before it is
     ''' cancelled.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Must match the last column of the #Source merge table and the DataTable column added in
     ''' CreateBulkMergeTable. The merge updates a matched row only when this flag is 1.

@@ -213,7 +213,7 @@ Partial Public Class DbPcsPosProductOptionItem
                 While Await drReader.ReadAsync()
                     ' $action values arrive in upper case and are compared in lower case; any
                     ' other value is not counted.
-                    Select Case CStr(drReader.Item(0)).ToLower()
+                    Select Case CStr(drReader.Item(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

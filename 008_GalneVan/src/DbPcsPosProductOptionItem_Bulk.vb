@@ -108,7 +108,7 @@ Partial Public Class DbPcsPosProductOptionItem
                 While drReader.Read()
                     ' $action yields INSERT, UPDATE or DELETE in upper case; any other value
                     ' is not counted.
-                    Select Case CStr(drReader.Item(0)).ToLower()
+                    Select Case CStr(drReader.Item(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -8,7 +8,7 @@ Imports System.ComponentModel
 Public Class DbPcsPosReceiptOption
     Implements INotifyPropertyChanged
 
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
 
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
@@ -249,7 +249,7 @@ Public Class DbPcsPosReceiptOption
         Using drChanges As SqlDataReader = scMerge.ExecuteReader()
             Try
                 While drChanges.Read()
-                    Select Case CStr(drChanges(0)).ToLower()
+                    Select Case CStr(drChanges(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -7,10 +7,10 @@ Public Class DbPcsPosSafeDrop
     Public Event PropertyChanged(sender As Object, e As PropertyChangedEventArgs) Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command (30000 /
-    ''' 3600 ≈ 8.3). GetShiftSafeDropTotal does not set it and keeps the provider default.
+    ''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
+    ''' GetShiftSafeDropTotal does not set it and keeps the provider default.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Column name of the per-row dirty bit in the merge upload. The DataTable, the temp table and
     ''' the MERGE update condition must all use this same name.
@@ -378,7 +378,7 @@ Public Class DbPcsPosSafeDrop
                 Do While srResults.Read()
                     ' $action yields INSERT, UPDATE or DELETE in upper case. Lowering makes the
                     ' match case-independent, and any other value is ignored.
-                    Select Case CStr(srResults(0)).ToLower
+                    Select Case CStr(srResults(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -867,7 +867,7 @@ Public Class DbPcsPosSafeDrop
         Using srResults As SqlDataReader = (Await scMerge.ExecuteReaderAsync())
             Try
                 Do While (Await srResults.ReadAsync())
-                    Select Case CStr(srResults(0)).ToLower
+                    Select Case CStr(srResults(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -6,7 +6,7 @@ Public Class DbPcsPosShopifyOrderPickItem
     Implements INotifyPropertyChanged
 
     'timeout for all commands on this table
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ' lista dei campi prefissata con gli alias       
     Public Shared ReadOnly EscapedSelectFields() As String = {"[OrderPickItemID]", "[OrderPickID]", "[OrderPickItemShopifyID]", "[ProductCode]", "[OrderPickItemWeightBased]", "[OrderPickItemQuantity]", "[OrderPickItemWeight]", "[OrderPickItemNotes]", "[OrderPickItemTaxable]", "[OrderPickItemUnitPriceIncTax]", "[OrderPickItemUnitPriceTax]"}
@@ -928,7 +928,7 @@ Public Class DbPcsPosShopifyOrderPickItem
 
                     ' $action returns INSERT, UPDATE or DELETE in upper case, so it is
                     ' lowercased before comparing. Any other value is ignored.
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 
@@ -960,7 +960,7 @@ Public Class DbPcsPosShopifyOrderPickItem
             Try
                 Do While Await drMerge.ReadAsync
 
-                    Select Case CStr(drMerge(0)).ToLower
+                    Select Case CStr(drMerge(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 

@@ -12,10 +12,9 @@ Public Class DbPcsPosSpecial
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout is counted in seconds, so 30000 lets each command run about 8 hours 20
-    ''' minutes (30000 / 3600 ≈ 8.33).
+    ''' CommandTimeout is counted in seconds, so 30 lets each command run 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT = 30000
+    Public Const SQLTIMEOUT = 30
     Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
 
 
@@ -385,7 +384,7 @@ Public Class DbPcsPosSpecial
                 While drReader.Read()
                     ' Only the action column is read. __RecordIndex__ is returned but not used,
                     ' and any other action value is ignored.
-                    Select Case CType(drReader(0), String).ToLower
+                    Select Case CType(drReader(0), String).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -824,7 +823,7 @@ INNER JOIN [#Source] s ON (((d.[SpecialID] IS NOT NULL AND s.[SpecialID] IS NOT 
         Using drReader = Await scMerge.ExecuteReaderAsync
             Try
                 While Await drReader.ReadAsync()
-                    Select Case CType(drReader(0), String).ToLower
+                    Select Case CType(drReader(0), String).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

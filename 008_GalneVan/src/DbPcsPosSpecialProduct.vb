@@ -6,10 +6,10 @@ Public Class DbPcsPosSpecialProduct
 
 #Region "Properties"
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command. The
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds per command. The
 	''' SqlBulkCopy uploads do not use this constant and keep their own timeout.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
 	
 	Public Event PropertyChanged As Global.System.ComponentModel.PropertyChangedEventHandler Implements Global.System.ComponentModel.INotifyPropertyChanged.PropertyChanged
@@ -373,7 +373,7 @@ Public Class DbPcsPosSpecialProduct
 				While drChanges.Read()
 					' $action yields INSERT, UPDATE or DELETE. Lowering the text makes the
 					' match case-insensitive, and any other value is ignored.
-					Select Case CType(drChanges(0), String).ToLower()
+					Select Case CType(drChanges(0), String).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 							
@@ -849,7 +849,7 @@ Public Class DbPcsPosSpecialProduct
 			Try
 				' Count changes by type
 				Do While Await drChanges.ReadAsync()
-					Select Case CType(drChanges(0), String).ToLower()
+					Select Case CType(drChanges(0), String).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 							

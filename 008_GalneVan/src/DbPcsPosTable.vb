@@ -8,7 +8,7 @@ Public Class DbPcsPosTable
 
     Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This must equal the column name written literally in both CREATE TABLE statements for
     ''' #Source.
@@ -366,7 +366,7 @@ Public Class DbPcsPosTable
                 While drReader.Read
                     ' $action yields INSERT, UPDATE or DELETE in upper case, and lowering the text
                     ' makes the match independent of case. Any other value is not counted.
-                    Select Case CType(drReader(0), String).ToLower()
+                    Select Case CType(drReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -864,7 +864,7 @@ Public Class DbPcsPosTable
         Using drReader As System.Data.SqlClient.SqlDataReader = Await scMerge.ExecuteReaderAsync
             Try
                 While Await drReader.ReadAsync
-                    Select Case CType(drReader(0), String).ToLower()
+                    Select Case CType(drReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

@@ -11,9 +11,9 @@ Public Class DbPcsPosTillCountDenomination
     Public Event PropertyChanged As ComponentModel.PropertyChangedEventHandler Implements ComponentModel.INotifyPropertyChanged.PropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout counts seconds, so 30000 allows about 8 hours 20 minutes per command.
+    ''' CommandTimeout counts seconds, so 30 allows 30 seconds per command.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Must equal the flag column created in CreateMergeSourceTempTable and added in
     ''' CreateBulkMergeTable; CreateBulkMerge filters updates on it.
@@ -356,7 +356,7 @@ Public Class DbPcsPosTillCountDenomination
                     If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).DenominationID = drReader(0)
                     ' $action yields INSERT, UPDATE or DELETE in upper case, and lower-casing
                     ' makes the match case-free. Any other value is counted nowhere.
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         Case "insert"
                             intCreated += 1
                         Case "update"
@@ -811,7 +811,7 @@ Public Class DbPcsPosTillCountDenomination
             Try
                 While Await drReader.ReadAsync
                     If Not drReader.IsDBNull(2) Then atRecords(CInt(drReader(2))).DenominationID = drReader(0)
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         Case "insert"
                             intCreated += 1
                         Case "update"

@@ -17,10 +17,10 @@ Partial Public Class DbPcsProductType
 		Implements INotifyPropertyChanged.PropertyChanged
 
 	''' <summary>
-	''' SqlCommand.CommandTimeout counts seconds, so 30000 allows a command to run for 30000 s,
-	''' about 8 h 20 min, before it times out.
+	''' SqlCommand.CommandTimeout counts seconds, so 30 allows a command to run for 30 s
+	''' before it times out.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 
 	''' <summary>
 	''' This must match the flag column name in the #Source CREATE TABLE statements and in
@@ -707,7 +707,7 @@ Partial Public Class DbPcsProductType
 
 					' $action returns INSERT, UPDATE or DELETE in upper case. The lowering makes
 					' the cases match.
-					Select Case CStr(drReader(1)).ToLower()
+					Select Case CStr(drReader(1)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 						Case "update"
@@ -1106,7 +1106,7 @@ Partial Public Class DbPcsProductType
 						atRecords(CInt(drReader(2))).fldProductTypeID = CInt(drReader(0))
 					End If
 
-					Select Case CStr(drReader(1)).ToLower()
+					Select Case CStr(drReader(1)).ToLowerInvariant()
 						Case "insert"
 							intInserted += 1
 						Case "update"

@@ -5,9 +5,9 @@ Public Class DbPcsSaleDemographic
 	Implements INotifyPropertyChanged
 
 	''' <summary>
-	''' CommandTimeout is in seconds, so 30000 allows about 8 hours 20 minutes per command.
+	''' CommandTimeout is in seconds, so 30 allows 30 seconds per command.
 	''' </summary>
-	Public Const SQLTIMEOUT As Integer = 30000
+	Public Const SQLTIMEOUT As Integer = 30
 	''' <summary>
 	''' The surrounding underscores keep this flag column from clashing with a table column name in
 	''' #Source.
@@ -368,7 +368,7 @@ Public Class DbPcsSaleDemographic
 
 					' $action comes back as INSERT, UPDATE or DELETE. Lower-casing keeps the match
 					' independent of that casing.
-					Select Case CStr(drResults(1)).ToLower()
+					Select Case CStr(drResults(1)).ToLowerInvariant()
 						Case "insert" : intInserted = intInserted + 1
 						Case "update" : intUpdated = intUpdated + 1
 						Case "delete" : intDeleted = intDeleted + 1
@@ -827,7 +827,7 @@ INNER JOIN [#Source] s ON (((d.[SaleDemographicID] IS NOT NULL AND s.[SaleDemogr
 						atRecords(CInt(drResults(2))).SaleDemographicID = CInt(drResults(0))
 					End If
 
-					Select Case CStr(drResults(1)).ToLower()
+					Select Case CStr(drResults(1)).ToLowerInvariant()
 						Case "insert" : intInserted = intInserted + 1
 						Case "update" : intUpdated = intUpdated + 1
 						Case "delete" : intDeleted = intDeleted + 1

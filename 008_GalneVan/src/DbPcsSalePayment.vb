@@ -13,7 +13,7 @@ Public Class DbPcsSalePayment
     ''' <summary>
     ''' Timeout value to sql context
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' Must equal the flag column name written literally in the CREATE TABLE [#Source] statements.
     ''' </summary>
@@ -330,7 +330,7 @@ Public Class DbPcsSalePayment
                     ' $action yields INSERT, UPDATE or DELETE in upper case, and lower-casing lets
                     ' the cases below match. Each output row counts once, so Total equals the rows
                     ' the MERGE touched.
-                    Select Case CStr(drReader(0)).ToLower()
+                    Select Case CStr(drReader(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"
@@ -378,8 +378,8 @@ Public Class DbPcsSalePayment
         Dim strSql As String = "CREATE TABLE [#Source] ([fldSaleID] BIGINT, [fldPaymentID] BIGINT, [fldPaymentAmount] MONEY, " & _
                                "[__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
         Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
-            ' CommandTimeout is in seconds, so SQLTIMEOUT of 30000 allows about 8 hours 20
-            ' minutes.
+            ' CommandTimeout is in seconds, so SQLTIMEOUT of 30 allows 30
+            ' seconds.
             scCommand.CommandTimeout = SQLTIMEOUT
             scCommand.ExecuteNonQuery()
         End Using
@@ -831,7 +831,7 @@ Public Class DbPcsSalePayment
         Using drReader As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drReader.ReadAsync()
-                    Select Case CStr(drReader(0)).ToLower()
+                    Select Case CStr(drReader(0)).ToLowerInvariant()
                         Case "insert"
                             intInserted += 1
                         Case "update"

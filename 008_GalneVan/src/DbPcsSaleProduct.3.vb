@@ -269,7 +269,7 @@ Partial Public Class DbPcsSaleProduct
                 Do While drReader.Read
                     ' The first column is compared without regard to case. Rows with any other
                     ' text are not counted, and a NULL there fails the cast.
-                    Select Case CType(drReader(0), String).ToLower
+                    Select Case CType(drReader(0), String).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
                         Case "update"

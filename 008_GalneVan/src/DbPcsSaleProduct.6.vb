@@ -108,7 +108,7 @@ Partial Public Class DbPcsSaleProduct
                 While Await scOutput.ReadAsync
                     ' The first output column holds the merge action. Matching ignores case, and
                     ' any other value is not counted.
-                    Select Case CStr(scOutput(0)).ToLower
+                    Select Case CStr(scOutput(0)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 

@@ -13,7 +13,7 @@ Partial Public Class DbPcsSaleProduct
     ''' the row clean.
     ''' </summary>
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
-   Public Const SQLTIMEOUT As Integer = 30000
+   Public Const SQLTIMEOUT As Integer = 30
    Protected Const BULK_MERGE_MODIFIED_FLAG_FIELD As String = "__MODIFIED__"
    Private m_lngfldSaleID As Long
    Private m_intfldSaleProductID As Integer

@@ -24,7 +24,7 @@ Public Class DbPcsSaleProductRefund
     ''' <summary>
     ''' SQL timeout
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Field used to determine if the record is set as modified during a bulk update
@@ -595,7 +595,7 @@ Public Class DbPcsSaleProductRefund
                     End If
 
                     ' Update metrics
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         ' $action yields INSERT, UPDATE or DELETE in upper case; the text is
                         ' lowered first so these cases match.
                         Case "insert"
@@ -676,8 +676,8 @@ Public Class DbPcsSaleProductRefund
             "[__MODIFIED__] BIT NOT NULL)"
 
         Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
-            ' CommandTimeout counts seconds, so an SQLTIMEOUT of 30000 allows about 8 h 20 min
-            ' (30000 / 3600 ≈ 8.3 h) before a command is cancelled.
+            ' CommandTimeout counts seconds, so an SQLTIMEOUT of 30 allows 30 s
+            ' before a command is cancelled.
             scCommand.CommandTimeout = SQLTIMEOUT
             scCommand.ExecuteNonQuery()
         End Using
@@ -1440,7 +1440,7 @@ Public Class DbPcsSaleProductRefund
                     End If
 
                     ' Update metrics
-                    Select Case CStr(drReader(1)).ToLower
+                    Select Case CStr(drReader(1)).ToLowerInvariant
                         Case "insert"
                             intInserted += 1
 

@@ -14,7 +14,7 @@ Public Class DbPcsStockTake
     ''' <summary>
     ''' Default query timeout
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     ''' <summary>
     ''' Field name for the cached modification flag
@@ -901,7 +901,7 @@ Public Class DbPcsStockTake
                     If Not drResults.IsDBNull(2) Then atRecords(drResults(2)).fldStockTakeID = CLng(drResults(0))
                     ' $action yields INSERT, UPDATE or DELETE, and lower-casing makes the
                     ' match independent of case.
-                    Select Case CStr(drResults(1)).ToLower
+                    Select Case CStr(drResults(1)).ToLowerInvariant
                         Case "insert" : intCountInserted += 1
                         Case "update" : intCountUpdated += 1
                         Case "delete" : intCountDeleted += 1
@@ -971,7 +971,7 @@ Public Class DbPcsStockTake
                  "[__RecordIndex__] BIGINT IDENTITY(0, 1), " &
                  "[__MODIFIED__] BIT NOT NULL)"
         Using scCmd As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
-            ' CommandTimeout counts seconds, so SQLTIMEOUT allows 30000 s, about 8 h 20 min,
+            ' CommandTimeout counts seconds, so SQLTIMEOUT allows 30 s
             ' per command.
             scCmd.CommandTimeout = SQLTIMEOUT
             scCmd.ExecuteNonQuery()
@@ -1642,7 +1642,7 @@ Public Class DbPcsStockTake
             Try
                 While Await drResults.ReadAsync
                     If Not drResults.IsDBNull(2) Then atRecords(drResults(2)).fldStockTakeID = CLng(drResults(0))
-                    Select Case CStr(drResults(1)).ToLower
+                    Select Case CStr(drResults(1)).ToLowerInvariant
                         Case "insert" : intCountInserted += 1
                         Case "update" : intCountUpdated += 1
                         Case "delete" : intCountDeleted += 1

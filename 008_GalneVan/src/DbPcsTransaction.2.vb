@@ -353,7 +353,7 @@ Partial Public Class DbPcsTransaction
                     End If
 
                     ' The action text is compared in lower case, and any other value is ignored.
-                    Select Case CStr(drChanges.Item(2)).ToLower
+                    Select Case CStr(drChanges.Item(2)).ToLowerInvariant
                         Case "insert" : intInserts += 1
                         Case "update" : intUpdates += 1
                         Case "delete" : intDeletes += 1

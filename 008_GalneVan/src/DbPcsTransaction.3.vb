@@ -9,10 +9,10 @@ Partial Public Class DbPcsTransaction
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' CommandTimeout counts seconds, so 30000 allows about 8 hours 20 minutes per command. The Get
+    ''' CommandTimeout counts seconds, so 30 allows 30 seconds per command. The Get
     ''' methods below do not set it and use the SqlCommand default of 30 seconds.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
 #Region "SQL Helpers"
     ''' <summary>

@@ -147,7 +147,7 @@ Partial Public Class DbPcsTransaction : Implements INotifyPropertyChanged
 
                     ' Lower-cased so the action text matches in any casing. Any other value is
                     ' counted nowhere, and a null action throws here.
-                    Select Case CStr(drMerge(2)).ToLower
+                    Select Case CStr(drMerge(2)).ToLowerInvariant
 
                         Case "insert" : intInserts += 1
                         Case "update" : intUpdates += 1

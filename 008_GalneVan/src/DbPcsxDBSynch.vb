@@ -14,7 +14,7 @@ Public Class DbPcsxDBSynch
     Implements System.ComponentModel.INotifyPropertyChanged
 
 #Region "Constants"
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 #End Region
 
 #Region "Shared Fields"
@@ -549,7 +549,7 @@ Public Class DbPcsxDBSynch
                 While drValues.Read()
                     ' Lower-casing lets the upper-case $action text match these cases. Any other
                     ' value is ignored and changes no count.
-                    Dim strAction As String = CType(drValues(0), String).ToLower()
+                    Dim strAction As String = CType(drValues(0), String).ToLowerInvariant()
                     Select Case strAction
                         Case "insert"
                             intInserted += 1
@@ -1156,7 +1156,7 @@ Public Class DbPcsxDBSynch
         Using drValues As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drValues.ReadAsync()
-                    Dim strAction As String = CType(drValues(0), String).ToLower()
+                    Dim strAction As String = CType(drValues(0), String).ToLowerInvariant()
                     Select Case strAction
                         Case "insert"
                             intInserted += 1

@@ -5,10 +5,10 @@ Public Class DbPcsxPrivilege
     Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' SqlCommand.CommandTimeout is in seconds, so this is 30000 s, or 8 h 20 min. The SqlBulkCopy
+    ''' SqlCommand.CommandTimeout is in seconds, so this is 30 s. The SqlBulkCopy
     ''' uploads do not use it and keep their own timeout.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
     ''' <summary>
     ''' This name must match in three places: the #Source definition, the DataTable column and the
     ''' MERGE update condition.
@@ -410,7 +410,7 @@ Public Class DbPcsxPrivilege
                 While drReader.Read()
                     ' MERGE reports $action in upper case, for example INSERT. The value is
                     ' lowered before comparing, and any other value is ignored.
-                    Select Case CType(drReader(0), String).ToLower()
+                    Select Case CType(drReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInsertedRecords += 1
                         Case "update"
@@ -877,7 +877,7 @@ Public Class DbPcsxPrivilege
         Using drReader As SqlDataReader = Await scMerge.ExecuteReaderAsync()
             Try
                 While Await drReader.ReadAsync()
-                    Select Case CType(drReader(0), String).ToLower()
+                    Select Case CType(drReader(0), String).ToLowerInvariant()
                         Case "insert"
                             intInsertedRecords += 1
                         Case "update"

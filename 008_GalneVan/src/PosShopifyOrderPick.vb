@@ -12,11 +12,11 @@ Public Class PosShopifyOrderPick
         Implements INotifyPropertyChanged
 
     ''' <summary>
-    ''' This value is used as SqlCommand.CommandTimeout, which counts seconds, so 30000 gives each
-    ''' command about 8 hours 20 minutes. It is a shared mutable field, so changing it affects every
+    ''' This value is used as SqlCommand.CommandTimeout, which counts seconds, so 30 gives each
+    ''' command 30 seconds. It is a shared mutable field, so changing it affects every
     ''' command built afterwards in the process.
     ''' </summary>
-    Public Shared SQLTIMEOUT As Integer = 30000
+    Public Shared SQLTIMEOUT As Integer = 30
 #Region " Properties "
 #Region " FieldData Properties "
   Public Event PropertyChanged As PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged

@@ -207,9 +207,9 @@ Partial Public Class DbPcsSalesShift
 #Region "CRUD"
 
     ''' <summary>
-    ''' CommandTimeout counts seconds, so each command may run 30000 s, which is 8 h 20 min.
+    ''' CommandTimeout counts seconds, so each command may run 30 s.
     ''' </summary>
-    Public Const SQLTIMEOUT As Integer = 30000
+    Public Const SQLTIMEOUT As Integer = 30
 
     Public Shared Function GetCount(ByVal scConnection As SqlConnection, Optional ByVal stTransaction As SqlTransaction = Nothing) As Integer
         Using scCommand As SqlCommand = CreateCount(Nothing, Nothing, scConnection, stTransaction)
@@ -426,7 +426,7 @@ Partial Public Class DbPcsSalesShift
                     If Not drResults.IsDBNull(2) Then atRecords(drResults(2)).fldSalesShiftID = drResults(0)
                     ' $action comes back upper case as INSERT, UPDATE or DELETE, so lowering it
                     ' keeps these cases matching.
-                    Select Case CStr(drResults(1)).ToLower
+                    Select Case CStr(drResults(1)).ToLowerInvariant
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1

@@ -205,7 +205,7 @@ Partial Public Class DbPcsSalesShift
                     ' The mapping is the same as in ProcessMerge: the third column is the record's
                     ' position in atRecords, and it is NULL for deleted target rows.
                     If Not drResults.IsDBNull(2) Then atRecords(drResults(2)).fldSalesShiftID = drResults(0)
-                    Select Case CStr(drResults(1)).ToLower
+                    Select Case CStr(drResults(1)).ToLowerInvariant
                         Case "insert" : intInserted += 1
                         Case "update" : intUpdated += 1
                         Case "delete" : intDeleted += 1
