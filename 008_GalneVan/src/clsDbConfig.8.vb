@@ -565,7 +565,7 @@ Partial Public NotInheritable Class clsDbConfig
         Return New SqlClient.SqlParameter() With {
             .ParameterName = "@fldConfigKey",
             .SqlDbType = SqlDbType.VarChar,
-            .Value = "%" & strfldConfigKey.Replace("%", "[%]") & "%"
+            .Value = "%" & strfldConfigKey.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
             }
 
     End Function
@@ -601,7 +601,7 @@ Partial Public NotInheritable Class clsDbConfig
         Return New SqlClient.SqlParameter() With {
             .ParameterName = "@fldConfigValue",
             .SqlDbType = SqlDbType.VarChar,
-            .Value = "%" & strfldConfigValue.Replace("%", "[%]") & "%"
+            .Value = "%" & strfldConfigValue.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
             }
 
     End Function
@@ -636,7 +636,7 @@ Partial Public NotInheritable Class clsDbConfig
         Return New SqlClient.SqlParameter() With {
             .ParameterName = "@ConfigDescription",
             .SqlDbType = SqlDbType.NVarChar,
-            .Value = "%" & strConfigDescription.Replace("%", "[%]") & "%"
+            .Value = "%" & strConfigDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
             }
 
     End Function
@@ -708,10 +708,8 @@ Partial Public NotInheritable Class clsDbConfig
                     cmSelect.Parameters.AddWithValue("@fldConfigKey", strKey)
                     Using drSelect As SqlClient.SqlDataReader = cmSelect.ExecuteReader()
                         If drSelect.Read Then
-                            ' A stored NULL makes CStr throw here. This overload then raises an
-                            ' ApplicationException, and it neither returns Nothing nor writes the
-                            ' default.
-                            strResult = CStr(drSelect(0))
+                            ' A stored NULL returns strDefault, and the default is not written.
+                            strResult = If(drSelect.IsDBNull(0), strDefault, CStr(drSelect(0)))
                         End If
                         ' The reader must be closed before the insert below. Without MARS, a
                         ' connection cannot run another command while a reader is open on it.
@@ -806,9 +804,8 @@ Partial Public NotInheritable Class clsDbConfig
                 cmSelect.Parameters.AddWithValue("@fldConfigKey", strKey)
                 Using drSelect As SqlClient.SqlDataReader = cmSelect.ExecuteReader()
                     If drSelect.Read Then
-                        ' A stored NULL makes CStr throw here, so the caller gets an
-                        ' ApplicationException and the default is not written.
-                        strResult = CStr(drSelect(0))
+                        ' A stored NULL returns strDefault, and the default is not written.
+                        strResult = If(drSelect.IsDBNull(0), strDefault, CStr(drSelect(0)))
                     End If
                     ' The reader must be closed before the insert below, which runs on the same
                     ' connection.
