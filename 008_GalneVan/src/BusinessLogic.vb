@@ -885,8 +885,8 @@ Retry:
                     Dim srdReceiptData As New SaleReceiptData(scConnection, slSale, "Sale Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault)
                     PosHardware.ReceiptPrint1(ReceiptProcessor.Process(srdReceiptData, scConnection, "Sale Receipt", PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, blnReprint), lavVoucher, wwWindow)
                     If Settings.SerialReceiptEnabled Then
-                        srdReceiptData = New SaleReceiptData(scConnection, slSale, "Serial Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault)
-                        PosHardware.SerialReceiptPrint(ReceiptProcessor.Process(srdReceiptData, scConnection, "Serial Receipt", Settings.SerialReceiptWidth, Config.WeightDecimalPlaces, blnReprint))
+                        Dim srdSerialReceiptData As New SaleReceiptData(scConnection, slSale, "Serial Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault)
+                        PosHardware.SerialReceiptPrint(ReceiptProcessor.Process(srdSerialReceiptData, scConnection, "Serial Receipt", Settings.SerialReceiptWidth, Config.WeightDecimalPlaces, blnReprint))
                     End If
                     If PosHardware.ReceiptPrinter2Available Then
                         Dim blnPrintReceipt As Boolean = False
@@ -899,7 +899,7 @@ Retry:
                                 End If
                             Case SecondReceiptPrintModeEnum.Never
                         End Select
-                        If blnPrintReceipt Then PosHardware.ReceiptPrint2(ReceiptProcessor.Process(New SaleReceiptData(scConnection, slSale, "Sale Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault), scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher, wwWindow)
+                        If blnPrintReceipt Then PosHardware.ReceiptPrint2(ReceiptProcessor.Process(srdReceiptData, scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher, wwWindow)
                     End If
                 Catch ex As Exception
                     objTrace.Exception(ex)

@@ -991,8 +991,8 @@ Public Class clsBusinessLogic
                     PosHardware.ReceiptPrint1(ReceiptProcessor.Process(rdReceiptData, scConnection, "Sale Receipt", PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, blnReprint), lavVoucher)
 
                     If Settings.SerialReceiptEnabled Then
-                        rdReceiptData = New SaleReceiptData(scConnection, dboSale, "Serial Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault())
-                        PosHardware.SerialReceiptPrint(ReceiptProcessor.Process(rdReceiptData, scConnection, "Serial Receipt", Settings.SerialReceiptWidth, Config.WeightDecimalPlaces, blnReprint))
+                        Dim rdSerialReceiptData As IReceiptDataSource = New SaleReceiptData(scConnection, dboSale, "Serial Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault())
+                        PosHardware.SerialReceiptPrint(ReceiptProcessor.Process(rdSerialReceiptData, scConnection, "Serial Receipt", Settings.SerialReceiptWidth, Config.WeightDecimalPlaces, blnReprint))
                     End If
 
                     If PosHardware.ReceiptPrinter2Available Then
@@ -1015,7 +1015,7 @@ Public Class clsBusinessLogic
 
                         If blnPrintReceipt2 Then
                             ' The second printer gets the sale receipt, as the first does.
-                            PosHardware.ReceiptPrint2(ReceiptProcessor.Process(New SaleReceiptData(scConnection, dboSale, "Sale Receipt", decGiftCardValueRemaining.HasValue, decGiftCardValueRemaining.GetValueOrDefault()), scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher)
+                            PosHardware.ReceiptPrint2(ReceiptProcessor.Process(rdReceiptData, scConnection, "Sale Receipt", PosHardware.PrinterWidthChars2, Config.WeightDecimalPlaces, blnReprint), lavVoucher)
                         End If
                     End If
 
