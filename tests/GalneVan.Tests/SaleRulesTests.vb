@@ -153,11 +153,7 @@ Public Class SaleRulesTests
             SaveProduct(scConnection, "K", "9300000000059", 0D)
             SaveProduct(scConnection, "A", "9300000000028", 4D)
             SaveProduct(scConnection, "B", "9300000000035", 3D)
-            Dim dbk As New DbPcsPosKit With {.PosKitID = Guid.NewGuid, .ProductCode = "K", .PosKitDescription = "A and B", .PosKitAltDescription = "", .PosKitCost = 6D, .PosKitIsActive = True, .PosKitCreated = Date.Now, .PosKitModified = Date.Now}
-            dbk.Save(scConnection)
-            For Each strCode In {"A", "B"}
-                Call New DbPcsPosKitItem With {.PosKitItemID = Guid.NewGuid, .PosKitID = dbk.PosKitID, .ProductCode = strCode, .PosKitItemQty = 1D, .PosKitItemIsActive = True, .PosKitItemCreated = Date.Now, .PosKitItemModified = Date.Now}.Save(scConnection)
-            Next
+            SaveKit(scConnection, "K", 6D, "A", "B")
         End Using
         Cache.Refresh()
 
