@@ -8,6 +8,7 @@ Partial Public NotInheritable Class clsDbCONFIG
     ''' </summary>
     Friend Shared Function GetValue(ByVal scConnection As SqlClient.SqlConnection, ByVal strKey As String, ByVal strDefault As String) As String
         Dim sReturnValue As String = Nothing
+        Dim bFound As Boolean = False
         Dim strSQL As String
 
         Try
@@ -18,15 +19,20 @@ Partial Public NotInheritable Class clsDbCONFIG
                 ' only one open reader unless multiple active result sets are enabled.
                 Using drReader As SqlClient.SqlDataReader = cmdSelect.ExecuteReader
                     If drReader.Read Then
-                        sReturnValue = drReader(0)
+                        bFound = True
+                        If drReader.IsDBNull(0) Then
+                            sReturnValue = strDefault
+                        Else
+                            sReturnValue = CStr(drReader(0))
+                        End If
                     End If
                     drReader.Close()
                 End Using
             End Using
 
-            ' Nothing here means no row matched the key. The default is written before it is
+            ' bFound False here means no row matched the key. The default is written before it is
             ' returned.
-            If sReturnValue Is Nothing Then
+            If Not bFound Then
                 strSQL = "INSERT INTO [Config] ([fldConfigKey], [fldConfigValue]) VALUES (@fldConfigKey, @fldConfigValue)"
                 Using cmdInsert As New SqlClient.SqlCommand(strSQL, scConnection)
                     cmdInsert.Parameters.AddWithValue("@fldConfigKey", strKey)
@@ -106,7 +112,7 @@ Partial Public NotInheritable Class clsDbCONFIG
                             ' example "TaxRate" is stored as "TAXRATE". Two keys that differ only
                             ' in case make Add throw, and that surfaces as an
                             ' ApplicationException.
-                            Result.Add(CStr(drReader(0)).ToUpper, drReader(1))
+                            Result.Add(CStr(drReader(0)).ToUpper, If(drReader.IsDBNull(1), Nothing, CStr(drReader(1))))
                         End While
                         drReader.Close()
                     End Using
