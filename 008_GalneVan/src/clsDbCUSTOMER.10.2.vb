@@ -976,7 +976,10 @@ Partial Public NotInheritable Class clsDbCUSTOMER
         ' \w covers letters, digits and underscore, so "[fldCustomerName] DESC, fldCustomerCode"
         ' passes, while quotes, semicolons, parentheses and hyphens fail. The pattern also accepts
         ' an empty string, and Nothing skips the test entirely.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, _
+                "^\s*(?:\[?\w+\]?(?:\.\[?\w+\]?)*(?:\s+(?:ASC|DESC))?" & _
+                "(?:\s*,\s*\[?\w+\]?(?:\.\[?\w+\]?)*(?:\s+(?:ASC|DESC))?)*)?\s*$", _
+                RegexOptions.IgnoreCase) Then
             ' This is thrown from inside each caller's Try, so callers receive it wrapped again in
             ' that caller's own ApplicationException, with this one as InnerException.
             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
