@@ -363,7 +363,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
                         ' Formatting with the invariant culture makes the date text independent of
                         ' the thread culture.
                         astrWhere.Add(String.Format( _
-                                    DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = {0}", _
+                                    DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0}#", _
                                     spParam.Value _
                                 ))
 
@@ -453,7 +453,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
                                 CStr(CBool(spParam.Value)))
                     ElseIf TypeOf (spParam.Value) Is Date Then
                         astrWhere.Add(String.Format( _
-                                    DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = {0}", _
+                                    DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0}#", _
                                     spParam.Value _
                                 ))
                     ElseIf IsNumeric(spParam.Value) Then
