@@ -631,11 +631,13 @@ Partial Public NotInheritable Class clsDbCUSTOMER
         If String.IsNullOrEmpty(strOrderBy) Then
             Return False
         End If
-        ' Only word characters, square brackets, dots, commas and whitespace are allowed.
+        ' Only a comma-separated list of names is allowed, where each name may be bracketed or
+        ' dotted and may be followed by ASC or DESC.
         ' "[fldCustomerName] DESC, fldCustomerCode" passes, but any text with quotes, semicolons,
         ' dashes or parentheses is refused. Function calls and CASE expressions therefore cannot
         ' be used as sort keys.
-        Return Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$")
+        Dim strItem As String = "(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?"
+        Return Regex.IsMatch(strOrderBy, "^\s*" + strItem + "(\s*,\s*" + strItem + ")*\s*$", RegexOptions.IgnoreCase)
     End Function
 
 #End Region
