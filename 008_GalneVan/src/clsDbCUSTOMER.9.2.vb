@@ -84,7 +84,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
                     "[fldCustomerActive], [fldCustomerPoints] " & _
                     "FROM [CUSTOMER] " & _
                     "WHERE [fldCustomerID] = @fldCustomerID" & _
-                    " ORDER BY " & strOrderBy
+                    If(String.IsNullOrEmpty(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strCommand, scConnection)
                     cmdSelect.CommandTimeout = 5
@@ -540,7 +540,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
                     "[fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], " & _
                     "[fldCustomerActive], [fldCustomerPoints] " & _
                     "FROM [CUSTOMER]" & _
-                    " ORDER BY " & strOrderBy
+                    If(String.IsNullOrEmpty(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strCommand, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 5
