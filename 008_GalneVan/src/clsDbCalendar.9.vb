@@ -140,7 +140,7 @@ Partial Public NotInheritable Class clsDbCalendar
     Friend Shared Function LikeParamName(ByVal strName As String) As SqlParameter
         ' Wraps the text in % for a contains match in SQL LIKE. A literal % is bracketed, so "50%"
         ' becomes "%50[%]%".
-        Return New SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamIsPublicHoliday(ByVal blnIsPublicHoliday As Boolean) As SqlParameter
