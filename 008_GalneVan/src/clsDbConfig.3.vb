@@ -620,7 +620,11 @@ Partial Public NotInheritable Class clsDbConfig
 		' \w allows letters, digits and underscores, and \s allows any whitespace. "fldConfigKey
 		' DESC, [fldConfigValue]" passes, while quotes, semicolons, hyphens and parentheses are
 		' rejected.
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
+		' Each comma-separated item is one column name, optionally dotted or bracketed, followed
+		' by at most ASC or DESC.
+		Dim strName As String = "(?:\[[\w\s\.]+\]|\w+)"
+		Dim strItem As String = strName & "(?:\." & strName & ")*(?:\s+(?:ASC|DESC))?"
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:" & strItem & "(?:\s*,\s*" & strItem & ")*)?\s*$", RegexOptions.IgnoreCase) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 	End Sub
