@@ -59,7 +59,7 @@ Partial Public NotInheritable Class clsDbConfig
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using cmData As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     ' Sixty seconds is twice the SqlCommand default of thirty. The GetValue
