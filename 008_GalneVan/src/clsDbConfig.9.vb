@@ -297,7 +297,7 @@ Partial Public NotInheritable Class clsDbConfig
 							' Keys are upper-cased here, so lookups must use upper-case keys. Two
 							' stored keys that differ only in case collide, and Add then throws,
 							' which fails the whole load.
-							Dic.Add(CStr(dr(0)).ToUpper(), CStr(dr(1)))
+							Dic.Add(CStr(dr(0)).ToUpper(), If(dr.IsDBNull(1), Nothing, CStr(dr(1))))
 						End While
 
 						dr.Close()
