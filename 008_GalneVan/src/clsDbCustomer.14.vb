@@ -298,10 +298,10 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerCode"
         sp.SqlDbType = SqlDbType.VarChar
-        ' The argument must not be Nothing, because Replace is called on it. A literal '%' is
-        ' bracketed so it is not treated as a wildcard, and the value is wrapped for a
-        ' contains-match: "10%" becomes "%10[%]%". Only '%' is escaped.
-        sp.Value = "%" & strfldCustomerCode.Replace("%", "[%]") & "%"
+        ' The argument must not be Nothing, because Replace is called on it. A literal '[', '%' or
+        ' '_' is bracketed so it is not treated as a pattern character, and the value is wrapped
+        ' for a contains-match: "10%" becomes "%10[%]%".
+        sp.Value = "%" & strfldCustomerCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -325,7 +325,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerName"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerName.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerAddress"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerAddress.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerAddress.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -383,7 +383,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerCity"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerCity.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerCity.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -411,7 +411,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerState"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerState.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerState.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerPostcode"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerPostcode.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerPostcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -467,7 +467,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerTel"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerTel.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerTel.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerFax"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerFax.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerFax.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerEmail"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerEmail.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerEmail.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -551,7 +551,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerWeb"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerWeb.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerWeb.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -579,7 +579,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerABN"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerABN.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerABN.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -607,7 +607,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerContact1"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerContact1.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerContact1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -635,7 +635,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
         sp.ParameterName = "@fldCustomerContact2"
         sp.SqlDbType = SqlDbType.VarChar
-        sp.Value = "%" & strfldCustomerContact2.Replace("%", "[%]") & "%"
+        sp.Value = "%" & strfldCustomerContact2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
         Return sp
 
@@ -748,8 +748,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
                             ' CInt throws OverflowException for an ID outside the Int32 range. Add
                             ' throws on a duplicate ID, and CStr throws on a DBNull name. Any of
-                            ' these ends the read, and the dictionary returned holds only the rows
-                            ' read before the failure.
+                            ' these ends the read, and the error is raised to the caller.
                             dicCustomer.Add(CInt(dtrReader(0)), CStr(dtrReader(1)))
 
                         End While
@@ -768,9 +767,10 @@ Partial Public NotInheritable Class clsDbCustomer
                 ' A thread abort is logged and then rethrown.
                 Throw
             Catch ex As Exception
-                ' Errors other than a thread abort are logged and not rethrown, so callers receive
-                ' a partial or empty dictionary rather than an exception.
+                ' Errors other than a thread abort are logged and wrapped with the original as the
+                ' inner exception.
                 otrace.Exception(ex)
+                Throw New ApplicationException("clsDbCustomer.GetCustomerDictionary: Error reading data from table ""Customer"": " & ex.Message, ex)
             End Try
 
             Return dicCustomer
