@@ -156,10 +156,9 @@ Partial Public NotInheritable Class clsDbCustomer
             Dim drRow As clsDrCustomer = Nothing
 
             Try
-                ' This reads the whole table and keeps only the first row returned. With no ORDER
-                ' BY, the server may return any row first. It returns Nothing when Customer is
-                ' empty.
-                Dim sql As String = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer]"
+                ' The query returns no rows. The result is a new row of a clsDtCustomer that
+                ' holds no data from Customer.
+                Dim sql As String = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] WHERE 1 = 0"
                 ' Read methods open their own connection from g_strConnectionString. They always
                 ' run outside any transaction a caller passes to Update.
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -172,9 +171,7 @@ Partial Public NotInheritable Class clsDbCustomer
                             Using dtTable As New clsDtCustomer()
                                 daAdapter.Fill((CType(dtTable, DataTable)))
 
-                                If dtTable.Rows.Count > 0 Then
-                                    drRow = CType(dtTable.Rows(0), clsDrCustomer)
-                                End If
+                                drRow = CType(dtTable.NewRow(), clsDrCustomer)
                             End Using
                         End Using
                     End Using
