@@ -216,7 +216,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                ElseIf TypeOf spParam.Value Is Boolean Then
                   lstConditions.Add(spParam.ParameterName.Substring(1) & " = '" & CStr(CBool(spParam.Value)) & "'")
                ElseIf TypeOf spParam.Value Is Date Then
-                  lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                  lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
                ElseIf IsNumeric(spParam.Value) Then
                   ' Invariant culture keeps the decimal point as ".", e.g. 12.5 rather than "12,5"
                   ' under a comma culture.
