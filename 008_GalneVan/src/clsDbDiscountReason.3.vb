@@ -623,11 +623,13 @@ Partial Public NotInheritable Class clsDbDiscountReason
         If strOrderBy Is Nothing Then
             Return strOrderBy
         End If
-        ' Only word characters, whitespace, square brackets, dots and commas are allowed.
+        ' Only comma-separated column names, optionally bracketed or dotted and each followed by
+        ' at most ASC or DESC, are allowed.
         ' "[fldDiscountResonDescription] DESC, fldDiscountResonID" passes, while anything holding
         ' a quote, semicolon, hyphen or parenthesis is rejected. The pattern does not check that
         ' the names are real columns; the server reports that when the query runs.
-        If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]*$") Then
+        Dim strItem As String = "\s*(\[\w+\]|\w+)(\.(\[\w+\]|\w+))*(\s+(ASC|DESC))?\s*"
+        If Not Regex.IsMatch(strOrderBy, "^\s*(" & strItem & "(," & strItem & ")*)?$", RegexOptions.IgnoreCase) Then
             Throw New ArgumentException("Invalid sort clause: " & strOrderBy)
         End If
         Return strOrderBy
