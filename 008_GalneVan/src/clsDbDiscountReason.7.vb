@@ -642,8 +642,8 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	''' Accepts a sort clause only if it is a comma-separated list of (optionally qualified) column names with an optional ASC or DESC.
 	''' </summary>
 	Private Shared Function SafeOrderBy(strOrderBy As String) As String
-		' Null, empty or whitespace input is returned unchanged without pattern checks.
-		If String.IsNullOrWhiteSpace(strOrderBy) Then Return strOrderBy
+		' Null, empty or whitespace input falls back to ordering by the primary key.
+		If String.IsNullOrWhiteSpace(strOrderBy) Then Return "[fldDiscountResonID]"
 		' Each comma-separated part is checked on its own. An empty part, such as from a trailing
 		' comma, fails because a name needs at least one word character.
 		For Each strPart As String In strOrderBy.Split(","c)
