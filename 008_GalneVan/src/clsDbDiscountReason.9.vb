@@ -265,7 +265,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 		Return New SqlParameter() With {
 			.ParameterName = "@fldDiscountResonDescription",
 			.SqlDbType = SqlDbType.VarChar,
-			.Value = "%" + strfldDiscountResonDescription.Replace("%", "[%]") + "%"}
+			.Value = "%" + strfldDiscountResonDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
 	End Function
 
 
