@@ -43,13 +43,13 @@ Partial Public NotInheritable Class clsDbDiscountType
     Friend Shared Function LikeParamfldDiscountTypeDescription( _
         ByVal strfldDiscountTypeDescription As String) As SqlClient.SqlParameter
 
-        ' Wraps the text in % so LIKE matches it anywhere, and escapes a typed % as [%] so it
-        ' matches literally rather than as a wildcard. For example, "10%" becomes "%10[%]%". The
-        ' argument must not be Nothing, since Replace is called on it.
+        ' Wraps the text in % so LIKE matches it anywhere, and escapes a typed [, % or _ by
+        ' bracketing it so it matches literally rather than as a wildcard or class. For example,
+        ' "10%" becomes "%10[%]%". The argument must not be Nothing, since Replace is called on it.
         Return New SqlClient.SqlParameter With _
             {.ParameterName = "@fldDiscountTypeDescription", _
             .SqlDbType = SqlDbType.VarChar, _
-            .Value = "%" & strfldDiscountTypeDescription.Replace("%", "[%]") & "%"}
+            .Value = "%" & strfldDiscountTypeDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 
     End Function
     ''' <summary>
