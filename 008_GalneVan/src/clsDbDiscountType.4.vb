@@ -11,11 +11,12 @@ Partial Public NotInheritable Class clsDbDiscountType
         If String.IsNullOrEmpty(strOrderBy) Then
             Return strOrderBy
         End If
-        ' The pattern admits only letters, digits, underscore, whitespace, square brackets, commas
-        ' and dots. A list like "[fldDiscountTypeDescription] DESC, [fldDiscountTypeID]" passes,
-        ' while anything containing a quote, semicolon, dash or parenthesis throws before any SQL
-        ' is built. Widening the character class widens what reaches the statement text.
-        If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+        ' The pattern admits only a comma-separated list of column names, each plain or in square
+        ' brackets, optionally dotted, and each optionally followed by ASC or DESC.
+        ' A list like "[fldDiscountTypeDescription] DESC, [fldDiscountTypeID]" passes,
+        ' while anything containing a quote, semicolon, dash, parenthesis or extra words throws
+        ' before any SQL is built. Widening the pattern widens what reaches the statement text.
+        If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?\s*)*$", RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy
