@@ -8,7 +8,8 @@ Imports Valtatia.Logging
 Partial Public NotInheritable Class clsDbDiscountType
 
     ''' <summary>
-    ''' Only word characters, square brackets, dots, commas and whitespace are allowed, so a list
+    ''' Only a comma-separated list of column names (optionally bracketed or dotted), each optionally
+    ''' followed by ASC or DESC, is allowed, so a list
     ''' like "[fldDiscountTypeDescription] DESC, fldDiscountTypeID" passes but any text containing
     ''' ';', quotes, parentheses or '-' throws. The string returned is the input itself and is
     ''' concatenated straight into the ORDER BY clause.
@@ -17,7 +18,8 @@ Partial Public NotInheritable Class clsDbDiscountType
         ' \w in .NET also matches Unicode letters, digits and underscore. Every caller runs this
         ' inside its Try, so the ArgumentException reaches the caller wrapped in an
         ' ApplicationException, before any connection is opened.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+        Dim strItem As String = "(?:\[[\w\.\s]+\]|\w+)(?:\.(?:\[[\w\.\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?\s*"
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:" & strItem & "(?:,\s*" & strItem & ")*)?$", RegexOptions.IgnoreCase) Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
         Return strOrderBy
     End Function
 
