@@ -95,7 +95,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 End If
                 ' SQL parameters carry values, not column names, so the sort clause is inserted as
                 ' text and relies on the check above.
-                strSQL &= " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim.Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using comCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     comCommand.CommandTimeout = 60
