@@ -579,7 +579,7 @@ Partial Public NotInheritable Class clsDbGiftCard
     {
       .ParameterName = "@Code", _
       .SqlDbType = SqlDbType.VarChar, _
-      .Value = "%" & strCode.Replace("%", "[%]") & "%" _
+      .Value = "%" & strCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%" _
     }
   End Function
 
