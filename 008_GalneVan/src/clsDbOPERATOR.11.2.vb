@@ -24,7 +24,7 @@ Partial Public NotInheritable Class clsDbOPERATOR
                         Do While drTables.Read
                             ' A duplicate operator code makes Add throw, and a null code or name
                             ' makes the conversion throw. Either one ends the read at that row,
-                            ' and the general catch below returns the operators added so far.
+                            ' and the general catch below traces the error and rethrows it.
                             dicOperatorDictionary.Add(CInt(drTables.Item(clsDbOPERATOR.FieldNamefldOperatorCode)), CStr(drTables.Item(clsDbOPERATOR.FieldNamefldOperatorName)))
                         Loop
                         drTables.Close()
@@ -37,6 +37,7 @@ Partial Public NotInheritable Class clsDbOPERATOR
                 Throw
             Catch ex As Exception
                 objTrace.Exception(ex)
+                Throw
             End Try
             Return dicOperatorDictionary
         End Using
