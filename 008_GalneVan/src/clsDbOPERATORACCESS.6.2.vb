@@ -850,9 +850,9 @@ Partial Public NotInheritable Class clsDbOPERATORACCESS
     ''' </summary>
     Private Shared Function CheckedOrderByClause(ByVal strOrderBy As String) As String
 
-        ' A null or empty expression is passed back as given, without checking.
+        ' A null or empty expression falls back to the key columns, so ORDER BY is never left bare.
         If String.IsNullOrEmpty(strOrderBy) Then
-            Return strOrderBy
+            Return "[fldOperatorCode], [fldAccessID]"
         End If
 
         ' Accept only a comma separated list of the table's columns, each
