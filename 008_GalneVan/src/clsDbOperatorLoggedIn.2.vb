@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Text.RegularExpressions
 
 Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
@@ -1018,6 +1019,14 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
         ' that contains one cannot be used for sorting.
         If strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse _
                 strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*") Then _
+            Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+
+        ' Only a comma-separated list of this table's columns, each optionally followed by ASC or
+        ' DESC, is accepted.
+        If Not Regex.IsMatch(strOrderBy, _
+                "^\s*(\[?OperatorLoggedIn\]?\.)?\[?(OperatorCode|Register|LastSeenUTC)\]?(\s+(ASC|DESC))?" & _
+                "(\s*,\s*(\[?OperatorLoggedIn\]?\.)?\[?(OperatorCode|Register|LastSeenUTC)\]?(\s+(ASC|DESC))?)*\s*$", _
+                RegexOptions.IgnoreCase) Then _
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 
     End Sub
