@@ -7,16 +7,17 @@ Imports System.Text.RegularExpressions
 Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
     ''' <summary>
-    ''' Checks characters only and does not confirm that the named columns exist. An unknown column
+    ''' Checks the clause's form only and does not confirm that the named columns exist. An unknown column
     ''' passes here, fails at the server, and reaches the caller as the wrapped
     ''' ApplicationException.
     ''' </summary>
     Private Shared Sub ValidateOrderBy5(ByVal strOrderBy As String)
-        ' Only letters, digits, underscores, whitespace, square brackets, commas and periods pass.
+        ' Only a comma-separated list of column names, bare or bracketed and optionally joined by
+        ' periods, each with an optional ASC or DESC, passes.
         ' So "[Register] DESC, [OperatorCode]" is accepted, while anything with a quote,
         ' semicolon, hyphen or parenthesis throws. Nothing and the empty string also throw,
         ' because the pattern needs at least one character.
-        If (strOrderBy Is Nothing) OrElse (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$")) Then
+        If (strOrderBy Is Nothing) OrElse (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*\s*$", RegexOptions.IgnoreCase)) Then
             Throw New ApplicationException("Invalid ORDER BY clause.")
         End If
     End Sub
