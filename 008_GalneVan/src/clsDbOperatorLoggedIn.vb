@@ -373,7 +373,8 @@ End Sub
 			Try
 			' Sets all three columns, both key fields included, from the supplied values.
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create connection
 			Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
 				' Open the connection
@@ -422,7 +423,8 @@ End Sub
 		Using objTrace As TraceObject = New TraceObject
 			Try
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create connection
 			Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
 				' Open the connection
@@ -533,7 +535,8 @@ End Sub
 			' case.
 			Try
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create command
 			Using scCommand As New SqlClient.SqlCommand(cstrSQL, scConnection)
 				' Set command timeout
@@ -578,7 +581,8 @@ End Sub
 		Using objTrace As TraceObject = New TraceObject
 			Try
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create command
 			Using scCommand As New SqlClient.SqlCommand(cstrSQL, scConnection)
 				' Set command timeout
@@ -678,7 +682,8 @@ End Sub
 			' is committed here.
 			Try
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create command
 			Using scCommand As New SqlClient.SqlCommand(cstrSQL, scConnection, stTransaction)
 				' Set command timeout
@@ -728,7 +733,8 @@ End Sub
 		Using objTrace As TraceObject = New TraceObject
 			Try
 			Const cstrSQL As String = "UPDATE [OperatorLoggedIn] SET " & _
-			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC"
+			"[OperatorCode] = @OperatorCode, [Register] = @Register, [LastSeenUTC] = @LastSeenUTC " & _
+			"WHERE [OperatorCode] = @OperatorCode AND [Register] = @Register"
 			' Create command
 			Using scCommand As New SqlClient.SqlCommand(cstrSQL, scConnection, stTransaction)
 				' Set command timeout
