@@ -141,7 +141,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
                     scCommand.CommandTimeout = 5
 
                     scCommand.Parameters.Add("@fldPaymentID", SqlDbType.BigInt).Value = lngfldPaymentID
-                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = strfldPaymentDescription
+                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = If(CObj(strfldPaymentDescription), DBNull.Value)
                     scCommand.Parameters.Add("@fldPaymentActive", SqlDbType.Bit).Value = blnfldPaymentActive
                     ' ADO.NET does not send a parameter whose Value is Nothing, and the statement
                     ' would then fail for a missing @fldPaymentProcess. Nothing is therefore
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
                     scCommand.CommandTimeout = 5
 
                     scCommand.Parameters.Add("@fldPaymentID", SqlDbType.BigInt).Value = lngfldPaymentID
-                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = strfldPaymentDescription
+                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = If(CObj(strfldPaymentDescription), DBNull.Value)
                     scCommand.Parameters.Add("@fldPaymentActive", SqlDbType.Bit).Value = blnfldPaymentActive
                     ' Nothing becomes SQL NULL for the same reason as in the overload without a
                     ' transaction.
