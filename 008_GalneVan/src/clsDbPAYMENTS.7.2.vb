@@ -613,8 +613,8 @@ Partial Public NotInheritable Class clsDbPAYMENTS
     ''' Checks that a sort expression holds only column names, brackets, commas and sort keywords
     ''' </summary>
     Private Shared Function IsSafeOrderBy(ByVal strOrderBy As String) As Boolean
-        ' Nothing is accepted without looking further.
-        If strOrderBy Is Nothing Then Return True
+        ' Nothing, an empty string or only whitespace is rejected, as it would leave an empty ORDER BY.
+        If String.IsNullOrWhiteSpace(strOrderBy) Then Return False
         For Each chrChar As Char In strOrderBy
             ' Only letters, digits, whitespace, "_", ",", "." and square brackets get through.
             ' So "[fldPaymentDescription] DESC, fldPaymentID" passes, while quotes,
