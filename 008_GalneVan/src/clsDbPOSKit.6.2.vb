@@ -565,7 +565,8 @@ Partial Public NotInheritable Class clsDbPOSKit
     Private Shared Function CheckPOSKitOrderBy(strOrderBy As String) As String
         ' \w also admits digits and underscores, so "2 DESC" passes and sorts by the second
         ' selected column. Any semicolon, quote, parenthesis or hyphen fails the match. Null or
-        ' empty input skips the check and is returned as given.
+        ' empty input falls back to sorting by POSKitID.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "[POSKitID]"
         If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\].,]+$") Then
             Throw New ApplicationException("Invalid sort clause: " & strOrderBy)
         End If
