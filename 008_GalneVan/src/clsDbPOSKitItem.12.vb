@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbPOSKitItem
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstrFilters.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
-                        lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                        lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is System.Guid Then
@@ -330,7 +330,7 @@ Partial Public NotInheritable Class clsDbPOSKitItem
                     ElseIf TypeOf lspSearchParam.Value Is Boolean Then
                         lstrFilters.Add(lspSearchParam.ParameterName.Substring(1) & " = " & CStr(CBool(lspSearchParam.Value)))
                     ElseIf TypeOf lspSearchParam.Value Is Date Then
-                        lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lspSearchParam.ParameterName.Substring(1) & " = {0}", lspSearchParam.Value))
+                        lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lspSearchParam.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd HH:mm:ss.fffffff}#", lspSearchParam.Value))
                     ElseIf IsNumeric(lspSearchParam.Value) Then
                         lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, lspSearchParam.ParameterName.Substring(1) & " = {0}", lspSearchParam.Value))
                     ElseIf TypeOf lspSearchParam.Value Is System.Guid Then
