@@ -3,14 +3,16 @@ Partial Public NotInheritable Class clsDbPOSKitItem
 
     ''' <summary>
     ''' Sort text for the ORDER BY clause is spliced into the SQL as written, so this check is the
-    ''' only guard on it. Only word characters, whitespace, commas, square brackets and dots pass.
+    ''' only guard on it. Only a comma-separated list of column names (word characters, square
+    ''' brackets and dots), each optionally followed by ASC or DESC, passes.
     ''' That rules out quotes, semicolons, parentheses and hyphens, so no literals, comments or
     ''' further statements can get in. For example, "[ProductCode] DESC, POSKitItemQty" passes and
     ''' "ProductCode; SELECT 1" is rejected.
     ''' </summary>
     Private Shared Function CheckedOrderBy(ByVal strOrderBy As String) As String
         ' Only column names, brackets, dots, commas and sort keywords may be used
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s,\[\]\.]*$") Then
+        Const strItem As String = "(?:\[[\w\s\.,]+\]|\w+)(?:\.(?:\[[\w\s\.,]+\]|\w+))*(?:\s+(?:ASC|DESC))?"
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:" & strItem & "(?:\s*,\s*" & strItem & ")*)?\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
             ' Every caller runs this inside its own Try, so this exception reaches the caller
             ' wrapped in a second ApplicationException that names the table.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
