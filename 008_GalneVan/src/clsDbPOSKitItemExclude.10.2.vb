@@ -88,7 +88,9 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
-                strSql = strSql & " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strSql = strSql & " ORDER BY " & strOrderBy
+                End If
                 Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scmdCommand.CommandTimeout = 5
                     scmdCommand.Parameters.AddRange(aspParams)
@@ -354,7 +356,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                         astrWhere.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is Date Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                        spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                        spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant culture keeps "." as the decimal separator, so 2.5 is
                         ' written "2.5" on any machine.
@@ -410,7 +412,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                         astrWhere.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is Date Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                        spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                        spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, _
                         spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
