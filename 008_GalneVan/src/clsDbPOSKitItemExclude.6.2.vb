@@ -705,9 +705,9 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
     Private Shared Function CheckOrderBy( _
             ByVal strOrderBy As String _
             ) As String
-        ' An empty, blank or Nothing sort order is returned exactly as given, with no check.
+        ' An empty, blank or Nothing sort order gives the key column, so the ORDER BY is never bare.
         If strOrderBy Is Nothing OrElse strOrderBy.Trim.Length = 0 Then
-            Return strOrderBy
+            Return "[POSKitItemExcludeID]"
         End If
         Dim astrColumns() As String = New String() {"POSKitItemExcludeID", "POSKitItemID", "ProductCode", "POSKitItemExcludeIsActive", "POSKitItemExcludeCreated", "POSKitItemExcludeModified"}
         ' Each comma-separated term must be one column name, optionally in square brackets,
