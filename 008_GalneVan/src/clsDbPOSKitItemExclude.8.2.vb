@@ -1106,10 +1106,10 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
         Dim strColumn As String
         Dim blnValid As Boolean
 
-        ' Nothing or an empty string is returned unchanged without checks, and the Sort methods
-        ' then append it after " ORDER BY " as it is.
+        ' Nothing or an empty string gives "(SELECT NULL)", which the Sort methods append after
+        ' " ORDER BY " so the rows come back in no set order.
         If String.IsNullOrEmpty(strOrderBy) Then
-            Return strOrderBy
+            Return "(SELECT NULL)"
         End If
 
         ' Each comma-separated item is checked on its own. A trailing comma, as in "ProductCode,",
