@@ -89,7 +89,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
         prmTemp.SqlDbType = SqlDbType.VarChar
         ' A literal % in the input is bracketed so LIKE treats it as a character, not a wildcard.
         ' For example, "50%" becomes "%50[%]%", which finds rows containing the text 50%.
-        prmTemp.Value = "%" & strfldProductPackage.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductPackage.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -112,7 +112,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductGrade"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductGrade.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductGrade.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -135,7 +135,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductAccountingCode"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductAccountingCode.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductAccountingCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -303,7 +303,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductLevelDays2"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductLevelDays2.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductLevelDays2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -326,7 +326,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductLevelDays"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductLevelDays.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductLevelDays.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustCode"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustCode.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -474,7 +474,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductNutritionAllergens"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductNutritionAllergens.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductNutritionAllergens.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -497,7 +497,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductNutritionIngredients"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductNutritionIngredients.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductNutritionIngredients.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -661,7 +661,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustom3"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustom3.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustom3.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -684,7 +684,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustom2"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustom2.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustom2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -707,7 +707,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustom1"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustom1.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustom1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -730,7 +730,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustomText2"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustomText2.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustomText2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
@@ -753,7 +753,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
            Dim prmTemp As New SqlParameter
         prmTemp.ParameterName = "@fldProductCustomText1"
         prmTemp.SqlDbType = SqlDbType.VarChar
-        prmTemp.Value = "%" & strfldProductCustomText1.Replace("%", "[%]") & "%"
+        prmTemp.Value = "%" & strfldProductCustomText1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return prmTemp
     End Function
 
