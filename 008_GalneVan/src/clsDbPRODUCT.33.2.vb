@@ -707,7 +707,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 									' just assign the value in case the data has been changed; only the weight base-ness of 
 									' the main barcode used is used.
 									If CBool(drData(FieldNamefldProductActive)) Then
-										dictProductWeightBased(CStr(drData(FieldNamefldProductEANBarcode))) = CBool(drData(FieldNamefldProductWeightBase))
+										dictProductWeightBased(CStr(drData(FieldNamefldProductEANBarcode))) = CBool(DefaultIfNull(drData(FieldNamefldProductWeightBase), False))
 									End If
 								Else
 									' A null flag on the first row for a barcode becomes False.
@@ -750,7 +750,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 									' just assign the value in case the data has been changed; only the Taxable-ness of 
 									' the main barcode used is used.
 									If CBool(drData(FieldNamefldProductActive)) Then
-										dictProductTaxable(CStr(drData(FieldNamefldProductEANBarcode))) = CBool(drData(FieldNamefldProductTax))
+										dictProductTaxable(CStr(drData(FieldNamefldProductEANBarcode))) = CBool(DefaultIfNull(drData(FieldNamefldProductTax), False))
 									End If
 								Else
 									' A null tax flag on the first row for a barcode becomes
@@ -791,7 +791,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 							For Each drData As DataRow In dtData.Rows
 								If dictByBarcode.ContainsKey(CStr(drData(FieldNamefldProductEANBarcode))) Then
 									If CBool(drData(FieldNamefldProductActive)) Then
-										dictByBarcode(CStr(drData(FieldNamefldProductEANBarcode))) = CDec(drData(FieldNamefldProductValue))
+										dictByBarcode(CStr(drData(FieldNamefldProductEANBarcode))) = CDec(DefaultIfNull(drData(FieldNamefldProductValue), 0D))
 									End If
 								Else
 									' A null value on the first row for a barcode becomes 0.
