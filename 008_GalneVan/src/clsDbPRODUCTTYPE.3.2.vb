@@ -110,7 +110,9 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
 
                 Using scnDatabase As New SqlConnection(g_strConnectionString)
                     scnDatabase.Open()
@@ -222,7 +224,9 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
 
                 Using scnDatabase As New SqlConnection(g_strConnectionString)
                     scnDatabase.Open()
@@ -301,8 +305,10 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 Dim strSQL As String = _
                     "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp] " & _
                     "FROM [PRODUCTTYPE] " & _
-                    "WHERE [fldProductTypeID] = @fldProductTypeID " & _
-                    "ORDER BY " & strOrderBy
+                    "WHERE [fldProductTypeID] = @fldProductTypeID"
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
                 Using scnDatabase As New SqlConnection(g_strConnectionString)
                     scnDatabase.Open()
                     Using cmdSelect As New SqlCommand(strSQL, scnDatabase)
