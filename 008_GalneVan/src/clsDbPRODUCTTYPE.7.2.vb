@@ -644,8 +644,8 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
     ''' Checks that a sort order consists only of column names, each optionally followed by ASC or DESC.
     ''' </summary>
     Private Shared Function IsValidOrderBy(ByVal strOrderBy As String) As Boolean
-        ' Nothing or an empty string counts as valid.
-        If String.IsNullOrEmpty(strOrderBy) Then Return True
+        ' Nothing or an empty string counts as invalid.
+        If String.IsNullOrEmpty(strOrderBy) Then Return False
         ' Accepts a comma-separated list of column names. Each name may be dot-qualified, may be
         ' bracketed, and may be followed by ASC or DESC in any case. Example:
         ' "[fldProductTypeOrder] asc, PRODUCTTYPE.fldProductTypeID DESC" passes. Any text with a
