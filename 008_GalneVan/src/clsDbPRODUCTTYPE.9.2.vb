@@ -93,7 +93,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
               lstrWhere.Add(lparam.ParameterName.Substring(1) & " = " & CBool(lparam.Value))
 
             ElseIf TypeOf lparam.Value Is Date Then
-              lstrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lparam.ParameterName.Substring(1) & " = {0}", lparam.Value))
+              lstrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lparam.ParameterName.Substring(1) & " = #{0}#", lparam.Value))
 
             ElseIf IsNumeric(lparam.Value) Then
               ' Invariant formatting keeps '.' as the decimal separator whatever the machine
@@ -161,7 +161,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
               lstrWhere.Add(lparam.ParameterName.Substring(1) & " = " & CBool(lparam.Value))
 
             ElseIf TypeOf lparam.Value Is Date Then
-              lstrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lparam.ParameterName.Substring(1) & " = {0}", lparam.Value))
+              lstrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, lparam.ParameterName.Substring(1) & " = #{0}#", lparam.Value))
 
             ElseIf IsNumeric(lparam.Value) Then
               lstrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, lparam.ParameterName.Substring(1) & " = {0}", lparam.Value))
