@@ -742,8 +742,8 @@ Partial Public NotInheritable Class clsDbPayments
     '''     Accepts only the table's columns, each optionally followed by ASC or DESC, as a sort order.
     ''' </summary>
     Private Shared Function CheckedPaymentsOrderBy(strOrderBy As String) As String
-        ' Null and empty come back as given, without being checked.
-        If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+        ' Null and empty fall back to ordering by the key column.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "[fldPaymentID]"
         ' Each comma-separated term is checked on its own, so a trailing comma leaves an empty
         ' term that fails. Example: "fldPaymentDescription DESC, [fldPaymentID]" passes, while
         ' "fldPaymentID, 2" fails.
