@@ -582,9 +582,9 @@ Partial Public NotInheritable Class clsDbPosKit
                         ' as Boolean literals.
                         arrWhere.Add(oParam.ParameterName.Substring(1) & " = " & CStr(CType(oParam.Value, Boolean)))
                     ElseIf TypeOf (oParam.Value) Is Date Then
-                        ' Written in the invariant "MM/dd/yyyy HH:mm:ss" pattern inside #...#, so
+                        ' Written in the invariant "MM/dd/yyyy HH:mm:ss.fffffff" pattern inside #...#, so
                         ' the filter reads the same whatever the current culture is.
-                        arrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, oParam.ParameterName.Substring(1) & " = #{0}#", oParam.Value))
+                        arrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, oParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", oParam.Value))
                     ElseIf IsNumeric(oParam.Value) Then
                         ' Strings and Booleans are tested before IsNumeric because IsNumeric also
                         ' accepts them. A numeric-looking string would otherwise go in unquoted.
