@@ -346,7 +346,7 @@ Partial Public NotInheritable Class clsDbPosKit
                     ElseIf TypeOf param.Value Is Date Then
                         ' Date literals in a DataTable expression sit between # marks and are read
                         ' with invariant formatting, so the invariant DateTimeFormat is used here.
-                        Conditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, param.ParameterName.Substring(1) & " = #{0}#", param.Value))
+                        Conditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, param.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd HH:mm:ss.fffffff}#", param.Value))
                     ElseIf IsNumeric(param.Value) Then
                         ' The invariant number format keeps a dot as the decimal separator
                         ' whatever the thread culture. So 12.5 is written as "PosKitCost = 12.5"
