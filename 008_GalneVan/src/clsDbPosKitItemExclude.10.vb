@@ -36,10 +36,10 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 		sqlparamProductCode.ParameterName = "@ProductCode"
 		sqlparamProductCode.SqlDbType = SqlDbType.NVarChar
 
-		' The code is wrapped in % wildcards for a contains-match, and any literal % is bracketed
-		' so it matches itself. For example, "10%" becomes "%10[%]%". strProductCode must not be
+		' The code is wrapped in % wildcards for a contains-match, and any literal [, % or _ is
+		' bracketed so it matches itself. For example, "10%" becomes "%10[%]%". strProductCode must not be
 		' Nothing, because Replace would then throw.
-		sqlparamProductCode.Value = "%" & strProductCode.Replace("%", "[%]") & "%"
+		sqlparamProductCode.Value = "%" & strProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
 		Return sqlparamProductCode
 	End Function
