@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 Partial Public NotInheritable Class clsDbPosKitItemExclude
 
@@ -573,7 +574,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 
     ''' <summary>
     ''' Checks a sort expression supplied by the caller before it is joined into ORDER BY.
-    ''' Column names cannot be sent as SqlParameters, so this character check is the only filter
+    ''' Column names cannot be sent as SqlParameters, so this character and term check is the only filter
     ''' applied to that text. Nothing is rewritten: the input either comes back unchanged or an
     ''' ApplicationException is thrown.
     ''' </summary>
@@ -590,6 +591,15 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
             Next
+            ' Each comma-separated term must be one column name, optionally qualified, and
+            ' optionally followed by ASC or DESC.
+            If strOrderBy.Length > 0 Then
+                For Each strTerm As String In strOrderBy.Split(","c)
+                    If Not Regex.IsMatch(strTerm, "^\s*(\[[\w ]+\]|\w+)(\.(\[[\w ]+\]|\w+))*(\s+(ASC|DESC))?\s*$", RegexOptions.IgnoreCase) Then
+                        Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                    End If
+                Next
+            End If
         End If
         Return strOrderBy
     End Function
