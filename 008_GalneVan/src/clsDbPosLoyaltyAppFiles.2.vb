@@ -591,10 +591,11 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Returns the ORDER BY clause unchanged if it holds only column names, brackets, dots, commas and sort keywords.
     ''' </summary>
     Private Shared Function ValidatedOrderBy(ByVal strOrderBy As String) As String
-        ' The pattern allows only word characters, whitespace, square brackets, commas and dots.
+        ' The pattern allows only a comma-separated list of column names, each optionally bracketed
+        ' and dot-qualified and optionally followed by ASC or DESC.
         ' "[FileName] DESC, PosLoyaltyAppFileID" passes; anything with a quote, semicolon, hyphen
         ' or parenthesis throws. \w also matches letters outside ASCII.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*((\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?(\s*,\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
             ' Every caller runs this inside its own Try, so the caller receives this error wrapped
             ' in its "Error retrieving data" ApplicationException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
