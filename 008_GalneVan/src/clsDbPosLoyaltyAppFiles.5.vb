@@ -43,7 +43,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                stSql &= " ORDER BY " & strOrderBy
+                If Trim(strOrderBy) <> "" Then stSql &= " ORDER BY " & strOrderBy
                 Using cmCommand As New SqlCommand(stSql, scConnection)
                     ' Sixty seconds, up from the ADO.NET default of thirty.
                     cmCommand.CommandTimeout = 60
@@ -154,7 +154,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                stSql &= " ORDER BY " & strOrderBy
+                If Trim(strOrderBy) <> "" Then stSql &= " ORDER BY " & strOrderBy
                 Using cmCommand As New SqlCommand(stSql, scConnection)
                     cmCommand.CommandTimeout = 60
                     cmCommand.Parameters.AddRange(aspParams)
@@ -216,7 +216,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 End If
                 Dim stSql As String
                 stSql = "" _
-                & "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID ORDER BY " & strOrderBy
+                & "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID" & If(Trim(strOrderBy) <> "", " ORDER BY " & strOrderBy, "")
                 Using cmCommand As New SqlCommand(stSql, scConnection)
                     cmCommand.CommandTimeout = 60
                     cmCommand.Parameters.AddWithValue("@PosLoyaltyAppFileID", guidPosLoyaltyAppFileID)
