@@ -832,7 +832,13 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If  ' If strOrderBy IsNot Nothing ...
 
-        ' Accepted text is returned as given, with no trimming, quoting or bracketing added.
+        ' With no sort text, a constant sort key keeps the statement valid and leaves the row
+        ' order unspecified.
+        If strOrderBy Is Nothing OrElse strOrderBy.Trim().Length = 0 Then
+            Return "(SELECT NULL)"
+        End If  ' If strOrderBy Is Nothing ...
+
+        ' Other accepted text is returned as given, with no trimming, quoting or bracketing added.
         Return strOrderBy
 
     End Function  ' ValidateOrderBy
