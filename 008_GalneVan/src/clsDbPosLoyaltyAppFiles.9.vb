@@ -252,9 +252,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     End Function
 
     Friend Shared Function LikeParamFileName(ByVal strFileName As String) As SqlParameter
-        ' Wraps the name in % for a contains match and escapes % as [%]; for example, "50%"
-        ' becomes "%50[%]%".
-        Return New SqlParameter With {.ParameterName = "@FileName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strFileName.Replace("%", "[%]") & "%"}
+        ' Wraps the name in % for a contains match and escapes [, % and _ as [[], [%] and [_];
+        ' for example, "50%" becomes "%50[%]%".
+        Return New SqlParameter With {.ParameterName = "@FileName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strFileName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamFileData(ByVal abytFileData As Byte()) As SqlParameter
