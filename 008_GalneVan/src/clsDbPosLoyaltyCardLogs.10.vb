@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                         ' DataTable expressions take date literals between # signs. The invariant
                         ' culture keeps the text readable by the expression parser whatever the
                         ' thread culture is.
-                        lstFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' For example, @SaleID with 42 gives "SaleID = 42". The invariant culture
                         ' keeps the decimal separator as a point.
@@ -248,7 +248,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        lstFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstFilter.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then
