@@ -99,7 +99,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
         'Order by clause
         If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
-        strSql &= " ORDER BY " & strOrderBy
+        If Not String.IsNullOrEmpty(strOrderBy) Then strSql &= " ORDER BY " & strOrderBy
 
         'Connect and fill dataset
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
         'Order by clause
         If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
-        strSql &= " ORDER BY " & strOrderBy
+        If Not String.IsNullOrEmpty(strOrderBy) Then strSql &= " ORDER BY " & strOrderBy
 
         'Connect and fill dataset
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                    "[CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] " & _
                  "FROM [PosLoyaltyCardLogs] " & _
                  "WHERE [CardLogID] = @CardLogID " & _
-                   "ORDER BY " & strOrderBy
+                   If(String.IsNullOrEmpty(strOrderBy), "", "ORDER BY " & strOrderBy)
 
         'Connect and fill dataset
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
