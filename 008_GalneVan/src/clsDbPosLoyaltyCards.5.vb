@@ -101,7 +101,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 'Set the SQL string
                 Dim strSql As String
                 ' ORDER BY only orders the rows that share this one card id.
-                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & strOrderBy
+                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID" & If(String.IsNullOrEmpty(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 'Create command
                 Using cmCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 'Set the SQL string
                 Dim strSql As String
                 ' Reached only after the sort order has matched the allowed pattern.
-                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & strOrderBy
+                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards]" & If(String.IsNullOrEmpty(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 'Create command
                 Using cmCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -351,7 +351,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 End If
 
                 'Set the sort order
-                strSql &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then strSql &= " ORDER BY " & strOrderBy
 
                 'Create command
                 Using cmCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 End If
 
                 'Set the sort order
-                strSql &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then strSql &= " ORDER BY " & strOrderBy
 
                 'Create command
                 Using cmCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -610,7 +610,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 
                 'Set the SQL string
                 Dim strSql As String
-                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & strOrderBy
+                strSql = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID" & If(String.IsNullOrEmpty(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 'Create command
                 Using cmCommand As New SqlClient.SqlCommand(strSql, scConnection)
