@@ -100,7 +100,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 End If
                 ' Column names cannot be passed as SQL parameters, so the sort text goes into the
                 ' statement as-is. The pattern check above is its only check.
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -193,7 +195,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -396,7 +400,10 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
-                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards]"
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scmCommand As New SqlCommand(strSQL, scConnection)
@@ -479,7 +486,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If Not String.IsNullOrEmpty(strOrderBy) Then
+                    strSQL &= " ORDER BY " & strOrderBy
+                End If
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
