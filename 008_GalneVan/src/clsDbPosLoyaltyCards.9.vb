@@ -496,14 +496,14 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     End Function
 
     ''' <summary>
-    ''' Wraps the value for a contains-match in FillLike. A literal '%' is escaped as "[%]", so
+    ''' Wraps the value for a contains-match in FillLike. A literal '[', '%' or '_' is bracketed, so
     ''' "12%3" becomes "%12[%]3%". A Nothing argument throws on Replace.
     ''' </summary>
     Friend Shared Function LikeParamCardNumber(ByVal strCardNumber As String) As SqlParameter
         Dim sqlParameter As New SqlParameter
         sqlParameter.ParameterName = "@CardNumber"
         sqlParameter.SqlDbType = SqlDbType.VarChar
-        sqlParameter.Value = "%" & strCardNumber.Replace("%", "[%]") & "%"
+        sqlParameter.Value = "%" & strCardNumber.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return sqlParameter
     End Function
 
@@ -565,7 +565,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
         Dim sqlParameter As New SqlParameter
         sqlParameter.ParameterName = "@Notes"
         sqlParameter.SqlDbType = SqlDbType.NVarChar
-        sqlParameter.Value = "%" & strNotes.Replace("%", "[%]") & "%"
+        sqlParameter.Value = "%" & strNotes.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return sqlParameter
     End Function
 
