@@ -870,7 +870,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     ' Accepts only sort clauses made of this table's columns, each optionally followed by ASC or DESC
     Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
         If strOrderBy Is Nothing Then
-            Return strOrderBy
+            Throw New ApplicationException("Invalid sort clause: " & strOrderBy)
         End If
         ' This list must change together with the SELECT column lists above. Otherwise sorting on
         ' a new column is rejected here.
