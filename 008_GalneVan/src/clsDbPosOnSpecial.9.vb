@@ -571,7 +571,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
     End Function
 
     ''' <summary>
-    ''' Wraps the code for a contains match and escapes % with brackets so it is taken
+    ''' Wraps the code for a contains match and escapes %, _ and [ with brackets so each is taken
     ''' literally: "10%" becomes "%10[%]%". strProductCode must not be Nothing, because Replace
     ''' is called on it.
     ''' </summary>
@@ -579,7 +579,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
         Dim pParam As New SqlParameter()
         pParam.ParameterName = "@ProductCode"
         pParam.SqlDbType = SqlDbType.VarChar
-        pParam.Value = "%" & strProductCode.Replace("%", "[%]") & "%"
+        pParam.Value = "%" & strProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return pParam
     End Function
 
