@@ -10,11 +10,14 @@ Partial Public NotInheritable Class clsDbPosPermissions
     ''' statement exactly as given.
     ''' </summary>
     Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
-        ' strOrderBy is placed in the SQL text itself, not passed as a parameter, so only letters,
-        ' digits, underscores, square brackets, whitespace, commas and dots are let through, e.g.
+        ' strOrderBy is placed in the SQL text itself, not passed as a parameter, so only a
+        ' comma-separated list of column names (plain or in square brackets, optionally
+        ' dot-qualified), each optionally followed by ASC or DESC, is let through, e.g.
         ' "[PermissionName] DESC, PrivilegeID". Quotes, semicolons, dashes and parentheses throw.
         ' A Nothing value is not tested.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
+        Dim strName As String = "(?:\w+|\[[\w\s.]+\])"
+        Dim strItem As String = strName + "(?:\." + strName + ")*(?:\s+(?:ASC|DESC))?"
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:" + strItem + "(?:\s*,\s*" + strItem + ")*)?\s*$", RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid sort order: " + strOrderBy)
         End If
     End Sub
