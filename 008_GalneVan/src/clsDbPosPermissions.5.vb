@@ -80,7 +80,8 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 				' The sort text can only be concatenated here, which is why it is checked just
 				' above.
-				Dim strSQL As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID"
+				If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL &= " ORDER BY " & strOrderBy
 
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -527,7 +528,8 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				 Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				' The sort text is concatenated directly and depends on the check just above.
-				Dim strSQL As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions]"
+				If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL &= " ORDER BY " & strOrderBy
 
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -633,7 +635,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then _
 				 Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 				' ORDER BY must come after WHERE, so it is appended last.
-				strSQL &= " ORDER BY " & strOrderBy
+				If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL &= " ORDER BY " & strOrderBy
 
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
