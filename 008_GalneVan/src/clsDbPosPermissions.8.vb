@@ -718,10 +718,10 @@ Partial Public NotInheritable Class clsDbPosPermissions
 	End Function
 
 	Friend Shared Function LikeParamPermissionName(ByVal strPermissionName As String) As SqlClient.SqlParameter
-		' The name is wrapped in % for a contains-match. Any % it already holds is bracketed so it
-		' matches a literal percent sign, so "50%" becomes "%50[%]%". A Nothing name fails at
+		' The name is wrapped in % for a contains-match. Any [, % or _ it already holds is bracketed
+		' so it matches literally, so "50%" becomes "%50[%]%". A Nothing name fails at
 		' Replace.
-		Return New SqlClient.SqlParameter() With {.ParameterName = "@PermissionName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPermissionName.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter() With {.ParameterName = "@PermissionName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPermissionName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamPermissionGranted(ByVal blnPermissionGranted As Boolean) As SqlClient.SqlParameter
