@@ -6,9 +6,9 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
     ''' parameter.
     ''' </summary>
     Private Shared Function CheckPosPriceBreakOrderBy(ByVal strOrderBy As String) As String
-        ' A null or empty sort string is returned unchanged, without the character check.
-        If String.IsNullOrEmpty(strOrderBy) Then
-            Return strOrderBy
+        ' A null, empty or blank sort string falls back to the key column, without the character check.
+        If String.IsNullOrWhiteSpace(strOrderBy) Then
+            Return "[PriceBreakID]"
         End If
         ' Only word characters, whitespace, square brackets, commas and dots pass. So "[Name]
         ' DESC, [StartDate]" is accepted, while text containing a quote, semicolon, dash or
