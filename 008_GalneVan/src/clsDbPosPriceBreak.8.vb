@@ -535,9 +535,9 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
     ' Allows only column names (optionally bracketed or qualified) with ASC/DESC, separated by commas.
     Private Shared Function CheckOrderBy8(ByVal strOrderBy As String) As String
-        ' Null or empty is returned unchanged. Every caller places the result directly after "
-        ' ORDER BY ", which needs at least one sort term.
-        If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+        ' Null or empty is refused as an invalid sort. Every caller places the result directly
+        ' after " ORDER BY ", which needs at least one sort term.
+        If String.IsNullOrEmpty(strOrderBy) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         ' One sort term is either a bracketed name or a run of word characters, optionally
         ' qualified with dots, then optionally ASC or DESC. \w also matches digits, so a column
         ' position such as "2" passes too. Inside brackets any character except ']' is accepted.
