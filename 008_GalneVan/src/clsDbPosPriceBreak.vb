@@ -132,7 +132,11 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 							scCommand.Parameters.Add("@EndDate", SqlDbType.DateTime).Value = dtEndDate
 						End If
 
-						scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+						If strAvailableDays Is Nothing Then
+							scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = DBNull.Value
+						Else
+							scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+						End If
 						scCommand.Parameters.Add("@Active", SqlDbType.Bit).Value = blnActive
 
 
@@ -285,7 +289,11 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 						scCommand.Parameters.Add("@EndDate", SqlDbType.DateTime).Value = dtEndDate
 					End If
 
-					scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+					If strAvailableDays Is Nothing Then
+						scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = DBNull.Value
+					Else
+						scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+					End If
 					scCommand.Parameters.Add("@Active", SqlDbType.Bit).Value = blnActive
 
 
@@ -421,7 +429,11 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 						scCommand.Parameters.Add("@EndDate", SqlDbType.DateTime).Value = dtEndDate
 					End If
 
-					scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+					If strAvailableDays Is Nothing Then
+						scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = DBNull.Value
+					Else
+						scCommand.Parameters.Add("@AvailableDays", SqlDbType.VarChar).Value = strAvailableDays
+					End If
 					scCommand.Parameters.Add("@Active", SqlDbType.Bit).Value = blnActive
 
 
