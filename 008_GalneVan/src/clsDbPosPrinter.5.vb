@@ -2,12 +2,14 @@ Partial Public NotInheritable Class clsDbPosPrinter
 
     ''' <summary>
     ''' Checks a caller-supplied ORDER BY text before it is concatenated into the SQL, because
-    ''' column names cannot be sent as parameters. Nothing or an empty string is returned unchanged
-    ''' and skips the pattern check. For example "[Name] DESC, [Device]" passes, while any
+    ''' column names cannot be sent as parameters. Nothing, an empty or a blank string skips the
+    ''' pattern check and yields a sort with no set order. For example "[Name] DESC, [Device]" passes, while any
     ''' semicolon, quote, hyphen or parenthesis makes the whole text fail.
     ''' </summary>
     Private Shared Function ValidatedPosPrinterOrderBy(ByVal strOrderBy As String) As String
 
+        ' No sort text still needs a valid expression after ORDER BY; this one keeps no set order
+        If String.IsNullOrEmpty(strOrderBy) OrElse strOrderBy.Trim().Length = 0 Then Return "(SELECT NULL)"
         ' Only column names, brackets, commas, dots and ASC/DESC keywords are allowed
         If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
             ' Every caller runs this inside its own Try, so the caller receives this exception
