@@ -764,10 +764,10 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	' Only column names, brackets, dots, commas, spaces and ASC/DESC may appear in a sort clause
 	Private Shared Function CheckedPosPrinterOrderBy(ByVal strOrderBy As String) As String
 		' Null or empty text skips the pattern check and comes back unchanged. The pattern
-		' allows letters, digits, underscore, brackets, dots, commas and whitespace, so
-		' "[Name] DESC, Device" passes, while a quote, semicolon, dash or parenthesis is
-		' rejected before any SQL is built.
-		If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+		' allows a comma-separated list of column names, plain or bracketed, optionally dotted,
+		' each optionally followed by ASC or DESC, so "[Name] DESC, Device" passes, while a quote,
+		' semicolon, dash, parenthesis or any other word is rejected before any SQL is built.
+		If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?\s*(,\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?\s*)*$", RegexOptions.IgnoreCase) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 		Return strOrderBy
