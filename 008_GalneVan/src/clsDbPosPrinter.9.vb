@@ -429,11 +429,11 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	''' <param name="strName">The value of the parameter</param>
 	''' <returns>System.Data.SqlClient.SqlParameter</returns>
 	Friend Shared Function LikeParamName(ByVal strName As String) As SqlClient.SqlParameter
-		' Each "%" is wrapped as [%] so that it matches literally; for example, "50%" becomes
-		' "%50[%]%". A strName of Nothing throws a NullReferenceException on Replace. This uses
+		' Each "[", "%" and "_" is wrapped in brackets so that it matches literally; for example,
+		' "50%" becomes "%50[%]%". A strName of Nothing throws a NullReferenceException on Replace. This uses
 		' the same name, @Name, as ParamName, so the Delete builders above would compare with =
 		' against the pattern. It only works as a pattern where the SQL uses LIKE.
-		Return New SqlClient.SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	''' <summary>Creates a new SQL parameter from the parameter ReceiptName</summary>
 	''' <param name="strReceiptName">The value of the parameter</param>
@@ -447,7 +447,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	Friend Shared Function LikeParamReceiptName(ByVal strReceiptName As String) As SqlClient.SqlParameter
 		' Same escaping and Nothing behaviour as LikeParamName. The name @ReceiptName matches
 		' ParamReceiptName, so it acts as a pattern only where the SQL uses LIKE.
-		Return New SqlClient.SqlParameter With {.ParameterName = "@ReceiptName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptName.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter With {.ParameterName = "@ReceiptName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	''' <summary>Creates a new SQL parameter from the parameter Device</summary>
 	''' <param name="strDevice">The value of the parameter</param>
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 	Friend Shared Function LikeParamDevice(ByVal strDevice As String) As SqlClient.SqlParameter
 		' Same escaping and Nothing behaviour as LikeParamName. The name @Device matches
 		' ParamDevice, so it acts as a pattern only where the SQL uses LIKE.
-		Return New SqlClient.SqlParameter With {.ParameterName = "@Device", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDevice.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter With {.ParameterName = "@Device", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDevice.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	''' <summary>Creates a new SQL parameter from the parameter PrinterType</summary>
 	''' <param name="intPrinterType">The value of the parameter</param>
