@@ -367,28 +367,33 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
     End Function
 
     ''' <summary>
-    ''' The destination rows are deleted before the copy, so copying a layout onto itself leaves it
-    ''' with no options. The two statements run without a transaction, so if the insert fails the
-    ''' destination stays empty. The connection must already be open. Errors reach the caller as raw
+    ''' The destination rows are deleted before the copy. Copying a layout onto itself changes
+    ''' nothing. The two statements run in one transaction, so if the insert fails the destination
+    ''' keeps its rows. The connection must already be open. Errors reach the caller as raw
     ''' SqlExceptions, not wrapped in ApplicationException.
     ''' </summary>
     Friend Shared Sub CopyReceiptOptions(ByVal scConnection As SqlClient.SqlConnection, ByVal strSource As String, ByVal strDest As String)
         Dim strSQL As String
 
-        strSQL = "DELETE FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName"
-        Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
-            scCommand.Parameters.Add("@ReceiptName", SqlDbType.VarChar).Value = strDest
-            scCommand.ExecuteNonQuery()
-        End Using
+        Using stTransaction As SqlClient.SqlTransaction = scConnection.BeginTransaction()
+            strSQL = "DELETE FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName AND [ReceiptName] <> @OldReceiptName"
+            Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
+                scCommand.Parameters.Add("@ReceiptName", SqlDbType.VarChar).Value = strDest
+                scCommand.Parameters.Add("@OldReceiptName", SqlDbType.VarChar).Value = strSource
+                scCommand.ExecuteNonQuery()
+            End Using
 
-        ' Copies name, sort order and value for every source option under the destination name. An
-        ' unknown source name inserts nothing.
-        strSQL = "INSERT INTO [PosReceiptOptions] ([ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue]) " & _
-            "SELECT @NewReceiptName, [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @OldReceiptName"
-        Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
-            scCommand.Parameters.Add("@OldReceiptName", SqlDbType.VarChar).Value = strSource
-            scCommand.Parameters.Add("@NewReceiptName", SqlDbType.VarChar).Value = strDest
-            scCommand.ExecuteNonQuery()
+            ' Copies name, sort order and value for every source option under the destination name. An
+            ' unknown source name inserts nothing.
+            strSQL = "INSERT INTO [PosReceiptOptions] ([ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue]) " & _
+                "SELECT @NewReceiptName, [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @OldReceiptName AND [ReceiptName] <> @NewReceiptName"
+            Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
+                scCommand.Parameters.Add("@OldReceiptName", SqlDbType.VarChar).Value = strSource
+                scCommand.Parameters.Add("@NewReceiptName", SqlDbType.VarChar).Value = strDest
+                scCommand.ExecuteNonQuery()
+            End Using
+
+            stTransaction.Commit()
         End Using
     End Sub
 
