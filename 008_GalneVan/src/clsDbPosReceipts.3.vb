@@ -35,7 +35,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 				' brackets, dots, whitespace and commas. "[ReceiptSortOrder] DESC, [ReceiptName]"
 				' passes; parentheses, quotes, semicolons and dashes are rejected.
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
-				strSql &= " ORDER BY " & strOrderBy
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 				End If
 
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
-				strSql &= " ORDER BY " & strOrderBy
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -227,8 +227,8 @@ Partial Public NotInheritable Class clsDbPosReceipts
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				Dim strSql As String = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] " & _
 				"FROM [PosReceipts] " & _
-				"WHERE [ReceiptName] = @ReceiptName " & _
-				"ORDER BY " & strOrderBy
+				"WHERE [ReceiptName] = @ReceiptName"
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -589,8 +589,8 @@ Partial Public NotInheritable Class clsDbPosReceipts
 			Try
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				Dim strSql As String = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] " & _
-				"FROM [PosReceipts] " & _
-				"ORDER BY " & strOrderBy
+				"FROM [PosReceipts]"
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
