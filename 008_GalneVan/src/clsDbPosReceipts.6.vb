@@ -20,10 +20,11 @@ Partial Public NotInheritable Class clsDbPosReceipts
 
         ' Nothing skips the check, and an empty string matches the pattern, so both reach the
         ' ORDER BY text unchanged; the query then ends in a bare ORDER BY, which the server
-        ' rejects and the caller's catch wraps. The pattern admits letters, digits,
-        ' underscore, whitespace, square brackets, commas and dots, so "[ReceiptSortOrder]
+        ' rejects and the caller's catch wraps. The pattern admits a comma-separated list of
+        ' plain or bracketed names, optionally dotted, each optionally followed by ASC or
+        ' DESC, so "[ReceiptSortOrder]
         ' DESC, ReceiptName" passes while "LEN(ReceiptName)" fails at the parentheses.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
             ' Every caller runs this check inside its own Try, so this exception is caught by
             ' the caller's general catch and wrapped again with the caller's error prefix; the
             ' text shown here ends up in the inner exception.
