@@ -435,9 +435,9 @@ Partial Public NotInheritable Class clsDbPosReceipts
     End Function
 
     Friend Shared Function LikeParamReceiptName(ByVal strReceiptName As String) As SqlParameter
-        ' Wraps the value in '%' for a contains-match and escapes '%' as [%], so a literal percent
-        ' matches only itself: "10%" becomes "%10[%]%". A Nothing argument fails on Replace.
-        Return New SqlParameter() With {.ParameterName = "@ReceiptName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptName.Replace("%", "[%]") & "%"}
+        ' Wraps the value in '%' for a contains-match and escapes '[' as [[], '%' as [%] and '_' as
+        ' [_], so each matches only itself: "10%" becomes "%10[%]%". A Nothing argument fails on Replace.
+        Return New SqlParameter() With {.ParameterName = "@ReceiptName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamReceiptSortOrder(ByVal intReceiptSortOrder As Integer) As SqlParameter
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 
     Friend Shared Function LikeParamReceiptXslt(ByVal strReceiptXslt As String) As SqlParameter
         ' Same pattern rules as LikeParamReceiptName, applied to the stylesheet text.
-        Return New SqlParameter() With {.ParameterName = "@ReceiptXslt", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptXslt.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@ReceiptXslt", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strReceiptXslt.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
 #End Region
