@@ -537,7 +537,7 @@ Partial Public NotInheritable Class clsDbPosTable
 	Public Shared Function GetActiveTables() As List(Of RestaurantTable)
 		Using scConnection As New SqlConnection(g_strConnectionString)
 			scConnection.Open()
-			Dim aTables As List(Of RestaurantTable) = GetAllTables(scConnection)
+			Dim aTables As List(Of RestaurantTable) = GetActiveTables(scConnection)
 			scConnection.Close()
 			Return aTables
 		End Using
