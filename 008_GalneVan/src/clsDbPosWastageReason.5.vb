@@ -41,7 +41,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 ' An ArgumentException here is also caught below and reaches the caller as the
                 ' inner exception of an ApplicationException.
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " + strOrderBy)
-                strSQL += " ORDER BY " + strOrderBy
+                If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL += " ORDER BY " + strOrderBy
 
                 ' No transaction is given, so this fails if the connection has a pending local
                 ' transaction. The GetDataRow and GetDataTable overloads take a transaction for
@@ -144,7 +144,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 If strWhere.Count > 0 Then strSQL += " WHERE " + Join(strWhere.ToArray, " AND ")
 
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " + strOrderBy)
-                strSQL += " ORDER BY " + strOrderBy
+                If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL += " ORDER BY " + strOrderBy
 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection)
                     cmdToExecute.CommandTimeout = 60
@@ -208,7 +208,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 Dim strSQL As String
 
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " + strOrderBy)
-                strSQL = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID ORDER BY " + strOrderBy
+                strSQL = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID"
+                If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL += " ORDER BY " + strOrderBy
 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection)
                     cmdToExecute.CommandTimeout = 60
@@ -538,7 +539,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 Dim strSQL As String
 
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " + strOrderBy)
-                strSQL = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " + strOrderBy
+                strSQL = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason]"
+                If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL += " ORDER BY " + strOrderBy
 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdToExecute.CommandTimeout = 60
