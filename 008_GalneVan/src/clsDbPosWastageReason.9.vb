@@ -400,7 +400,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 		Return New SqlParameter With {
 			.ParameterName = "@Text",
 			.SqlDbType = SqlDbType.NVarChar,
-			.Value = "%" & strText.Replace("%", "[%]") & "%"
+			.Value = "%" & strText.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 		}
 	End Function
 
