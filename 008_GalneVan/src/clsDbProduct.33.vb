@@ -52,7 +52,7 @@ Partial Public NotInheritable Class clsDbProduct
                                     If CType(drItem(FieldNamefldProductActive), Boolean) Then 'Only add Product if Active
 
                                         'Add it to the dictionary (CostPrice)
-                                        dicProductCostPrice(CType(drItem(FieldNamefldProductEANBarcode), String)) = CType(drItem(FieldNamefldProductValue), Decimal)
+                                        dicProductCostPrice(CType(drItem(FieldNamefldProductEANBarcode), String)) = CType(DefaultIfNull(drItem(FieldNamefldProductValue), Decimal.Zero), Decimal)
 
                                     End If
 
@@ -131,14 +131,14 @@ Partial Public NotInheritable Class clsDbProduct
                     scConnectionString.Open()
 
                     Using scSQL As New SqlCommand(strSql, scConnectionString)
-                        ' Each term is wrapped in % for a contains-match, and a literal % is put
-                        ' in brackets so it is not read as a wildcard. Example: "50%" becomes
+                        ' Each term is wrapped in % for a contains-match, and a literal %, _ or [ is
+                        ' put in brackets so it is not read as a wildcard or class. Example: "50%" becomes
                         ' "%50[%]%", which matches barcodes that contain "50%". AddWithValue types
                         ' the value from the .NET String, so it is sent as nvarchar.
                         scSQL.Parameters.AddWithValue("@fldProductEANBarcode",
-                                                      "%" & strBarcode.Replace("%", "[%]") & "%")
+                                                      "%" & strBarcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%")
                         scSQL.Parameters.AddWithValue("@fldProductDescription",
-                                                      "%" & strDescription.Replace("%", "[%]") & "%")
+                                                      "%" & strDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%")
                         ' The connection is already open, so Fill leaves it open rather than
                         ' opening and closing it itself.
                         Using sdaSQL As New SqlDataAdapter(scSQL)
@@ -194,14 +194,14 @@ Partial Public NotInheritable Class clsDbProduct
             scSql.Parameters.Add("@fldProductCode", SqlDbType.VarChar)
             scSql.Parameters.Add("@Quantity", SqlDbType.Int)
             scSql.Parameters.Add("@Weight", SqlDbType.Decimal)
-            ' Three seconds per statement; a timeout surfaces as a SqlException and is therefore
-            ' retried by the loop below.
+            ' Three seconds per statement; a timeout surfaces as a SqlException and leaves the
+            ' method with the entry still in the list.
             scSql.CommandTimeout = 3
             While lstRemoval.Count > 0
-                ' A SqlException, a command timeout included, is swallowed and leaves the entry at
-                ' the head of the list, so the next pass of the loop retries that same entry. The
-                ' loop returns only after every entry has been applied. Any other exception leaves
-                ' the method with the unapplied entries still in the caller's list.
+                ' A SqlException, a command timeout included, is passed on and leaves the entry at
+                ' the head of the list. The loop returns only after every entry has been applied.
+                ' Any exception leaves the method with the unapplied entries still in the caller's
+                ' list.
                 Try
                     ' Always index 0: the success path removes the head, so index 0 is always the
                     ' next pending entry.
@@ -216,6 +216,7 @@ Partial Public NotInheritable Class clsDbProduct
                     ' with no stock change.
                     lstRemoval.RemoveAt(0)
                 Catch ex As SqlException
+                    Throw
                 End Try
             End While
         End Using
