@@ -16,7 +16,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 			Const constLogicalAnd As String = " AND "
 			Const constEquals As String = " = "
 			Const constApostrophe As String = "'"
-			Const constFilterDateFormat As String = "#{0}#"
+			Const constFilterDateFormat As String = "#{0:MM/dd/yyyy HH:mm:ss.fffffff}#"
 			Const constFilterDoubleSingleQuote As String = "''"
 			Const constFilterNumericFormat As String = "{0}"
 			Const constSquareCloseBracket As String = "]"
