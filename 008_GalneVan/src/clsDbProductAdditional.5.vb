@@ -5,14 +5,17 @@ Partial Public NotInheritable Class clsDbProductAdditional
 #Region "Get Data"
 
    ''' <summary>
-   ''' Accepts only word characters, square brackets, dots, whitespace and commas. "[ProductCode]
-   ''' DESC, FreightCost" passes, while anything with a quote, semicolon, parenthesis, hyphen or
-   ''' operator fails. The result is pasted straight into the SQL text, so widening this pattern
+   ''' Accepts only a comma-separated list of column names, each optionally dotted or bracketed and
+   ''' followed by ASC or DESC. "[ProductCode] DESC, FreightCost" passes, while anything with a quote,
+   ''' semicolon, parenthesis, hyphen, operator or other extra word fails. The result is pasted
+   ''' straight into the SQL text, so widening this pattern
    ''' widens what a caller can put into the statement. In .NET, \w also matches Unicode letters,
    ''' digits and underscore. Nothing returns True.
    ''' </summary>
    Private Shared Function IsSafeOrderBy(ByVal strOrderBy As String) As Boolean
-      Return strOrderBy Is Nothing OrElse System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$")
+      Return strOrderBy Is Nothing OrElse System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, _
+         "^\s*((\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?(\s*,\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?)*)?\s*$", _
+         System.Text.RegularExpressions.RegexOptions.IgnoreCase)
    End Function
 
    ''' <summary>
