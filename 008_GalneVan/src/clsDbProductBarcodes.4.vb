@@ -4,7 +4,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
     ''' <summary>
     ''' Guards the only caller-supplied text that is concatenated into SQL unparameterised. It
-    ''' allows letters, digits, underscore, square brackets, dots, commas and whitespace.
+    ''' allows comma-separated column names, plain or bracketed and optionally dotted, each
+    ''' optionally followed by ASC or DESC.
     ''' "[fldProductAltSupplier] DESC, fldProductCode" passes, while any quote, semicolon, dash or
     ''' parenthesis is rejected.
     ''' </summary>
@@ -12,7 +13,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
         ' If() only keeps IsMatch from receiving Nothing. The original argument is returned, so an
         ' empty or Nothing order passes and leaves ORDER BY with nothing after it, which the
         ' server rejects.
-        If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]*$") Then
+        If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?\s*(?:,\s*|$))*$", RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         End If
         Return strOrderBy
