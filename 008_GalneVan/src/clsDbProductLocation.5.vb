@@ -92,7 +92,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$")) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If (Not String.IsNullOrWhiteSpace(strOrderBy)) Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using cmSelect As New SqlClient.SqlCommand(strSQL, scConnection)
                     cmSelect.CommandTimeout = 60
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$")) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                If (Not String.IsNullOrWhiteSpace(strOrderBy)) Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using cmSelect As New SqlClient.SqlCommand(strSQL, scConnection)
                     cmSelect.CommandTimeout = 60
@@ -253,7 +253,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" &
-                    " ORDER BY " & strOrderBy
+                    If(String.IsNullOrWhiteSpace(strOrderBy), "", " ORDER BY " & strOrderBy)
 
                 Using cmSelect As New SqlClient.SqlCommand(strSQL, scConnection)
                     cmSelect.CommandTimeout = 60
