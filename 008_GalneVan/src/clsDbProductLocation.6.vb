@@ -10,11 +10,12 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Allow only column names, brackets, dots, commas, whitespace and sort keywords in an ORDER BY clause
     ''' </summary>
     Private Shared Function CheckProductLocationOrderBy(strOrderBy As String) As String
-        ' Only word characters, square brackets, dots, commas and whitespace pass. For example,
-        ' "[fldProductLocationDescription] DESC, fldProductLocationID" is accepted, and ASC and
-        ' DESC pass as plain words. Any semicolon, quote, hyphen or parenthesis raises
+        ' Only a comma-separated list of column names, each optionally dotted or bracketed and
+        ' optionally followed by ASC or DESC, passes. For example,
+        ' "[fldProductLocationDescription] DESC, fldProductLocationID" is accepted. Any other
+        ' word, semicolon, quote, hyphen or parenthesis raises
         ' ArgumentException before the SQL text is built.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s\.,]+\]|\w+)(?:\.(?:\[[\w\s\.,]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s\.,]+\]|\w+)(?:\.(?:\[[\w\s\.,]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         ' The text is returned unchanged and placed right after ORDER BY. A value that passes the
         ' check must still name real columns, or the query fails when it runs.
         Return strOrderBy
