@@ -105,7 +105,9 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 
                         ' strOrderBy is added to the SQL text as it is. Only the check above
                         ' limits it.
-                        strSQL &= " ORDER BY " & strOrderBy
+                        If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                            strSQL &= " ORDER BY " & strOrderBy
+                        End If
 
                         ' Prepare command
                         Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
