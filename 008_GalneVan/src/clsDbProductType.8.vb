@@ -9,9 +9,9 @@ Partial Public NotInheritable Class clsDbProductType
 	''' Every sorting overload calls this before building its SQL.
 	''' </summary>
 	Private Shared Function ValidateOrderByClause(ByVal strOrderBy As String) As String
-		' Null or empty input skips the pattern check and is returned as it was given.
-		If String.IsNullOrEmpty(strOrderBy) Then
-			Return strOrderBy
+		' Null, empty or whitespace-only input skips the pattern check and falls back to the ID column.
+		If String.IsNullOrWhiteSpace(strOrderBy) Then
+			Return "fldProductTypeID"
 		End If
 		' Only letters, digits, underscores, square brackets, backticks, dots, whitespace and
 		' commas are accepted, because the clause is concatenated into the SQL text rather than
