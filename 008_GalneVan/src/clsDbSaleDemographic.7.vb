@@ -12,8 +12,9 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     ''' fails as an unknown column.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' Nothing or an empty string skips the check and is returned as it came.
-        If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+        ' Nothing or an empty string skips the check and falls back to the ID column, since every
+        ' caller appends ORDER BY before the returned text.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "[SaleDemographicID]"
         For Each strPart As String In strOrderBy.Split(","c)
             ' Each part is trimmed first, so spaces after commas are allowed. Any other text
             ' throws, including two columns in one part or a function call.
