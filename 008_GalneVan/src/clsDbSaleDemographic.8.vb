@@ -710,8 +710,8 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	''' <remarks>If more than one value is provided, they are "AND"ed together.</remarks>
 	Friend Shared Sub Delete(ParamArray aspParams As SqlParameter())
 
-		' If aspParams is empty, no WHERE clause is added and the statement removes every row in
-		' SaleDemographic.
+		' If aspParams is empty, no statement is run and an ApplicationException is raised, so no
+		' row in SaleDemographic is removed.
 		Using objTrace As New modPerformance.TraceObject
 
 			Try
@@ -734,6 +734,8 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 					Next
 					If aValues.Count > 0 Then
 						strSql = strSql & " WHERE " & Join(aValues.ToArray(), " AND ")
+					Else
+						Throw New ApplicationException("Minimum one parameter must be passed.")
 					End If
 
 					Using cmCommand As New SqlCommand(strSql, scConnection)
