@@ -508,9 +508,9 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 	''' </summary>
 	''' <param name="strRefundReason">The value to search for.</param>
 	Friend Shared Function LikeParamRefundReason(ByVal strRefundReason As System.String) As SqlParameter
-		' Literal '%' is bracketed so it is not a wildcard, then the text is wrapped for a
+		' Literal '[', '%' and '_' are bracketed so they are not wildcards, then the text is wrapped for a
 		' contains match. "10%" becomes "%10[%]%". strRefundReason must not be Nothing.
-		Return New SqlParameter() With {.ParameterName = "@RefundReason", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strRefundReason.Replace("%", "[%]") & "%"}
+		Return New SqlParameter() With {.ParameterName = "@RefundReason", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strRefundReason.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Partial Public Class clsDtSaleProductRefunds
