@@ -85,7 +85,7 @@ Partial Public NotInheritable Class clsDbSALES
                         strSelectParts.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
 
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        strSelectParts.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                        strSelectParts.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fff}#", spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant culture keeps the decimal point a ".", so 1.5 gives "=
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class clsDbSALES
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         strSelectParts.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        strSelectParts.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
+                        strSelectParts.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         strSelectParts.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then
