@@ -119,6 +119,7 @@ Partial Public NotInheritable Class clsDbSales
         Using objSessionControl As New modPerformance.TraceObject
             ' add the record
             Dim strCmd As String = _
+                "SET IDENTITY_INSERT [Sales] ON; " & _
                 "INSERT INTO [Sales] (" & _
                 "[fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], " & _
                 "[fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], " & _
@@ -129,7 +130,8 @@ Partial Public NotInheritable Class clsDbSales
                 "@fldSaleDiscount, @fldSaleInvoiceNumber, @fldSaleMarkDown, @fldSaleComputerName, @fldSalesShiftID, @fldSaleGrandTotalEx, " & _
                 "@fldSaleHoldComment, @fldSaledHold, @fldSalePostcode, @fldSaleComplete, @fldSaleInTender, @fldSaleTaxTotal, " & _
                 "@fldSaleExported, @SaleNotes, @SaleInTenderTimestampUtc, @TableID, @LoyaltyCardID, @LastExportError, @SmsOrderID" & _
-                ")"
+                "); " & _
+                "SET IDENTITY_INSERT [Sales] OFF"
 
             Try
                 ' execute SQL command
