@@ -537,7 +537,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
             Try
                 ' Totals one sale's payments only. With no GROUP BY, SUM always returns exactly
                 ' one row for ExecuteScalar to read.
-                strSQL = "SELECT SUM([fldPaymentAmount]) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
+                strSQL = "SELECT ISNULL(SUM([fldPaymentAmount]), 0) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
                 Using scnConnection As New SqlConnection(g_strConnectionString)
                     scnConnection.Open()
                     Using scmSelect As New SqlCommand(strSQL, scnConnection)
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
         Using objPerfTrace As New TraceObject
             Dim strSQL As String, decReturn As Decimal
             Try
-                strSQL = "SELECT SUM([fldPaymentAmount]) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
+                strSQL = "SELECT ISNULL(SUM([fldPaymentAmount]), 0) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
                 ' scConnection must already be open, and since no transaction is passed, it must
                 ' have none pending.
                 Using scmSelect As New SqlCommand(strSQL, scConnection)
@@ -597,7 +597,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
         Using objPerfTrace As New TraceObject
             Dim strSQL As String, decReturn As Decimal
             Try
-                strSQL = "SELECT SUM([fldPaymentAmount]) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
+                strSQL = "SELECT ISNULL(SUM([fldPaymentAmount]), 0) FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID"
                 ' Enlisted in stTransaction, so the sum includes rows the caller's transaction has
                 ' inserted or deleted but not yet committed.
                 Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)
