@@ -509,7 +509,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
         strSql =
           "SELECT sp.[fldPaymentAmount], ppt.[TransactionAmount] " &
           "FROM [SalesPayments] sp INNER JOIN [Sales] s ON s.[fldSaleID] = sp.[fldSaleID] INNER JOIN [PosPaymentsTransaction] ppt ON ppt.[TransactionSaleID] = sp.[fldSaleID] AND ppt.[TransactionPaymentID] = sp.[fldPaymentID] " &
-          "WHERE s.[fldSaleComplete] = @fldCashPaymentID AND ppt.[TransactionPaymentID] = @fldCashPaymentID AND s.[fldSalesShiftID] = @fldSalesShiftID;"
+          "WHERE s.[fldSaleComplete] = 1 AND ppt.[TransactionPaymentID] = @fldCashPaymentID AND s.[fldSalesShiftID] = @fldSalesShiftID;"
 
         Using scCmd As New SqlCommand(strSql, scConnection, stTransaction)
           scCmd.Parameters.AddWithValue("@fldSalesShiftID", lngShiftID)
