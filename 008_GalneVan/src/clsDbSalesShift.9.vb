@@ -385,7 +385,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
 						' Dates go between # marks in invariant format so the filter parses the
 						' same under any regional setting.
-						lstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						lstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 
 					ElseIf IsNumeric(sp.Value) = True Then
 
@@ -456,7 +456,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
 					ElseIf TypeOf sp.Value Is DateTime Then
 
-						lstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						lstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 
 					ElseIf IsNumeric(sp.Value) = True Then
 
