@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                    {
                        .ParameterName = "@SubOperationNotes",
                        .SqlDbType = SqlDbType.NVarChar,
-                       .Value = "%" & strSubOperationNotes.Replace("%", "[%]") & "%"
+                       .Value = "%" & strSubOperationNotes.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                    }
         End Function
 
