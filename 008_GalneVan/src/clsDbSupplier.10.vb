@@ -776,10 +776,13 @@ Partial Public NotInheritable Class clsDbSupplier
     Private Shared Function SupplierOrderByIsSafe(strOrderBy As String) As Boolean
         ' Nothing passes the check, the same as an empty string.
         If strOrderBy Is Nothing Then Return True
-        ' The pattern admits only letters, digits, underscores, whitespace, square brackets,
-        ' commas and dots. An empty string also matches. Anything else, such as a quote,
-        ' semicolon or dash, makes the caller throw before any SQL is built or run.
-        Return Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$")
+        ' The pattern admits only a comma-separated list of column names, each plain or in
+        ' square brackets, optionally dotted, and each optionally followed by ASC or DESC.
+        ' An empty string also matches. Anything else, such as a quote, semicolon, dash or
+        ' extra words, makes the caller throw before any SQL is built or run.
+        Dim strName As String = "(?:\[[\w\s]+\]|\w+)"
+        Dim strItem As String = strName & "(?:\." & strName & ")*(?:\s+(?:ASC|DESC))?"
+        Return Regex.IsMatch(strOrderBy, "^\s*(?:" & strItem & "\s*(?:,\s*" & strItem & "\s*)*)?$", RegexOptions.IgnoreCase)
     End Function
 
 End Class
