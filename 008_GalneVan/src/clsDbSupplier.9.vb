@@ -345,7 +345,7 @@ Partial Public NotInheritable Class clsDbSupplier
             Try
 
                 Dim strSelect As String
-                strSelect = "SELECT [fldSupplierCode], [fldSupplierName], [fldSupplierAddress], [fldSupplierCity], [fldSupplierPostCode], [fldSupplierTel], [fldSupplierFax], [fldSupplierEmail], [fldSupplierWeb], [fldSupplierABN], [fldSupplierContact1], [fldSupplierContact2], [fldSupplierActive], [fldSupplierState], [fldSupplierTerms], [fldSupplierExcludeExport] FROM [Supplier] WHERE [fldSupplierCode] = @fldSupplierCode ORDER BY " + strOrderBy
+                strSelect = "SELECT [fldSupplierCode], [fldSupplierName], [fldSupplierAddress], [fldSupplierCity], [fldSupplierPostCode], [fldSupplierTel], [fldSupplierFax], [fldSupplierEmail], [fldSupplierWeb], [fldSupplierABN], [fldSupplierContact1], [fldSupplierContact2], [fldSupplierActive], [fldSupplierState], [fldSupplierTerms], [fldSupplierExcludeExport] FROM [Supplier] WHERE [fldSupplierCode] = @fldSupplierCode ORDER BY " + SupplierOrderBy(strOrderBy)
 
                 Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)
 
