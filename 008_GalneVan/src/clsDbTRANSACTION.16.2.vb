@@ -42,7 +42,7 @@ Partial Public NotInheritable Class clsDbTRANSACTION
 
                     ElseIf TypeOf aspParam.Value Is DateTime Then
                         ' Value is date, format to datetime and enclose in pounds
-                        strFilterParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        strFilterParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:yyyy-MM-dd'T'HH:mm:ss.fffffff}#", aspParam.Value))
 
                     ElseIf IsNumeric(aspParam.Value) = True Then
                         ' Is numeric
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class clsDbTRANSACTION
             Dim strSQL As String = "SELECT TOP 1 [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], " _
                 & "[fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], " _
                 & "[fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], " _
-                & "[fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight] " _
+                & "[fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial] " _
                 & "FROM [Transaction] WHERE [fldTransactionNetWeight] >= 0.001 AND [fldProductCode] = @ProductCode " _
                 & "AND ([fldTransactionSold] IS NULL OR [fldTransactionSold] = 0) " _
                 & "ORDER BY [fldTransactionDateTime] ASC;"
