@@ -112,7 +112,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				' The check above restricts strOrderBy to word characters, brackets, whitespace,
 				' commas and dots. A rejected value is caught below and reaches the caller wrapped
 				' in a second ApplicationException.
-				strSelect &= " ORDER BY " & strOrderBy
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
 				Using sqlConnection As New SqlConnection(g_strConnectionString)
@@ -335,8 +335,8 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				strSelect =
 					"SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" &
 				" FROM [TRANSACTIONSTATE]" &
-					" WHERE [fldTransactionStateID] = @fldTransactionStateID" &
-				" ORDER BY " & strOrderBy
+					" WHERE [fldTransactionStateID] = @fldTransactionStateID"
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
 				Using sqlConnection As New SqlConnection(g_strConnectionString)
@@ -433,8 +433,8 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				' build SELECT section
 				strSelect =
 					"SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" &
-					" FROM [TRANSACTIONSTATE]" &
-				" ORDER BY " & strOrderBy
+					" FROM [TRANSACTIONSTATE]"
+				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
 				Using sqlConnection As New SqlConnection(g_strConnectionString)
