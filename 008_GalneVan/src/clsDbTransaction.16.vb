@@ -47,7 +47,7 @@ Partial Public NotInheritable Class clsDbTransaction
                         ' Dates are written as #...# literals in invariant format, with the month
                         ' before the day, so the filter parses the same way under any regional
                         ' settings.
-                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant format keeps '.' as the decimal separator, so 2.5 is written
                         ' as "= 2.5" and not "= 2,5" under a comma-decimal culture.
