@@ -654,14 +654,14 @@ Partial Public NotInheritable Class clsDbTransaction
 
 			Try
 
-				' The sort text is appended to the statement as it stands, so only letters,
-				' digits, underscores, whitespace, square brackets, commas and dots are accepted.
+				' The sort text is appended to the statement as it stands, so only a comma-separated
+				' list of column names, each optionally followed by ASC or DESC, is accepted.
 				' For example, "[fldBatchID] DESC, fldTransactionDateTime" passes, but text
 				' containing quotes, parentheses, semicolons or hyphens is rejected before any
 				' connection is opened. A Nothing value skips this test and an empty one passes
 				' it, yet both leave ORDER BY with no expression, so the server rejects the
 				' statement and the caller gets an ApplicationException.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:(?:\[[\w ]+\]|\w+)\.)*(?:\[[\w ]+\]|\w+)(?:\s+(?:ASC|DESC))?\s*(?:,\s*(?:(?:\[[\w ]+\]|\w+)\.)*(?:\[[\w ]+\]|\w+)(?:\s+(?:ASC|DESC))?\s*)*)?$", RegexOptions.IgnoreCase) Then
 					Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 				End If
 
