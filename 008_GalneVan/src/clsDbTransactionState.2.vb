@@ -525,12 +525,13 @@ Partial Public NotInheritable Class clsDbTransactionState
 
         Using cls As New modPerformance.TraceObject
             Try
-                ' Only word characters, square brackets, whitespace, commas and dots pass, so
+                ' Only comma-separated column names, optionally bracketed or dotted and each
+                ' optionally followed by ASC or DESC, pass, so
                 ' "[fldTransactionStateDescription] DESC, fldTransactionStateID" is accepted and
                 ' anything containing a semicolon, quote or parenthesis is refused. An empty or
                 ' Nothing value passes this check but leaves ORDER BY with no column, which the
                 ' server rejects.
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\s,\.]*$") Then
+                If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 Dim strSQL As String = "SELECT " _
@@ -646,7 +647,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 End If
                 ' The WHERE clause must already be appended here, because ORDER BY has to come
                 ' after it in the statement.
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\s,\.]*$") Then
+                If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSQL &= " ORDER BY " & strOrderBy
