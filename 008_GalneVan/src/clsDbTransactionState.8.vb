@@ -117,7 +117,9 @@ Partial Public NotInheritable Class clsDbTransactionState
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' ORDER BY is appended after any WHERE clause, which is the order SQL requires.
-                strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                End If
 
                 Using scCommand As New SqlCommand(strStoredProcedureName, scConnection)
                     scCommand.CommandTimeout = 60
@@ -189,7 +191,10 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strStoredProcedureName = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY " & strOrderBy
+                strStoredProcedureName = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID"
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                End If
 
                 Using scCommand As New SqlCommand(strStoredProcedureName, scConnection)
                     scCommand.CommandTimeout = 60
@@ -260,7 +265,10 @@ Partial Public NotInheritable Class clsDbTransactionState
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' Without a WHERE clause, every row is returned in the requested order.
-                strStoredProcedureName = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & strOrderBy
+                strStoredProcedureName = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState]"
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                End If
 
                 Using scCommand As New SqlCommand(strStoredProcedureName, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -361,7 +369,9 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                End If
 
                 Using scCommand As New SqlCommand(strStoredProcedureName, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -469,7 +479,9 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
+                    strStoredProcedureName = strStoredProcedureName & " ORDER BY " & strOrderBy
+                End If
 
                 Using scCommand As New SqlCommand(strStoredProcedureName, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
