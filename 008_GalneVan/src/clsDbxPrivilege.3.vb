@@ -70,7 +70,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' semicolon, hyphen, parenthesis or "=" is rejected before any connection is
                 ' opened.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege]"
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
@@ -177,7 +178,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' "@AccessIsActive" gives "... FROM [xPrivilege] WHERE [AccessIsActive] =
                 ' @AccessIsActive ORDER BY [AccessID]".
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
@@ -282,7 +283,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' after it.
                 If strParams.Count > 0 Then strSQL &= " WHERE " & Join(strParams.ToArray, " AND ")
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
@@ -359,7 +360,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 ' With the filter on the primary key, at most one row comes back, so the sort
                 ' order cannot change the result.
-                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege] WHERE [PrivilegeID] = @PrivilegeID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege] WHERE [PrivilegeID] = @PrivilegeID"
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
@@ -439,7 +441,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
             Try
                 ' Same ORDER BY check as GetDataTableSort, applied before the connection opens.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege]"
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
@@ -530,7 +533,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 ' The sort is appended after the WHERE clause, so it orders only the rows that
                 ' matched every parameter.
-                strSQL &= " ORDER BY " & strOrderBy
+                If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
                     sqlConn.Open()
