@@ -117,8 +117,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 "[AccessDelete], " + _
                 "[AccessView], " + _
                 "[AccessIsActive] " + _
-            "FROM [xPrivilege] " + _
-            "ORDER BY " + strOrderBy
+            "FROM [xPrivilege]" + _
+            If(String.IsNullOrWhiteSpace(strOrderBy), "", " ORDER BY " + strOrderBy)
 
         '------------------------------------------------------------
         ' Create connection and command and then execute SQL command 
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         ' strOrderBy is the only caller text put into the SQL without a parameter, so the check
         ' above must stay directly before this line. ORDER BY has to follow any WHERE, so it is
         ' appended last.
-        strSQL = strSQL & " ORDER BY " & strOrderBy
+        If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL = strSQL & " ORDER BY " & strOrderBy
 
         '------------------------------------------------------------
         ' Create connection and command and then execute SQL command 
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
 
         ' strOrderBy is the only text added to the SQL without a parameter. It depends on the
         ' check directly above.
-        strSQL = strSQL & " ORDER BY " & strOrderBy
+        If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL = strSQL & " ORDER BY " & strOrderBy
 
         '------------------------------------------------------------
         ' Create connection and command and then execute SQL command 
@@ -997,8 +997,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 "[AccessDelete], " + _
                 "[AccessView], " + _
                 "[AccessIsActive] " + _
-            "FROM [xPrivilege] " + _
-            "ORDER BY " + strOrderBy
+            "FROM [xPrivilege]" + _
+            If(String.IsNullOrWhiteSpace(strOrderBy), "", " ORDER BY " + strOrderBy)
 
         '------------------------------------------------------------
         ' Create connection and command and then execute SQL command 
@@ -1193,7 +1193,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         End If
 
         ' strOrderBy is appended without a parameter, so it depends on the check directly above.
-        strSQL = strSQL & " ORDER BY " & strOrderBy
+        If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL = strSQL & " ORDER BY " & strOrderBy
 
         '------------------------------------------------------------
         ' Create connection and command and then execute SQL command 
@@ -1242,14 +1242,17 @@ Partial Public NotInheritable Class clsDbxPrivilege
   ''' </summary>
   Private Shared Function IsValidOrderByClause(ByVal strOrderBy As String) As Boolean
     ' Nothing is accepted before the pattern runs, because Regex.IsMatch throws on a null input.
+    ' Nothing, an empty or a blank string leaves the ORDER BY out.
     If strOrderBy Is Nothing Then
       Return True
     End If
-    ' Only word characters, whitespace, square brackets, commas and dots pass, and the whole
-    ' string must match. For example "[AccessID] DESC, AccessDescription" passes, but any text
-    ' with a semicolon, quote, dash or parenthesis fails. That keeps comments, string literals and
-    ' function calls out of the statement. An empty string also matches.
-    Return Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$")
+    ' The whole string must be comma-separated column names, each plain or in square
+    ' brackets, optionally dotted, and each optionally followed by ASC or DESC. For example
+    ' "[AccessID] DESC, AccessDescription" passes, but extra words, a semicolon, quote, dash or
+    ' parenthesis fail. That keeps other statements, comments, string literals and function calls
+    ' out of the statement.
+    Const kstrColumn As String = "(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?"
+    Return Regex.IsMatch(strOrderBy, "^\s*(" & kstrColumn & "\s*(,\s*" & kstrColumn & "\s*)*)?$", RegexOptions.IgnoreCase)
   End Function
 
 End Class
