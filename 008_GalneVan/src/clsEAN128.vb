@@ -261,7 +261,9 @@ Public Class clsEAN128
                 ' ChrW(29) is the GS character a scanner sends for FNC1. The index moves past it,
                 ' so it is never passed to ParseEntry as part of an element.
                 Dim intSepIndex As Integer = strData.IndexOf(ChrW(29), intIndex)
-                If intSepIndex >= 0 Then
+                If intSepIndex = intIndex Then
+                    intIndex += 1
+                ElseIf intSepIndex >= 0 Then
                     ParseEntry(strData.Substring(intIndex, intSepIndex - intIndex))
                     intIndex = intSepIndex + 1
                 Else
@@ -391,10 +393,10 @@ Public Class clsEAN128
                 Case "20"
                     Return 4
                 Case "37"
-                    ' AI 37 is read as variable length only when a GS character falls within the
-                    ' next ten characters. Otherwise the element is taken as the AI plus four
-                    ' characters.
-                    If strData.Substring(intIndex, Math.Min(strData.Length - intIndex, 10)).Contains(ChrW(29)) Then
+                    ' AI 37 is read as variable length when a GS character falls within the
+                    ' next eleven characters or no more than ten characters remain. Otherwise the
+                    ' element is taken as the AI plus four characters.
+                    If strData.Length - intIndex <= 10 OrElse strData.Substring(intIndex, Math.Min(strData.Length - intIndex, 11)).Contains(ChrW(29)) Then
                         Return -1
                     Else
                         Return 6
