@@ -148,10 +148,16 @@ Public Class PcsProductQuery
             Dim epaPcsAddress As New EndpointAddress(Me.Site.Url)
 
             Dim pcsWebService As New PCSWebService.PCSWebServicesSoapClient(bndPcsBinding, epaPcsAddress)
-            pcsWebService.Open()
+            Try
+                pcsWebService.Open()
 
-            ' Invoke the necessary method on the web service to actually find the product
-            slResult = pcsWebService.QueryProduct(strProductCode)
+                ' Invoke the necessary method on the web service to actually find the product
+                slResult = pcsWebService.QueryProduct(strProductCode)
+                pcsWebService.Close()
+            Catch
+                pcsWebService.Abort()
+                Throw
+            End Try
 
             e.Result = slResult
         End If
@@ -227,6 +233,19 @@ Public Class PcsProductQueryCollection
         ' Detaching on removal stops removed queries from still raising ContainedItemChanged.
         RemoveHandler Me(index).PropertyChanged, AddressOf OnContentPropertyChanged
         MyBase.RemoveItem(index)
+    End Sub
+
+    Protected Overrides Sub SetItem(index As Integer, item As PcsProductQuery)
+        RemoveHandler Me(index).PropertyChanged, AddressOf OnContentPropertyChanged
+        AddHandler item.PropertyChanged, AddressOf OnContentPropertyChanged
+        MyBase.SetItem(index, item)
+    End Sub
+
+    Protected Overrides Sub ClearItems()
+        For Each pqPcsProductQuery As PcsProductQuery In Me
+            RemoveHandler pqPcsProductQuery.PropertyChanged, AddressOf OnContentPropertyChanged
+        Next
+        MyBase.ClearItems()
     End Sub
 
     Private Sub OnContentPropertyChanged(sender As Object, e As PropertyChangedEventArgs)
