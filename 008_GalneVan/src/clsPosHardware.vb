@@ -915,9 +915,12 @@ Public Class clsPosHardware
                     ' With auto-close on, the drawer is held open only for the duration of the
                     ' Pop.
                     If Settings.DeviceCashDrawerAutoClose Then m_cdCashDrawer.Open()
-                    Dim blnPop = m_cdCashDrawer.Pop()
-                    If Settings.DeviceCashDrawerAutoClose Then m_cdCashDrawer.Close()
-                    Return blnPop
+                    Try
+                        Dim blnPop = m_cdCashDrawer.Pop()
+                        Return blnPop
+                    Finally
+                        If Settings.DeviceCashDrawerAutoClose Then m_cdCashDrawer.Close()
+                    End Try
                 Else
                     ' A missing drawer counts as success only when none is configured, so a till
                     ' without a drawer can still complete a sale. A configured drawer that failed
@@ -963,8 +966,11 @@ Public Class clsPosHardware
     Public Shared Sub ReceiptPrint1(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher)
         If m_pPrinter1 IsNot Nothing Then
             If Settings.DevicePrinterAutoClose Then m_pPrinter1.Open()
-            m_pPrinter1.Print(lstReceipt, lavVoucher)
-            If Settings.DevicePrinterAutoClose Then m_pPrinter1.Close()
+            Try
+                m_pPrinter1.Print(lstReceipt, lavVoucher)
+            Finally
+                If Settings.DevicePrinterAutoClose Then m_pPrinter1.Close()
+            End Try
         End If
     End Sub
     Public Shared Sub ReceiptPrint2(lstReceipt As List(Of String), lavVoucher As LoyaltyAppVoucher)
