@@ -158,10 +158,6 @@ Public MustInherit Class ReceiptPrinter
     Public Shared Function RenderToBitmap(lstReceiptLines As List(Of String), intWidthDots As Integer, Optional intWidthChars As Integer = 0) As Bitmap
         Dim lstReceiptEntities As List(Of ReceiptEntity) = BreakDownTaggedString(String.Join(vbNewLine, lstReceiptLines))
 
-        For intCount As Integer = 1 To Settings.ExtraLinesBeforeReceiptCut
-            lstReceiptEntities.Add(New ReceiptEntityText(vbNewLine))
-        Next
-
         Dim pcsControl As New PrinterControlSequencesEscP()
         Dim prsStream As PrinterStream
         Dim bytReceiptData As Byte()
