@@ -213,8 +213,10 @@ Public Class clsScaleEvvazoIclActual
                         End If
                     Loop
                 Catch ex As Exception
-                    ' Sleep for 100 milliseconds if there was any error
-                    Thread.Sleep(100)
+                    ' Sleep for 100 milliseconds if there was any error, and end if a quit is requested
+                    If m_mreRequestQuit.WaitOne(100) Then
+                        blnQuit = True
+                    End If
                 Finally
                     ' Runs after both a quit and an error, so every pass of the outer loop
                     ' builds a new SerialPort.
