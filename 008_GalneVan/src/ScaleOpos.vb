@@ -87,6 +87,17 @@ Public Class ScaleOpos
                     Return
                 Catch ex As Exception
                     'Continue in case of error and try to connect to the next scale
+                    Try
+                        If m_sScale IsNot Nothing Then
+                            If m_sScale.Claimed Then
+                                m_sScale.Release()
+                            End If
+                            m_sScale.Close()
+                        End If
+                    Catch
+                        ''Ignore exceptions
+                    End Try
+                    m_sScale = Nothing
                 End Try
             End If
         Next
