@@ -292,7 +292,7 @@ Public Class clsScaleSerial
                     End If
 
                     ' Make sure everything is synched up with the data before we process 
-                    If intBodyIndex >= 0 AndAlso intEndIndex >= 0 AndAlso intEndIndex - intBodyIndex > 0 Then
+                    If intBodyIndex >= 0 AndAlso intEndIndex >= 0 AndAlso intEndIndex - intBodyIndex >= 0 Then
                         ' Remove everything from the buffer up to (not including) the trailing bytes
                         m_babBuffer.Remove(intEndIndex + m_aintTrailing.Length)
 
@@ -368,7 +368,7 @@ Public Class clsScaleSerial
         ' Parse the body so we can work out the weight. This example assumes the scale sends something like "126.8" or "0.58"
         Dim strBody As String = System.Text.Encoding.ASCII.GetString(abytBody)
         ' Throws on a non-numeric body. OnRead catches this and drops the packet.
-        Dim decWeight As Decimal = Decimal.Parse(strBody)
+        Dim decWeight As Decimal = Decimal.Parse(strBody, System.Globalization.CultureInfo.InvariantCulture)
 
         ' Scale value is assumed to be in grams, so convert it to KG
         If Not strBody.Contains(".") Then
