@@ -59,6 +59,7 @@ Public Class ScaleSimulator
                 'Free other state (managed objects).
                 Me.m_objSimulator.ScaleActive = False
                 Me.m_objSimulator.ScaleOpen = False
+                RemoveHandler Me.m_objSimulator.WeightObtained, AddressOf m_objSimulator_WeightObtained
             End If
 
         End If
