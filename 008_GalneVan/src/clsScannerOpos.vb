@@ -36,6 +36,13 @@ Public Class clsScannerOpos
                     Exit For
                 Catch ex As Exception
                     'Ignore
+                    If m_sScanner IsNot Nothing Then
+                        Try
+                            m_sScanner.Close()
+                        Catch
+                        End Try
+                        m_sScanner = Nothing
+                    End If
                 End Try
             End If
         Next
