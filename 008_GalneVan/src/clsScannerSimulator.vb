@@ -45,6 +45,7 @@ Public Class clsScannerSimulator
             If disposing Then
                 ' Tells the simulator the scanner is no longer open, undoing the constructor.
                 m_ssSimulator.ScannerOpen = False
+                RemoveHandler m_ssSimulator.OnScan, AddressOf m_ssSimulator_OnScan
             End If
         End If
         m_blnDisposed = True
