@@ -532,29 +532,29 @@ Public Class clsSettings
     End Function
 
     ''' <summary>
-    ''' Reads and writes WindowsPrinterRaw1Language, not SerialPrinter1Language, under the
+    ''' Reads and writes SerialPrinter1Language under the
     ''' element name SerialPrinter1Language. The result of TryParse is ignored, so a string it
     ''' rejects sets the field to the enum's zero value with no error.
     ''' </summary>
     <XmlElement("SerialPrinter1Language"), Browsable(False)>
     Public Property Proxy_SerialPrinter1Language As String
         Get
-            Return WindowsPrinterRaw1Language.ToString
+            Return SerialPrinter1Language.ToString
         End Get
         Set(value As String)
-            [Enum].TryParse(value, WindowsPrinterRaw1Language)
+            [Enum].TryParse(value, SerialPrinter1Language)
         End Set
     End Property
     ''' <summary>
-    ''' Same mapping as printer 1, onto WindowsPrinterRaw2Language.
+    ''' Same mapping as printer 1, onto SerialPrinter2Language.
     ''' </summary>
     <XmlElement("SerialPrinter2Language"), Browsable(False)>
     Public Property Proxy_SerialPrinter2Language As String
         Get
-            Return WindowsPrinterRaw2Language.ToString
+            Return SerialPrinter2Language.ToString
         End Get
         Set(value As String)
-            [Enum].TryParse(value, WindowsPrinterRaw2Language)
+            [Enum].TryParse(value, SerialPrinter2Language)
         End Set
     End Property
     ''' <summary>
