@@ -81,11 +81,11 @@ Public Class clsXsltTextExtensions
                         ' 10 drop 2 on the left and 3 on the right.
                         Return strText.Substring(CInt((strText.Length - intDisplayWidth) / 2), intDisplayWidth)
                     Else
-                        ' Leading spaces are floor(width/2) minus ceil(length/2), and the rest of
+                        ' Leading spaces are floor(width/2) minus ceil(length/2), never below zero, and the rest of
                         ' the width is trailing spaces. Width 10 with "abc" gives 5 - 2 = 3
                         ' leading and 4 trailing.
                         intLeftSpaceSide = CInt(Int(intDisplayWidth / 2))
-                        intRightSpaceSide = CInt(Int(strText.Length / 2 + 0.5))
+                        intRightSpaceSide = Math.Min(intLeftSpaceSide, CInt(Int(strText.Length / 2 + 0.5)))
                         Return New String(" "c, intLeftSpaceSide - intRightSpaceSide) & strText & New String(" "c, intDisplayWidth - (intLeftSpaceSide - intRightSpaceSide + strText.Length))
                     End If
                 Else
@@ -109,7 +109,7 @@ Public Class clsXsltTextExtensions
     Public Function FormatDate(dValue As Date) As String
         ' In a custom format, "/" and ":" become the current culture's separators, and dddd and tt
         ' use its day names and AM/PM designators.
-        Return dValue.ToString("dddd, dd/MM/yyyy  HH:mm tt")
+        Return dValue.ToString("dddd, dd/MM/yyyy  hh:mm tt")
     End Function
 
     Public Function FormatDateShort(dValue As Date) As String
