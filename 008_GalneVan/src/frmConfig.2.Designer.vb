@@ -1127,7 +1127,7 @@ Partial Class frmConfig
         Me.cmbSerialReceiptBaud.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmbSerialReceiptBaud.FormattingEnabled = True
-        Me.cmbSerialReceiptBaud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbSerialReceiptBaud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbSerialReceiptBaud.Location = New System.Drawing.Point(140, 38)
         Me.cmbSerialReceiptBaud.Name = "cmbSerialReceiptBaud"
         Me.cmbSerialReceiptBaud.Size = New System.Drawing.Size(491, 32)
