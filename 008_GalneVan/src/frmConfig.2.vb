@@ -6,12 +6,25 @@ Partial Public Class frmConfig
 #Region "Button Events"
     ''' <summary>
     ''' Saves the serial receipt and hardware first, then copies each control into Settings, and
-    ''' writes everything out only at SaveSettings. An exception at any step, such as a failed
-    ''' Decimal.Parse, leaves the fields already assigned changed on Settings in memory, skips
-    ''' SaveSettings and keeps the dialog open.
+    ''' writes everything out only at SaveSettings. The enabled safe drop threshold and default
+    ''' float are checked before anything is changed. An exception at any later step leaves the
+    ''' fields already assigned changed on Settings in memory, skips SaveSettings and keeps the
+    ''' dialog open.
     ''' </summary>
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
         Using New TraceObject()
+            Dim decCheck As Decimal
+            If chkSafeDropEnable.Checked AndAlso Not Decimal.TryParse(txtSafeDropLevel.Text, decCheck) Then
+                MessageBox.Show(Me, "Enter a valid safe drop threshold.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                txtSafeDropLevel.Focus()
+                Exit Sub
+            End If
+            If chkDefaultFloatEnable.Checked AndAlso Not Decimal.TryParse(txtDefaultFloat.Text, decCheck) Then
+                MessageBox.Show(Me, "Enter a valid default float.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                txtDefaultFloat.Focus()
+                Exit Sub
+            End If
+
             ' Serial Receipt
             SaveSerialReceipt()
 
@@ -43,8 +56,8 @@ Partial Public Class frmConfig
             ' Safe drop threshold
             If chkSafeDropEnable.Checked Then
                 ' This is parsed only while safe drop is enabled, so a disabled checkbox keeps the
-                ' previous threshold. Decimal.Parse uses the current culture and throws on empty
-                ' or non-numeric text.
+                ' previous threshold. Decimal.Parse uses the current culture, and empty or
+                ' non-numeric text is rejected at the start of this handler.
                 Settings.SafeDropThreshold = Decimal.Parse(txtSafeDropLevel.Text)
             End If
 
@@ -63,7 +76,7 @@ Partial Public Class frmConfig
             ' Default float
             If chkDefaultFloatEnable.Checked Then
                 ' As with the safe drop threshold, the float is parsed only when enabled, and
-                ' empty or non-numeric text throws here.
+                ' empty or non-numeric text is rejected at the start of this handler.
                 Settings.DefaultFloat = Decimal.Parse(txtDefaultFloat.Text)
             End If
 
