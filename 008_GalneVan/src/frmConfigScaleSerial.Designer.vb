@@ -203,7 +203,7 @@ Partial Class frmConfigScaleSerial
         Me.cmbBaud.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right),System.Windows.Forms.AnchorStyles)
         Me.cmbBaud.FormattingEnabled = true
-        Me.cmbBaud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbBaud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbBaud.Location = New System.Drawing.Point(121, 44)
         Me.cmbBaud.Name = "cmbBaud"
         Me.cmbBaud.Size = New System.Drawing.Size(359, 32)
