@@ -80,10 +80,15 @@ Public Class frmConfigScaleSerial
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
 
-        ' If a parse in SaveScale throws, DialogResult is never set. Settings assigned before the
-        ' failing line keep their new values.
-        SaveScale()
-        DialogResult = Windows.Forms.DialogResult.OK
+        ' If a parse in SaveScale throws, DialogResult is never set and no setting is changed.
+        Try
+            SaveScale()
+            DialogResult = Windows.Forms.DialogResult.OK
+        Catch ex As Exception
+            MessageBox.Show(Me, String.Format("There was a problem saving the settings. Check your settings and try again.{0}{1}{2} - {3}", _
+                           vbCrLf, vbCrLf, ex.GetType.Name, ex.Message), _
+                           "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
 
@@ -123,11 +128,15 @@ Public Class frmConfigScaleSerial
 
     Private Sub SaveScale()
 
+        Dim intBaud As Integer = Integer.Parse(cmbBaud.Text)
+        Dim parParity As Parity = CType([Enum].Parse(GetType(Parity), cmbParity.Text), Parity)
+        Dim intDataBits As Integer = Integer.Parse(cmbDataBits.Text)
+        Dim sbStopBits As StopBits = CType([Enum].Parse(GetType(StopBits), cmbStopBits.Text), StopBits)
         Settings.ScaleComPort = cmbComPort.Text
-        Settings.ScaleBaudRate = Integer.Parse(cmbBaud.Text)
-        Settings.ScaleParity = CType([Enum].Parse(GetType(Parity), cmbParity.Text), Parity)
-        Settings.ScaleDataBits = Integer.Parse(cmbDataBits.Text)
-        Settings.ScaleStopBits = CType([Enum].Parse(GetType(StopBits), cmbStopBits.Text), StopBits)
+        Settings.ScaleBaudRate = intBaud
+        Settings.ScaleParity = parParity
+        Settings.ScaleDataBits = intDataBits
+        Settings.ScaleStopBits = sbStopBits
         Settings.ScaleRtsCts = chkRtsCts.Checked
         Settings.ScaleDsrDtr = chkDsrDtr.Checked
         Settings.ScaleXonXoff = chkXonXoff.Checked
