@@ -17,6 +17,14 @@ Public Class frmConfigScanner2
     ' --------------------------------------------------------------------------------
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
 
+        Try
+            Dim intBaudRate As Integer = CInt(cmbScanner2Baud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbScanner2Baud.Focus()
+            Exit Sub
+        End Try
+
         SaveScanner2()
 
         ' Setting DialogResult closes the dialog, so it happens only after SaveScanner2 returns;
