@@ -127,7 +127,12 @@ Public Class frmPopupCustomerAddEdit
         m_cCustomer.fldCustomerPostcode = txtPostcode.Text
         m_cCustomer.CustomerAccountingCode = txtAccountingCode.Text
 
-        m_cCustomer.Save(scConnection, Nothing)
+        Try
+            m_cCustomer.Save(scConnection, Nothing)
+        Catch
+            If newrecord Then m_cCustomer = Nothing
+            Throw
+        End Try
 
         'Add the customer to the system.
         If newrecord Then
