@@ -138,7 +138,12 @@ Public Class frmPopupCustomerCreate
 		m_cCustomer.fldCustomerState = txtState.Text
 		m_cCustomer.fldCustomerPostcode = txtPostcode.Text
 
-		m_cCustomer.Save(scConnection, Nothing)
+		Try
+			m_cCustomer.Save(scConnection, Nothing)
+		Catch
+			If bNew Then m_cCustomer = Nothing
+			Throw
+		End Try
 
         ' Only new customers are appended to the cache.
         If bNew Then Cache.Customers.Add(m_cCustomer)
