@@ -50,6 +50,8 @@ Public Class frmPopupCustomerSelect
             'Couldn't find customer, so deselect customer
             If Not blnFound Then
                 Customer = Nothing
+                butEdit.Enabled = False
+                butAccept.Enabled = False
             End If
         Else
             ' With no prior customer, selecting the top row raises SelectedRowChanged, which sets
@@ -115,7 +117,12 @@ Public Class frmPopupCustomerSelect
         Using frm As New frmPopupCustomerAddEdit
             frm.Customer = Me.Customer
             If frm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                m_lstCustomersResult.Add(frm.Customer)
+                Dim intIndex As Integer = m_lstCustomersResult.IndexOf(Me.Customer)
+                If intIndex >= 0 Then
+                    m_lstCustomersResult(intIndex) = frm.Customer
+                Else
+                    m_lstCustomersResult.Add(frm.Customer)
+                End If
                 m_blnIgnoreEvents = True
                 ddcCustomers.DataList = m_lstCustomersResult
                 m_blnIgnoreEvents = False
