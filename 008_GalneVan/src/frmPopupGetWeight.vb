@@ -240,6 +240,9 @@ Partial Friend Class frmPopupGetWeight
     End Sub
 
     Private Sub WeightDataReceived(ByVal e As ScaleEventArgs)
+        SyncLock Me
+            If m_blnIgnoreScaleData Then Exit Sub
+        End SyncLock
         ' Runs on the UI thread. Setting the bound properties raises PropertyChanged, which
         ' refreshes the text boxes.
         WeightValid = (e.Status = ScaleStatusEnum.Valid)
