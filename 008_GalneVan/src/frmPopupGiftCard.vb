@@ -127,9 +127,11 @@ Public Class frmPopupGiftCard
             'We are on the amount page.
             Dim decAmount As Decimal
 
-            ' An unparsable amount is ignored and the amount page stays open. Parsing uses the
-            ' current culture.
-            If Decimal.TryParse(txtAmount.Text, decAmount) Then
+            ' An unparsable amount, or a payment outside the allowed range, is ignored and the
+            ' amount page stays open. Parsing uses the current culture.
+            If Decimal.TryParse(txtAmount.Text, decAmount) AndAlso
+               (Mode <> GiftCardMode.UsingCard OrElse
+                (decAmount >= 0 AndAlso decAmount <= Math.Min(m_gcCard.CurrentValue, Me.MaxAmount))) Then
                 ' The card number is taken from txtEntry, not from Code. This works because
                 ' ShowAmount leaves txtEntry untouched. ShowScan clears it, so an amount can only
                 ' follow a scan that has not been reset.
@@ -312,7 +314,7 @@ Public Class frmPopupGiftCard
                 'Gift card can be activated, or can be empty.
                 If m_gcCard Is Nothing Then
                     ShowResult("Gift card not found.")
-                ElseIf m_gcCard.Active = False Then
+                ElseIf m_gcCard.Active = False AndAlso Not m_gcCard.IsVariable Then
                     ShowResult("Gift card is not active.")
                 ElseIf m_gcCard.Expiry.HasValue AndAlso m_gcCard.Expiry.Value.Date < Date.Now.Date Then
                     ShowResult("Gift card has expired.")
