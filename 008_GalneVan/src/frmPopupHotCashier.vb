@@ -250,6 +250,8 @@ Public Class frmPopupHotCashier
             Else
                 cashier.Terminal = Nothing
                 cashier.SaleID = Nothing
+                cashier.SaleTotal = Nothing
+                cashier.InTender = Nothing
 
             End If
 
