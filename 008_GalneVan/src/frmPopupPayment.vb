@@ -31,6 +31,7 @@ Public Class frmPopupPayment
     ''' Filled by PopulatePaymentTypes and used to name surcharges.
     ''' </summary>
     Dim m_lPaymentsTypes As Lookup(Of Long, DbPcsPayment)
+    Dim m_blnPaymentTypesLoaded As Boolean
 
     Public Sub New(decTotal As Decimal, lngSaleID As Long)
         MyBase.New()
@@ -184,6 +185,10 @@ Public Class frmPopupPayment
             PopulatePaymentTypes()
 
             UpdateTotals()
+
+            ' Keep the power fail flags when the grid could not be loaded, so a later load can
+            ' still recover the transaction.
+            If Not m_blnPaymentTypesLoaded Then Return
 
             ' Perform power fail check if we were in EFT beforehand.
             If modGlobals.Settings.InEftpos AndAlso modGlobals.Settings.InEftposSaleID = Me.SaleID Then
@@ -393,6 +398,7 @@ Public Class frmPopupPayment
                 Next
 
                 'Init surcharges for those payments
+                m_lstSurcharges.Clear()
                 For Each transaction In lTransactions.Where(Function(p) p.TransactionSurcharge.HasValue)
                     If transaction.TransactionSurcharge.Value = 0D Then Continue For
 
@@ -407,9 +413,11 @@ Public Class frmPopupPayment
                     m_lstSurcharges.Add(New Surcharge(transaction.TransactionGuid, CType(transaction.TransactionPaymentID, Integer), surchargeDescription, transaction.TransactionSurcharge.Value))
 
                 Next
+                m_blnPaymentTypesLoaded = True
             Catch ex As Exception
                 ' Exceptions are traced and swallowed, leaving the grid as it was at the point of
                 ' failure.
+                m_blnPaymentTypesLoaded = False
                 tmrTrace.Exception(ex)
             End Try
         End Using
@@ -510,7 +518,7 @@ Public Class frmPopupPayment
                             ' PerformEft already wrote its payment when the terminal approved.
                             ' Only simplified manual EFT, which just filled the cell, is written
                             ' here.
-                            Case "EFT"
+                            Case "EFT", "EFT_MOTO"
                                 If modGlobals.Config.SimplifiedManualEftpos AndAlso TypeOf m_objEFTPOS Is BradaNor.clsEftposProviderManual Then
                                     clsBusinessLogic.ReceivePayment(SaleID, CLng(dgvrRow.Cells(0).Value),
                                                                     False, CDec(dgvrRow.Cells(2).Value), 0D,
