@@ -258,7 +258,7 @@ Partial Class frmPopupPaymentLoyaltyApp
         Me.TableLayoutPanel2.ColumnCount = 2
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.TableLayoutPanel2.Controls.Add(Me.butErrorCancel, 0, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.butErrorCancel, 1, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.butErrorRetry, 0, 0)
         Me.TableLayoutPanel2.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.TableLayoutPanel2.Location = New System.Drawing.Point(0, 495)
