@@ -185,11 +185,15 @@ Public Class frmPopupPaymentLoyaltyApp
             mpcContainer.SelectedPage = mppComms
             Log.LogDebug("Loyaltyapp form: Cancelling transaction")
 
-            ' Any failure while cancelling is ignored, and the form still closes with Cancel.
+            ' A failure while cancelling is shown; Retry returns to the QR page, so the transaction can still be checked or cancelled, and Cancel closes the form.
             Try
                 Await CancelTransaction()
             Catch ex As Exception
-
+                Log.LogError("Loyaltyapp form: Error cancelling transaction", ex)
+                If MsgBox("An error ocurred when cancelling the Loyalty app transaction." & vbCrLf & vbCrLf & ex.GetType.Name & ": " & ex.Message, vbCritical + vbRetryCancel, "Error") = vbRetry Then
+                    mpcContainer.SelectedPage = mppQr
+                    Return
+                End If
             End Try
 
             Log.LogDebug("Loyaltyapp form: DialogResult=Cancel")
@@ -206,6 +210,7 @@ Public Class frmPopupPaymentLoyaltyApp
         Try
             ' Retry reuses the Amount accepted on the earlier entry.
             m_tTransaction = Await BeginPayWithPoints(Amount)
+            m_lavVoucher = New LoyaltyAppVoucher("VoucherSpend.xml", m_tTransaction)
 
             qcdCode.QrCodeData = m_tTransaction.Token
             mpcContainer.SelectedPage = mppQr
