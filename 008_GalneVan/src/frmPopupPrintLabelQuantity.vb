@@ -211,6 +211,10 @@ Public Class frmPopupPrintLabelQuantity
             cmbPackage.DisplayMember = "PackagingDescription"
             cmbPackage.DataSource = m_blPackaging
 
+            If peDefault IsNot Nothing AndAlso Not m_blPackaging.Any(Function(pe) pe.PackagingCode = peDefault.PackagingCode) Then
+                peDefault = Nothing
+            End If
+
             ' Priority order: the previous selection, then the product's own package (skipped when
             ' config prefers IW), then IW.
             If peDefault Is Nothing AndAlso (Not Config.LabelPrintDefaultUseIW) AndAlso (m_pProduct IsNot Nothing AndAlso m_pProduct.Package IsNot Nothing) Then
