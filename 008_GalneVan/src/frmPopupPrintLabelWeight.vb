@@ -146,6 +146,8 @@ Public Class frmPopupPrintLabelWeight
                     m_decPricePerUnitIncTax = decOldPricePerUnitIncTax
                 End If
 
+                m_decTotalPriceIncTax = m_decPricePerUnitIncTax * m_decNetWeight
+
                 UpdateFormDisplay()
 
             End If
@@ -546,7 +548,7 @@ Public Class frmPopupPrintLabelWeight
                             Else ' Not m_blnWaitingForWeightZero
                                 ' Check buffer for average (100% load) and variance
                                 If (m_cabBuffer.Valid AndAlso
-                                    m_cabBuffer.Average > TareKg + Settings.ScaleResolution * 5 AndAlso
+                                    m_cabBuffer.Average > Settings.ScaleResolution * 5 AndAlso
                                     m_cabBuffer.Variance <= Settings.ScaleAutoAcceptVariance) Then
 
                                     ' Set flag waiting for return to zero
