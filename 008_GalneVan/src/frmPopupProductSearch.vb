@@ -378,6 +378,11 @@ Public Class frmPopupProductSearch
                                 blnMatch = False
                                 Exit For
                             End If
+                        Case "StockLevel"
+                            If pEachProduct.StockLevel <> spiSearchParam.ValueDecimal Then
+                                blnMatch = False
+                                Exit For
+                            End If
                     End Select
                 Next
             End If
@@ -532,7 +537,7 @@ Public Class frmPopupProductSearch
                 If m_blnReprocessingRequired Then
                     m_blnReprocessingRequired = False
                     m_blnIsProcessing = True
-                    m_bwSearch.RunWorkerAsync(GetSearchParams())
+                    m_bwSearch.RunWorkerAsync(New SearchParams(GetSearchParams(), m_lstSortItems))
                     Return
                 End If
             End SyncLock
