@@ -37,7 +37,7 @@ Public Class frmPopupQuantityAmount
 
             ' Passing Nothing as the provider uses the current culture's separators and currency
             ' symbol, and parentheses parse as negative, so "(5)" gives -5.
-            If Decimal.TryParse(strAmount, CType(intStyle, NumberStyles), Nothing, decAmount) Then
+            If Decimal.TryParse(strAmount, CType(intStyle, NumberStyles), Nothing, decAmount) AndAlso decAmount >= 0 AndAlso Decimal.Round(decAmount) <= Integer.MaxValue Then
                 ' Convert.ToInt32 rounds half to even, so 2.5 gives 2 and 3.5 gives 4.
                 intAmount = Convert.ToInt32(decAmount)
                 If intAmount >= 0 Then
@@ -45,7 +45,7 @@ Public Class frmPopupQuantityAmount
                 End If
             End If
 
-            ' Blank, unreadable and negative text all give 0, so callers need IsBlank to tell
+            ' Blank, unreadable, negative and too-large text all give 0, so callers need IsBlank to tell
             ' blank from zero.
             Return 0
 
