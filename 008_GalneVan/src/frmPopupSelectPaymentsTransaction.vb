@@ -49,11 +49,24 @@ Public Class frmPopupSelectPaymentsTransaction
                 PopulateTransactions()
 
             Catch ex As Exception
-                ' Load errors are only traced. The dialog still opens, and Reverse stays disabled
+                ' Load errors are traced and reported. The dialog still opens, and Reverse stays disabled
                 ' because the designer starts it that way.
                 trace.Exception(ex)
+                MsgBox("The payments for this sale could not be loaded." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Payments")
             End Try
         End Using
+    End Sub
+
+    Private Sub frmPopupSelectPaymentsTransaction_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Unhook the terminal events so the shared terminal does not keep this form alive.
+        m_objEFTPOS = Nothing
+    End Sub
+
+    Private Sub frmPopupSelectPaymentsTransaction_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+        ' Hook the terminal events again if this form is shown after being closed.
+        If Visible AndAlso m_objEFTPOS Is Nothing Then
+            m_objEFTPOS = g_objEFTPOS
+        End If
     End Sub
 
     Private Sub m_objEFTPOS_PrintReceipt(sender As Object, e As BradaNor.PrintReceiptEventArgs) Handles m_objEFTPOS.PrintReceipt
