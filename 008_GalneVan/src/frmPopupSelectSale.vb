@@ -101,6 +101,7 @@ Public Class frmPopupSelectSale
         If m_blnIgnoreEvents Then Exit Sub
         Using New TraceObject
             PopulateSales()
+            UpdateFormState()
         End Using
     End Sub
 
