@@ -6,7 +6,7 @@ Public Class frmPopupSelectShift
     ''' </summary>
     Private m_lngShiftID As Long = -1
     ''' <summary>
-    ''' Stays -1 until a row's selection state has changed.
+    ''' Stays -1 until a row is selected.
     ''' </summary>
     Public ReadOnly Property ShiftID As Long
         Get
@@ -43,7 +43,9 @@ Public Class frmPopupSelectShift
 
    Private Sub dtpDate_ValueChanged(sender As Object, e As EventArgs) Handles dtpDate.ValueChanged
       If Not m_blnIgnoreEvents Then
+         Me.m_lngShiftID = -1
          Call PopulateShifts()
+         Call UpdateFormState()
       End If
    End Sub
 
@@ -52,7 +54,9 @@ Public Class frmPopupSelectShift
          If (e.StateChanged And DataGridViewElementStates.Selected) <> 0 Then
             ' Runs whenever a row's Selected state changes, which also happens as the grid is
             ' rebound.
-            Me.m_lngShiftID = CType(e.Row.DataBoundItem, DbPcsSalesShift).fldSalesShiftID
+            If e.Row.Selected Then
+               Me.m_lngShiftID = CType(e.Row.DataBoundItem, DbPcsSalesShift).fldSalesShiftID
+            End If
 
             Call UpdateFormState()
          End If
