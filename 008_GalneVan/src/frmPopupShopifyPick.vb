@@ -287,6 +287,7 @@ Public Class frmPopupShopifyPick
     Dim objTrace As New modPerformance.TraceObject()
     Dim salSale As Sale = Nothing
     Dim pidSurchargeProduct As Product = Nothing
+    Dim blnSaleCompleted As Boolean
     Try
       'Clear cache and refresh - this is a significant time where this has failed in the past
       Cache.Refresh()
@@ -329,6 +330,7 @@ Public Class frmPopupShopifyPick
           'Add sale line
           Dim slNewRow As New SaleLine(liCounter, objShopifyShippingProduct.ProductCode, objShopifyShippingProduct.Barcode, 0, 1, objShopifyShippingProduct.Description, False, psopOrder.OrderPickShippingTotalIncTax, psopOrder.OrderPickShippingTotalIncTax, psopOrder.OrderPickShippingTotalTax > 0, False)
           salSale.SaleLines.Add(slNewRow)
+          liCounter += 1
         End If
 
         'Save sale in separate transaction from tender to allow a separate view on the order
@@ -371,6 +373,7 @@ Public Class frmPopupShopifyPick
                     Dim slSurchargeRow As New SaleLine(liCounter, pidSurchargeProduct.ProductCode, pidSurchargeProduct.Barcode, 0, 1, srChargeItem.Description, False, 0, srChargeItem.Amount, False, False)
                     slSurchargeRow.IsSurchargeRow = True
                     salSale.SaleLines.Add(slSurchargeRow)
+                    liCounter += 1
                   Next
 
                   ' now we have built up the list so save it
@@ -383,6 +386,7 @@ Public Class frmPopupShopifyPick
               SavePaymentInfo(salSale.SaleID, lstPayments, scConnection)
               CompleteSale(salSale.SaleID, scConnection)
               MarkItemsAsSoldAndReduceStock(salSale.SaleID, scConnection, Nothing)
+              blnSaleCompleted = True
               scConnection.Close()
             End Using
 
@@ -428,8 +432,8 @@ Public Class frmPopupShopifyPick
     Catch ex As Exception
       objTrace.Exception(ex)
 
-      'If the sale was created cancel it
-      If salSale IsNot Nothing AndAlso salSale.SaleID > 0 Then
+      'If the sale was created and not completed cancel it
+      If salSale IsNot Nothing AndAlso salSale.SaleID > 0 AndAlso Not blnSaleCompleted Then
         Try
           CancelSale(salSale.SaleID)
         Catch
