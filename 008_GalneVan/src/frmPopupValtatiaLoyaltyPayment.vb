@@ -73,7 +73,7 @@ Public Class frmPopupValtatiaLoyaltyPayment
 
             ' Allows a currency symbol because the box is prefilled with C2 text. Input that fails
             ' to parse, including text with a sign, is ignored and the page stays.
-            If Decimal.TryParse(txtAmount.Text, Globalization.NumberStyles.AllowDecimalPoint Or Globalization.NumberStyles.AllowCurrencySymbol, Nothing, decEnteredDollars) Then
+            If Decimal.TryParse(txtAmount.Text, Globalization.NumberStyles.AllowDecimalPoint Or Globalization.NumberStyles.AllowCurrencySymbol Or Globalization.NumberStyles.AllowThousands, Nothing, decEnteredDollars) Then
                 decEnteredDollars = RoundMoneyToWholeCents(decEnteredDollars)
                 ' Amounts that round to zero or exceed the sale limit are ignored. The card
                 ' balance is checked later by DeductBalance.
@@ -143,6 +143,7 @@ Public Class frmPopupValtatiaLoyaltyPayment
                     blnDeductionSuccessful = False
                     objTransaction.Rollback()
                     ShowError("There was an error deducting value for the loyalty card." & vbCrLf & vbCrLf & ex.Message)
+                    Return
                 End Try
             End Using
             objConnection.Close()
