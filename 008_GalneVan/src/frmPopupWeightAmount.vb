@@ -13,8 +13,8 @@ Public Class frmPopupWeightAmount
 
             ' Add any initialization after the InitializeComponent() call.
             lblPrompt.Text = strPrompt
-            ' N2 adds group separators, which the Currency parse in Value reads back.
-            txtAmount.Text = decAmount.ToString("N2")
+            ' N3 adds group separators, which the Currency parse in Value reads back.
+            txtAmount.Text = decAmount.ToString("N3")
         End Using
 
     End Sub
