@@ -924,8 +924,8 @@ Public Class frmPrimary
             mnuOperator.Visible = m_frmLockForm.ShowOperatorMenu
 
             mnuEndShift.Visible = m_frmLockForm.ShowShiftMenu
-            mnuEditStartShift.Visible = m_frmDisplayedForm.ShowShiftMenu AndAlso PermissionSet.CanGetPermission(PermissionEnum.AllowAdjustStartShift, g_psOperatorPermissions)
-            mnuShift.Visible = m_frmDisplayedForm.ShowShiftMenu
+            mnuEditStartShift.Visible = m_frmLockForm.ShowShiftMenu AndAlso PermissionSet.CanGetPermission(PermissionEnum.AllowAdjustStartShift, g_psOperatorPermissions)
+            mnuShift.Visible = m_frmLockForm.ShowShiftMenu
             butLock.Visible = m_frmLockForm.CanScreenLock
 
             tlpHeader.ColumnStyles(3).Width = If(m_frmLockForm.CanScreenLock, 64, 0)
@@ -1022,22 +1022,26 @@ Public Class frmPrimary
                             End Using
 
                             'Update the suspended sales display
-                            If lngSuspendedSalesCount = 0 Then
-                                tsslSuspendedSales.Visible = False
-                            Else
-                                If lngSuspendedSalesCount > 1 Then
-                                    tsslSuspendedSales.Text = CStr(lngSuspendedSalesCount) & " suspended sales"
-                                Else
-                                    tsslSuspendedSales.Text = CStr(lngSuspendedSalesCount) & " suspended sale"
-                                End If
-                                tsslSuspendedSales.Visible = True
-                            End If
+                            BeginInvoke(Sub()
+                                            If lngSuspendedSalesCount = 0 Then
+                                                tsslSuspendedSales.Visible = False
+                                            Else
+                                                If lngSuspendedSalesCount > 1 Then
+                                                    tsslSuspendedSales.Text = CStr(lngSuspendedSalesCount) & " suspended sales"
+                                                Else
+                                                    tsslSuspendedSales.Text = CStr(lngSuspendedSalesCount) & " suspended sale"
+                                                End If
+                                                tsslSuspendedSales.Visible = True
+                                            End If
+                                        End Sub)
 
                         Catch
 
                             ' On any failure the label is hidden rather than left showing an old
                             ' count.
-                            tsslSuspendedSales.Visible = False
+                            BeginInvoke(Sub()
+                                            tsslSuspendedSales.Visible = False
+                                        End Sub)
 
                         End Try
 
