@@ -45,6 +45,7 @@ Public Class frmPrintExercise
             lstLog.Items.Add($"ERROR: {e.Error.GetType().Name}: {e.Error.Message}")
             lstLog.SelectedIndex = lstLog.Items.Count - 1
         End If
+        butStartStop.Text = "&Start"
     End Sub
 
     Private Function GetSales() As List(Of Long)
