@@ -20,7 +20,12 @@ Public Class frmReportTest
         ' Each click builds a new report from fresh data, rather than reusing the previous one.
         Dim rpt As ReportDocument = New rptPosShiftCashFlow
         rpt.SetDataSource(GetPosCashflowDataset(nudShiftID.Value))
+        Dim oldRpt As ReportDocument = TryCast(crvViewer.ReportSource, ReportDocument)
         crvViewer.ReportSource = rpt
+        If oldRpt IsNot Nothing Then
+            oldRpt.Close()
+            oldRpt.Dispose()
+        End If
     End Sub
 
     ''' <summary>
