@@ -66,7 +66,7 @@ Public Class frmSaleLogin
             End If
 
             'Branding config
-            If txtPassword.Text.ToLower() = "!brand" Then
+            If txtPassword.Text.ToLower() = "!brand" AndAlso txtUsername.Text.Equals(Settings.ConfigMagicPassword, StringComparison.OrdinalIgnoreCase) Then
                 Using frmConfiguration As New frmConfigBranding
                     frmConfiguration.ShowDialog(Me)
                 End Using
@@ -78,7 +78,7 @@ Public Class frmSaleLogin
             End If
 
             'General config
-            If txtPassword.Text.ToLower() = "!config" Then
+            If txtPassword.Text.ToLower() = "!config" AndAlso txtUsername.Text.Equals(Settings.ConfigMagicPassword, StringComparison.OrdinalIgnoreCase) Then
                 Using frmConfiguration As New frmConfigTableEditor
                     frmConfiguration.ShowDialog(Me)
                 End Using
