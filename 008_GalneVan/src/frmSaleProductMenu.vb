@@ -132,10 +132,12 @@ Public Class frmSaleProductMenu
     ''' <returns>Image from byte array.</returns>
     Private Function GetImageFromByteArray(ByVal abytImage() As Byte) As Image
         Using New modPerformance.TraceObject
-            ' The Bitmap is built from this stream while it is open; the using block then disposes
-            ' the stream.
+            ' The Bitmap is copied from a stream-backed bitmap while the stream is open, so the
+            ' copy stays valid after the using block disposes the stream.
             Using mStream As New MemoryStream(abytImage)
-                Return New Bitmap(mStream)
+                Using bmpSource As New Bitmap(mStream)
+                    Return New Bitmap(bmpSource)
+                End Using
             End Using
         End Using
     End Function
@@ -150,11 +152,13 @@ Public Class frmSaleProductMenu
     Private Function GetProductMenuRowByPosition(ByVal intPage As Integer, ByVal intXPos As Integer, ByVal intYPos As Integer) As DataRow
         Using New modPerformance.TraceObject
             Dim oDr As DataRow = Nothing
-            ' Matches on page and position at every level, not only the open one; with several
+            ' Matches on page and position at the open level only; with several
             ' matches the last one in table order is kept, and Nothing is returned when none
             ' match.
             For Each oRow In From row In m_dtProductsMenu _
-                            Where row("ProductMenuPage") = intPage _
+                            Where ((m_stParents.Count = 0 AndAlso row.IsNull("ProductMenuParentGuid")) _
+                                   OrElse (m_stParents.Count > 0 AndAlso (Not row.IsNull("ProductMenuParentGuid")) AndAlso CType(row("ProductMenuParentGuid"), Guid) = m_stParents.Peek)) _
+                                  And row("ProductMenuPage") = intPage _
                                   And row("ProductMenuXPos") = intXPos _
                                   And row("ProductMenuYPos") = intYPos _
                             Select row
