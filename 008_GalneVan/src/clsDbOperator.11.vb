@@ -60,8 +60,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ''' <summary>
     ''' Codes become dictionary keys, so a duplicate code makes Add throw inside the loop. A NULL
-    ''' code or name throws too. The exception is logged, and the entries read before it are
-    ''' returned. An error before the first row returns an empty dictionary.
+    ''' code or name throws too. The exception is logged and rethrown.
     ''' </summary>
     Friend Shared Function GetOperatorDictionary() As Dictionary(Of Integer, String)
 
@@ -98,6 +97,7 @@ Partial Public NotInheritable Class clsDbOperator
 
             Catch ex As Exception
                 poTrace.Exception(ex)
+                Throw
 
             End Try
 
@@ -139,6 +139,7 @@ Partial Public NotInheritable Class clsDbOperator
 
             Catch ex As Exception
                 poTrace.Exception(ex)
+                Throw
 
             End Try
 
