@@ -56,12 +56,11 @@ Partial Public NotInheritable Class clsDbPayments
                     Using scCommand As New SqlCommand(strSQL, scConnection)
                         scCommand.CommandTimeout = 60
                         scCommand.Parameters.Add("@fldPaymentID", SqlDbType.BigInt).Value = lngfldPaymentID
-                        scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = strfldPaymentDescription
+                        scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = If(CObj(strfldPaymentDescription), DBNull.Value)
                         scCommand.Parameters.Add("@fldPaymentActive", SqlDbType.Bit).Value = blnfldPaymentActive
                         ' A Nothing process is sent as DBNull, which stores NULL. A parameter
                         ' whose Value is Nothing is treated as not supplied, and the command
-                        ' would fail. The description has no such mapping, so callers must
-                        ' pass a string.
+                        ' would fail.
                         If strfldPaymentProcess Is Nothing Then
                             scCommand.Parameters.Add("@fldPaymentProcess", SqlDbType.VarChar).Value = DBNull.Value
                         Else
@@ -168,7 +167,7 @@ Partial Public NotInheritable Class clsDbPayments
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.Add("@fldPaymentID", SqlDbType.BigInt).Value = lngfldPaymentID
-                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = strfldPaymentDescription
+                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = If(CObj(strfldPaymentDescription), DBNull.Value)
                     scCommand.Parameters.Add("@fldPaymentActive", SqlDbType.Bit).Value = blnfldPaymentActive
                     If strfldPaymentProcess Is Nothing Then
                         scCommand.Parameters.Add("@fldPaymentProcess", SqlDbType.VarChar).Value = DBNull.Value
@@ -264,7 +263,7 @@ Partial Public NotInheritable Class clsDbPayments
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.Add("@fldPaymentID", SqlDbType.BigInt).Value = lngfldPaymentID
-                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = strfldPaymentDescription
+                    scCommand.Parameters.Add("@fldPaymentDescription", SqlDbType.VarChar).Value = If(CObj(strfldPaymentDescription), DBNull.Value)
                     scCommand.Parameters.Add("@fldPaymentActive", SqlDbType.Bit).Value = blnfldPaymentActive
                     If strfldPaymentProcess Is Nothing Then
                         scCommand.Parameters.Add("@fldPaymentProcess", SqlDbType.VarChar).Value = DBNull.Value
