@@ -572,7 +572,7 @@ Partial Public NotInheritable Class clsDbProduct
                                 ' wins.
                                 If GetProductWeightBasedDictionary.ContainsKey(CStr(drProduct(FieldNamefldProductEANBarcode))) Then
                                     'If the barcode is duplicated, only an active product overwrites the stored value
-                                    If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
+                                    If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False))
                                 Else
                                     'If the barcode is as yet not duplicated, just insert its details into the dictionary
                                     GetProductWeightBasedDictionary.Add(CStr(drProduct(FieldNamefldProductEANBarcode)), CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False)))
@@ -617,7 +617,7 @@ Partial Public NotInheritable Class clsDbProduct
                             ' row is kept, and only later active duplicates overwrite it.
                             If GetProductWeightBasedDictionary.ContainsKey(CStr(drProduct(FieldNamefldProductEANBarcode))) Then
                                 'If the barcode is duplicated, only an active product overwrites the stored value
-                                If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductWeightBase))
+                                If CBool(drProduct(FieldNamefldProductActive)) Then GetProductWeightBasedDictionary.Item(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False))
                             Else
                                 'If the barcode is as yet not duplicated, just insert its details into the dictionary
                                 GetProductWeightBasedDictionary.Add(CStr(drProduct(FieldNamefldProductEANBarcode)), CBool(DefaultIfNull(drProduct(FieldNamefldProductWeightBase), False)))
@@ -660,11 +660,11 @@ Partial Public NotInheritable Class clsDbProduct
                                 ' The merge follows the weight map's rules: the first row is kept
                                 ' even if inactive, and only active duplicates overwrite it. A
                                 ' single active product among duplicates therefore always supplies
-                                ' the tax flag. A NULL tax or active value in a duplicate row
-                                ' makes CBool throw.
+                                ' the tax flag. A NULL active value in a duplicate row makes CBool
+                                ' throw.
                                 If GetProductTaxableDictionary.ContainsKey(CStr(drProduct(FieldNamefldProductEANBarcode))) Then
                                     If CBool(drProduct(FieldNamefldProductActive)) Then
-                                        GetProductTaxableDictionary(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(drProduct(FieldNamefldProductTax))
+                                        GetProductTaxableDictionary(CStr(drProduct(FieldNamefldProductEANBarcode))) = CBool(DefaultIfNull(drProduct(FieldNamefldProductTax), False))
                                     End If
                                 Else
                                     'If the barcode is as yet not duplicated, just insert its details into the dictionary
