@@ -283,4 +283,30 @@ Public Class DataLayerTests
             Assert.Equal({"111", Nothing}, lstItems.Select(Function(si) si.fldProductEANBarcode).ToArray())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub OneOperatorsLastSeenIsUpdatedWhileAnotherIsLoggedIn()
+        TillDatabase.Create()
+        Dim dtBefore As New Date(2024, 3, 1, 9, 0, 0), dtAfter As New Date(2024, 3, 1, 9, 5, 0)
+        clsDbOperatorLoggedIn.Insert(1, "TILL1", dtBefore)
+        clsDbOperatorLoggedIn.Insert(2, "TILL2", dtBefore)
+        clsDbOperatorLoggedIn.Update(1, "TILL1", dtAfter)
+        Dim dtLoggedIn = clsDbOperatorLoggedIn.GetDataTableSort("[OperatorCode]")
+        Assert.Equal({"TILL1", "TILL2"}, dtLoggedIn.Select(Function(dr) dr.Register).ToArray())
+        Assert.Equal({dtAfter, dtBefore}, dtLoggedIn.Select(Function(dr) dr.LastSeenUTC).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ASalesPaymentsTotalIsZeroWithoutPaymentsAndItsShiftsChangeCountsCompletedCashSales()
+        Dim strConnection = TillDatabase.Create()
+        Assert.Equal(0D, clsDbSalesPayments.GetTotal(99))
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim slSale As New DbPcsSale() With {.fldSaleDateTime = Date.Now, .fldCustomerID = 1, .fldSaleMoneyReceived = 20D, .fldSalesShiftID = 5, .fldSaleComplete = True}
+            slSale.Save(scConnection)
+            clsDbSalesPayments.Insert(scConnection, slSale.fldSaleID, 2, 20D)
+            Call New DbPcsPosPaymentsTransaction() With {.TransactionGuid = Guid.NewGuid(), .TransactionSaleID = slSale.fldSaleID, .TransactionPaymentID = 2, .TransactionAmount = 17.42D}.Save(scConnection)
+        End Using
+        Assert.Equal(2.6D, clsDbSalesPayments.GetChangeTotalForShift(5, 2))
+    End Sub
 End Class
