@@ -162,6 +162,20 @@ Public Class TenderTests
     End Sub
 
     <Fact>
+    Public Sub ReceiptCentresAFullWidthFieldAndPrintsAnAfternoonTimeOnTheTwelveHourClock()
+        Dim prLayout As New DbPcsPosReceipt With {.ReceiptName = "Sale Receipt", .ReceiptXslt = "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform"" xmlns:ext=""urn:XsltTextExtensions"">" &
+            "<xsl:output method=""text""/><xsl:template match=""/""><xsl:value-of select=""ext:FixAlignText('Thanks!', 7, 1)""/><xsl:text>&#13;</xsl:text><xsl:value-of select=""ext:FormatDate('2025-03-01T14:30:00')""/></xsl:template></xsl:stylesheet>"}
+        Dim ciCulture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.InvariantCulture
+        Try
+            Dim lstLines = ReceiptProcessor.Process(New EmptyReceipt, prLayout, 40, 3, False)
+            Assert.Equal({"Thanks!", "Saturday, 01/03/2025  02:30 PM"}, lstLines)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = ciCulture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SaleCompleteReachesEveryListenerWhenOneFails()
         Dim decSeen As Decimal
         Dim ehFails As ApplicationMessager.SaleCompleteEventHandler = Sub(lngSaleID, decTotal, decPaid, decCashOut, decChange) Throw New InvalidOperationException("display offline")
