@@ -53,4 +53,17 @@ Public Class ConfigScreenTests
                          giRoot.GridItems.Cast(Of GridItem).SelectMany(Function(giCategory) giCategory.GridItems.Cast(Of GridItem)).Select(Function(gi) gi.Label))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SerialPrinterLanguagesComeBackFromTheSavedSettings()
+        ' SaveSettings and LoadSettings write and read the settings file with this serializer.
+        Dim xsSettings As New Xml.Serialization.XmlSerializer(GetType(GalneVan.clsSettings))
+        Using msFile As New IO.MemoryStream()
+            xsSettings.Serialize(msFile, New GalneVan.clsSettings With {.SerialPrinter1Language = GalneVan.PrinterLanguageEnum.EscPNew, .SerialPrinter2Language = GalneVan.PrinterLanguageEnum.Senor})
+            msFile.Position = 0
+            Dim sLoaded = DirectCast(xsSettings.Deserialize(msFile), GalneVan.clsSettings)
+            Assert.Equal({GalneVan.PrinterLanguageEnum.EscPNew, GalneVan.PrinterLanguageEnum.Senor, GalneVan.PrinterLanguageEnum.EscP, GalneVan.PrinterLanguageEnum.EscP},
+                         {sLoaded.SerialPrinter1Language, sLoaded.SerialPrinter2Language, sLoaded.WindowsPrinterRaw1Language, sLoaded.WindowsPrinterRaw2Language})
+        End Using
+    End Sub
 End Class
