@@ -172,6 +172,8 @@ Public Class clsPrinterWindowsRaw
         Marshal.FreeCoTaskMem(ipUnmanagedData)
         If Not blnResult Then
             Marshal.ThrowExceptionForHR(Marshal.GetHRForLastWin32Error)
+        ElseIf intWritten <> abytData.Length Then
+            Throw New IOException("Only " & intWritten & " of " & abytData.Length & " bytes were written to the printer.")
         End If
     End Sub
 
