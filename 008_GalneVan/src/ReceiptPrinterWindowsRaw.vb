@@ -293,6 +293,8 @@ Public Class ReceiptPrinterWindowsRaw
         ' the memory.
         If Not blnWritten Then
             Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())    ' WritePrinter
+        ElseIf dwWritten <> abytData.Length Then
+            Throw New IO.IOException("Only " & dwWritten & " of " & abytData.Length & " bytes were written to the printer.")
         End If
     End Sub
 
