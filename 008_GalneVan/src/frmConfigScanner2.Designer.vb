@@ -170,7 +170,7 @@ Partial Class frmConfigScanner2
         Me.cmbScanner2Baud.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmbScanner2Baud.FormattingEnabled = True
-        Me.cmbScanner2Baud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbScanner2Baud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbScanner2Baud.Location = New System.Drawing.Point(170, 50)
         Me.cmbScanner2Baud.Name = "cmbScanner2Baud"
         Me.cmbScanner2Baud.Size = New System.Drawing.Size(495, 32)
