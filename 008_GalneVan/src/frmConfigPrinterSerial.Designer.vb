@@ -188,7 +188,7 @@ Partial Class frmConfigPrinterSerial
         '
         Me.cmbPrinterBaud.Dock = System.Windows.Forms.DockStyle.Fill
         Me.cmbPrinterBaud.FormattingEnabled = True
-        Me.cmbPrinterBaud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbPrinterBaud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbPrinterBaud.Location = New System.Drawing.Point(164, 40)
         Me.cmbPrinterBaud.Name = "cmbPrinterBaud"
         Me.cmbPrinterBaud.Size = New System.Drawing.Size(155, 32)
