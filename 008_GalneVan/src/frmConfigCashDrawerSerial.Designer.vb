@@ -145,7 +145,7 @@ Partial Class frmConfigCashDrawerSerial
         '
         Me.cmbCashDrawerBaud.Dock = System.Windows.Forms.DockStyle.Fill
         Me.cmbCashDrawerBaud.FormattingEnabled = True
-        Me.cmbCashDrawerBaud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbCashDrawerBaud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbCashDrawerBaud.Location = New System.Drawing.Point(164, 40)
         Me.cmbCashDrawerBaud.Name = "cmbCashDrawerBaud"
         Me.cmbCashDrawerBaud.Size = New System.Drawing.Size(155, 32)
