@@ -189,7 +189,7 @@ Partial Class frmConfigScaleEvvazoIclActual
         Me.cmbBaud.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmbBaud.FormattingEnabled = True
-        Me.cmbBaud.Items.AddRange(New Object() {"110", "300", "800", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
+        Me.cmbBaud.Items.AddRange(New Object() {"110", "300", "600", "1200", "2400", "4800", "9600", "14400", "19200", "28800", "38400", "56000", "57600", "115200"})
         Me.cmbBaud.Location = New System.Drawing.Point(170, 50)
         Me.cmbBaud.Name = "cmbBaud"
         Me.cmbBaud.Size = New System.Drawing.Size(495, 32)
