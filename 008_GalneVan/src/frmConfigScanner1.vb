@@ -11,6 +11,14 @@ Public Class frmConfigScanner1
     End Sub
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
+        Try
+            Dim intBaudRate As Integer = CInt(cmbScanner1Baud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbScanner1Baud.Focus()
+            Exit Sub
+        End Try
+
         Call SaveScanner1()
         ' Settings are saved before this assignment closes the modal dialog.
         Me.DialogResult = DialogResult.OK
