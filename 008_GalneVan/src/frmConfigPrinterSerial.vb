@@ -23,6 +23,14 @@ Public Class frmConfigPrinterSerial
     End Sub
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
+        Try
+            Dim intBaudRate As Integer = CInt(cmbPrinterBaud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbPrinterBaud.Focus()
+            Exit Sub
+        End Try
+
         Call SavePrinter()
         ' This runs only after SavePrinter returns, so an exception while saving leaves the result
         ' unset.
@@ -109,7 +117,7 @@ Public Class frmConfigPrinterSerial
             Case 0
 
                 Settings.SerialPrinter1ComPort = cmbPrinterComPort.Text
-                ' CInt throws if the typed baud text is not numeric.
+                ' OK has already checked that CInt reads the typed baud text.
                 Settings.SerialPrinter1BaudRate = CInt(cmbPrinterBaud.Text)
                 ' Enum.Parse throws if nothing is selected and Text is empty.
                 Settings.SerialPrinter1Parity = CType([Enum].Parse(GetType(Parity), cmbPrinterParity.Text), Parity)
