@@ -15,6 +15,14 @@ Public Class frmConfigCashDrawerSerial
     End Sub
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
+        Try
+            Dim intBaudRate As Integer = CInt(cmbCashDrawerBaud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbCashDrawerBaud.Focus()
+            Exit Sub
+        End Try
+
         SaveCashDrawer()
         ' Saving comes before closing; Cancel closes without saving.
         Me.DialogResult = Windows.Forms.DialogResult.OK
