@@ -11,6 +11,14 @@ Public Class frmConfigLineDisplay
     End Sub
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
+        Try
+            Dim intBaudRate As Integer = CInt(cmbLineDisplayBaud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbLineDisplayBaud.Focus()
+            Exit Sub
+        End Try
+
         ' Save before setting DialogResult, because that closes the dialog. Cancel never writes
         ' settings.
         SaveLineDisplay()
