@@ -10,6 +10,14 @@ Public Class frmConfigScaleEvvazoIclActual
     End Sub
 
     Private Sub butOK_Click(sender As Object, e As EventArgs) Handles butOK.Click
+        Try
+            Dim intBaudRate As Integer = CInt(cmbBaud.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MessageBox.Show("The baud rate must be a whole number.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            cmbBaud.Focus()
+            Exit Sub
+        End Try
+
         SaveScale()
         ' Setting DialogResult closes the dialog; Cancel closes without saving.
         Me.DialogResult = Windows.Forms.DialogResult.OK
