@@ -24,6 +24,13 @@ Partial Public Class frmConfig
                 txtDefaultFloat.Focus()
                 Exit Sub
             End If
+            Try
+                decCheck = CInt(cmbSerialReceiptBaud.Text)
+            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+                MessageBox.Show(Me, "Enter a valid baud rate.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                cmbSerialReceiptBaud.Focus()
+                Exit Sub
+            End Try
 
             ' Serial Receipt
             SaveSerialReceipt()
