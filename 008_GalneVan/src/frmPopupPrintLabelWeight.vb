@@ -622,6 +622,8 @@ Public Class frmPopupPrintLabelWeight
             cmbPackage.DisplayMember = "PackagingDescription"
             cmbPackage.DataSource = m_blPackaging
 
+            If peSelected IsNot Nothing AndAlso Not m_blPackaging.Any(Function(peExp) peExp.PackagingCode = peSelected.PackagingCode) Then peSelected = Nothing
+
             ' Look for selected, if we don't have one previously set
 
             ' IW config
