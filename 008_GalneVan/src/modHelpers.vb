@@ -65,8 +65,8 @@ Public Module modHelpers
     End Function
 
     Public Function GetImageFromByteArray(abytImage As Byte()) As Image
-        Using msStream As New IO.MemoryStream(abytImage)
-            Return New Bitmap(msStream)
+        Using msStream As New IO.MemoryStream(abytImage), bmpSource As New Bitmap(msStream)
+            Return New Bitmap(bmpSource)
         End Using
     End Function
 
