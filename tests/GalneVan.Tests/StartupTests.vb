@@ -102,4 +102,22 @@ Public Class StartupTests
             Assert.Null(DbPcsConfig.GetConfig("SQLConnectionSMS", scConnection))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BrandingWordAtTheLogInOpensBrandingOnlyUnderTheConfigurationPassword()
+        ' The log-in screen: "!brand" as the password alone is a failed log-in; with the settings'
+        ' configuration password as the user (as a first set-up, with no operator yet, types it) branding opens.
+        Dim hsOpened As New HashSet(Of Windows.Forms.Form)
+        Using frmLogin As New frmSaleLogin, tmClose As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler tmClose.Tick, Sub() Windows.Forms.Application.OpenForms.OfType(Of frmConfigBranding)().ToList().ForEach(Sub(f) If hsOpened.Add(f) Then f.Close())
+            tmClose.Start()
+            frmLogin.txtPassword.Text = "!brand"
+            TillDatabase.Click(frmLogin.butLogin)
+            Assert.Empty(hsOpened)
+            frmLogin.txtUsername.Text = modGlobals.Settings.ConfigMagicPassword
+            frmLogin.txtPassword.Text = "!brand"
+            TillDatabase.Click(frmLogin.butLogin)
+            Assert.Single(hsOpened)
+        End Using
+    End Sub
 End Class
