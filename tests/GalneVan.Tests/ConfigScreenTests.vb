@@ -66,4 +66,20 @@ Public Class ConfigScreenTests
                          {sLoaded.SerialPrinter1Language, sLoaded.SerialPrinter2Language, sLoaded.WindowsPrinterRaw1Language, sLoaded.WindowsPrinterRaw2Language})
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ScaleDialogOkWithNoBaudRateKeepsTheDialogOpenAndTheSettingsAsTheyWere()
+        GalneVan.modGlobals.Settings = New GalneVan.clsSettings With {.ScaleComPort = "COM1"}
+        Using frmScale As New GalneVan.frmConfigScaleSerial, tmClose As New Timer With {.Interval = 50}
+            ' The operator closes the message that OK shows.
+            AddHandler tmClose.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+            tmClose.Start()
+            frmScale.Show()
+            frmScale.cmbComPort.Text = "COM2"
+            frmScale.cmbBaud.Text = ""
+            frmScale.butOK.PerformClick()
+            Assert.True(frmScale.Visible)
+            Assert.Equal("COM1", GalneVan.modGlobals.Settings.ScaleComPort)
+        End Using
+    End Sub
 End Class
