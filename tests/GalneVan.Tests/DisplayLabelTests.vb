@@ -102,4 +102,26 @@ Public Class DisplayLabelTests
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WeightLabelTotalFollowsThePriceChangedAfterAKeyedWeight()
+        ' Print Label for a weighed product at $4.00 a kg: 2 kg keyed, then the price changed to $5.00 a kg.
+        Settings = New clsSettings With {.TerminalName = "TILL1"}
+        Dim decTotal As Decimal
+        Dim ehUpdate As ApplicationMessager.SaleScaleUpdateEventHandler = Sub(strProduct, blnValid, decWeight, decTare, decUnit, decPriceTotal) decTotal = decPriceTotal
+        AddHandler ApplicationMessager.SaleScaleUpdate, ehUpdate
+        Using frmLabel As New frmPopupPrintLabelWeight With {.Product = New Product With {.Description = "Apples", .WeightBased = True, .PricePerUnitExTax = 4D}},
+              tmPrice As New Timer With {.Interval = 50}
+            AddHandler tmPrice.Tick, Sub() Application.OpenForms.OfType(Of frmPopupMoneyAmount)().ToList().ForEach(Sub(f)
+                                                                                                                    f.Value = 5D
+                                                                                                                    f.DialogResult = DialogResult.OK
+                                                                                                                End Sub)
+            tmPrice.Start()
+            frmLabel.SetNetWeight(2D)
+            TillDatabase.Click(frmLabel.butChangePrice)
+            ' The total that the label prints and the customer display shows.
+            Assert.Equal(10D, decTotal)
+        End Using
+        RemoveHandler ApplicationMessager.SaleScaleUpdate, ehUpdate
+    End Sub
 End Class
