@@ -210,6 +210,11 @@ Public Class frmPopupPayment
         End Using
     End Sub
 
+    Private Sub frmPopupPayment_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        ' Unhook the terminal events so the shared terminal does not keep this form alive.
+        Me.m_objEFTPOS = Nothing
+    End Sub
+
     Private Sub m_objEFTPOS_PrintReceipt(sender As Object, e As BradaNor.PrintReceiptEventArgs) Handles m_objEFTPOS.PrintReceipt
         Dim lstLines As New List(Of String)
 
