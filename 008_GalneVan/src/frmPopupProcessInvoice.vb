@@ -247,20 +247,20 @@ Public Class frmPopupProcessInvoice
                             MarkItemsAsSoldAndReduceStock(objSale.fldSaleID, objConnection, Nothing)
                             objConnection.Close()
                         End Using
-                        ApplicationMessager.OnSaleComplete(objSale.fldSaleID, frmTender.Total, frmTender.Paid, frmTender.CashOut, frmTender.Change)
+                        ' Clearing objSale here means an exception from the receipt or change
+                        ' display no longer cancels a sale that is already completed.
+                        objSale = Nothing
+                        ApplicationMessager.OnSaleComplete(frmTender.SaleID, frmTender.Total, frmTender.Paid, frmTender.CashOut, frmTender.Change)
 
                         If (Config.ReceiptMethod = ReceiptMethodEnum.Basic) Then
-                            PrintReceipt(objSale.fldSaleID, Me, False, Nothing, Nothing)
+                            PrintReceipt(frmTender.SaleID, Me, False, Nothing, Nothing)
                         Else
                             Using frmReceipt As New frmPopupReceipt
-                                frmReceipt.SaleID = objSale.fldSaleID
+                                frmReceipt.SaleID = frmTender.SaleID
                                 frmReceipt.Reprint = True
                                 frmReceipt.ShowDialog(g_objDisplayManager.PrimaryForm)
                             End Using
                         End If
-                        ' Clearing objSale here means an exception from the receipt or change
-                        ' display no longer cancels a sale that is already completed.
-                        objSale = Nothing
 
                         ApplicationMessager.OnSaleIdle()
 
