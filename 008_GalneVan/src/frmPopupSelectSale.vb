@@ -112,8 +112,10 @@ Public Class frmPopupSelectSale
             ' RowStateChanged fires for any state change, so only changes to the Selected state
             ' load the sale's items.
             If e.StateChanged And DataGridViewElementStates.Selected Then
-                m_lngSaleID = CLng(e.Row.Cells("SaleNo").Value)
-                PopulateSaleItems(m_lngSaleID)
+                If e.Row.Selected Then
+                    m_lngSaleID = CLng(e.Row.Cells("SaleNo").Value)
+                    PopulateSaleItems(m_lngSaleID)
+                End If
                 UpdateFormState()
             End If
 
