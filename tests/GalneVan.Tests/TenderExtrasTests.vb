@@ -112,6 +112,29 @@ Public Class TenderExtrasTests
     End Sub
 
     <Fact>
+    Public Sub RefundToAnUnsoldVariableCardActivatesItAtTheRefund()
+        Dim lngGiftID As Long
+        Using scConnection = OpenTill("GIFT CARD", lngGiftID)
+            Using scCommand As New SqlCommand("INSERT INTO [GiftCard] ([Code], [Created], [Active], [Expiry]) VALUES ('GC-3001', GETDATE(), 0, NULL)", scConnection)
+                scCommand.ExecuteNonQuery()
+            End Using
+            ' The tender's refund to a gift card: the card is scanned and the $25 owed back is accepted.
+            Using frmRefund As New frmPopupGiftCard With {.Mode = frmPopupGiftCard.GiftCardMode.RefundingCard, .MaxAmount = 25D, .Code = "GC-3001"},
+                  timEnter As New Windows.Forms.Timer With {.Interval = 100}
+                AddHandler timEnter.Tick, Sub()
+                                              If frmRefund.mpcContainer.SelectedPage Is frmRefund.mppAmount Then frmRefund.kpAmount.OnInputEnter()
+                                              If frmRefund.mpcContainer.SelectedPage Is frmRefund.mppResult OrElse frmRefund.mpcContainer.SelectedPage Is frmRefund.mppError Then frmRefund.DialogResult = Windows.Forms.DialogResult.Cancel
+                                          End Sub
+                timEnter.Start()
+                Assert.Equal(Windows.Forms.DialogResult.OK, frmRefund.ShowDialog())
+            End Using
+            Dim gcRefunded = GiftCard.LoadCode("GC-3001")
+            Assert.True(gcRefunded.Active)
+            Assert.Equal(25D, gcRefunded.CurrentValue)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HeadOfficeGiftCardSoldToppedUpPaidWithAndCheckedThroughTheWebService()
         Dim tlFree As New TcpListener(IPAddress.Loopback, 0)
         tlFree.Start()
