@@ -193,6 +193,47 @@ Public Class TenderExtrasTests
     End Sub
 
     <Fact>
+    Public Sub ShopifyOrderWithShippingPaidWithTwoSurchargedCardsGetsOneLineNumberALine()
+        Dim lngEftID As Long
+        Using scConnection = OpenTill("EFT", lngEftID)
+            For Each strCode In {"P1", "SHIP", "SURCH"}
+                Call New DbPcsProduct With {.fldProductCode = strCode, .fldProductEANBarcode = 9300000000000 + strCode.Length, .fldProductDescription = strCode, .fldProductPrice = 20D, .fldProductTax = False,
+                    .fldProductWeightBase = False, .fldProductFixWeight = 0D, .fldProductActive = True, .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
+            Next
+            modGlobals.Config.ShopifyShippingPLU = "SHIP"
+            modGlobals.Config.SurchargeProductPLU = "SURCH"
+            Dim psopOrder As New DbPcsPosShopifyOrderPick With {.OrderPickID = Guid.NewGuid(), .OrderPickCreated = Now, .OrderPickDownloaded = Now, .OrderPickShopifyOrderNo = "1001", .OrderPickTotalIncTax = 30D, .OrderPickShippingTotalIncTax = 10D, .SaleID = 0}
+            psopOrder.Save(scConnection)
+            Call New DbPcsPosShopifyOrderPickItem With {.OrderPickItemID = Guid.NewGuid(), .OrderPickID = psopOrder.OrderPickID, .ProductCode = "P1", .OrderPickItemQuantity = 1, .OrderPickItemUnitPriceIncTax = 20D, .OrderPickItemNotes = ""}.Save(scConnection)
+            ' Two card payments with a surcharge each, as the terminal's approvals record them while the tender is open.
+            Dim lngSaleID As Long
+            Dim dlgPaid As ApplicationMessager.SaleInPaymentEventHandler = Sub(lngID, decTotal)
+                                                                               lngSaleID = lngID
+                                                                               clsBusinessLogic.ReceivePayment(lngID, lngEftID, False, 15.5D, 0D, Nothing, "REF1", "AUTH1", 0.5D)
+                                                                               clsBusinessLogic.ReceivePayment(lngID, lngEftID, False, 16D, 0D, Nothing, "REF2", "AUTH2", 1D)
+                                                                           End Sub
+            AddHandler ApplicationMessager.SaleInPayment, dlgPaid
+            ' The pick screen's Complete on the order; every popup (tender, receipt) is accepted.
+            Using frmPick As New frmPopupShopifyPick, timAccept As New Windows.Forms.Timer With {.Interval = 100}
+                AddHandler timAccept.Tick, Sub() Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.DialogResult = Windows.Forms.DialogResult.OK)
+                timAccept.Start()
+                Try
+                    Dim tskTender = DirectCast(GetType(frmPopupShopifyPick).GetMethod("TenderOrder", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmPick, {psopOrder}), Threading.Tasks.Task(Of Boolean))
+                    TillDatabase.WaitFor(Function() tskTender.IsCompleted)
+                    Assert.True(tskTender.Result)
+                Finally
+                    RemoveHandler ApplicationMessager.SaleInPayment, dlgPaid
+                    modGlobals.Config.SurchargeProductPLU = String.Empty
+                End Try
+            End Using
+
+            Dim lstLines = DbPcsSaleProduct.LoadBySaleID(lngSaleID, scConnection).OrderBy(Function(sp) sp.fldSaleProductID).ToList()
+            Assert.Equal({1, 2, 3, 4}, lstLines.Select(Function(sp) CInt(sp.fldSaleProductID)))
+            Assert.True(DbPcsSale.LoadByID(lngSaleID, scConnection).fldSaleComplete.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LoyaltyCardIssuedEarnsOnASaleAndPaysForAnother()
         Dim lngLoyaltyID As Long
         Using scConnection = OpenTill("VALTATIA LOYALTY", lngLoyaltyID)
