@@ -180,6 +180,24 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub CustomerEditedFromTheSelectListStaysOneRow()
+        SaleWithTwoLines()
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Call New DbPcsCustomer With {.fldCustomerCode = "C3", .fldCustomerName = "Cy"}.Save(scConnection, Nothing)
+        End Using
+        Cache.Refresh()
+        ' The sale screen's Customer button: the list selects its top customer, Edit opens it and Update saves it.
+        Using frmSelect As New frmPopupCustomerSelect, timSave As New Timer With {.Interval = 100}
+            AddHandler timSave.Tick, Sub() Application.OpenForms.OfType(Of frmPopupCustomerAddEdit).ToList().ForEach(Sub(f) f.butSave.PerformClick())
+            timSave.Start()
+            frmSelect.Show()
+            frmSelect.butEdit.PerformClick()
+            Assert.Equal({"Cy"}, DirectCast(frmSelect.Controls.Find("ddcCustomers", True).Single(), DataDisplayConfigurable).DataList.Cast(Of DbPcsCustomer).Select(Function(c) c.fldCustomerName))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EmptyCategoryFilterReadsBackEmptySoBoutiqueShowsEveryCategory()
         Dim strConnection = TillDatabase.Create()
         Call New ConfigManager().LoadConfig(strConnection) ' seeds the settings, the empty filter as ""
