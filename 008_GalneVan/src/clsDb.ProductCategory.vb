@@ -532,7 +532,7 @@ Partial Public NotInheritable Class clsDbProductCategory
         Return New System.Data.SqlClient.SqlParameter With {
                                                     .ParameterName = "@fldProductCategoryDescription",
                                                     .SqlDbType = System.Data.SqlDbType.VarChar,
-                                                    .Value = "%" & strfldProductCategoryDescription.Replace("%", "[%]") & "%"
+                                                    .Value = "%" & strfldProductCategoryDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                                              }
     End Function
 
@@ -567,7 +567,7 @@ Partial Public NotInheritable Class clsDbProductCategory
         Return New System.Data.SqlClient.SqlParameter With {
                                                     .ParameterName = "@ProductCategoryForeColor",
                                                     .SqlDbType = System.Data.SqlDbType.Char,
-                                                    .Value = "%" & strProductCategoryForeColor.Replace("%", "[%]") & "%"
+                                                    .Value = "%" & strProductCategoryForeColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                                              }
     End Function
 
@@ -589,7 +589,7 @@ Partial Public NotInheritable Class clsDbProductCategory
         Return New System.Data.SqlClient.SqlParameter With {
                                                     .ParameterName = "@ProductCategoryBackColor",
                                                     .SqlDbType = System.Data.SqlDbType.Char,
-                                                    .Value = "%" & strProductCategoryBackColor.Replace("%", "[%]") & "%"
+                                                    .Value = "%" & strProductCategoryBackColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                                              }
     End Function
 
@@ -627,7 +627,7 @@ Partial Public NotInheritable Class clsDbProductCategory
         Return New System.Data.SqlClient.SqlParameter With {
                                                     .ParameterName = "@ProductCategoryDescription",
                                                     .SqlDbType = System.Data.SqlDbType.NVarChar,
-                                                    .Value = "%" & strProductCategoryDescription.Replace("%", "[%]") & "%"
+                                                    .Value = "%" & strProductCategoryDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                                              }
     End Function
 

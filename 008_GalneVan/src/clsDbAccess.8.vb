@@ -648,7 +648,7 @@ Partial Public NotInheritable Class clsDbAccess
 		' Wraps the text in % for a contains match and escapes a literal % as [%], so "50%"
 		' becomes "%50[%]%". Intended for FillLike and FillLikeSort. A Nothing argument throws on
 		' Replace.
-		Return New SqlParameter() With {.ParameterName = "@fldAccessDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldAccessDescription.Replace("%", "[%]") & "%"}
+		Return New SqlParameter() With {.ParameterName = "@fldAccessDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldAccessDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamfldAccessActive(ByVal blnfldAccessActive As Nullable(Of Boolean)) As SqlParameter

@@ -502,7 +502,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
         ' '%' in the input is bracketed so it matches literally, then the value is wrapped in '%'
         ' to match anywhere: "50%" becomes "%50[%]%". This works only where the query uses LIKE,
         ' as FillLike does for string values.
-        spParam.Value = "%" & strOperation.Replace("%", "[%]") & "%"
+        spParam.Value = "%" & strOperation.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return spParam
     End Function
 
@@ -575,7 +575,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
         spParam.ParameterName = "@SiteName"
         spParam.SqlDbType = SqlDbType.NVarChar
         ' Same escaping as LikeParamOperation: "North%" becomes "%North[%]%".
-        spParam.Value = "%" & strSiteName.Replace("%", "[%]") & "%"
+        spParam.Value = "%" & strSiteName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return spParam
     End Function
 

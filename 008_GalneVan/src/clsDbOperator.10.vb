@@ -515,7 +515,7 @@ Partial Public NotInheritable Class clsDbOperator
         ' Wraps the value in '%' for a contains match and writes any '%' in it as "[%]" so it is
         ' matched literally. For example "50%" becomes "%50[%]%". The argument must not be
         ' Nothing, as Replace is called on it.
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorName", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorName.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorName", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ' Utility function to return a parameter of type System.String representing the column fldOperatorPassword
@@ -534,7 +534,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ' Utility function to filter rows in table using a contains "LIKE '%value%'" query on the field 'fldOperatorPassword'.
     Friend Shared Function LikeParamfldOperatorPassword(ByVal strfldOperatorPassword As String) As System.Data.SqlClient.SqlParameter
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorPassword", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorPassword.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorPassword", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorPassword.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ' Utility function to return a parameter of type System.Boolean representing the column fldOperatorMaster
@@ -562,7 +562,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ' Utility function to filter rows in table using a contains "LIKE '%value%'" query on the field 'fldOperatorDomainUser'.
     Friend Shared Function LikeParamfldOperatorDomainUser(ByVal strfldOperatorDomainUser As String) As System.Data.SqlClient.SqlParameter
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorDomainUser", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorDomainUser.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorDomainUser", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorDomainUser.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ' Utility function to return a parameter of type System.String representing the column fldOperatorMSAGraderCode
@@ -580,7 +580,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ' Utility function to filter rows in table using a contains "LIKE '%value%'" query on the field 'fldOperatorMSAGraderCode'.
     Friend Shared Function LikeParamfldOperatorMSAGraderCode(ByVal strfldOperatorMSAGraderCode As String) As System.Data.SqlClient.SqlParameter
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorMSAGraderCode", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorMSAGraderCode.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorMSAGraderCode", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorMSAGraderCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ' Utility function to return a parameter of type System.String representing the column fldOperatorDomainIdentifier
@@ -598,7 +598,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ' Utility function to filter rows in table using a contains "LIKE '%value%'" query on the field 'fldOperatorDomainIdentifier'.
     Friend Shared Function LikeParamfldOperatorDomainIdentifier(ByVal strfldOperatorDomainIdentifier As String) As System.Data.SqlClient.SqlParameter
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorDomainIdentifier", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorDomainIdentifier.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@fldOperatorDomainIdentifier", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strfldOperatorDomainIdentifier.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ' Utility function to return a parameter of type System.Int32 representing the column fldOperatorTimeoutMinutes
@@ -643,7 +643,7 @@ Partial Public NotInheritable Class clsDbOperator
 
     ' Utility function to filter rows in table using a contains "LIKE '%value%'" query on the field 'OperatorBarcode'.
     Friend Shared Function LikeParamOperatorBarcode(ByVal strOperatorBarcode As String) As System.Data.SqlClient.SqlParameter
-        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@OperatorBarcode", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strOperatorBarcode.Replace("%", "[%]") & "%"}
+        Return New System.Data.SqlClient.SqlParameter With {.ParameterName = "@OperatorBarcode", .SqlDbType = System.Data.SqlDbType.VarChar, .Value = "%" & strOperatorBarcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ''' <summary>

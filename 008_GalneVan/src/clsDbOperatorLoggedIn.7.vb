@@ -711,7 +711,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 		Return New SqlParameter With {
 			.ParameterName = "@Register",
 			.SqlDbType = SqlDbType.NVarChar,
-			.Value = "%" & strRegister.Replace("%", "[%]") & "%"}
+			.Value = "%" & strRegister.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	''' <summary>
 	''' Sent as DateTime2. Callers should pass a UTC value to match the times stored by

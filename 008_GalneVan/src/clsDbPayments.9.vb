@@ -386,10 +386,9 @@ Partial Public NotInheritable Class clsDbPayments
     End Function
 
     Friend Shared Function LikeParamfldPaymentDescription(ByVal strfldPaymentDescription As String) As SqlParameter
-        ' This wraps the text for a contains-match with LIKE. Only % is bracketed so it matches
-        ' literally: "50%" becomes "%50[%]%". Other LIKE wildcards in the text pass through
-        ' unchanged. A Nothing argument throws at Replace.
-        Return New SqlParameter() With {.ParameterName = "@fldPaymentDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPaymentDescription.Replace("%", "[%]") & "%"}
+        ' This wraps the text for a contains-match with LIKE. [, % and _ are bracketed so they
+        ' match literally: "50%" becomes "%50[%]%". A Nothing argument throws at Replace.
+        Return New SqlParameter() With {.ParameterName = "@fldPaymentDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPaymentDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldPaymentActive(ByVal blnfldPaymentActive As Boolean) As SqlParameter
@@ -415,7 +414,7 @@ Partial Public NotInheritable Class clsDbPayments
     Friend Shared Function LikeParamfldPaymentProcess(ByVal strfldPaymentProcess As String) As SqlParameter
         ' This wraps the text the same way as LikeParamfldPaymentDescription. A Nothing argument
         ' throws here, unlike ParamfldPaymentProcess, which maps it to NULL.
-        Return New SqlParameter() With {.ParameterName = "@fldPaymentProcess", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPaymentProcess.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldPaymentProcess", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPaymentProcess.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldPaymentIncludeInTakings(ByVal blnfldPaymentIncludeInTakings As Boolean) As SqlParameter

@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
     End Function
 
     Friend Shared Function LikeParamAdvertFileName(ByVal strAdvertFileName As String) As SqlClient.SqlParameter
-        Return New SqlClient.SqlParameter With {.ParameterName = "@AdvertFileName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strAdvertFileName.Replace("%", "[%]") & "%"}
+        Return New SqlClient.SqlParameter With {.ParameterName = "@AdvertFileName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strAdvertFileName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamAdvertEnabled(ByVal blnAdvertEnabled As Boolean) As SqlClient.SqlParameter

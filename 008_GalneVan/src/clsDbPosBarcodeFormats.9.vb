@@ -119,7 +119,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
     Friend Shared Function LikeParamPrefixMatch(ByVal strPrefixMatch As String) As SqlParameter
         ' The value is wrapped in % for a SQL LIKE "contains" search, and a literal % is escaped
         ' as [%]. For example, "5%" becomes "%5[%]%".
-        Return New SqlParameter With {.ParameterName = "@PrefixMatch", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPrefixMatch.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@PrefixMatch", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPrefixMatch.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamDataFormat(ByVal strDataFormat As String) As SqlParameter
@@ -129,7 +129,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
     Friend Shared Function LikeParamDataFormat(ByVal strDataFormat As String) As SqlParameter
         ' This uses the same wrapping and escaping as LikeParamPrefixMatch, for the DataFormat
         ' column.
-        Return New SqlParameter With {.ParameterName = "@DataFormat", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strDataFormat.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@DataFormat", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strDataFormat.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Private Shared ReadOnly Property Formats() As clsDtPosBarcodeFormats

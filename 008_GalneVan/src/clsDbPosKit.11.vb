@@ -431,7 +431,7 @@ Partial Public NotInheritable Class clsDbPosKit
         Return New SqlParameter With {
                .ParameterName = "@ProductCode",
                .SqlDbType = SqlDbType.VarChar,
-               .Value = "%" & strProductCode.Replace("%", "[%]") & "%"
+               .Value = "%" & strProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
            }
     End Function
 
@@ -457,7 +457,7 @@ Partial Public NotInheritable Class clsDbPosKit
         Return New SqlParameter With {
                .ParameterName = "@PosKitDescription",
                .SqlDbType = SqlDbType.NVarChar,
-               .Value = "%" & strPosKitDescription.Replace("%", "[%]") & "%"
+               .Value = "%" & strPosKitDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
            }
     End Function
 
@@ -481,7 +481,7 @@ Partial Public NotInheritable Class clsDbPosKit
         Return New SqlParameter With {
                .ParameterName = "@PosKitAltDescription",
                .SqlDbType = SqlDbType.NVarChar,
-               .Value = "%" & strPosKitAltDescription.Replace("%", "[%]") & "%"
+               .Value = "%" & strPosKitAltDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
            }
     End Function
 
@@ -614,7 +614,7 @@ Partial Public NotInheritable Class clsDbPosKit
         Return New SqlParameter With {
                .ParameterName = "@PosKitForeColor",
                .SqlDbType = SqlDbType.Char,
-               .Value = "%" & strPosKitForeColor.Replace("%", "[%]") & "%"
+               .Value = "%" & strPosKitForeColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
            }
     End Function
 
@@ -644,7 +644,7 @@ Partial Public NotInheritable Class clsDbPosKit
         Return New SqlParameter With {
                .ParameterName = "@PosKitBackColor",
                .SqlDbType = SqlDbType.Char,
-               .Value = "%" & strPosKitBackColor.Replace("%", "[%]") & "%"
+               .Value = "%" & strPosKitBackColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
            }
     End Function
 

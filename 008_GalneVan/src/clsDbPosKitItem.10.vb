@@ -820,7 +820,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
         Return New SqlParameter With { _
             .ParameterName = "@ProductCode", _
             .SqlDbType = SqlDbType.NVarChar, _
-            .Value = "%" & strProductCode.Replace("%", "[%]") & "%" _
+            .Value = "%" & strProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%" _
         }
     End Function
 
@@ -904,7 +904,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
         Return New SqlParameter With { _
             .ParameterName = "@ProductGrade", _
             .SqlDbType = SqlDbType.NVarChar, _
-            .Value = "%" & strProductGrade.Replace("%", "[%]") & "%" _
+            .Value = "%" & strProductGrade.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%" _
         }
     End Function
 

@@ -423,7 +423,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Return New SqlParameter With {
                     .ParameterName = "@Barcode",
                     .SqlDbType = SqlDbType.VarChar,
-                    .Value = "%" & strBarcode.Replace("%", "[%]") & "%"
+                    .Value = "%" & strBarcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
                     }
                 End Function
     Friend Shared Function ParamAmount(decAmount As Decimal) As SqlParameter

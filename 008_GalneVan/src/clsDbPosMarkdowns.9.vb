@@ -554,7 +554,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
         ' Literal '%' is escaped as "[%]" so it is matched as a character, and the value is
         ' wrapped in '%' to match anywhere in the name. Example: "10%" becomes "%10[%]%". A
         ' Nothing argument throws on Replace.
-        Return New SqlParameter With {.ParameterName = "@POSMarkdownName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strPOSMarkdownName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@POSMarkdownName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strPOSMarkdownName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamPOSMarkdownType(intPOSMarkdownType As Integer) As SqlParameter
         Return New SqlParameter With {.ParameterName = "@POSMarkdownType", .SqlDbType = SqlDbType.Int, .Value = intPOSMarkdownType}

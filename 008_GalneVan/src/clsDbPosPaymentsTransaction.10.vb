@@ -264,7 +264,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
         ' Wraps the text for a contains match and escapes "%" so it is matched literally. For
         ' example, "50%" becomes "%50[%]%". Unlike ParamTransactonReceipt, Nothing is not turned
         ' into DBNull here.
-        Return New SqlParameter With {.ParameterName = "@TransactonReceipt", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactonReceipt).Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@TransactonReceipt", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactonReceipt).Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamTransactionRef(ByVal strTransactionRef As String) As SqlParameter
@@ -280,7 +280,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
     End Function
 
     Friend Shared Function LikeParamTransactionRef(ByVal strTransactionRef As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@TransactionRef", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactionRef).Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@TransactionRef", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactionRef).Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamTransactionAuthNo(ByVal strTransactionAuthNo As String) As SqlParameter
@@ -296,7 +296,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
     End Function
 
     Friend Shared Function LikeParamTransactionAuthNo(ByVal strTransactionAuthNo As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@TransactionAuthNo", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactionAuthNo).Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@TransactionAuthNo", .SqlDbType = SqlDbType.VarChar, .Value = "%" & CStr(strTransactionAuthNo).Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamTransactionTimestamp(ByVal dtTransactionTimestamp As Nullable(Of DateTime)) As SqlParameter

@@ -360,7 +360,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
     Friend Shared Function LikeParamName(ByVal strName As String) As SqlClient.SqlParameter
         ' Wraps the value for a contains match and escapes literal percent signs; for example,
         ' "50%" becomes "%50[%]%". strName must not be Nothing.
-        Return New SqlClient.SqlParameter() With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("%", "[%]") & "%"}
+        Return New SqlClient.SqlParameter() With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ''' <summary>
@@ -420,7 +420,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
     Friend Shared Function LikeParamGrade(ByVal strGrade As String) As SqlClient.SqlParameter
         ' Contains match with percent signs escaped; strGrade must not be Nothing.
-        Return New SqlClient.SqlParameter() With {.ParameterName = "@Grade", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strGrade.Replace("%", "[%]") & "%"}
+        Return New SqlClient.SqlParameter() With {.ParameterName = "@Grade", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strGrade.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamPackage(ByVal strPackage As String) As SqlClient.SqlParameter
@@ -437,7 +437,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
     Friend Shared Function LikeParamPackage(ByVal strPackage As String) As SqlClient.SqlParameter
         ' Contains match with percent signs escaped; strPackage must not be Nothing.
-        Return New SqlClient.SqlParameter() With {.ParameterName = "@Package", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPackage.Replace("%", "[%]") & "%"}
+        Return New SqlClient.SqlParameter() With {.ParameterName = "@Package", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strPackage.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamShelfSize(ByVal intShelfSize? As Integer) As SqlClient.SqlParameter
@@ -485,7 +485,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
     Friend Shared Function LikeParamAvailableDays(ByVal strAvailableDays As String) As SqlClient.SqlParameter
         ' Contains match with percent signs escaped; strAvailableDays must not be Nothing.
-        Return New SqlClient.SqlParameter() With {.ParameterName = "@AvailableDays", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strAvailableDays.Replace("%", "[%]") & "%"}
+        Return New SqlClient.SqlParameter() With {.ParameterName = "@AvailableDays", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strAvailableDays.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamActive(ByVal blnActive As Boolean) As SqlClient.SqlParameter

@@ -223,7 +223,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 	Friend Shared Function LikeParamProductMenuText(ByVal strProductMenuText As String) As SqlParameter
 		' This builds a contains-match, and a literal % is escaped as [%]. For example, "50%"
 		' becomes "%50[%]%". The argument must not be Nothing because Replace is called on it.
-		Return New SqlParameter With {.ParameterName = "@ProductMenuText", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strProductMenuText.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@ProductMenuText", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strProductMenuText.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamProductMenuImage(ByVal abytProductMenuImage As Byte()) As SqlParameter
@@ -247,7 +247,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 	Friend Shared Function LikeParamProductMenuProductCode(ByVal strProductMenuProductCode As String) As SqlParameter
 		' The pattern is built the same way as in LikeParamProductMenuText, and the argument must
 		' not be Nothing here either.
-		Return New SqlParameter With {.ParameterName = "@ProductMenuProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductMenuProductCode.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@ProductMenuProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductMenuProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamProductMenuFont(ByVal strProductMenuFont As String) As SqlParameter
@@ -267,7 +267,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 		' The pattern is built the same way as in LikeParamProductMenuText. Unlike
 		' ParamProductMenuFont, Nothing is not mapped to DBNull here, and Replace would fail on
 		' it.
-		Return New SqlParameter With {.ParameterName = "@ProductMenuFont", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductMenuFont.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@ProductMenuFont", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductMenuFont.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamProductMenuFontSize(ByVal decProductMenuFontSize As Decimal?) As SqlParameter

@@ -259,7 +259,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
         ' Wraps the value for a "contains" LIKE match and escapes a literal % as [%]. Example:
         ' "10%" becomes "%10[%]%". The Delete overloads build "=" comparisons, so there the
         ' pattern text is compared literally. A Nothing argument throws on Replace.
-        Return New SqlParameter("@ReceiptName", SqlDbType.VarChar) With {.Value = "%" & strReceiptName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter("@ReceiptName", SqlDbType.VarChar) With {.Value = "%" & strReceiptName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamReceiptOptionName(ByVal strReceiptOptionName As String) As SqlParameter
@@ -267,7 +267,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
     End Function
 
     Friend Shared Function LikeParamReceiptOptionName(ByVal strReceiptOptionName As String) As SqlParameter
-        Return New SqlParameter("@ReceiptOptionName", SqlDbType.VarChar) With {.Value = "%" & strReceiptOptionName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter("@ReceiptOptionName", SqlDbType.VarChar) With {.Value = "%" & strReceiptOptionName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamReceiptOptionSortOrder(ByVal intReceiptOptionSortOrder As Integer?) As SqlParameter

@@ -487,7 +487,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 		' Wraps the text in "%" for a contains-match, and escapes a literal "%" as "[%]".
 		' "50%" becomes "%50[%]%". strSafeDropUser must not be Nothing, because Replace is
 		' called on it.
-		LikeParamSafeDropUser = New SqlParameter With {.ParameterName = "@SafeDropUser", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSafeDropUser.Replace("%", "[%]") & "%"}
+		LikeParamSafeDropUser = New SqlParameter With {.ParameterName = "@SafeDropUser", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSafeDropUser.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamSafeDropTerminal(ByVal strSafeDropTerminal As String) As SqlParameter
@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 	End Function
 
 	Friend Shared Function LikeParamSafeDropTerminal(ByVal strSafeDropTerminal As String) As SqlParameter
-		LikeParamSafeDropTerminal = New SqlParameter With {.ParameterName = "@SafeDropTerminal", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSafeDropTerminal.Replace("%", "[%]") & "%"}
+		LikeParamSafeDropTerminal = New SqlParameter With {.ParameterName = "@SafeDropTerminal", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSafeDropTerminal.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamSafeDropAmount(ByVal decSafeDropAmount As Decimal) As SqlParameter

@@ -539,7 +539,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
         Return New SqlParameter() With {
             .ParameterName = "@SaleNotesTemplateText",
             .SqlDbType = SqlDbType.NVarChar,
-            .Value = "%" & strSaleNotesTemplateText.Replace("%", "[%]") & "%"}
+            .Value = "%" & strSaleNotesTemplateText.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 
     End Function
 

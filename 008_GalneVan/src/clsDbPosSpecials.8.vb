@@ -481,7 +481,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 		' Wraps the name in % for a contains match, and brackets % so it matches literally. For
 		' example, "10%" becomes "%10[%]%". Use it with FillLike so the column is compared with
 		' LIKE.
-		Return New SqlParameter With {.ParameterName = "@SpecialName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSpecialName.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@SpecialName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSpecialName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamSpecialTotal(decSpecialTotal As Decimal) As SqlParameter

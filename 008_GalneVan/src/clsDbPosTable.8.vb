@@ -467,14 +467,14 @@ Partial Public NotInheritable Class clsDbPosTable
 	Friend Shared Function LikeParamLocation(ByVal strLocation As String) As SqlClient.SqlParameter
 		' Wraps the text in % so it matches anywhere. Literal % is escaped as [%], so "50%"
 		' becomes "%50[%]%". A Nothing argument throws on Replace.
-		Return New SqlClient.SqlParameter With {.ParameterName = "@Location", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strLocation.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter With {.ParameterName = "@Location", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strLocation.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	Friend Shared Function ParamName(ByVal strName As String) As SqlClient.SqlParameter
 		Return New SqlClient.SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = strName}
 	End Function
 	Friend Shared Function LikeParamName(ByVal strName As String) As SqlClient.SqlParameter
 		' Same wrapping and escaping as LikeParamLocation.
-		Return New SqlClient.SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("%", "[%]") & "%"}
+		Return New SqlClient.SqlParameter With {.ParameterName = "@Name", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 	Friend Shared Function ParamCapacity(ByVal intCapacity As Integer) As SqlClient.SqlParameter
 		Return New SqlClient.SqlParameter With {.ParameterName = "@Capacity", .SqlDbType = SqlDbType.Int, .Value = intCapacity}

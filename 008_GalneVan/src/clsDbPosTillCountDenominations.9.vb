@@ -231,7 +231,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 
 		' Builds a contains-match pattern for LIKE, with any literal % bracketed so it is not
 		' treated as a wildcard. For example, "5%" becomes "%5[%]%". strName must not be Nothing.
-		Return New SqlParameter("@Name", SqlDbType.NVarChar) With {.Value = "%" + strName.Replace("%", "[%]") + "%"}
+		Return New SqlParameter("@Name", SqlDbType.NVarChar) With {.Value = "%" + strName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
 
 	End Function
 

@@ -435,7 +435,7 @@ Partial Public NotInheritable Class clsDbProduct
 		' Surrounds the text with % so the search matches it anywhere in the column. Each % in the
 		' input becomes [%] so it matches a literal percent sign; for example, "10%" becomes
 		' "%10[%]%". The argument must not be Nothing, since Replace is called on it.
-		pParameter.Value = "%" & strfldProductCode.Replace("%", "[%]") & "%"
+		pParameter.Value = "%" & strfldProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
 		Return pParameter
 	End Function
@@ -471,7 +471,7 @@ Partial Public NotInheritable Class clsDbProduct
 
 		pParameter.ParameterName = "@fldProductGeneralStatement"
 		pParameter.SqlDbType = System.Data.SqlDbType.VarChar
-		pParameter.Value = "%" & strfldProductGeneralStatement.Replace("%", "[%]") & "%"
+		pParameter.Value = "%" & strfldProductGeneralStatement.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
 		Return pParameter
 	End Function
@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbProduct
 
 		pParameter.ParameterName = "@fldProductDescription"
 		pParameter.SqlDbType = System.Data.SqlDbType.VarChar
-		pParameter.Value = "%" & strfldProductDescription.Replace("%", "[%]") & "%"
+		pParameter.Value = "%" & strfldProductDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
 		Return pParameter
 	End Function
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class clsDbProduct
 		pParameter.SqlDbType = System.Data.SqlDbType.VarChar
 		' Unlike ParamfldProductHungStyle, this does not accept Nothing, because Replace is called
 		' on the argument.
-		pParameter.Value = "%" & strfldProductHungStyle.Replace("%", "[%]") & "%"
+		pParameter.Value = "%" & strfldProductHungStyle.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 
 		Return pParameter
 	End Function

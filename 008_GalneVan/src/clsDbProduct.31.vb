@@ -74,7 +74,7 @@ Partial Public NotInheritable Class clsDbProduct
         ' missing search term has to be handled before this is called, since this helper never
         ' returns a NULL parameter.
         likeParameter.Value = ("%" _
-                    + (strfldProductPackage.Replace("%", "[%]") + "%"))
+                    + (strfldProductPackage.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductGrade(ByVal strfldProductGrade As String) As SqlParameter
@@ -99,7 +99,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductGrade"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductGrade.Replace("%", "[%]") + "%"))
+                    + (strfldProductGrade.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductAccountingCode(ByVal strfldProductAccountingCode As String) As SqlParameter
@@ -122,7 +122,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductAccountingCode"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductAccountingCode.Replace("%", "[%]") + "%"))
+                    + (strfldProductAccountingCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductMinLevel(ByVal decfldProductMinLevel As Nullable(Of Decimal)) As SqlParameter
@@ -231,7 +231,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductLevelDays"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductLevelDays.Replace("%", "[%]") + "%"))
+                    + (strfldProductLevelDays.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductLevelDays2(ByVal strfldProductLevelDays2 As String) As SqlParameter
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductLevelDays2"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductLevelDays2.Replace("%", "[%]") + "%"))
+                    + (strfldProductLevelDays2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductLastPrint(ByVal dtfldProductLastPrint As Nullable(Of Date)) As SqlParameter
@@ -394,7 +394,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustCode"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustCode.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     ''' <summary>
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductNutritionAllergens"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductNutritionAllergens.Replace("%", "[%]") + "%"))
+                    + (strfldProductNutritionAllergens.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductNutritionIngredients(ByVal strfldProductNutritionIngredients As String) As SqlParameter
@@ -487,15 +487,15 @@ Partial Public NotInheritable Class clsDbProduct
         Return parameter
     End Function
     ''' <summary>
-    ''' The argument must not be Nothing. Only the percent sign is wrapped, so other characters
-    ''' pass to LIKE as typed.
+    ''' The argument must not be Nothing. The percent sign, underscore and [ are wrapped in
+    ''' brackets, so they pass to LIKE as typed.
     ''' </summary>
     Friend Shared Function LikeParamfldProductNutritionIngredients(ByVal strfldProductNutritionIngredients As String) As SqlParameter
         Dim likeParameter As New SqlParameter()
         likeParameter.ParameterName = "@fldProductNutritionIngredients"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductNutritionIngredients.Replace("%", "[%]") + "%"))
+                    + (strfldProductNutritionIngredients.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     ''' <summary>
@@ -653,7 +653,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustom1"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustom1.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustom1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductCustom2(ByVal strfldProductCustom2 As String) As SqlParameter
@@ -675,7 +675,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustom2"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustom2.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustom2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductCustom3(ByVal strfldProductCustom3 As String) As SqlParameter
@@ -698,7 +698,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustom3"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustom3.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustom3.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductCustomText1(ByVal strfldProductCustomText1 As String) As SqlParameter
@@ -721,7 +721,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustomText1"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustomText1.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustomText1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductCustomText2(ByVal strfldProductCustomText2 As String) As SqlParameter
@@ -743,7 +743,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductCustomText2"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductCustomText2.Replace("%", "[%]") + "%"))
+                    + (strfldProductCustomText2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     Friend Shared Function ParamfldProductRetailReadyPackage(ByVal strfldProductRetailReadyPackage As String) As SqlParameter
@@ -765,7 +765,7 @@ Partial Public NotInheritable Class clsDbProduct
         likeParameter.ParameterName = "@fldProductRetailReadyPackage"
         likeParameter.SqlDbType = SqlDbType.VarChar
         likeParameter.Value = ("%" _
-                    + (strfldProductRetailReadyPackage.Replace("%", "[%]") + "%"))
+                    + (strfldProductRetailReadyPackage.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return likeParameter
     End Function
     ''' <summary>

@@ -89,10 +89,9 @@ Partial Public NotInheritable Class clsDbProduct
     Friend Shared Function LikeParamfldProductRetailReadyDescription( _
     ByVal strfldProductRetailReadyDescription As String) As SqlParameter
         ' The text is wrapped for a contains match, and each % is bracketed so it matches
-        ' literally; for example, 10% becomes %10[%]%. Underscore and [ pass through unchanged and
-        ' keep their LIKE meaning. A Nothing argument throws on Replace, whereas the Param version
-        ' sends NULL.
-        Return New SqlParameter With {.ParameterName = "@fldProductRetailReadyDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductRetailReadyDescription.Replace("%", "[%]") + "%"}
+        ' literally; for example, 10% becomes %10[%]%. Underscore and [ are bracketed too. A
+        ' Nothing argument throws on Replace, whereas the Param version sends NULL.
+        Return New SqlParameter With {.ParameterName = "@fldProductRetailReadyDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductRetailReadyDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamfldProductPickedTarget( _
@@ -282,7 +281,7 @@ Partial Public NotInheritable Class clsDbProduct
     ByVal strfldProductCustom4 As String) As SqlParameter
         ' The same pattern rules as the other Like functions apply: % is matched literally, and
         ' Nothing throws instead of becoming NULL.
-        Return New SqlParameter With {.ParameterName = "@fldProductCustom4", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductCustom4.Replace("%", "[%]") + "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductCustom4", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductCustom4.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamfldProductCustom5( _
@@ -300,7 +299,7 @@ Partial Public NotInheritable Class clsDbProduct
 
     Friend Shared Function LikeParamfldProductCustom5( _
     ByVal strfldProductCustom5 As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldProductCustom5", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductCustom5.Replace("%", "[%]") + "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductCustom5", .SqlDbType = SqlDbType.VarChar, .Value = "%" + strfldProductCustom5.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamProductIsSynch( _
@@ -334,7 +333,7 @@ Partial Public NotInheritable Class clsDbProduct
     ByVal strProductLabel As String) As SqlParameter
         ' The pattern is sent as NVarChar to match ParamProductLabel, so the % wrapping and
         ' bracketing work the same way on Unicode text.
-        Return New SqlParameter With {.ParameterName = "@ProductLabel", .SqlDbType = SqlDbType.NVarChar, .Value = "%" + strProductLabel.Replace("%", "[%]") + "%"}
+        Return New SqlParameter With {.ParameterName = "@ProductLabel", .SqlDbType = SqlDbType.NVarChar, .Value = "%" + strProductLabel.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamProductPrice2( _
@@ -367,7 +366,7 @@ Partial Public NotInheritable Class clsDbProduct
 
     Friend Shared Function LikeParamProductPosForeColor( _
     ByVal strProductPosForeColor As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@ProductPosForeColor", .SqlDbType = SqlDbType.Char, .Value = "%" + strProductPosForeColor.Replace("%", "[%]") + "%"}
+        Return New SqlParameter With {.ParameterName = "@ProductPosForeColor", .SqlDbType = SqlDbType.Char, .Value = "%" + strProductPosForeColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamProductPosBackColor( _
@@ -385,7 +384,7 @@ Partial Public NotInheritable Class clsDbProduct
 
     Friend Shared Function LikeParamProductPosBackColor( _
     ByVal strProductPosBackColor As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@ProductPosBackColor", .SqlDbType = SqlDbType.Char, .Value = "%" + strProductPosBackColor.Replace("%", "[%]") + "%"}
+        Return New SqlParameter With {.ParameterName = "@ProductPosBackColor", .SqlDbType = SqlDbType.Char, .Value = "%" + strProductPosBackColor.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"}
     End Function
 
     Friend Shared Function ParamProductPosSortOrder( _

@@ -145,7 +145,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		' Wraps the text for a LIKE contains-match and escapes a literal % in the bracket form SQL
 		' Server reads: "10%" becomes "%10[%]%". A Nothing argument throws, because Replace is
 		' called on it.
-		prmCurrent.Value = "%" & strProductCode.Replace("%", "[%]") & "%"
+		prmCurrent.Value = "%" & strProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 		Return prmCurrent
 	End Function
 
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		Dim prmCurrent As New SqlParameter
 		prmCurrent.ParameterName = "@ProductCoOLDescription"
 		prmCurrent.SqlDbType = SqlDbType.NVarChar
-		prmCurrent.Value = "%" & strProductCoOLDescription.Replace("%", "[%]") & "%"
+		prmCurrent.Value = "%" & strProductCoOLDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 		Return prmCurrent
 	End Function
 
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		Dim prmCurrent As New SqlParameter
 		prmCurrent.ParameterName = "@ProductAdditionalLabelName1"
 		prmCurrent.SqlDbType = SqlDbType.NVarChar
-		prmCurrent.Value = "%" & strProductAdditionalLabelName1.Replace("%", "[%]") & "%"
+		prmCurrent.Value = "%" & strProductAdditionalLabelName1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 		Return prmCurrent
 	End Function
 
@@ -247,7 +247,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		Dim prmCurrent As New SqlParameter
 		prmCurrent.ParameterName = "@ProductAdditionalLabelName2"
 		prmCurrent.SqlDbType = SqlDbType.NVarChar
-		prmCurrent.Value = "%" & strProductAdditionalLabelName2.Replace("%", "[%]") & "%"
+		prmCurrent.Value = "%" & strProductAdditionalLabelName2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 		Return prmCurrent
 	End Function
 

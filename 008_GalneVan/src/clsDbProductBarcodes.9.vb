@@ -277,7 +277,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     Friend Shared Function LikeParamfldProductCode(ByVal strfldProductCode As String) As SqlParameter
         ' The value is wrapped in '%' to match anywhere in the column, and a literal '%' is
         ' escaped as "[%]". For example, "10%" gives "%10[%]%". A Nothing argument throws here.
-        Return New SqlParameter With {.ParameterName = "@fldProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ''' <summary>
@@ -298,7 +298,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     ''' Like parameter for the column [fldProductAltSupplier].
     ''' </summary>
     Friend Shared Function LikeParamfldProductAltSupplier(ByVal strfldProductAltSupplier As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldProductAltSupplier", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductAltSupplier.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductAltSupplier", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductAltSupplier.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ''' <summary>
@@ -324,7 +324,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     Friend Shared Function LikeParamfldProductAltSupplierCode(ByVal strfldProductAltSupplierCode As String) As SqlParameter
         ' A Nothing argument throws here. Unlike ParamfldProductAltSupplierCode, it is not mapped
         ' to DBNull.
-        Return New SqlParameter With {.ParameterName = "@fldProductAltSupplierCode", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strfldProductAltSupplierCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductAltSupplierCode", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strfldProductAltSupplierCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
 #End Region

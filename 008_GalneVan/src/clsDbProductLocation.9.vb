@@ -213,10 +213,10 @@ Partial Public NotInheritable Class clsDbProductLocation
 
     '''LIKE Parameter definition for field [fldProductLocationDescription]'''
     Friend Shared Function LikeParamfldProductLocationDescription(ByVal strfldProductLocationDescription As String) As SqlParameter
-        ' Only the exact value of '%' is escaped, so "50%" becomes "%50[%]%". The parameter name
+        ' '[', '%' and '_' are escaped, so "50%" becomes "%50[%]%". The parameter name
         ' is the same as the exact-match one, so the wildcards only work where a query compares
         ' with LIKE; Delete and the lookups use "=". A Nothing argument throws on Replace.
-        Return New SqlParameter With {.ParameterName = "@fldProductLocationDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductLocationDescription.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldProductLocationDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductLocationDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     '''Parameter definition for field [fldProductLocationActive]'''

@@ -551,7 +551,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     Friend Shared Function LikeParamfldProductCode(ByVal strfldProductCode As String) As SqlParameter
             Return New SqlParameter() With {.ParameterName = "@fldProductCode",
                                             .SqlDbType = SqlDbType.NVarChar,
-                                            .Value = "%" & strfldProductCode.Replace("%", "[%]") & "%"}
+                                            .Value = "%" & strfldProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
         End Function
 
     Friend Shared Function ParamfldSupplierCode(ByVal strfldSupplierCode As String) As SqlParameter
@@ -570,7 +570,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     Friend Shared Function LikeParamfldSupplierCode(ByVal strfldSupplierCode As String) As SqlParameter
             Return New SqlParameter() With {.ParameterName = "@fldSupplierCode",
                                             .SqlDbType = SqlDbType.NVarChar,
-                                            .Value = "%" & strfldSupplierCode.Replace("%", "[%]") & "%"}
+                                            .Value = "%" & strfldSupplierCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
         End Function
 
     ''' <summary>
@@ -604,7 +604,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     Friend Shared Function LikeParamProductSuppliersCode(ByVal strProductSuppliersCode As String) As SqlParameter
             Return New SqlParameter() With {.ParameterName = "@ProductSuppliersCode",
                                             .SqlDbType = SqlDbType.NVarChar,
-                                            .Value = "%" & strProductSuppliersCode.Replace("%", "[%]") & "%"}
+                                            .Value = "%" & strProductSuppliersCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
         End Function
 
     ''' <summary>

@@ -569,7 +569,7 @@ Partial Public NotInheritable Class clsDbProductType
         ' Makes a contains match for LIKE, with % in the text bracketed so it matches literally.
         ' Example: "50%" becomes "%50[%]%". A Nothing argument throws at Replace.
         spParam.Value = ("%" _
-                    + (strfldProductTypeDescription.Replace("%", "[%]") + "%"))
+                    + (strfldProductTypeDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") + "%"))
         Return spParam
     End Function
     

@@ -312,7 +312,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
         Return New SqlClient.SqlParameter With {
             .ParameterName = "@Gender",
             .SqlDbType = SqlDbType.NVarChar,
-            .Value = "%" & strGender.Replace("%", "[%]") & "%"
+            .Value = "%" & strGender.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         }
     End Function
 
@@ -330,7 +330,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
         Return New SqlClient.SqlParameter With {
             .ParameterName = "@Age",
             .SqlDbType = SqlDbType.NVarChar,
-            .Value = "%" & strAge.Replace("%", "[%]") & "%"
+            .Value = "%" & strAge.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         }
     End Function
 

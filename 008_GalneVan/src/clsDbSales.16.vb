@@ -203,11 +203,11 @@ Partial Public NotInheritable Class clsDbSales
     End Function
     Friend Shared Function LikeParamfldSaleInvoiceNumber(strfldSaleInvoiceNumber As String) As SqlParameter
         ' The value is wrapped in % for a contains match, and a literal % is escaped as [%] for
-        ' SQL Server LIKE: "10%" becomes "%10[%]%". Only % is escaped, so _ and [ keep their LIKE
-        ' meaning. The argument must not be Nothing, unlike ParamfldSaleInvoiceNumber, which sends
+        ' SQL Server LIKE: "10%" becomes "%10[%]%", and _ and [ likewise. The argument must not
+        ' be Nothing, unlike ParamfldSaleInvoiceNumber, which sends
         ' DBNull. This builder shares its parameter name with the equality builder, so only one of
         ' the two can be used in a single command.
-        Return New SqlParameter With {.ParameterName = "@fldSaleInvoiceNumber", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleInvoiceNumber.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleInvoiceNumber", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleInvoiceNumber.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamfldSaleMarkDown(decfldSaleMarkDown As Decimal?) As SqlParameter
         Dim Result As New SqlParameter
@@ -232,7 +232,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamfldSaleComputerName(strfldSaleComputerName As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldSaleComputerName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleComputerName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleComputerName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleComputerName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamfldSalesShiftID(lngfldSalesShiftID As Long?) As SqlParameter
         Dim Result As New SqlParameter
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamfldSaleHoldComment(strfldSaleHoldComment As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldSaleHoldComment", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleHoldComment.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleHoldComment", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleHoldComment.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamfldSaledHold(blnfldSaledHold As Boolean?) As SqlParameter
         Dim Result As New SqlParameter
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamfldSalePostcode(strfldSalePostcode As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldSalePostcode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalePostcode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSalePostcode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalePostcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamfldSaleComplete(blnfldSaleComplete As Boolean?) As SqlParameter
         Dim Result As New SqlParameter
@@ -318,7 +318,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamfldSaleInTender(strfldSaleInTender As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldSaleInTender", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleInTender.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleInTender", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleInTender.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
     Friend Shared Function ParamfldSaleTaxTotal(decfldSaleTaxTotal As Decimal?) As SqlParameter
         Dim Result As New SqlParameter
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamSaleNotes(strSaleNotes As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@SaleNotes", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSaleNotes.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@SaleNotes", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strSaleNotes.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamSaleInTenderTimestampUtc(dtSaleInTenderTimestampUtc As Date?) As SqlParameter
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class clsDbSales
         Return Result
     End Function
     Friend Shared Function LikeParamLastExportError(strLastExportError As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@LastExportError", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strLastExportError.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@LastExportError", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strLastExportError.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamSmsOrderID(intSmsOrderID As Integer?) As SqlParameter

@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     ''' on it.
     ''' </summary>
     Friend Shared Function LikeParamfldSaleProductCode(ByVal strfldSaleProductCode As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@fldSaleProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleProductCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldSaleProductWeight(ByVal decfldSaleProductWeight As Decimal) As SqlParameter
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 
     Friend Shared Function LikeParamfldSaleProductDescription(ByVal strfldSaleProductDescription As String) As SqlParameter
         ' Same contains-match form as the code filter. The argument must not be Nothing.
-        Return New SqlParameter With {.ParameterName = "@fldSaleProductDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleProductDescription.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@fldSaleProductDescription", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSaleProductDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     ''' <summary>
@@ -252,7 +252,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     Friend Shared Function LikeParamScannedBarcode(ByVal strScannedBarcode As String) As SqlParameter
         ' Contains-match on the scanned barcode. "%" is escaped as [%], and Nothing is not
         ' accepted.
-        Return New SqlParameter With {.ParameterName = "@ScannedBarcode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strScannedBarcode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@ScannedBarcode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strScannedBarcode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamIsWeightCalculated(ByVal blnIsWeightCalculated As Boolean?) As SqlParameter
@@ -322,7 +322,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     Friend Shared Function LikeParamNotes(ByVal strNotes As String) As SqlParameter
         ' Contains-match on notes, sent as NVarChar like ParamNotes. The argument must not be
         ' Nothing.
-        Return New SqlParameter With {.ParameterName = "@Notes", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strNotes.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@Notes", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strNotes.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamIsSpecial(ByVal blnIsSpecial As Boolean?) As SqlParameter
@@ -386,7 +386,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     End Function
 
     Friend Shared Function LikeParamProductPLU(ByVal strProductPLU As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@ProductPLU", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductPLU.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@ProductPLU", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strProductPLU.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamPrinted(ByVal blnPrinted As Boolean?) As SqlParameter
@@ -414,7 +414,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
     End Function
 
     Friend Shared Function LikeParamGiftCardCode(ByVal strGiftCardCode As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@GiftCardCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strGiftCardCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@GiftCardCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strGiftCardCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamIsPriceBreak(ByVal blnIsPriceBreak As Boolean?) As SqlParameter

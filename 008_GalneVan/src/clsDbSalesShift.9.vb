@@ -527,7 +527,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	Friend Shared Function LikeParamfldSalesShiftComputerName(strfldSalesShiftComputerName As String) As SqlParameter
 		' It uses the same name as the equality parameter. The Delete overloads always build '='
 		' conditions, so the pattern acts as a pattern only in SQL that uses LIKE.
-		Return New SqlParameter With {.ParameterName = "@fldSalesShiftComputerName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalesShiftComputerName.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@fldSalesShiftComputerName", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalesShiftComputerName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamfldSalesShiftNote(strfldSalesShiftNote As String) As SqlParameter
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 	End Function
 
 	Friend Shared Function LikeParamfldSalesShiftNote(strfldSalesShiftNote As String) As SqlParameter
-		Return New SqlParameter With {.ParameterName = "@fldSalesShiftNote", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalesShiftNote.Replace("%", "[%]") & "%"}
+		Return New SqlParameter With {.ParameterName = "@fldSalesShiftNote", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldSalesShiftNote.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 	Friend Shared Function ParamfldSalesShiftExported(blnfldSalesShiftExported As Boolean?) As SqlParameter

@@ -800,7 +800,7 @@ Partial Public NotInheritable Class clsDbSubOperation
 		Return New SqlParameter() With { _
 			.ParameterName = "@fldSubOperationProductCode", _
 			.SqlDbType = SqlDbType.VarChar, _
-			.Value = "%" & strfldSubOperationProductCode.Replace("%", "[%]") & "%"}
+			.Value = "%" & strfldSubOperationProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 
@@ -842,7 +842,7 @@ Partial Public NotInheritable Class clsDbSubOperation
 		Return New SqlParameter() With { _
 			.ParameterName = "@SubOperationMachineName", _
 			.SqlDbType = SqlDbType.NVarChar, _
-			.Value = "%" & strSubOperationMachineName.Replace("%", "[%]") & "%"}
+			.Value = "%" & strSubOperationMachineName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
 	End Function
 
 

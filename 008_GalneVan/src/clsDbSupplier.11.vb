@@ -370,7 +370,7 @@ Partial Public NotInheritable Class clsDbSupplier
         arsParam.SqlDbType = SqlDbType.VarChar
         ' Wraps the value for a contains-style LIKE match and turns each literal % into [%]. For
         ' example, "50%" becomes "%50[%]%". The argument must not be Nothing.
-        arsParam.Value = "%" & strfldSupplierCode.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -386,7 +386,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierName"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierName.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -402,7 +402,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierAddress"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierAddress.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierAddress.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierCity"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierCity.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierCity.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -434,7 +434,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierPostCode"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierPostCode.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierPostCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierTel"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierTel.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierTel.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -466,7 +466,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierFax"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierFax.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierFax.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierEmail"
         arsParam.SqlDbType = SqlDbType.NVarChar
-        arsParam.Value = "%" & strfldSupplierEmail.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierEmail.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -499,7 +499,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierWeb"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierWeb.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierWeb.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -515,7 +515,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierABN"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierABN.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierABN.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierContact1"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierContact1.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierContact1.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -547,7 +547,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierContact2"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierContact2.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierContact2.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -571,7 +571,7 @@ Partial Public NotInheritable Class clsDbSupplier
         Dim arsParam As New SqlParameter
         arsParam.ParameterName = "@fldSupplierState"
         arsParam.SqlDbType = SqlDbType.VarChar
-        arsParam.Value = "%" & strfldSupplierState.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierState.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 
@@ -594,7 +594,7 @@ Partial Public NotInheritable Class clsDbSupplier
         arsParam.SqlDbType = SqlDbType.NVarChar
         ' Unlike ParamfldSupplierTerms, this method has no Nothing check, so a Nothing argument
         ' fails on Replace.
-        arsParam.Value = "%" & strfldSupplierTerms.Replace("%", "[%]") & "%"
+        arsParam.Value = "%" & strfldSupplierTerms.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
         Return arsParam
     End Function
 

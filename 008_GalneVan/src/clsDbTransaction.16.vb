@@ -105,7 +105,7 @@ Partial Public NotInheritable Class clsDbTransaction
         ' Builds a contains-match pattern in which % is escaped as [%] so it matches literally;
         ' for example, "10%" becomes "%10[%]%". A Nothing argument throws on Replace, while
         ' ParamfldProductCode accepts it.
-        Return New SqlParameter() With {.ParameterName = "@fldProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldProductCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldProductCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldGradeCode(strfldGradeCode As String) As SqlParameter
@@ -113,7 +113,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldGradeCode(strfldGradeCode As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldGradeCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldGradeCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldGradeCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldGradeCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldTransactionFresh(blnfldTransactionFresh As Boolean) As SqlParameter
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldPackageCode(strfldPackageCode As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldPackageCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPackageCode.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldPackageCode", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldPackageCode.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldTransactionDateTime(dtfldTransactionDateTime As Date) As SqlParameter
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldTransactionPC(strfldTransactionPC As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldTransactionPC", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionPC.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldTransactionPC", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionPC.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldBatchID(lngfldBatchID As Long?) As SqlParameter
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldTrasnactionNote(strfldTrasnactionNote As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldTrasnactionNote", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTrasnactionNote.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldTrasnactionNote", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTrasnactionNote.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldTransactionSupplier(strfldTransactionSupplier As String) As SqlParameter
@@ -284,7 +284,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldTransactionSupplier(strfldTransactionSupplier As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldTransactionSupplier", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionSupplier.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldTransactionSupplier", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionSupplier.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldTransactionPrice(decfldTransactionPrice As Decimal?) As SqlParameter
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldTransactionCustomer(strfldTransactionCustomer As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldTransactionCustomer", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionCustomer.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldTransactionCustomer", .SqlDbType = SqlDbType.VarChar, .Value = "%" & strfldTransactionCustomer.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldTransactionTareWeight(decfldTransactionTareWeight As Decimal?) As SqlParameter
@@ -342,7 +342,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     Friend Shared Function LikeParamfldExternalSerial(strfldExternalSerial As String) As SqlParameter
-        Return New SqlParameter() With {.ParameterName = "@fldExternalSerial", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strfldExternalSerial.Replace("%", "[%]") & "%"}
+        Return New SqlParameter() With {.ParameterName = "@fldExternalSerial", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strfldExternalSerial.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamfldIsProcessed(blnfldIsProcessed As Boolean?) As SqlParameter

@@ -192,7 +192,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 
         Return New SqlParameter With {.ParameterName = "@fldTransactionStateDescription",
             .SqlDbType = SqlDbType.VarChar,
-            .Value = "%" & strfldTransactionStateDescription.Replace("%", "[%]") & "%"}
+            .Value = "%" & strfldTransactionStateDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function ' Shorthand for @fldTransactionStateDescription 
 
     Friend Shared Function ParamfldTransactionStateActive(blnfldTransactionStateActive As Boolean) As SqlParameter

@@ -336,11 +336,11 @@ Partial Public NotInheritable Class clsDbxDBSynch
     End Function
 
     ''' <summary>
-    ''' Builds a contains-match for LIKE: "50%" becomes "%50[%]%", so a literal % is matched. Only %
-    ''' is escaped; _ and [ keep their LIKE meaning. A Nothing argument throws on Replace.
+    ''' Builds a contains-match for LIKE: "50%" becomes "%50[%]%", so a literal % is matched, and
+    ''' likewise _ and [. A Nothing argument throws on Replace.
     ''' </summary>
     Friend Shared Function LikeParamDBSynchSiteName(ByVal strDBSynchSiteName As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@DBSynchSiteName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchSiteName.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@DBSynchSiteName", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchSiteName.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamDBSynchURL(ByVal strDBSynchURL As String) As SqlParameter
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     End Function
 
     Friend Shared Function LikeParamDBSynchURL(ByVal strDBSynchURL As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@DBSynchURL", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchURL.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@DBSynchURL", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchURL.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Friend Shared Function ParamDBSynchIsClient(ByVal blnDBSynchIsClient As Boolean?) As SqlParameter
@@ -398,7 +398,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     End Function
 
     Friend Shared Function LikeParamDBSynchPassword(ByVal strDBSynchPassword As String) As SqlParameter
-        Return New SqlParameter With {.ParameterName = "@DBSynchPassword", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchPassword.Replace("%", "[%]") & "%"}
+        Return New SqlParameter With {.ParameterName = "@DBSynchPassword", .SqlDbType = SqlDbType.NVarChar, .Value = "%" & strDBSynchPassword.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"}
     End Function
 
     Partial Public Class clsDtxDBSynch

@@ -662,7 +662,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
 	            ' Wraps the text for a contains match and escapes % so it matches literally: "50%"
 	            ' becomes "%50[%]%". The value must not be Nothing, because Replace is called on
 	            ' it directly.
-	            .Value = "%" & strAccessDescription.Replace("%", "[%]") & "%"
+	            .Value = "%" & strAccessDescription.Replace("[", "[[]").Replace("%", "[%]").Replace("_", "[_]") & "%"
 	        End With
 	        Return prmAccessDescription
 	    End Function 'LikeParamAccessDescription
