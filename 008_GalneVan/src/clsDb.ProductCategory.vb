@@ -363,7 +363,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                                       String.Format(
                                                  CultureInfo.InvariantCulture.DateTimeFormat,
                                                        sqlpParam.ParameterName.Substring(1) & " = " &
-                                                       "#{0}#",
+                                                       "#{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                                                        sqlpParam.Value)
                         )
                     ElseIf IsNumeric(sqlpParam.Value) Then
@@ -453,7 +453,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                                       String.Format(
                                                  CultureInfo.InvariantCulture.DateTimeFormat,
                                                        sqlpParam.ParameterName.Substring(1) & " = " &
-                                                       "#{0}#",
+                                                       "#{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                                                        sqlpParam.Value)
                         )
                     ElseIf IsNumeric(sqlpParam.Value) Then

@@ -539,7 +539,7 @@ Partial Public NotInheritable Class clsDbAccess
 					ElseIf TypeOf spParam.Value Is DateTime Then
 						' Invariant formatting keeps the #...# literal readable by the filter
 						' parser whatever the user's regional settings.
-						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' Invariant culture writes 1.5, not 1,5, which the filter would misread.
 						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
@@ -598,7 +598,7 @@ Partial Public NotInheritable Class clsDbAccess
 					ElseIf TypeOf spParam.Value Is Boolean Then
 						lstrFilters.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 					ElseIf TypeOf spParam.Value Is DateTime Then
-						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						lstrFilters.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
 					ElseIf TypeOf spParam.Value Is Guid Then

@@ -38,7 +38,7 @@ Partial Public NotInheritable Class clsDbCalendar
                     ElseIf TypeOf (spParam.Value) Is Date Then
                         ' The filter parser reads #...# dates in invariant format, so the current
                         ' culture must not be used. The time part is included in the comparison.
-                        astrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        astrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant format keeps '.' as the decimal separator, so 12.5 is written
                         ' as "12.5" and not "12,5".
@@ -91,7 +91,7 @@ Partial Public NotInheritable Class clsDbCalendar
                     ElseIf TypeOf (spParam.Value) Is Boolean Then
                         astrFilters.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf (spParam.Value) Is Date Then
-                        astrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        astrFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         astrFilters.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf (spParam.Value) Is Guid Then

@@ -434,7 +434,7 @@ Partial Public NotInheritable Class clsDbConfig
                         ' Dates and numbers use the invariant culture so the expression parser
                         ' reads them the same under any regional settings. For example 1.5 is
                         ' written "1.5", never "1,5".
-                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) & " = #{0}#", pParam.Value))
+                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
                     ElseIf IsNumeric(pParam.Value) Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, pParam.ParameterName.Substring(1) & " = {0}", pParam.Value))
                     ElseIf TypeOf pParam.Value Is Guid Then
@@ -504,7 +504,7 @@ Partial Public NotInheritable Class clsDbConfig
                     ElseIf TypeOf pParam.Value Is Boolean Then
                         astrWhere.Add(pParam.ParameterName.Substring(1) & " = " & CBool(pParam.Value))
                     ElseIf TypeOf pParam.Value Is Date Then
-                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) & " = #{0}#", pParam.Value))
+                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
                     ElseIf IsNumeric(pParam.Value) Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, pParam.ParameterName.Substring(1) & " = {0}", pParam.Value))
                     ElseIf TypeOf pParam.Value Is Guid Then

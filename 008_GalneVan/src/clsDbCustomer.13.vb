@@ -683,7 +683,7 @@ Partial Public NotInheritable Class clsDbCustomer
                     ElseIf TypeOf p.Value Is Date Then
                         ' Dates go between # marks in invariant format, so the parser reads them
                         ' the same way under any current culture.
-                        aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0}#", p.Value))
+                        aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", p.Value))
                     ElseIf IsNumeric(p.Value) Then
                         ' Invariant format keeps "." as the decimal separator, so 12.5 is written
                         ' "12.5" even under a culture that would write "12,5".

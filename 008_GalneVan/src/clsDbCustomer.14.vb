@@ -219,7 +219,7 @@ Partial Public NotInheritable Class clsDbCustomer
                         ' The invariant culture writes the date as month/day/year inside '#'
                         ' delimiters, which is the date literal form a DataTable filter expression
                         ' parses. A local culture with day/month order would swap day and month.
-                        alstParams.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        alstParams.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant format always writes '.' as the decimal separator, so 12.5
                         ' appears as 12.5 and never as 12,5, whatever the thread culture.

@@ -132,7 +132,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 					ElseIf TypeOf (spParam.Value) Is DateTime Then
 						' DataTable filter expressions take dates between # marks. The invariant
 						' culture keeps the text independent of the machine's regional settings.
-						lstrConditionList.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0}#", spParam.Value))
+						lstrConditionList.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' Invariant formatting keeps "." as the decimal separator, e.g. 2.5 is
 						' written as "fldX = 2.5" on any locale.
@@ -200,7 +200,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 					ElseIf TypeOf (spParam.Value) Is Boolean Then
 						lstrConditionList.Add(spParam.ParameterName.Substring(1) + " = " + CStr(CBool(spParam.Value)))
 					ElseIf TypeOf (spParam.Value) Is DateTime Then
-						lstrConditionList.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0}#", spParam.Value))
+						lstrConditionList.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						lstrConditionList.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) + " = {0}", spParam.Value))
 					ElseIf TypeOf (spParam.Value) Is Guid Then

@@ -455,7 +455,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                ElseIf TypeOf aspParameter.Value Is DateTime Then
                   ' Dates go between '#' and use the invariant culture, so month and day order
                   ' does not depend on the machine's regional settings.
-                  arlstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParameter.ParameterName.Substring(1) & " = #{0}#", aspParameter.Value))
+                  arlstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParameter.Value))
                ElseIf IsNumeric(aspParameter.Value) Then
                   ' The invariant number format always writes '.' as the decimal separator, so
                   ' 12.5 stays 12.5 and never becomes 12,5.
@@ -509,7 +509,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                ElseIf TypeOf aspParameter.Value Is Boolean Then
                   arlstWhere.Add(aspParameter.ParameterName.Substring(1) & " = " & CType(aspParameter.Value, Boolean))
                ElseIf TypeOf aspParameter.Value Is DateTime Then
-                  arlstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParameter.ParameterName.Substring(1) & " = #{0}#", aspParameter.Value))
+                  arlstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParameter.Value))
                ElseIf IsNumeric(aspParameter.Value) Then
                   arlstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParameter.ParameterName.Substring(1) & " = {0}", aspParameter.Value))
                ElseIf TypeOf aspParameter.Value Is Guid Then

@@ -359,11 +359,10 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstParamStrings.Add(spParam.ParameterName.Substring(1) & " = " & CType(spParam.Value, Boolean).ToString)
                     ElseIf TypeOf spParam.Value Is Date Then
-                        ' Dates are written between '#' in the invariant culture's general
-                        ' pattern, month/day/year with 24-hour time, which filter expressions read
-                        ' regardless of the user's locale. Fractional seconds are not written, so
-                        ' only TimestampUTC values on whole seconds can match.
-                        lstParamStrings.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        ' Dates are written between '#' in the invariant culture, month/day/year
+                        ' with 24-hour time and fractional seconds, which filter expressions read
+                        ' regardless of the user's locale.
+                        lstParamStrings.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant number format keeps '.' as the decimal separator: 12.5 is
                         ' written "12.5", not "12,5" as under a comma-decimal culture.
@@ -411,7 +410,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstParamStrings.Add(spParam.ParameterName.Substring(1) & " = " & CType(spParam.Value, Boolean).ToString)
                     ElseIf TypeOf spParam.Value Is Date Then
-                        lstParamStrings.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstParamStrings.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstParamStrings.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then

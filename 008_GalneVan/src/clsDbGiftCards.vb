@@ -442,7 +442,7 @@ Partial Public NotInheritable Class clsDbGiftCard
           ElseIf TypeOf (spParam.Value) Is Date Then
             ' The invariant format gives month/day/year inside #...#, which is the date literal
             ' form DataTable expressions parse regardless of the machine's culture.
-            lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+            lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
           ElseIf IsNumeric(spParam.Value) Then
             ' The invariant number format keeps '.' as the decimal separator. Example:
@@ -514,7 +514,7 @@ Partial Public NotInheritable Class clsDbGiftCard
             lstConditions.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 
           ElseIf TypeOf (spParam.Value) Is Date Then
-            lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+            lstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
           ElseIf IsNumeric(spParam.Value) Then
             lstConditions.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))

@@ -411,7 +411,7 @@ Partial Public NotInheritable Class clsDbOperator
                     ElseIf TypeOf aspParam.Value Is DateTime Then
                         ' Invariant culture keeps the date text in a form the expression parser
                         ' reads between '#' marks, whatever the machine's regional settings.
-                        aConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        aConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                     ElseIf IsNumeric(aspParam.Value) Then
                         ' Invariant formatting keeps '.' as the decimal separator, so 1.5 is not
                         ' written as "1,5" on machines that use a comma.
@@ -469,7 +469,7 @@ Partial Public NotInheritable Class clsDbOperator
                     ElseIf TypeOf aspParam.Value Is Boolean Then
                         aConditions.Add(aspParam.ParameterName.Substring(1) & " = " & CStr(CBool(aspParam.Value)))
                     ElseIf TypeOf aspParam.Value Is DateTime Then
-                        aConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        aConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                     ElseIf IsNumeric(aspParam.Value) Then
                         aConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParam.ParameterName.Substring(1) & " = {0}", aspParam.Value))
                     ElseIf TypeOf aspParam.Value Is System.Guid Then

@@ -639,7 +639,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                         ' DataTable.Select expressions take dates between # signs. The invariant
                         ' culture keeps the month and day order fixed whatever the machine's
                         ' regional settings.
-                        strSQLArray.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spSQLParameter.ParameterName.Substring(1) & " = #{0}#", spSQLParameter.Value))
+                        strSQLArray.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spSQLParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spSQLParameter.Value))
                     ElseIf IsNumeric(spSQLParameter.Value) Then
                         ' The invariant number format keeps the decimal separator a period, so 1.5
                         ' is written as 1.5 and not 1,5 on a machine that uses comma decimals.

@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 					ElseIf TypeOf (spPram.Value) Is DateTime Then
 						' Invariant culture keeps the #...# date literal independent of the
 						' machine's regional settings.
-						lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spPram.ParameterName.Substring(1) & " = #{0}#", spPram.Value))
+						lstrFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spPram.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spPram.Value))
 					ElseIf IsNumeric(spPram.Value) Then
 						' Invariant culture writes a decimal point rather than a local decimal
 						' comma.

@@ -564,7 +564,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 						' DATE/TIME FIELD
 
-						aslstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						aslstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 
 						' NUMERIC FIELD
@@ -643,7 +643,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 						' DATE/TIME FIELD
 
-						aslstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						aslstWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 
 						' NUMERIC FIELD

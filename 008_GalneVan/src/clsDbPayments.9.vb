@@ -294,7 +294,7 @@ Partial Public NotInheritable Class clsDbPayments
                         ' Invariant culture writes the date in month/day/year order inside #...#.
                         ' The filter expression parses that form whatever the machine's regional
                         ' settings.
-                        lsFilterSegments.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName().Substring(1) & " = #{0}#", spParameter.Value))
+                        lsFilterSegments.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName().Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParameter.Value))
                     ElseIf IsNumeric(spParameter.Value) Then
                         ' Invariant number format keeps '.' as the decimal separator, so 12.5
                         ' stays 12.5 rather than 12,5.
@@ -347,7 +347,7 @@ Partial Public NotInheritable Class clsDbPayments
                     ElseIf TypeOf (spParameter.Value) Is Boolean Then
                         lsFilterSegments.Add(spParameter.ParameterName.Substring(1) & " = " & CStr(CBool(spParameter.Value)))
                     ElseIf TypeOf (spParameter.Value) Is Date Then
-                        lsFilterSegments.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName().Substring(1) & " = #{0}#", spParameter.Value))
+                        lsFilterSegments.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName().Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParameter.Value))
                     ElseIf IsNumeric(spParameter.Value) Then
                         lsFilterSegments.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParameter.ParameterName().Substring(1) & " = {0}", spParameter.Value))
                     ElseIf TypeOf (spParameter.Value) Is System.Guid Then

@@ -70,7 +70,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     ElseIf TypeOf spmParam.Value Is Boolean Then
                         alstConditions.Add(spmParam.ParameterName.Substring(1) & " = " & CStr(CBool(spmParam.Value)))
                     ElseIf TypeOf spmParam.Value Is Date Then
-                        alstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spmParam.ParameterName.Substring(1) & " = #{0}#", spmParam.Value))
+                        alstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spmParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spmParam.Value))
                     ElseIf IsNumeric(spmParam.Value) Then
                         alstConditions.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spmParam.ParameterName.Substring(1) & " = {0}", spmParam.Value))
                     ElseIf TypeOf spmParam.Value Is System.Guid Then
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     ElseIf TypeOf spmParam.Value Is Boolean Then
                         alstConditions.Add(spmParam.ParameterName.Substring(1) & " = " & CStr(CBool(spmParam.Value)))
                     ElseIf TypeOf spmParam.Value Is Date Then
-                        alstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spmParam.ParameterName.Substring(1) & " = #{0}#", spmParam.Value))
+                        alstConditions.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spmParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spmParam.Value))
                     ElseIf IsNumeric(spmParam.Value) Then
                         alstConditions.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spmParam.ParameterName.Substring(1) & " = {0}", spmParam.Value))
                     ElseIf TypeOf spmParam.Value Is System.Guid Then

@@ -29,7 +29,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                     ElseIf TypeOf spParam.Value Is DateTime Then
                         ' Dates are written between # marks with invariant formatting so the
                         ' filter parses the same way under any regional setting.
-                        lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant formatting keeps '.' as the decimal separator, so 1.5 is never
                         ' written as 1,5.
@@ -81,7 +81,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then

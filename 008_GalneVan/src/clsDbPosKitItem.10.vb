@@ -648,7 +648,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                         ' The invariant culture fixes the month and day order and the separators,
                         ' so the #...# literal parses the same under any machine locale.
                         lstrSelectCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                                               prmLoop.ParameterName.Substring(1) & " = #{0}#", prmLoop.Value))
+                                               prmLoop.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", prmLoop.Value))
 
                     ElseIf IsNumeric(prmLoop.Value) Then
                         ' The invariant number format keeps "." as the decimal separator, so 1.5
@@ -730,7 +730,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 
                     ElseIf TypeOf prmLoop.Value Is Date Then
                         lstrSelectCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                                               prmLoop.ParameterName.Substring(1) & " = #{0}#", prmLoop.Value))
+                                               prmLoop.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", prmLoop.Value))
 
                     ElseIf IsNumeric(prmLoop.Value) Then
                         lstrSelectCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, _

@@ -648,7 +648,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                         ' Dates are written between # signs in the invariant culture format,
                         ' so the month and day order the expression parser reads does not
                         ' depend on the culture of the machine running it.
-                        aliParamList.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName.Substring(1) & " = #{0}#", spParameter.Value))
+                        aliParamList.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParameter.Value))
                     ElseIf IsNumeric(spParameter.Value) Then
                         ' Numbers are formatted with the invariant culture so the decimal
                         ' separator is always '.', e.g. 2.5 rather than "2,5", which the
@@ -720,7 +720,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                     ElseIf TypeOf spParameter.Value Is Boolean Then
                         aliParamList.Add(spParameter.ParameterName.Substring(1) & " = " & CBool(spParameter.Value))
                     ElseIf TypeOf spParameter.Value Is Date Then
-                        aliParamList.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName.Substring(1) & " = #{0}#", spParameter.Value))
+                        aliParamList.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParameter.Value))
                     ElseIf IsNumeric(spParameter.Value) Then
                         aliParamList.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParameter.ParameterName.Substring(1) & " = {0}", spParameter.Value))
                     ElseIf TypeOf spParameter.Value Is Guid Then

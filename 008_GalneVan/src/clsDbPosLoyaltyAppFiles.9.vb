@@ -151,7 +151,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                     ElseIf TypeOf aspParam.Value Is Date Then
                         ' Invariant culture gives a month-first date between # signs, the form
                         ' DataTable filter expressions read, whatever the machine's culture.
-                        asFields.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        asFields.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                     ElseIf IsNumeric(aspParam.Value) Then
                         ' Invariant culture keeps '.' as the decimal separator, so 2.5 is
                         ' written as 2.5 and not 2,5 under a comma culture.
@@ -211,7 +211,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                     ElseIf TypeOf aspParam.Value Is Boolean Then
                         asFields.Add(aspParam.ParameterName.Substring(1) & " = " & CBool(aspParam.Value))
                     ElseIf TypeOf aspParam.Value Is Date Then
-                        asFields.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        asFields.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                     ElseIf IsNumeric(aspParam.Value) Then
                         asFields.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParam.ParameterName.Substring(1) & " = {0}", aspParam.Value))
                     ElseIf TypeOf aspParam.Value Is Guid Then

@@ -386,9 +386,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                     ElseIf TypeOf sqlParameter.Value Is Boolean Then
                         astrFilters.Add(sqlParameter.ParameterName.Substring(1) & " = " & CBool(sqlParameter.Value))
                     ElseIf TypeOf sqlParameter.Value Is DateTime Then
-                        ' The invariant general format gives month/day/year with no fractional
-                        ' seconds, so a stored value with milliseconds never equals this filter.
-                        astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0}#", sqlParameter.Value))
+                        ' The invariant culture gives month/day/year with fractional seconds, so a
+                        ' stored value with milliseconds equals this filter.
+                        astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sqlParameter.Value))
                     ElseIf IsNumeric(sqlParameter.Value) Then
                         astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, sqlParameter.ParameterName.Substring(1) & " = {0}", sqlParameter.Value))
                     ElseIf TypeOf sqlParameter.Value Is Guid Then
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                     ElseIf TypeOf sqlParameter.Value Is Boolean Then
                         astrFilters.Add(sqlParameter.ParameterName.Substring(1) & " = " & CBool(sqlParameter.Value))
                     ElseIf TypeOf sqlParameter.Value Is DateTime Then
-                        astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0}#", sqlParameter.Value))
+                        astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sqlParameter.Value))
                     ElseIf IsNumeric(sqlParameter.Value) Then
                         astrFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, sqlParameter.ParameterName.Substring(1) & " = {0}", sqlParameter.Value))
                     ElseIf TypeOf sqlParameter.Value Is Guid Then

@@ -237,7 +237,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                     ElseIf TypeOf spParam.Value Is Date
                         ' The invariant culture keeps day and month order the same whatever the
                         ' thread culture is.
-                        sa_where.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        sa_where.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value)
                         ' Invariant formatting writes 2.5 rather than "2,5", which the filter
                         ' parser would not read as one number.
@@ -289,7 +289,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                     ElseIf TypeOf spParam.Value Is Boolean
                         sa_where.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CType(spParam.Value, Boolean)))
                     ElseIf TypeOf spParam.Value Is Date
-                        sa_where.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        sa_where.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value)
                         sa_where.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid

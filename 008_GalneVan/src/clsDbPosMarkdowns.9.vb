@@ -459,7 +459,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                     ElseIf TypeOf (sqlParam.Value) Is DateTime Then
                         ' Filter expressions read dates between '#' marks. The invariant format
                         ' keeps the text independent of the machine's regional settings.
-                        aList.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParam.ParameterName.Substring(1) & " = #{0}#", sqlParam.Value))
+                        aList.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sqlParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sqlParam.Value))
                     ElseIf IsNumeric(sqlParam.Value) Then
                         ' InvariantCulture keeps '.' as the decimal separator whatever the UI
                         ' culture is. Example: 12.5 gives "POSMarkdownAmount = 12.5", not "12,5".
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                     ElseIf TypeOf (p.Value) Is Boolean Then
                         aList.Add(p.ParameterName.Substring(1) & " = " & CBool(p.Value))
                     ElseIf TypeOf (p.Value) Is DateTime Then
-                        aList.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0}#", p.Value))
+                        aList.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", p.Value))
                     ElseIf IsNumeric(p.Value) Then
                         aList.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, p.ParameterName.Substring(1) & " = {0}", p.Value))
                     ElseIf TypeOf (p.Value) Is Guid Then

@@ -455,7 +455,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
                         ' Formatted with the invariant culture so that the #...# date literal
                         ' is read the same way under any regional setting.
                         lstWheres.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                                                    pParam.ParameterName.Substring(1) & " = #{0}#", pParam.Value))
+                                                    pParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
                     ElseIf IsNumeric(pParam.Value) Then
                         ' The invariant number format keeps a period as the decimal separator,
                         ' which the filter syntax needs, so 12.5 is written as 12.5 and not
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
                         lstWheres.Add(pParam.ParameterName.Substring(1) & " = " & CBool(pParam.Value))
                     ElseIf TypeOf pParam.Value Is DateTime Then
                         lstWheres.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                                                    pParam.ParameterName.Substring(1) & " = #{0}#", pParam.Value))
+                                                    pParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
                     ElseIf IsNumeric(pParam.Value) Then
                         lstWheres.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, _
                                                     pParam.ParameterName.Substring(1) & " = {0}", pParam.Value))

@@ -122,7 +122,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     ElseIf TypeOf spParam.Value Is Date Then
                         ' Invariant culture keeps the #...# date literal independent of the
                         ' machine's regional settings.
-                        lstSelect.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstSelect.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant culture keeps "." as the decimal separator, so 12.5 is written
                         ' as 12.5 and not 12,5.
@@ -182,7 +182,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstSelect.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
-                        lstSelect.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstSelect.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstSelect.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then

@@ -584,7 +584,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 					ElseIf TypeOf spParam.Value Is DateTime Then
 						' Yes - add date delimiters and format the date appropriately
-						asWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						asWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
 					ElseIf IsNumeric(spParam.Value) Then
 						' Yes - format the number appropriately
@@ -660,7 +660,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 					ElseIf TypeOf spParam.Value Is DateTime Then
 						' Yes - add date delimiters and format the date appropriately
-						asWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						asWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
 					ElseIf IsNumeric(spParam.Value) Then
 						' Yes - format the number appropriately

@@ -267,7 +267,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                     ElseIf TypeOf spCurrent.Value Is Date Then
                         ' Select expressions read #...# dates in invariant format, so a user
                         ' culture such as dd/MM cannot swap day and month.
-                        lstWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0}#", spCurrent.Value))
+                        lstWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spCurrent.Value))
                     ElseIf IsNumeric(spCurrent.Value) Then
                         ' Invariant formatting keeps a decimal point, so 1.5 never becomes "1,5"
                         ' in the expression.
@@ -317,7 +317,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                     ElseIf TypeOf spCurrent.Value Is Boolean Then
                         lstWhere.Add(spCurrent.ParameterName.Substring(1) & " = " & CStr(CBool(spCurrent.Value)))
                     ElseIf TypeOf spCurrent.Value Is Date Then
-                        lstWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0}#", spCurrent.Value))
+                        lstWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spCurrent.Value))
                     ElseIf IsNumeric(spCurrent.Value) Then
                         lstWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spCurrent.ParameterName.Substring(1) & " = {0}", spCurrent.Value))
                     ElseIf TypeOf spCurrent.Value Is Guid Then

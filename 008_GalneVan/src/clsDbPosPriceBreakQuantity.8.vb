@@ -369,7 +369,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 						' accepts as boolean literals.
 						lstrWhereClauses.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 					ElseIf TypeOf spParam.Value Is Date Then
-						lstrWhereClauses.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstrWhereClauses.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' The invariant culture always writes '.' as the decimal separator. For
 						' example, 12.5 gives "BreakQuantity = 12.5" even when the current culture
@@ -430,7 +430,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 					ElseIf TypeOf spParam.Value Is Boolean Then
 						lstrWhereClauses.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 					ElseIf TypeOf spParam.Value Is Date Then
-						lstrWhereClauses.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstrWhereClauses.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						lstrWhereClauses.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
 					ElseIf TypeOf spParam.Value Is Guid Then

@@ -296,7 +296,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 					ElseIf TypeOf spParam.Value Is Date Then
 						' Dates must be wrapped in #
 						astrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-							 spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+							 spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' Numeric values can be validated a bit further, which allows us to include
 						' them less quotes
@@ -367,7 +367,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 					ElseIf TypeOf spParam.Value Is Date Then
 						' Dates must be wrapped in #
 						astrWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-							 spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+							 spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' Numeric values can be validated a bit further, which allows us to include
 						' them less quotes

@@ -564,7 +564,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
           ElseIf TypeOf sqlParameter.Value Is DateTime Then
             ' Dates are written as a #...# literal in invariant month-first form, so the filter
             ' reads the same under every culture.
-            alstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0}#", sqlParameter.Value))
+            alstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sqlParameter.Value))
           ElseIf IsNumeric(sqlParameter.Value) Then
             ' Invariant formatting keeps "." as the decimal separator, giving 1.5 rather than
             ' "1,5" under a comma-decimal culture.
@@ -629,7 +629,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
           ElseIf TypeOf sqlParameter.Value Is Boolean Then
             alstrWhere.Add(sqlParameter.ParameterName.Substring(1) & " = " & CBool(sqlParameter.Value))
           ElseIf TypeOf sqlParameter.Value Is DateTime Then
-            alstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0}#", sqlParameter.Value))
+            alstrWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sqlParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sqlParameter.Value))
           ElseIf IsNumeric(sqlParameter.Value) Then
             'the following is locale safe
             alstrWhere.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, sqlParameter.ParameterName.Substring(1) & " = {0}", sqlParameter.Value))

@@ -97,7 +97,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					ElseIf TypeOf spParam.Value Is Date Then
 						' The invariant culture keeps the date inside #...# readable by the filter
 						' parser on any regional setting.
-						lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' The invariant number format makes a decimal 12.5 render as 12.5, not
 						' 12,5, whatever the thread culture is.
@@ -149,7 +149,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					ElseIf TypeOf spParam.Value Is Boolean Then
 						lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 					ElseIf TypeOf spParam.Value Is Date Then
-						lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						lstFilter.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
 					ElseIf TypeOf spParam.Value Is Guid Then

@@ -338,7 +338,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                     ElseIf TypeOf spParam.Value Is Date Then
                         ' Invariant formatting makes the date text independent of the user's
                         ' culture.
-                        alWhereClauses.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        alWhereClauses.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant formatting always writes '.' as the decimal separator, so 2.5
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                         alWhereClauses.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
 
                     ElseIf TypeOf spParam.Value Is Date Then
-                        alWhereClauses.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        alWhereClauses.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then
                         alWhereClauses.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))

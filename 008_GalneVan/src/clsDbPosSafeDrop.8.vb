@@ -372,7 +372,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 					ElseIf TypeOf (aspParam.Value) Is Date Then
 						' Dates go between # marks in invariant format, as the Select
 						' expression syntax requires, whatever the current culture.
-						lst.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+						lst.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
 					ElseIf IsNumeric(aspParam.Value) Then
 						' The invariant format keeps the decimal point. 12.5 is written
 						' "12.5", never "12,5".
@@ -428,7 +428,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 					ElseIf TypeOf (aspParam.Value) Is Boolean Then
 						lst.Add(aspParam.ParameterName.Substring(1) & " = " & CBool(aspParam.Value))
 					ElseIf TypeOf (aspParam.Value) Is Date Then
-						lst.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+						lst.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
 					ElseIf IsNumeric(aspParam.Value) Then
 						lst.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParam.ParameterName.Substring(1) & " = {0}", aspParam.Value))
 					ElseIf TypeOf (aspParam.Value) Is Guid Then

@@ -373,7 +373,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                         lstrCriteria.Add(par.ParameterName.Substring(1) & " = " & CStr(CType(par.Value, Boolean)))
                     ElseIf TypeOf par.Value Is Date Then
                         ' Add date criteria to string list
-                        lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, par.ParameterName.Substring(1) & " = #{0}#", par.Value))
+                        lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, par.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", par.Value))
                     ElseIf IsNumeric(par.Value) Then
                         ' Add numeric criteria to string list
                         lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, par.ParameterName.Substring(1) & " = {0}", par.Value))
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                         lstrCriteria.Add(par.ParameterName.Substring(1) & " = " & CStr(CType(par.Value, Boolean)))
                     ElseIf TypeOf par.Value Is Date Then
                         ' Add date criteria to string list
-                        lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, par.ParameterName.Substring(1) & " = #{0}#", par.Value))
+                        lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, par.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", par.Value))
                     ElseIf IsNumeric(par.Value) Then
                         ' Add numeric criteria to string list
                         lstrCriteria.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, par.ParameterName.Substring(1) & " = {0}", par.Value))

@@ -377,7 +377,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 					ElseIf TypeOf pmParameter.Value Is DateTime Then
 						' Invariant culture keeps the date inside # # readable by Select whatever
 						' the current culture.
-						strConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pmParameter.ParameterName.Substring(1) & " = #{0}#", pmParameter.Value))
+						strConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pmParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pmParameter.Value))
 					ElseIf IsNumeric(pmParameter.Value) Then
 						' Invariant culture keeps "." as the decimal separator. For example, 12.5
 						' stays "12.5" and not "12,5".
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 					ElseIf TypeOf pmParameter.Value Is Boolean Then
 						strConditions.Add((pmParameter.ParameterName.Substring(1) & " = ") & CBool(pmParameter.Value))
 					ElseIf TypeOf pmParameter.Value Is DateTime Then
-						strConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pmParameter.ParameterName.Substring(1) & " = #{0}#", pmParameter.Value))
+						strConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pmParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pmParameter.Value))
 					ElseIf IsNumeric(pmParameter.Value) Then
 						strConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, pmParameter.ParameterName.Substring(1) & " = {0}", pmParameter.Value))
 					ElseIf TypeOf pmParameter.Value Is Guid Then

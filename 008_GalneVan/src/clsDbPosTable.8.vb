@@ -385,7 +385,7 @@ Partial Public NotInheritable Class clsDbPosTable
 					ElseIf TypeOf (sp.Value) Is Date Then
 						' Invariant formatting keeps the #...# literal readable by the expression
 						' parser whatever the current culture.
-						aslFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						aslFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 					ElseIf IsNumeric(sp.Value) Then ' For some reason, IsNumeric returns True if sp.Value is a Boolean...
 						' Invariant formatting writes 2.5 rather than "2,5" under a comma-decimal
 						' culture.
@@ -427,7 +427,7 @@ Partial Public NotInheritable Class clsDbPosTable
 					ElseIf TypeOf (sp.Value) Is Boolean Then
 						aslFilter.Add(sp.ParameterName.Substring(1) & " = " & CBool(sp.Value))
 					ElseIf TypeOf (sp.Value) Is Date Then
-						aslFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						aslFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 					ElseIf IsNumeric(sp.Value) Then ' For some reason, IsNumeric returns True if sp.Value is a Boolean...
 						aslFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, sp.ParameterName.Substring(1) & " = {0}", sp.Value))
 					ElseIf TypeOf (sp.Value) Is Guid Then

@@ -120,7 +120,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 					ElseIf TypeOf (pParam.Value) Is Date Then
 						' Dates use #...# delimiters in invariant format so the filter parses the
 						' same under any regional setting.
-						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) + " = #{0}#", pParam.Value))
+						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
 					ElseIf IsNumeric(pParam.Value) Then
 						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, pParam.ParameterName.Substring(1) + " = {0}", pParam.Value))
 					ElseIf TypeOf (pParam.Value) Is Guid Then
@@ -177,7 +177,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 					ElseIf TypeOf (pParam.Value) Is Boolean Then
 						slFilters.Add(pParam.ParameterName.Substring(1) + " = " + CStr(CBool(pParam.Value)))
 					ElseIf TypeOf (pParam.Value) Is Date Then
-						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) + " = #{0}#", pParam.Value))
+						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParam.Value))
 					ElseIf IsNumeric(pParam.Value) Then
 						slFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, pParam.ParameterName.Substring(1) + " = {0}", pParam.Value))
 					ElseIf TypeOf (pParam.Value) Is Guid Then

@@ -296,7 +296,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
       ' Select expressions read dates inside #...# and numbers in invariant format, so the
       ' current culture must not shape the literal. Example: 2.50D gives "Value = 2.50", never
       ' "Value = 2,50".
-      lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+      lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
      ElseIf IsNumeric(spParam.Value) Then
       lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
      ElseIf TypeOf spParam.Value Is Guid Then
@@ -344,7 +344,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
      ElseIf TypeOf spParam.Value Is Boolean Then
       lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
      ElseIf TypeOf spParam.Value Is DateTime Then
-      lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+      lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
      ElseIf IsNumeric(spParam.Value) Then
       lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
      ElseIf TypeOf spParam.Value Is Guid Then

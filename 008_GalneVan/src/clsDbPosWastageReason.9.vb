@@ -30,7 +30,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 					ElseIf TypeOf spParam.Value Is Date Then
 						' Invariant culture keeps the #...# date literal in a form the filter
 						' parser reads, whatever the machine's regional settings.
-						aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						' Invariant culture always writes '.' as the decimal separator, so 1.5
 						' never becomes "1,5" in the filter.
@@ -90,7 +90,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 					ElseIf TypeOf spParam.Value Is Boolean Then
 						aryWhere.Add(spParam.ParameterName.Substring(1) & " = " & CType(spParam.Value, Boolean).ToString)
 					ElseIf TypeOf spParam.Value Is Date Then
-						aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+						aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 					ElseIf IsNumeric(spParam.Value) Then
 						aryWhere.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
 					ElseIf TypeOf spParam.Value Is Guid Then

@@ -322,7 +322,7 @@ Partial Public NotInheritable Class clsDbProduct
 						' The invariant format writes the date month first inside # delimiters,
 						' which DataTable expressions read the same way whatever the user's
 						' culture.
-						aryWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParameter.ParameterName.Substring(1) & " = #{0}#", pParameter.Value))
+						aryWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParameter.Value))
 					ElseIf IsNumeric(pParameter.Value) Then
 						' The invariant number format always uses '.' as the decimal separator, so
 						' 1.5 stays 1.5 rather than becoming 1,5 under a comma culture.
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbProduct
 					ElseIf TypeOf pParameter.Value Is Boolean Then
 						aryWhere.Add(pParameter.ParameterName.Substring(1) & " = " & CType(CType(pParameter.Value, Boolean), String))
 					ElseIf TypeOf pParameter.Value Is Date Then
-						aryWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParameter.ParameterName.Substring(1) & " = #{0}#", pParameter.Value))
+						aryWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, pParameter.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pParameter.Value))
 					ElseIf IsNumeric(pParameter.Value) Then
 						aryWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, pParameter.ParameterName.Substring(1) & " = {0}", pParameter.Value))
 					ElseIf TypeOf pParameter.Value Is Guid Then

@@ -570,7 +570,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                         ' The DataTable filter syntax expects dates between # signs, and
                         ' formatting them in the invariant culture keeps the result independent of
                         ' the machine's regional settings.
-                        alWhereParams.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0}#", spParam.Value))
+                        alWhereParams.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant number format writes 12.5 rather than 12,5, even on a
                         ' machine whose culture uses a decimal comma, so the filter parser reads

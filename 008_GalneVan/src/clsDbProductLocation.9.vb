@@ -86,7 +86,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                         ' order whatever the machine's culture is.
                         asClauses.Add(String.Format(
                            System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat,
-                           spParam.ParameterName.Substring(1) & " = #{0}#",
+                           spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                            spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then
@@ -156,7 +156,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                     ElseIf TypeOf (spParam.Value) Is DateTime Then
                         asClauses.Add(String.Format(
                            System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat,
-                           spParam.ParameterName.Substring(1) & " = #{0}#",
+                           spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                            spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then

@@ -430,7 +430,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                         ElseIf TypeOf aspParam.Value Is Date Then
                             ' The invariant culture gives a fixed month/day/year order inside
                             ' #...#, whatever the machine's regional settings are.
-                            lstParams.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                            lstParams.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                         ElseIf IsNumeric(aspParam.Value) Then
                             ' The invariant culture writes '.' as the decimal separator, e.g. 2.5
                             ' stays "2.5" on a machine whose own culture writes "2,5".
@@ -490,7 +490,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                         ElseIf TypeOf aspParam.Value Is Boolean Then
                             lstParams.Add(aspParam.ParameterName.Substring(1) & " = " & CType(aspParam.Value, Boolean))
                         ElseIf TypeOf aspParam.Value Is Date Then
-                            lstParams.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                            lstParams.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                         ElseIf IsNumeric(aspParam.Value) Then
                             lstParams.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParam.ParameterName.Substring(1) & " = {0}", aspParam.Value))
                         ElseIf TypeOf aspParam.Value Is Guid Then

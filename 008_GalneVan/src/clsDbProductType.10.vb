@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbProductType
                                 ' Invariant culture keeps the month and day order independent of
                                 ' the machine culture. DataTable expressions read #...# dates the
                                 ' same way.
-                                listSelectFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, (spParam.ParameterName.Substring(1) + " = #{0}#"), spParam.Value))
+                                listSelectFilters.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, (spParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#"), spParam.Value))
                             Else
                                 ' This comes after the String, Boolean and DateTime checks, so
                                 ' numeric-looking strings and booleans keep their quoted forms

@@ -856,7 +856,7 @@ Partial Public NotInheritable Class clsDbProductType
                         ' Select expressions delimit dates with #. Formatting with the invariant
                         ' culture keeps the order of month and day and the separators independent
                         ' of the machine's regional settings.
-                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0}#", spParam.Value))
+                        astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) + " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
 
                     ElseIf IsNumeric(spParam.Value) Then
 

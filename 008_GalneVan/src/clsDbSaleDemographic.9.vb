@@ -171,7 +171,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                         lstWhereFields.Add(pspParam.ParameterName.Substring(1) & " = " & CType(pspParam.Value, Boolean))
                     ElseIf TypeOf pspParam.Value Is DateTime Then
                         lstWhereFields.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat,
-                                                         pspParam.ParameterName.Substring(1) & " = #{0}#", pspParam.Value))
+                                                         pspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pspParam.Value))
                     ElseIf IsNumeric(pspParam.Value) Then
                         lstWhereFields.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat,
                                                          pspParam.ParameterName.Substring(1) & " = {0}", pspParam.Value))
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                         lstWhereFields.Add(pspParam.ParameterName.Substring(1) & " = " & CType(pspParam.Value, Boolean))
                     ElseIf TypeOf pspParam.Value Is DateTime Then
                         lstWhereFields.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat,
-                                                         pspParam.ParameterName.Substring(1) & " = #{0}#", pspParam.Value))
+                                                         pspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", pspParam.Value))
                     ElseIf IsNumeric(pspParam.Value) Then
                         lstWhereFields.Add(String.Format(Globalization.CultureInfo.InvariantCulture.NumberFormat,
                                                          pspParam.ParameterName.Substring(1) & " = {0}", pspParam.Value))

@@ -382,7 +382,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 						' Dates and numbers use the invariant culture so the filter parses the
 						' same on any machine locale. For example, 1.5 is written "1.5", not
 						' "1,5".
-						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 					ElseIf IsNumeric(sp.Value) Then
 						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, sp.ParameterName.Substring(1) & " = {0}", sp.Value))
 					ElseIf TypeOf sp.Value Is Guid Then
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 					ElseIf TypeOf sp.Value Is Boolean Then
 						aFilterBits.Add(sp.ParameterName.Substring(1) & " = " & CType(CBool(sp.Value), String))
 					ElseIf TypeOf sp.Value Is Date Then
-						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
 					ElseIf IsNumeric(sp.Value) Then
 						aFilterBits.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, sp.ParameterName.Substring(1) & " = {0}", sp.Value))
 					ElseIf TypeOf sp.Value Is Guid Then

@@ -27,11 +27,11 @@ Partial Public NotInheritable Class clsDbSales
                         '--- the string comparison when Access casts a boolean to string is "True" or "False"
                         asCriteria.Add(sp.ParameterName.Substring(1) & " = " & CBool(sp.Value))
                     ElseIf TypeOf sp.Value Is DateTime Then
-                        ' The invariant general pattern writes the value month first inside #
+                        ' The invariant culture writes the value month first inside #
                         ' delimiters, which the DataColumn expression parser reads as a date
-                        ' literal. The literal holds whole seconds only, so a stored value with
-                        ' fractional seconds does not compare equal.
-                        asCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+                        ' literal. The literal keeps fractional seconds, so a stored value with
+                        ' them compares equal.
+                        asCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
                     ElseIf IsNumeric(sp.Value) Then
                         ' The invariant format keeps "." as the decimal separator, so 12.5 is
                         ' written as "fldSaleDiscount = 12.5" whatever the machine culture; a
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class clsDbSales
                         '--- the string comparison when Access casts a boolean to string is "True" or "False"
                         asCriteria.Add(sp.ParameterName.Substring(1) & " = " & CBool(sp.Value))
                     ElseIf TypeOf sp.Value Is DateTime Then
-                        asCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0}#", sp.Value))
+                        asCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, sp.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", sp.Value))
                     ElseIf IsNumeric(sp.Value) Then
                         asCriteria.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, sp.ParameterName.Substring(1) & " = {0}", sp.Value))
                     ElseIf TypeOf sp.Value Is Guid Then

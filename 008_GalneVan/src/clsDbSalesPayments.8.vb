@@ -407,7 +407,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                         ' Dates are wrapped in # and formatted with the invariant culture, so the
                         ' literal has the same month and day order whatever the machine's regional
                         ' settings.
-                        lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' Invariant number formatting keeps the decimal separator a period, so
                         ' 12.5 is written as 12.5 and never 12,5 on a comma-decimal locale.
@@ -457,7 +457,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstWhere.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is Date Then
-                        lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstWhere.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is System.Guid Then

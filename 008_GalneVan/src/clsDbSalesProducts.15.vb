@@ -485,7 +485,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
                         ' Dates are written inside # in invariant-culture format, so the
                         ' expression parser reads them the same whatever the machine's regional
                         ' settings.
-                        aslWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+                        aslWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
                     ElseIf IsNumeric(aspParam.Value) Then
                         ' The invariant number format keeps "." as the decimal separator, so 2.5
                         ' is written "2.5" rather than "2,5" under a comma-decimal culture.

@@ -41,7 +41,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
                     ElseIf TypeOf spParam.Value Is DateTime Then
                         ' Dates go between # marks and are formatted with the invariant culture.
                         ' This keeps the text the same whatever culture the till runs under.
-                        lstFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilters.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant number format always writes "." as the decimal separator,
                         ' so 12.5 stays 12.5 and not 12,5. That matters because the expression

@@ -23,7 +23,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         astrParts.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
-                        astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is System.Guid Then
@@ -65,7 +65,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         astrParts.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
-                        astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         astrParts.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is System.Guid Then

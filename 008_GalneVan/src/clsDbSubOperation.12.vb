@@ -446,7 +446,7 @@ Partial Public NotInheritable Class clsDbSubOperation
 						' The invariant culture gives month/day/year with a 24-hour time inside #
 						' marks, which is the form the expression parser reads regardless of the
 						' machine's culture.
-						aclsWhereClause.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+						aclsWhereClause.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
 					ElseIf IsNumeric(aspParam.Value) Then
 						' The invariant culture keeps '.' as the decimal separator. A weight of
 						' 12.5 becomes "fldSubOperationWeight = 12.5" even where the local culture
@@ -507,7 +507,7 @@ Partial Public NotInheritable Class clsDbSubOperation
 					ElseIf TypeOf aspParam.Value Is Boolean Then
 						aclsWhereClause.Add(aspParam.ParameterName.Substring(1) & " = " & CBool(aspParam.Value))
 					ElseIf TypeOf aspParam.Value Is Date Then
-						aclsWhereClause.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0}#", aspParam.Value))
+						aclsWhereClause.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, aspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", aspParam.Value))
 					ElseIf IsNumeric(aspParam.Value) Then
 						aclsWhereClause.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, aspParam.ParameterName.Substring(1) & " = {0}", aspParam.Value))
 					ElseIf TypeOf aspParam.Value Is Guid Then

@@ -260,7 +260,7 @@ Partial Public NotInheritable Class clsDbSupplier
                     ElseIf TypeOf (arsParam.Value) Is Date Then
                         ' Invariant formatting inside #...# makes the date literal independent of
                         ' the user's regional settings.
-                        aslConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, arsParam.ParameterName.Substring(1) & " = #{0}#", arsParam.Value))
+                        aslConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, arsParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", arsParam.Value))
                     ElseIf IsNumeric(arsParam.Value) Then
                         ' Invariant formatting always writes a dot as the decimal separator, so
                         ' 1.5 stays 1.5 under a comma-decimal locale.
@@ -328,7 +328,7 @@ Partial Public NotInheritable Class clsDbSupplier
                     ElseIf TypeOf (arsParam.Value) Is Boolean Then
                         aslConditions.Add(arsParam.ParameterName.Substring(1) & " = " & CBool(arsParam.Value))
                     ElseIf TypeOf (arsParam.Value) Is Date Then
-                        aslConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, arsParam.ParameterName.Substring(1) & " = #{0}#", arsParam.Value))
+                        aslConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, arsParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", arsParam.Value))
                     ElseIf IsNumeric(arsParam.Value) Then
                         aslConditions.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, arsParam.ParameterName.Substring(1) & " = {0}", arsParam.Value))
                     ElseIf TypeOf (arsParam.Value) Is System.Guid Then

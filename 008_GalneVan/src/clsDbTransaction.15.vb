@@ -445,9 +445,9 @@ Partial Public NotInheritable Class clsDbTransaction
                         asbConditions.Add(spCurrent.ParameterName.Substring(1) & " = " & CBool(spCurrent.Value))
                     ElseIf TypeOf spCurrent.Value Is Date Then
                         ' The invariant format puts month before day, as the #...# literal
-                        ' expects. The general pattern has whole seconds only, so a stored value
-                        ' with milliseconds will not compare equal.
-                        asbConditions.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0}#", spCurrent.Value))
+                        ' expects. Fractional seconds are kept, so a stored value with
+                        ' milliseconds compares equal.
+                        asbConditions.Add(String.Format(Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spCurrent.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spCurrent.Value))
                     ElseIf IsNumeric(spCurrent.Value) Then
                         ' Strings are handled above, so this only sees non-string numeric values.
                         ' The invariant format keeps '.' as the decimal separator on any locale,

@@ -77,7 +77,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                         lstWhere.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
                         lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat,
-                                                  spParam.ParameterName.Substring(1) & " = #{0}#",
+                                                  spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                                                   spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstWhere.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat,
@@ -132,7 +132,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                         lstWhere.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is Date Then
                         lstWhere.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat,
-                                                  spParam.ParameterName.Substring(1) & " = #{0}#",
+                                                  spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#",
                                                   spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstWhere.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat,

@@ -238,10 +238,10 @@ Partial Public NotInheritable Class clsDbxDBSynch
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        ' The invariant culture writes the general month/day/year
-                        ' hours:minutes:seconds pattern. The expression parser reads that between
+                        ' The invariant culture writes month/day/year
+                        ' hours:minutes:seconds with fractional seconds. The expression parser reads that between
                         ' # marks whatever the current culture is.
-                        lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant format keeps '.' as the decimal separator, so 1.5 is
                         ' written "1.5" and never "1,5".
@@ -292,7 +292,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstFilter.Add(spParam.ParameterName.Substring(1) & " = " & CStr(CBool(spParam.Value)))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstFilter.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then

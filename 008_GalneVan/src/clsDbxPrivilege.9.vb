@@ -498,7 +498,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
 	                        ' Invariant culture gives a month-first date inside #...#, which
 	                        ' DataTable expressions expect whatever the machine's regional
 	                        ' settings are.
-	                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0}#", p.Value))
+	                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", p.Value))
 	                    ElseIf IsNumeric(p.Value) Then
 	                        ' Invariant formatting keeps a dot as the decimal separator. For
 	                        ' example 12.5 stays 12.5 instead of becoming 12,5 on a comma culture,
@@ -561,7 +561,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
 	                    ElseIf TypeOf p.Value Is Boolean Then
 	                        lstFilters.Add(p.ParameterName.Substring(1) & " = " & CStr(CBool(p.Value)))
 	                    ElseIf TypeOf p.Value Is DateTime Then
-	                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0}#", p.Value))
+	                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, p.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", p.Value))
 	                    ElseIf IsNumeric(p.Value) Then
 	                        lstFilters.Add(String.Format(CultureInfo.InvariantCulture.NumberFormat, p.ParameterName.Substring(1) & " = {0}", p.Value))
 	                    ElseIf TypeOf p.Value Is Guid Then
