@@ -155,6 +155,7 @@ Public Class DataLayerTests
         Assert.Equal({"50% Club"}, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("50%")).Select(Function(dr) dr.fldCustomerName).ToArray())
         Assert.Equal(3, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("CLUB")).Count)
         Assert.Equal(1, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("b_")).Count)
+        Assert.Equal(0, clsDbCustomer.GetDataTableLikeSort("[fldCustomerCode]", clsDbCustomer.LikeParamfldCustomerName("0_c")).Count)
     End Sub
 
     <Fact>
