@@ -159,6 +159,15 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub AShiftIsLookedUpInItsLoadedTableByItsOpeningTime()
+        TillDatabase.Create()
+        Dim dtOpen As New Date(2024, 3, 5, 9, 30, 15, 250)
+        Dim lngID = clsDbSalesShift.Insert(dtOpen, dtOpen.AddHours(8), False, "TILL1", "", False)
+        Dim drShift = clsDbSalesShift.LookupDataRowFromTable(clsDbSalesShift.GetDataTable(), clsDbSalesShift.ParamfldSalesShiftOpenDate(dtOpen))
+        Assert.Equal(lngID, drShift.fldSalesShiftID)
+    End Sub
+
+    <Fact>
     Public Sub NullColumnsReadAsTheCallersDefaults()
         Dim strConnection = TillDatabase.Create()
         Dim lngID = InsertCustomer("C1", "Zelda Brown")
