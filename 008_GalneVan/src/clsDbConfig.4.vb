@@ -10,9 +10,8 @@ Partial Public NotInheritable Class clsDbConfig
     ''' parenthesis throws ArgumentException.
     ''' </summary>
     Private Shared Function CheckOrderBy(strOrderBy As String) As String
-        ' The pattern ends in *, so an empty string matches, and Nothing skips the test entirely.
-        ' Both come back unchanged and leave the ORDER BY clause empty, which the server then
-        ' rejects.
+        ' Nothing and an empty string give (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy, "strOrderBy")
         End If

@@ -619,9 +619,9 @@ Partial Public NotInheritable Class clsDbDiscountReason
     ' brackets, dots, commas and sort directions
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' A null clause is handed back unchanged rather than rejected.
-        If strOrderBy Is Nothing Then
-            Return strOrderBy
+        ' A null or empty clause gives (SELECT NULL), a sort in no set order, rather than being rejected.
+        If String.IsNullOrEmpty(strOrderBy) Then
+            Return "(SELECT NULL)"
         End If
         ' Only comma-separated column names, optionally bracketed or dotted and each followed by
         ' at most ASC or DESC, are allowed.

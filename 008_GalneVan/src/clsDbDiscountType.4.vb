@@ -9,7 +9,7 @@ Partial Public NotInheritable Class clsDbDiscountType
     ''' </summary>
     Private Shared Function SafeOrderBy(strOrderBy As String) As String
         If String.IsNullOrEmpty(strOrderBy) Then
-            Return strOrderBy
+            Return "(SELECT NULL)"
         End If
         ' The pattern admits only a comma-separated list of column names, each plain or in square
         ' brackets, optionally dotted, and each optionally followed by ASC or DESC.

@@ -816,7 +816,9 @@ Partial Public NotInheritable Class clsDbDiscountType
 	Private Shared Function CheckDiscountTypeOrderBy(ByVal strOrderBy As String) As String
 		' Allows only word characters, brackets, whitespace, commas and periods. For example,
 		' "[fldDiscountTypeDescription] DESC, fldDiscountTypeID" passes, while anything containing
-		' ';', a quote, '(' or '-' throws. Nothing skips the check.
+		' ';', a quote, '(' or '-' throws. Nothing or an empty string gives (SELECT NULL), a sort in
+		' no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If

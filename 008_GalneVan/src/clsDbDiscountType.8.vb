@@ -15,6 +15,7 @@ Partial Public NotInheritable Class clsDbDiscountType
     ''' concatenated straight into the ORDER BY clause.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' \w in .NET also matches Unicode letters, digits and underscore. Every caller runs this
         ' inside its Try, so the ArgumentException reaches the caller wrapped in an
         ' ApplicationException, before any connection is opened.

@@ -6,10 +6,11 @@ Partial Public NotInheritable Class clsDbOperator
 #Region " Private Declares "
 
   ''' <summary>
-  ''' Returns the clause as given or throws. Nothing passes through and leaves the statement ending
-  ''' in a bare ORDER BY, which the server rejects, so every Sort overload needs a non-empty clause.
+  ''' Returns the clause as given or throws. Nothing or an empty string gives (SELECT NULL), a sort
+  ''' in no set order.
   ''' </summary>
   Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
+    If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
     ' Only these four sequences are refused. Any other text, including a column name that does not
     ' exist, is appended after ORDER BY unchanged and fails only when the server runs the query.
     If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then

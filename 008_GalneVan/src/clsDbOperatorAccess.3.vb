@@ -9,10 +9,9 @@ Partial Public NotInheritable Class clsDbOperatorAccess
     ''' Allows only column names, brackets, dots, commas and whitespace (e.g. "[fldOperatorCode] DESC, fldAccessID") in an ORDER BY clause.
     ''' </summary>
     Private Shared Function ValidateOrderByClause(ByVal strOrderBy As String) As String
-        ' Nothing is handed back unchanged. An empty string also matches the pattern, because *
-        ' allows zero characters.
-        If strOrderBy Is Nothing Then
-            Return strOrderBy
+        ' Nothing or an empty string gives (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then
+            Return "(SELECT NULL)"
         End If
         ' In .NET, \w also covers digits, the underscore and Unicode letters, so ASC and DESC pass
         ' as plain words. A clause with ';', quotes, '-', '(' or '=' throws here, before any

@@ -6,11 +6,11 @@ Partial Public NotInheritable Class clsDbOperatorAccess
     ''' Guards the text placed after ORDER BY, which cannot be sent as a SqlParameter. It lets
     ''' through only letters, digits, underscore, whitespace, square brackets, commas and dots. For
     ''' example, "[fldAccessID] DESC, fldOperatorCode" passes, while anything with a semicolon,
-    ''' quote, dash or parenthesis throws. Nothing or an empty string is returned unchanged without
-    ''' a check.
+    ''' quote, dash or parenthesis throws. Nothing or an empty string gives (SELECT NULL), a sort in
+    ''' no set order, without a check.
     ''' </summary>
     Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
-        If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' The pattern is anchored at both ends, so every character must be allowed; one other
         ' character anywhere rejects the whole string.
         If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then

@@ -14,6 +14,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
   ''' commas, dots, parentheses and words such as ASC / DESC.
   ''' </summary>
   Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
+    If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
     ' The pattern admits only word characters, whitespace, square brackets, commas, dots and
     ' parentheses. Quotes, semicolons and hyphens are refused, so "[PrefixMatch] DESC, [ID]"
     ' passes and "ID; SELECT 1" fails on the semicolon.

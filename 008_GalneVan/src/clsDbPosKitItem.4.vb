@@ -5,10 +5,11 @@ Partial Public NotInheritable Class clsDbPosKitItem
 #Region "GETTERS"
 
 	''' <summary>
-	''' Returns the sort expression unchanged when it passes. Nothing or an empty string is returned
-	''' without checking, and callers still append it after " ORDER BY ".
+	''' Returns the sort expression unchanged when it passes. Nothing or an empty string gives
+	''' (SELECT NULL), a sort in no set order, without checking.
 	''' </summary>
 	Private Shared Function ValidatedOrderBy(ByVal strOrderBy As String) As String
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		' ORDER BY cannot take a SqlParameter, so the sort text is pasted into the SQL and this
 		' pattern is its only check. Letters, digits, underscores, whitespace, square brackets,
 		' commas and dots pass, so "[ProductCode] DESC, PosKitItemQty" is accepted. Any quote,

@@ -575,12 +575,11 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     ''' <summary>
     ''' Checks a sort expression supplied by the caller before it is joined into ORDER BY.
     ''' Column names cannot be sent as SqlParameters, so this character and term check is the only filter
-    ''' applied to that text. Nothing is rewritten: the input either comes back unchanged or an
-    ''' ApplicationException is thrown.
+    ''' applied to that text. Nothing or an empty string gives (SELECT NULL), a sort in no set order;
+    ''' other input either comes back unchanged or an ApplicationException is thrown.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' Nothing skips the check and is returned as Nothing. An empty string passes the loop
-        ' with zero iterations and comes back empty.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         If strOrderBy IsNot Nothing Then
             For Each chrChar As Char In strOrderBy
                 ' Allowed are letters and digits (Char.IsLetterOrDigit, so non-ASCII letters

@@ -591,6 +591,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     ''' Returns the ORDER BY clause unchanged if it holds only column names, brackets, dots, commas and sort keywords.
     ''' </summary>
     Private Shared Function ValidatedOrderBy(ByVal strOrderBy As String) As String
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' The pattern allows only a comma-separated list of column names, each optionally bracketed
         ' and dot-qualified and optionally followed by ASC or DESC.
         ' "[FileName] DESC, PosLoyaltyAppFileID" passes; anything with a quote, semicolon, hyphen

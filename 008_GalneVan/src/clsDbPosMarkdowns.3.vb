@@ -9,6 +9,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
     '   Allow only column names, brackets, commas, dots and sort words in ORDER BY
     '---------------------------------------------------------------------------
     Private Shared Function SafeOrderBy(strOrderBy As String) As String
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' Only word characters, whitespace, square brackets, commas and dots are allowed, so
         ' "[POSMarkdownName] DESC, POSMarkdownID" passes but anything with a semicolon, quote,
         ' dash or parenthesis is rejected. An empty string matches the pattern too.
@@ -17,8 +18,6 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
             ' their own ApplicationException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
-        ' Nothing skips the check and is returned as Nothing, which then adds nothing after ORDER
-        ' BY.
         Return strOrderBy
     End Function
 

@@ -276,9 +276,6 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 			Try
 				Dim strSQL As String
 
-				' An empty or Nothing strOrderBy passes CheckOrderBy but leaves "ORDER BY" with no
-				' column. The server then rejects the query, and the call fails with an
-				' ApplicationException.
 				strSQL = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & CheckOrderBy(strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -549,8 +546,9 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	' Only column names, brackets, commas, dots and ASC/DESC may appear in an ORDER BY clause
 	Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
 		' \w covers letters, digits and underscore, so "[BreakQuantity] DESC, PriceEachIncGst"
-		' passes, while "Active = 1" fails on '='. Nothing is let through unchecked, and so is an
-		' empty string.
+		' passes, while "Active = 1" fails on '='. Nothing or an empty string gives (SELECT NULL), a
+		' sort in no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
 			Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 		End If

@@ -763,8 +763,9 @@ Partial Public NotInheritable Class clsDbPosPrinter
 
 	' Only column names, brackets, dots, commas, spaces and ASC/DESC may appear in a sort clause
 	Private Shared Function CheckedPosPrinterOrderBy(ByVal strOrderBy As String) As String
-		' Null or empty text skips the pattern check and comes back unchanged. The pattern
-		' allows a comma-separated list of column names, plain or bracketed, optionally dotted,
+		' Null or empty text gives (SELECT NULL), a sort in no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
+		' The pattern allows a comma-separated list of column names, plain or bracketed, optionally dotted,
 		' each optionally followed by ASC or DESC, so "[Name] DESC, Device" passes, while a quote,
 		' semicolon, dash, parenthesis or any other word is rejected before any SQL is built.
 		If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?\s*(,\s*(\[[\w\s]+\]|\w+)(\.(\[[\w\s]+\]|\w+))*(\s+(ASC|DESC))?\s*)*$", RegexOptions.IgnoreCase) Then

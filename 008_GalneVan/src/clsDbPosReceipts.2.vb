@@ -14,9 +14,9 @@ Partial Public NotInheritable Class clsDbPosReceipts
 
     ' Only column names, brackets, commas, dots and sort directions are allowed in a sort expression.
     Private Shared Function ValidatedOrderBy(strOrderBy As String) As String
-        ' Nothing and an empty string both pass unchanged: the check is skipped for Nothing, and
-        ' the pattern allows zero items. Each comma-separated item is a column name, plain or
-        ' bracketed and optionally dotted, followed by nothing or by ASC or DESC. So
+        ' Nothing and an empty string give (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
+        ' Each comma-separated item is a column name, plain or bracketed and optionally dotted, followed by nothing or by ASC or DESC. So
         ' "[ReceiptSortOrder] DESC, [ReceiptName]" passes, while any quote, semicolon, dash,
         ' parenthesis or other word is rejected.
         If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*((\w+|\[[\w\s]+\])(\.(\w+|\[[\w\s]+\]))*(\s+(ASC|DESC))?(\s*,\s*(\w+|\[[\w\s]+\])(\.(\w+|\[[\w\s]+\]))*(\s+(ASC|DESC))?)*)?\s*$", Text.RegularExpressions.RegexOptions.IgnoreCase) Then

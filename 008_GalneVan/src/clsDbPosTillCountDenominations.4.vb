@@ -546,8 +546,9 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 	''' </summary>
 	Private Shared Function CheckOrderBy4(ByVal strOrderBy As String) As String
 		' Only word characters, square brackets, dots, commas and whitespace pass. "[SortIndex]
-		' DESC, Name" passes; "Value;" or "Name--" throws an ArgumentException. Nothing skips the
-		' check and is returned as is.
+		' DESC, Name" passes; "Value;" or "Name--" throws an ArgumentException. Nothing or an empty
+		' string gives (SELECT NULL), a sort in no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
 			Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 		End If

@@ -12,7 +12,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
     Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
         ' Only word characters, whitespace, square brackets, commas and periods pass. So "[Text]
         ' DESC, [WastageReasonID]" is accepted, while any text with a quote, semicolon, hyphen or
-        ' parenthesis throws. A Nothing value skips the check and is returned unchanged.
+        ' parenthesis throws. Nothing or an empty string gives (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If

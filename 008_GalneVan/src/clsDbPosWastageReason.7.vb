@@ -778,8 +778,9 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 		' Only letters, digits, underscores, whitespace, square brackets, commas and dots pass. So
 		' "[Text] DESC, WastageReasonID" is accepted, while text holding a quote, semicolon, dash
 		' or parenthesis is rejected. A sort order cannot be passed as a SqlParameter, which is
-		' why the text is checked and then joined into the SQL as is. A null sort order skips the
-		' check.
+		' why the text is checked and then joined into the SQL as is. A null or empty sort order
+		' gives (SELECT NULL), a sort in no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
 			Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 		End If

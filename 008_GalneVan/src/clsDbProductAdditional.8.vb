@@ -646,9 +646,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
     ' Accepts only column names, brackets, commas, dots and sort keywords in an ORDER BY clause.
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         ' Callers append the result directly after "ORDER BY ", so an empty or Nothing expression
-        ' leaves that clause without a column and the query fails. Callers must pass a non-empty
-        ' sort expression to the sorting methods.
-        If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+        ' gives (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' The sort expression is pasted into the SQL text rather than passed as a parameter, so
         ' every character that reaches the query must fit this pattern. \w also admits Unicode
         ' letters, digits and underscores. For example, "[ProductCode] DESC, [FreightCost]"

@@ -5,8 +5,9 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 	Private Shared Function ValidateOrderBy(ByVal strOrderBy As String) As String
 		' Only word characters, whitespace, commas, dots and square brackets pass. So
 		' "[fldProductCode] DESC, fldProductAltSupplier" is accepted, while text with quotes,
-		' semicolons, dashes or parentheses throws before any SQL runs. Nothing skips the check
-		' and is returned as is; an empty string also matches.
+		' semicolons, dashes or parentheses throws before any SQL runs. Nothing or an empty string
+		' gives (SELECT NULL), a sort in no set order.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		If (strOrderBy IsNot Nothing AndAlso System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s,\.\[\]]*$") = False) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If

@@ -10,9 +10,9 @@ Partial Public NotInheritable Class clsDbProductBarcodes
     ''' parenthesis is rejected.
     ''' </summary>
     Private Shared Function CheckedOrderBy(strOrderBy As String) As String
-        ' If() only keeps IsMatch from receiving Nothing. The original argument is returned, so an
-        ' empty or Nothing order passes and leaves ORDER BY with nothing after it, which the
-        ' server rejects.
+        ' An empty or Nothing order gives (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
+        ' If() only keeps IsMatch from receiving Nothing.
         If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?\s*(?:,\s*|$))*$", RegexOptions.IgnoreCase) Then
             Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         End If

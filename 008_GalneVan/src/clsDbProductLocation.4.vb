@@ -14,9 +14,9 @@ Partial Public NotInheritable Class clsDbProductLocation
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         ' Only letters, digits, underscores, square brackets, whitespace, commas and dots pass. So
         ' "[fldProductLocationDescription] DESC, fldProductLocationID" is accepted, while a clause
-        ' holding a semicolon, quote, dash or parenthesis throws. Nothing is checked as an empty
-        ' string and passes. The result is appended straight after ORDER BY, so callers must still
-        ' supply at least one column.
+        ' holding a semicolon, quote, dash or parenthesis throws. Nothing or an empty string gives
+        ' (SELECT NULL), a sort in no set order, as the result is appended straight after ORDER BY.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         ' The clause is returned exactly as passed, not trimmed or rewritten, so what the caller
         ' gives is what reaches SQL Server.
@@ -609,8 +609,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 If liWhereParams.Count > 0 Then
                     strSQL &= " WHERE " & Join(liWhereParams.ToArray, " AND ")
                 End If
-                ' Appended after the WHERE, as SQL requires. Nothing or an empty clause passes the
-                ' check but leaves ORDER BY with no column.
+                ' Appended after the WHERE, as SQL requires.
                 strSQL &= " ORDER BY " & CheckOrderBy(strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection)

@@ -10,6 +10,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     ''' Allow only column names, brackets, dots, commas, whitespace and sort keywords in an ORDER BY clause
     ''' </summary>
     Private Shared Function CheckProductLocationOrderBy(strOrderBy As String) As String
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' Only a comma-separated list of column names, each optionally dotted or bracketed and
         ' optionally followed by ASC or DESC, passes. For example,
         ' "[fldProductLocationDescription] DESC, fldProductLocationID" is accepted. Any other

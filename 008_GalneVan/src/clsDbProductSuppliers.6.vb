@@ -944,10 +944,10 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 
     ''' <summary>Rejects sort clauses that could end the statement or smuggle in further SQL</summary>
     Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
-        ' Nothing comes back unchanged instead of being rejected, so this check throws only when
-        ' one of the four markers below is present.
-        If strOrderBy Is Nothing Then
-            Return strOrderBy
+        ' Nothing or an empty string gives (SELECT NULL), a sort in no set order, instead of being
+        ' rejected, so this check throws only when one of the four markers below is present.
+        If String.IsNullOrEmpty(strOrderBy) Then
+            Return "(SELECT NULL)"
         End If
         ' Rejects statement separators, quote marks and both comment styles. For example,
         ' "fldSupplierCode DESC, ProductSuppliersOrder" passes, while "fldSupplierCode;" throws.

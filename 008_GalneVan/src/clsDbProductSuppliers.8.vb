@@ -6,6 +6,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 
 	Private Shared Function ValidateOrderBy(ByVal strOrderBy As String) As String
 
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		' Rejects sort expressions that could end or extend the statement
 		If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "'") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
 			' The offending text is included in the message, which the caller then sees inside

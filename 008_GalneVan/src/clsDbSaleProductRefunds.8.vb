@@ -6,7 +6,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 #Region " Public methods "
 	''' <summary>
 	''' Pattern search on a new connection, sorted. String criteria use LIKE and others use =, and
-	''' strOrderBy must be a non-empty column list.
+	''' strOrderBy must be a column list.
 	''' </summary>
 	Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 		Using oTraceObj = New TraceObject()
@@ -666,9 +666,9 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
 	''' <summary>Rejects ORDER BY clauses containing characters other than column names, separators and sort keywords.</summary>
 	Private Shared Function CheckOrderBy8(ByVal strOrderBy As String) As String
-		' Null or empty is returned unchanged, which leaves a bare " ORDER BY " that the server
-		' rejects. The sort overloads therefore need a non-empty column list.
-		If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
+		' Null or empty gives (SELECT NULL), a sort in no set order, so that " ORDER BY " is not
+		' left bare.
+		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 
 		For Each c As Char In strOrderBy
 			' The ORDER BY text is joined into the SQL as text rather than passed as a parameter,

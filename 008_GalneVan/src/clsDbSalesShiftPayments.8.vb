@@ -702,13 +702,13 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
     ''' <summary>
     ''' Checks caller-supplied ORDER BY text before it is joined into the SQL. It throws on the
     ''' first bad term and otherwise returns the text unchanged. A Nothing value skips every check
-    ''' and is returned as Nothing.
+    ''' and gives (SELECT NULL), a sort in no set order.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         Dim astrColumns() As String = {"fldSalesShiftID", "fldPaymentID", "fldSalesShiftPaymentAmount", "fldSalesShiftPaymentDiffrence", "fldSalesShiftCountedAmount", "fldSalesShiftPaymentCollected"}
 
         If strOrderBy Is Nothing Then
-            Return strOrderBy
+            Return "(SELECT NULL)"
         End If
 
         ' Terms are split on commas only. An empty string or a trailing comma gives an empty term

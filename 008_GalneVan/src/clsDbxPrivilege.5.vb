@@ -13,8 +13,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' <param name="strOrderBy">Order by clause to be checked</param>
     ''' <returns>Returns the order by clause unchanged</returns>
     Private Shared Function ValidateOrderByClause(ByVal strOrderBy As String) As String
-        ' Nothing and an empty string both match the pattern and come back unchanged, so callers
-        ' must pass at least one column or the ORDER BY text ends with nothing after it.
+        ' Nothing and an empty string give (SELECT NULL), a sort in no set order.
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' Parentheses, quotes, semicolons, operators and "@" fail the match, so expressions and
         ' function calls cannot be sorted on, while "[AccessID] DESC, AccessDescription" passes.
         If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
@@ -490,8 +490,6 @@ Partial Public NotInheritable Class clsDbxPrivilege
                     strQuery &= " WHERE " & Join(aspClauses.ToArray, " AND ")
                 End If
 
-                ' An empty or Nothing clause passes validation unchanged, so at least one sort
-                ' column must be supplied.
                 strQuery &= " ORDER BY " & ValidateOrderByClause(strOrderBy)
 
                 Using scCmd As New SqlClient.SqlCommand(strQuery, scConnection)

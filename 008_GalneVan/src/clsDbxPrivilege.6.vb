@@ -648,9 +648,10 @@ Partial Public NotInheritable Class clsDbxPrivilege
     ''' cannot be sent as a parameter. Only letters, digits, underscores, whitespace, square
     ''' brackets, commas and dots pass. "[AccessID] DESC, [AccessDescription]" is returned
     ''' unchanged, while text with a semicolon, quote, hyphen or parenthesis throws. Null or empty
-    ''' text skips the check and is returned as given.
+    ''' text gives (SELECT NULL), a sort in no set order.
     ''' </summary>
     Private Shared Function ValidatePrivilegeOrderBy(ByVal strOrderBy As String) As String
+        If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' In .NET regular expressions \w also matches non-ASCII letters and digits, so accented
         ' names pass the screen.
         If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
