@@ -394,7 +394,7 @@ Partial Public NotInheritable Class clsDbAccess
         Using objTraceObject As New modPerformance.TraceObject
             Dim dtReturn As clsDtAccess
             Try
-                Dim strSQL As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -474,7 +474,7 @@ Partial Public NotInheritable Class clsDbAccess
                 If lstrCols.Count > 0 Then strSQL &= " WHERE " & Join(lstrCols.ToArray, " AND ")
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
                 ' filters are built.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSQL, scConnection)

@@ -220,7 +220,7 @@ Partial Public NotInheritable Class clsDbAccess
                     & "[fldAccessDescription], " _
                     & "[fldAccessActive] " _
                     & "FROM [Access] " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     Using odata As New SqlDataAdapter(ocmdAccess)
@@ -313,7 +313,7 @@ Partial Public NotInheritable Class clsDbAccess
                 If aWhere.Count > 0 Then ostrSQL &= " WHERE " & Join(aWhere.ToArray, " AND ") 'Append additional WHERE conditions to the SQL text
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
                 ' conditions are joined.
-                ostrSQL &= " ORDER BY " & strOrderBy
+                ostrSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     ocmdAccess.Parameters.AddRange(aspParams)
@@ -413,7 +413,7 @@ Partial Public NotInheritable Class clsDbAccess
                 Next 'oParam
                 If aWhere.Count > 0 Then ostrSQL &= " WHERE " & Join(aWhere.ToArray, " AND ") 'Append additional WHERE conditions to the SQL text
                 ' Appended after the LIKE and equality conditions, as ORDER BY must come last.
-                ostrSQL &= " ORDER BY " & strOrderBy
+                ostrSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     ocmdAccess.Parameters.AddRange(aspParams)
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class clsDbAccess
                     & "[fldAccessActive] " _
                     & "FROM [Access] " _
                     & "WHERE [fldAccessID] = @fldAccessID " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     ocmdAccess.Parameters.AddWithValue("@fldAccessID", lngfldAccessID)
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class clsDbAccess
                     & "[fldAccessDescription], " _
                     & "[fldAccessActive] " _
                     & "FROM [Access] " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     Using odata As New SqlDataAdapter(ocmdAccess)
@@ -652,7 +652,7 @@ Partial Public NotInheritable Class clsDbAccess
                 If aWhere.Count > 0 Then ostrSQL &= " WHERE " & Join(aWhere.ToArray, " AND ") 'Append additional WHERE conditions to the SQL text
                 ' Placed after the WHERE conditions so the statement stays in SELECT, WHERE, ORDER
                 ' BY order.
-                ostrSQL &= " ORDER BY " & strOrderBy
+                ostrSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocmdAccess As New SqlCommand(ostrSQL, scConnection)
                     ocmdAccess.CommandTimeout = 60 'Default CommandTimeout is 30 seconds
                     ocmdAccess.Parameters.AddRange(aspParams)

@@ -116,9 +116,8 @@ Partial Public NotInheritable Class clsDbAccess
                 End If
 
                 ' The sort text is appended as raw SQL after any WHERE clause. It must be a valid
-                ' ORDER BY list such as "[fldAccessDescription] DESC". An empty string leaves a
-                ' bare ORDER BY, and the query fails with a wrapped ApplicationException.
-                strSelect += " ORDER BY " & strOrderBy
+                ' ORDER BY list such as "[fldAccessDescription] DESC".
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSelect As New SqlCommand(strSelect, scConnection)
                     cmSelect.CommandTimeout = 60
@@ -188,7 +187,7 @@ Partial Public NotInheritable Class clsDbAccess
 
             Try
                 Dim strSelect As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] " & _
-                               "FROM [Access] WHERE [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
+                               "FROM [Access] WHERE [fldAccessID] = @fldAccessID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSelect As New SqlCommand(strSelect, scConnection)
                     cmSelect.CommandTimeout = 60
@@ -595,7 +594,7 @@ Partial Public NotInheritable Class clsDbAccess
 
             Try
                 Dim strSelect As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] " & _
-                               "FROM [Access] ORDER BY " & strOrderBy
+                               "FROM [Access] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSelect As New SqlCommand(strSelect, scConnection, stTransaction)
                     cmSelect.CommandTimeout = 60
@@ -697,7 +696,7 @@ Partial Public NotInheritable Class clsDbAccess
 
                 ' The ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' filters are joined.
-                strSelect += " ORDER BY " & strOrderBy
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSelect As New SqlCommand(strSelect, scConnection, stTransaction)
                     cmSelect.CommandTimeout = 60

@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbAccess
             If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
             End If
-            strSql = strSql & " ORDER BY " & strOrderBy
+            strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Execute data query
             Using cmData As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class clsDbAccess
             End If
 
             ' Build data query
-            strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] WHERE [fldAccessID] = @fldAccessID" & " ORDER BY " & strOrderBy
+            strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] WHERE [fldAccessID] = @fldAccessID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Execute data query
             Using cmData As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -260,7 +260,7 @@ Partial Public NotInheritable Class clsDbAccess
             End If
 
             ' Build data query
-            strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access]" & " ORDER BY " & strOrderBy
+            strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access]" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Execute data query
             Using cmData As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class clsDbAccess
             If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
             End If
-            strSql = strSql & " ORDER BY " & strOrderBy
+            strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Execute data query
             Using cmData As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbAccess
             If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
             End If
-            strSql = strSql & " ORDER BY " & strOrderBy
+            strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Execute data query
             Using cmData As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)

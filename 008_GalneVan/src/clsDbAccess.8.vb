@@ -91,9 +91,8 @@ Partial Public NotInheritable Class clsDbAccess
 					strSql &= " WHERE " & Join(lstrJoins.ToArray(), " AND ")
 				End If
 				' strOrderBy is appended as written, so it must be valid ORDER BY text such as
-				' "[fldAccessDescription] DESC". An empty value leaves a bare ORDER BY and the
-				' query fails.
-				strSql &= " ORDER BY " & strOrderBy
+				' "[fldAccessDescription] DESC".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmdCommand.CommandTimeout = 60
@@ -198,7 +197,7 @@ Partial Public NotInheritable Class clsDbAccess
 				If lstrJoins.Count > 0 Then
 					strSql &= " WHERE " & Join(lstrJoins.ToArray(), " AND ")
 				End If
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmdCommand.CommandTimeout = 60

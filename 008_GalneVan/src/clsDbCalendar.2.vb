@@ -674,14 +674,13 @@ Partial Public NotInheritable Class clsDbCalendar
     ''' <returns>DataTable</returns>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtCalendar
         ' strOrderBy is appended as SQL text, not as a parameter, so it must be a valid column
-        ' list such as "[CalendarDate] DESC, [Name]". An empty string leaves a bare ORDER BY that
-        ' the server rejects.
+        ' list such as "[CalendarDate] DESC, [Name]".
         Using objTrace = New TraceObject
             Dim dtTable As clsDtCalendar
 
             Try
                 'construct command string
-                Dim strSqlCommand As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & strOrderBy
+                Dim strSqlCommand As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'connect to database
                 Using scConnection = New SqlConnection(g_strConnectionString)
@@ -785,7 +784,7 @@ Partial Public NotInheritable Class clsDbCalendar
     ''' <returns>DataTable</returns>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As clsDtCalendar
         ' Combines the equality filter with strOrderBy. The filter parameters are values, while
-        ' strOrderBy is inserted as SQL text and must be a valid, non-empty column list.
+        ' strOrderBy is inserted as SQL text and must be a valid column list.
         Using objTrace = New TraceObject
             Dim dtTable As clsDtCalendar
 
@@ -802,7 +801,7 @@ Partial Public NotInheritable Class clsDbCalendar
                     strSqlCommand &= " WHERE " & Join(listWhere.ToArray(), " AND ")
                 End If
                 ' ORDER BY must follow WHERE in the statement, so it is appended after the filter.
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'connect to database
                 Using scConnection = New SqlConnection(g_strConnectionString)

@@ -97,10 +97,8 @@ Partial Public NotInheritable Class clsDbCalendar
 					strSql &= " WHERE " & Join(aspWhere.ToArray, " AND ")
 				End If
 				' strOrderBy is appended verbatim after any WHERE clause, so it must be a complete
-				' ORDER BY list such as "[CalendarDate] DESC, [Name]". An empty string leaves a
-				' bare ORDER BY, which SQL Server rejects, and that surfaces as the wrapped
-				' ApplicationException.
-				strSql &= " ORDER BY " & strOrderBy
+				' ORDER BY list such as "[CalendarDate] DESC, [Name]".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)
@@ -166,7 +164,7 @@ Partial Public NotInheritable Class clsDbCalendar
 			Try
 				' strOrderBy goes in verbatim after the key filter and must be a complete ORDER BY
 				' list.
-				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)
@@ -229,7 +227,7 @@ Partial Public NotInheritable Class clsDbCalendar
 		Using tmr As New TraceObject
 			Dim dsReturn As clsDsCalendar
 			Try
-				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)
@@ -317,7 +315,7 @@ Partial Public NotInheritable Class clsDbCalendar
 				End If
 				' The ORDER BY must come after the WHERE clause, so it is appended only once all
 				' filters are joined.
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)
@@ -408,9 +406,8 @@ Partial Public NotInheritable Class clsDbCalendar
 				If aspWhere.Count > 0 Then
 					strSql &= " WHERE " & Join(aspWhere.ToArray, " AND ")
 				End If
-				' strOrderBy is appended verbatim; an empty string leaves a bare ORDER BY that SQL
-				' Server rejects.
-				strSql &= " ORDER BY " & strOrderBy
+				' strOrderBy is appended verbatim.
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)
@@ -469,7 +466,7 @@ Partial Public NotInheritable Class clsDbCalendar
 		Using tmr As New TraceObject
 			Dim dsReturn As clsDsCalendar
 			Try
-				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using conDb As New SqlConnection(g_strConnectionString)
 					conDb.Open()
 					Using cmdDb As New SqlCommand(strSql, conDb)

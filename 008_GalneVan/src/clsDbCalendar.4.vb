@@ -408,7 +408,7 @@ Partial Public NotInheritable Class clsDbCalendar
       Try
         ' Initialise the command string.
         Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday]" & _
-            " FROM [Calendar] ORDER BY " & strOrderBy
+            " FROM [Calendar] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
@@ -530,7 +530,7 @@ Partial Public NotInheritable Class clsDbCalendar
         End If
 
         ' Add the Order By condition to SQL statement.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
@@ -634,8 +634,7 @@ Partial Public NotInheritable Class clsDbCalendar
     ByVal strOrderBy As String, _
     ByVal scConnection As SqlClient.SqlConnection, _
     ByVal ParamArray aspParams() As SqlClient.SqlParameter) As clsDtCalendar
-    ' String values use LIKE and other values use "=", then the rows are sorted by strOrderBy. An
-    ' empty strOrderBy fails even when the filter is valid.
+    ' String values use LIKE and other values use "=", then the rows are sorted by strOrderBy.
     Using T As New modPerformance.TraceObject
       Try
         ' Build string for filter / where clause.
@@ -669,7 +668,7 @@ Partial Public NotInheritable Class clsDbCalendar
         End If
 
         ' Add the Order By condition to SQL statement.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
@@ -742,7 +741,7 @@ Partial Public NotInheritable Class clsDbCalendar
         ' Initialise the command string.
         Dim strSql As String = _
           "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID" & _
-            " ORDER BY " & strOrderBy
+            " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
@@ -809,13 +808,13 @@ Partial Public NotInheritable Class clsDbCalendar
   Friend Shared Function GetDataSetSort( _
       ByVal strOrderBy As String, _
       ByVal scConnection As SqlClient.SqlConnection) As clsDsCalendar
-    ' strOrderBy must be valid SQL after ORDER BY, and an empty value makes Fill fail. Rows are
+    ' strOrderBy must be valid SQL after ORDER BY. Rows are
     ' loaded into the dataset's Calendar table in that order.
     Using T As New modPerformance.TraceObject()
       Try
         ' Initialise the command string.
         Dim strSql As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday]" & _
-            " FROM [Calendar] ORDER BY " & strOrderBy
+            " FROM [Calendar] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         ' As elsewhere, the connection may be open or closed, because Fill restores its original
         ' state after reading.

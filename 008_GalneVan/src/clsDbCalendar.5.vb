@@ -94,9 +94,8 @@ Partial Public NotInheritable Class clsDbCalendar
 					strSQL &= " WHERE " & String.Join(" AND ", lst.ToArray)
 				End If
 				' strOrderBy is appended as given after the WHERE clause, so it must be a valid
-				' ORDER BY list such as "[CalendarDate] DESC". An empty string leaves a bare ORDER
-				' BY, and the query fails.
-				strSQL &= " ORDER BY " & strOrderBy
+				' ORDER BY list such as "[CalendarDate] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' create the data adapter to retrieve the data from the database.
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -205,9 +204,8 @@ Partial Public NotInheritable Class clsDbCalendar
 				If lst.Count > 0 Then
 					strSQL &= " WHERE " & String.Join(" AND ", lst.ToArray)
 				End If
-				' strOrderBy follows the WHERE clause and must be a valid ORDER BY list. An empty
-				' string makes the query fail.
-				strSQL &= " ORDER BY " & strOrderBy
+				' strOrderBy follows the WHERE clause and must be a valid ORDER BY list.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' create the data adapter to retrieve the data from the database.
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -275,7 +273,7 @@ Partial Public NotInheritable Class clsDbCalendar
 			Try
 				' Sorting is applied after the ID filter. strOrderBy is appended as given and must
 				' be a valid ORDER BY list.
-				Dim strSQL As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] WHERE [CalendarID] = @CalendarID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -673,8 +671,8 @@ Partial Public NotInheritable Class clsDbCalendar
 			Dim dt As clsDbCalendar.clsDtCalendar
 			Try
 				' strOrderBy is appended as given and must be a valid ORDER BY list such as
-				' "[CalendarDate]". An empty string makes the query fail.
-				Dim strSQL As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & strOrderBy
+				' "[CalendarDate]".
+				Dim strSQL As String = "SELECT [CalendarID], [CalendarDate], [Name], [IsPublicHoliday] FROM [Calendar] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

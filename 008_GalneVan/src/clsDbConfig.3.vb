@@ -88,7 +88,7 @@ Partial Public NotInheritable Class clsDbConfig
 				' The sort clause is checked before it is appended, so a rejected clause throws
 				' before any connection is opened.
 				CheckConfigOrderBy(strOrderBy)
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Fill Data Table
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -190,7 +190,7 @@ Partial Public NotInheritable Class clsDbConfig
 					strSQL &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				End If
 				CheckConfigOrderBy(strOrderBy)
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Fill Data Table
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -259,7 +259,7 @@ Partial Public NotInheritable Class clsDbConfig
 			Try
 				' The check runs first so a rejected sort clause never reaches the SQL text.
 				CheckConfigOrderBy(strOrderBy)
-				Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Fill Data Table
 				Using scConnection As New SqlConnection(g_strConnectionString)

@@ -339,10 +339,9 @@ Partial Public NotInheritable Class clsDbConfig
       Try
         Dim lstrSQL As String
 
-        ' strOrderBy is appended as written and must be a non-empty ORDER BY list such as
-        ' "[fldConfigKey] DESC". An empty string leaves "ORDER BY" with nothing after it, and
-        ' the server rejects the query.
-        lstrSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] ORDER BY " & strOrderBy
+        ' strOrderBy is appended as written and must be an ORDER BY list such as
+        ' "[fldConfigKey] DESC".
+        lstrSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using lcmCommand As New SqlCommand(lstrSQL, scConnection, stTransaction)
           lcmCommand.CommandTimeout = 60
@@ -428,7 +427,7 @@ Partial Public NotInheritable Class clsDbConfig
         If llstCriteria.Count > 0 Then lstrSQL &= " WHERE " & Join(llstCriteria.ToArray, " AND ")
 
         ' ORDER BY has to follow the WHERE clause, so it is appended only after the criteria.
-        lstrSQL &= " ORDER BY " & strOrderBy
+        lstrSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using lcmCommand As New SqlCommand(lstrSQL, scConnection, stTransaction)
           lcmCommand.CommandTimeout = 60
@@ -528,8 +527,8 @@ Partial Public NotInheritable Class clsDbConfig
         If llstCriteria.Count > 0 Then lstrSQL &= " WHERE " & Join(llstCriteria.ToArray, " AND ")
 
         ' ORDER BY has to follow the WHERE clause, so it is appended only after the criteria.
-        ' strOrderBy must be a non-empty ORDER BY list.
-        lstrSQL &= " ORDER BY " & strOrderBy
+        ' strOrderBy must be an ORDER BY list.
+        lstrSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using lcmCommand As New SqlCommand(lstrSQL, scConnection, stTransaction)
           lcmCommand.CommandTimeout = 60
@@ -599,8 +598,8 @@ Partial Public NotInheritable Class clsDbConfig
         'replace default SELECT statement (e.g. SELECT * FROM tbl) with a WHERE clause using the parameters:
         Dim lstrSQL As String
 
-        ' strOrderBy must be a non-empty ORDER BY list. It only orders rows that share this key.
-        lstrSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
+        ' strOrderBy must be an ORDER BY list. It only orders rows that share this key.
+        lstrSQL = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [Config] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using lcmCommand As New SqlCommand(lstrSQL, scConnection, stTransaction)
           lcmCommand.CommandTimeout = 60

@@ -15,15 +15,14 @@ Partial Public NotInheritable Class clsDbConfig
             Try
 
                 ' strOrderBy is appended verbatim, so it must be a complete sort list such as
-                ' "[fldConfigKey] ASC". An empty string leaves a bare ORDER BY, which the server
-                ' rejects; that reaches the caller as the ApplicationException below.
+                ' "[fldConfigKey] ASC".
                 Dim strSQL As String = "SELECT " _
                         & "[fldConfigKey], " _
                         & "[fldConfigValue], " _
                         & "[ConfigDescription] " _
                         & "FROM [Config] " _
                         & "ORDER BY " _
-                        & strOrderBy
+                        & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Runs on the caller's connection and transaction. SqlDataAdapter.Fill opens a
                 ' closed connection and closes it again afterwards. If the connection has a
@@ -156,7 +155,7 @@ Partial Public NotInheritable Class clsDbConfig
 
                 ' ORDER BY must follow the WHERE clause, so this append has to stay after the
                 ' filter is built.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -282,7 +281,7 @@ Partial Public NotInheritable Class clsDbConfig
                 End If
 
                 ' This must stay after the WHERE clause is built.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -560,15 +559,13 @@ Partial Public NotInheritable Class clsDbConfig
         Using toTimer = New TraceObject
             Try
 
-                ' An empty strOrderBy leaves a bare ORDER BY, and the server rejects the
-                ' statement.
                 Dim strSQL As String = "SELECT " _
                         & "[fldConfigKey], " _
                         & "[fldConfigValue], " _
                         & "[ConfigDescription] " _
                         & "FROM [Config] " _
                         & "ORDER BY " _
-                        & strOrderBy
+                        & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -675,9 +672,8 @@ Partial Public NotInheritable Class clsDbConfig
                     strSQL &= " WHERE " & Join(aslWhere.ToArray, " AND ")
                 End If
 
-                ' This must stay after the WHERE clause; an empty strOrderBy makes the statement
-                ' invalid.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' This must stay after the WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' A new connection per call, outside any transaction the caller holds.
                 Using scConnection As New SqlConnection(g_strConnectionString)

@@ -4,9 +4,8 @@ Partial Public NotInheritable Class clsDbCustomer
 
 	''' <summary>
 	''' Returns the rows for one customer ID as a typed table, in the order given. strOrderBy is
-	''' appended as text straight after "ORDER BY ", so it must be a valid, non-empty sort list such
-	''' as "[fldCustomerName] ASC". An empty list makes the statement invalid, and the error comes
-	''' back wrapped.
+	''' appended as text straight after "ORDER BY ", so it must be a valid sort list such
+	''' as "[fldCustomerName] ASC".
 	''' </summary>
 	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction, lngfldCustomerID As Long) As clsDtCustomer
 
@@ -17,7 +16,7 @@ Partial Public NotInheritable Class clsDbCustomer
 				' The command must carry the caller's transaction when one is pending on the
 				' connection, or SqlClient refuses to run it. Pass Nothing only when the
 				' connection has no open transaction.
-				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & strOrderBy, scConnection, stTransaction)
+				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection, stTransaction)
 					' Sixty seconds instead of the thirty-second SqlClient default, so a slow read
 					' of the whole table is not cut short.
 					scCommand.CommandTimeout = 60
@@ -96,7 +95,7 @@ Partial Public NotInheritable Class clsDbCustomer
 			Try
 				Const strSql As String = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY "
 
-				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & strOrderBy, scConnection, stTransaction)
+				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					Using sdaDataAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(scCommand)
 						Dim dsDataSet As clsDsCustomer = New clsDsCustomer
@@ -197,7 +196,7 @@ Partial Public NotInheritable Class clsDbCustomer
 				' ORDER BY must come after any WHERE clause, so it is appended only once the
 				' filter is complete. It is added even when there are no parameters, so strOrderBy
 				' is always required.
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -298,7 +297,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
 				If asWhere.Count > 0 Then strSql &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				' Appended after the WHERE clause because SQL requires ORDER BY last.
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -530,7 +529,7 @@ Partial Public NotInheritable Class clsDbCustomer
 	End Sub
 
 	''' <summary>
-	''' As Fill, with the rows sorted by strOrderBy. The sort list must not be empty.
+	''' As Fill, with the rows sorted by strOrderBy.
 	''' </summary>
 	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String)
 
@@ -540,7 +539,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
 				Using scConnection As SqlClient.SqlConnection = New SqlConnection(g_strConnectionString)
 					scConnection.Open()
-					Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & strOrderBy, scConnection)
+					Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 						scCommand.CommandTimeout = 60
 						Using sdaDataAdapter As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter(scCommand)
 							sdaDataAdapter.Fill(dsDataSet, "Customer")

@@ -81,7 +81,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
     ''' <summary>
     ''' Same filter as Fill. strOrderBy is appended verbatim after ORDER BY, so it must be valid SQL
-    ''' order text such as "[fldCustomerName] DESC". An empty string gives a syntax error.
+    ''' order text such as "[fldCustomerName] DESC".
     ''' </summary>
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams() As SqlParameter)
         Using tr As New TraceObject
@@ -107,7 +107,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 End If
 
                 ' ORDER BY must follow the WHERE clause. strOrderBy is not passed as a parameter.
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
                     cnConnection.Open()
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 End If
 
                 ' Appended after the WHERE, so the order text sorts the filtered rows.
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
                     cnConnection.Open()
@@ -305,7 +305,7 @@ Partial Public NotInheritable Class clsDbCustomer
             Try
                 Dim strSELECT As String
 
-                strSELECT = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & strOrderBy
+                strSELECT = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
                     cnConnection.Open()
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbCustomer
             Try
                 Dim strSELECT As String
 
-                strSELECT = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " & strOrderBy
+                strSELECT = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSELECT, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -475,7 +475,7 @@ Partial Public NotInheritable Class clsDbCustomer
                     strSELECT = strSELECT & " WHERE " & Join(alstStatement.ToArray, " AND ")
                 End If
 
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSELECT, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -578,7 +578,7 @@ Partial Public NotInheritable Class clsDbCustomer
                     strSELECT = strSELECT & " WHERE " & Join(alstStatement.ToArray, " AND ")
                 End If
 
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSELECT, scConnection)
                     cmCommand.CommandTimeout = 60

@@ -21,8 +21,8 @@ Partial Public NotInheritable Class clsDbCustomer
             Try
                 Dim strSQL As String
                 ' strOrderBy is put into the SQL unchanged after ORDER BY, so it must be a
-                ' non-empty column list that is valid for this SELECT, such as "[fldCustomerName]
-                ' DESC". An empty string leaves a bare ORDER BY and the query fails.
+                ' column list that is valid for this SELECT, such as "[fldCustomerName]
+                ' DESC".
                 strSQL = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], " & _
                          "[fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], " & _
                          "[fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], " & _
@@ -30,7 +30,7 @@ Partial Public NotInheritable Class clsDbCustomer
                          "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] " & _
                          "FROM [Customer] " & _
                          "WHERE [fldCustomerID] = @fldCustomerID " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCmd As New SqlCommand(strSQL, scConnection)
                     ' The timeout is 60 seconds, twice the SqlClient default of 30. A slower query
                     ' raises a SqlException, which is wrapped below.
@@ -116,7 +116,7 @@ Partial Public NotInheritable Class clsDbCustomer
                          "[fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], " & _
                          "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] " & _
                          "FROM [Customer] " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCmd)
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 If alWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(alWhere.ToArray, " AND ")
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
@@ -345,7 +345,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 If alWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(alWhere.ToArray, " AND ")
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60

@@ -108,9 +108,8 @@ Partial Public NotInheritable Class clsDbCustomer
 
             If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray(), " AND ")
             ' strOrderBy is appended as written after the WHERE clause, so it must be a valid
-            ' ORDER BY list such as "[fldCustomerName] ASC". An empty string leaves a bare ORDER
-            ' BY, which fails and reaches the caller as an ApplicationException.
-            strSQL &= " ORDER BY " & strOrderBy
+            ' ORDER BY list such as "[fldCustomerName] ASC".
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()
@@ -188,7 +187,7 @@ Partial Public NotInheritable Class clsDbCustomer
             "[fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], " & _
             "[fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], " & _
             "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] " & _
-            "FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & strOrderBy
+            "FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()
@@ -269,7 +268,7 @@ Partial Public NotInheritable Class clsDbCustomer
             strSQL = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], " & _
             "[fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], " & _
             "[fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], " & _
-            "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " & strOrderBy
+            "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()
@@ -362,7 +361,7 @@ Partial Public NotInheritable Class clsDbCustomer
             Next
 
             If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray(), " AND ")
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()
@@ -462,7 +461,7 @@ Partial Public NotInheritable Class clsDbCustomer
             Next
 
             If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray(), " AND ")
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()
@@ -539,7 +538,7 @@ Partial Public NotInheritable Class clsDbCustomer
             "[fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], " & _
             "[fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], " & _
             "[IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] " & _
-            "FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & strOrderBy
+            "FROM [Customer] WHERE [fldCustomerID] = @fldCustomerID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cn As New SqlConnection(g_strConnectionString)
                cn.Open()

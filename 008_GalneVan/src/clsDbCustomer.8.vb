@@ -533,10 +533,8 @@ Partial Public NotInheritable Class clsDbCustomer
 
                 ' strOrderBy is appended as SQL text rather than sent as a parameter, because
                 ' ORDER BY column names cannot be parameterised. It must be a valid list such as
-                ' "[fldCustomerName], [fldCustomerCode] DESC". An empty string leaves a bare
-                ' "ORDER BY ", which the server rejects as a syntax error, reported through the
-                ' ApplicationException below.
-                strSQL = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " + strOrderBy
+                ' "[fldCustomerName], [fldCustomerCode] DESC".
+                strSQL = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -658,7 +656,7 @@ Partial Public NotInheritable Class clsDbCustomer
 
                 ' ORDER BY must come after WHERE in the SQL grammar, so it is appended only once
                 ' the filter is in place.
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60

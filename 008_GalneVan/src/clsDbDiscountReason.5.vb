@@ -16,12 +16,11 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	'''</remarks>
 	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsDiscountReason
 		' strOrderBy is placed into the SQL text as it is, not passed as a parameter. It must be a
-		' valid ORDER BY list such as "[fldDiscountResonDescription] DESC". An empty string leaves
-		' "ORDER BY" with nothing after it, and the server rejects the query.
+		' valid ORDER BY list such as "[fldDiscountResonDescription] DESC".
 		Using tmTrace As New TraceObject()
 			Try
 				'Create the query text
-				Dim strSql As String = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] FROM [DiscountReason] ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] FROM [DiscountReason] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCmd As New SqlCommand(strSql, scConnection)
 					' Sixty seconds, twice the SqlCommand default of 30.
@@ -137,7 +136,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 				' The sort clause has to follow the WHERE clause, so it is appended only after the
 				' conditions are built. strOrderBy has the same rules as in the other sorted
 				' overloads.
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCmd As New SqlCommand(strSql, scConnection)
 					scmCmd.CommandTimeout = 60
@@ -245,7 +244,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 					strSql &= " WHERE " & Join(liCtr.ToArray(), " AND ")
 				End If
 
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCmd As New SqlCommand(strSql, scConnection)
 					scmCmd.CommandTimeout = 60
@@ -311,7 +310,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 		Using tmTrace As New TraceObject()
 			Try
 				'Create the query text
-				Dim strSql As String = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] FROM [DiscountReason] WHERE [fldDiscountResonID] = @fldDiscountResonID ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] FROM [DiscountReason] WHERE [fldDiscountResonID] = @fldDiscountResonID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCmd As New SqlCommand(strSql, scConnection)
 					scmCmd.CommandTimeout = 60

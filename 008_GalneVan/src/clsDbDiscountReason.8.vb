@@ -49,11 +49,10 @@ Partial Public NotInheritable Class clsDbDiscountReason
 
 				' *** Only add WHERE clause if there are parameters, otherwise all records are returned.
 				If lstrCriteria.Count > 0 Then strSQL &= " WHERE " & Join(lstrCriteria.ToArray(), " AND ")
-				' strOrderBy is appended verbatim after the criteria. An empty string leaves
-				' "ORDER BY " with nothing after it, which SQL Server rejects, and the caller
-				' receives it as the wrapped ApplicationException. Example value:
+				' strOrderBy is appended verbatim after the criteria.
+				' Example value:
 				' "fldDiscountResonDescription DESC".
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection)
@@ -166,8 +165,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 	 ByVal strOrderBy As String, _
 	 ByVal scConnection As SqlConnection, _
 	 ByVal ParamArray aspParams() As SqlParameter)
-		' LIKE criteria for string values plus the caller's sort. An empty strOrderBy fails at SQL
-		' Server.
+		' LIKE criteria for string values plus the caller's sort.
 		Using p_TraceObject As New TraceObject
 
 			Try
@@ -194,7 +192,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 
 				' *** Only add WHERE clause if there are parameters, otherwise all records are returned.
 				If lstrCriteria.Count > 0 Then strSQL &= " WHERE " & Join(lstrCriteria.ToArray(), " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection)
@@ -289,7 +287,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 				strSQL = _
 				 "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] " & _
 				 "FROM [DiscountReason] " & _
-				 "WHERE [fldDiscountResonID] = @fldDiscountResonID ORDER BY " & strOrderBy
+				 "WHERE [fldDiscountResonID] = @fldDiscountResonID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection)
@@ -380,7 +378,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 				' *** Build SQL command.
 				strSQL = _
 				 "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive] " & _
-				 "FROM [DiscountReason] ORDER BY " & strOrderBy
+				 "FROM [DiscountReason] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -501,7 +499,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 
 				' *** Only add WHERE clause if there are parameters, otherwise all records are returned.
 				If lstrCriteria.Count > 0 Then strSQL &= " WHERE " & Join(lstrCriteria.ToArray(), " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -626,7 +624,7 @@ Partial Public NotInheritable Class clsDbDiscountReason
 
 				' *** Only add WHERE clause if there are parameters, otherwise all records are returned.
 				If lstrCriteria.Count > 0 Then strSQL &= " WHERE " & Join(lstrCriteria.ToArray(), " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' *** Retrieve matching rows.
 				Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -264,9 +264,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
     ''' <summary>
     ''' strOrderBy goes into the SQL text unchanged, not as a parameter, so it must be a valid
-    ''' ORDER BY list such as "[fldDiscountTypeDescription] DESC". An empty string leaves a bare
-    ''' ORDER BY, which SQL Server rejects, and that error comes back as an
-    ''' ApplicationException.
+    ''' ORDER BY list such as "[fldDiscountTypeDescription] DESC".
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtDiscountType
         Using trace As New modPerformance.TraceObject
@@ -278,7 +276,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                     "[fldDiscountTypeActive], " & _
                     "[fldDiscountTypePercentage], " & _
                     "[DiscountTypeManagerOnly] " & _
-                 "FROM [DiscountType] ORDER BY " & strOrderBy
+                 "FROM [DiscountType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open connection to database.
                 Using sqlcon As New SqlConnection(modGlobals.g_strConnectionString)
@@ -391,7 +389,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                 End If
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
                 ' conditions. With no parameters, the whole table is sorted.
-                lstrSqlCmd &= " ORDER BY " & strOrderBy
+                lstrSqlCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Open connection to database.
                 Using sqlcon As New SqlConnection(modGlobals.g_strConnectionString)
                     sqlcon.Open()
@@ -508,9 +506,8 @@ Partial Public NotInheritable Class clsDbDiscountType
                 If lstrWhereClause.Count > 0 Then
                     lstrSqlCmd &= " WHERE " & Join(lstrWhereClause.ToArray(), " AND ")
                 End If
-                ' Appended after the WHERE clause. An empty strOrderBy leaves a bare ORDER BY,
-                ' which the server rejects.
-                lstrSqlCmd &= " ORDER BY " & strOrderBy
+                ' Appended after the WHERE clause.
+                lstrSqlCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Open connection to database.
                 Using sqlcon As New SqlConnection(modGlobals.g_strConnectionString)
                     sqlcon.Open()
@@ -595,7 +592,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                     "[fldDiscountTypePercentage], " & _
                     "[DiscountTypeManagerOnly] " & _
                  "FROM [DiscountType] WHERE [fldDiscountTypeID] = @fldDiscountTypeID" & _
-                 " ORDER BY " & strOrderBy
+                 " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open connection to database.
                 Using sqlcon As New SqlConnection(modGlobals.g_strConnectionString)
@@ -682,7 +679,7 @@ Partial Public NotInheritable Class clsDbDiscountType
                     "[fldDiscountTypeActive], " & _
                     "[fldDiscountTypePercentage], " & _
                     "[DiscountTypeManagerOnly] " & _
-                 "FROM [DiscountType] ORDER BY " & strOrderBy
+                 "FROM [DiscountType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open connection to database.
                 Using sqlcon As New SqlConnection(modGlobals.g_strConnectionString)

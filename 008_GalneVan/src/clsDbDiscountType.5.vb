@@ -61,8 +61,7 @@ Partial Public NotInheritable Class clsDbDiscountType
         Using otiTrace As New TraceObject()
         Try
             ' strOrderBy becomes part of the SQL text as given, so it must name columns of
-            ' DiscountType. An empty string leaves "ORDER BY" with nothing after it and the
-            ' command fails.
+            ' DiscountType.
             Dim strSql As String = "SELECT " & _
             "[fldDiscountTypeID], " & _
             "[fldDiscountTypeDescription], " & _
@@ -70,7 +69,7 @@ Partial Public NotInheritable Class clsDbDiscountType
             "[fldDiscountTypePercentage], " & _
             "[DiscountTypeManagerOnly] " & _
             "FROM [DiscountType] " & _
-            "ORDER BY " & strOrderBy
+            "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
@@ -190,9 +189,8 @@ Partial Public NotInheritable Class clsDbDiscountType
                 strSql = (strSql & (" WHERE " & Join(alsParameters.ToArray(), " AND ")))
             End If
             ' strOrderBy is appended as raw SQL text after the WHERE clause, so it must be a valid
-            ' ORDER BY list such as "[fldDiscountTypeDescription] DESC". An empty string leaves a
-            ' bare ORDER BY and the query fails.
-            strSql = (strSql & (" ORDER BY " & strOrderBy))
+            ' ORDER BY list such as "[fldDiscountTypeDescription] DESC".
+            strSql = (strSql & (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)))
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
                 cmd.Parameters.AddRange(aspParams)
@@ -309,9 +307,8 @@ Partial Public NotInheritable Class clsDbDiscountType
             If (alsParameters.Count > 0) Then
                 strSql = (strSql & (" WHERE " & Join(alsParameters.ToArray(), " AND ")))
             End If
-            ' Appended after the WHERE clause. strOrderBy must be valid ORDER BY text, and an
-            ' empty string makes the query fail.
-            strSql = (strSql & (" ORDER BY " & strOrderBy))
+            ' Appended after the WHERE clause. strOrderBy must be valid ORDER BY text.
+            strSql = (strSql & (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)))
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
                 cmd.Parameters.AddRange(aspParams)
@@ -397,7 +394,7 @@ Partial Public NotInheritable Class clsDbDiscountType
             "[DiscountTypeManagerOnly] " & _
             "FROM [DiscountType] " & _
             "WHERE [fldDiscountTypeID] = @fldDiscountTypeID " & _
-            "ORDER BY " & strOrderBy
+            "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
@@ -481,7 +478,7 @@ Partial Public NotInheritable Class clsDbDiscountType
             "[fldDiscountTypePercentage], " & _
             "[DiscountTypeManagerOnly] " & _
             "FROM [DiscountType] " & _
-            "ORDER BY " & strOrderBy
+            "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
@@ -595,7 +592,7 @@ Partial Public NotInheritable Class clsDbDiscountType
             End If
             ' Must come after the WHERE clause. strOrderBy is inserted as written and must be
             ' valid ORDER BY text.
-            strSql = (strSql & (" ORDER BY " & strOrderBy))
+            strSql = (strSql & (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)))
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
                 cmd.Parameters.AddRange(aspParams)
@@ -705,9 +702,8 @@ Partial Public NotInheritable Class clsDbDiscountType
             If (alsParameters.Count > 0) Then
                 strSql = (strSql & (" WHERE " & Join(alsParameters.ToArray(), " AND ")))
             End If
-            ' Appended last because ORDER BY must follow the WHERE clause. An empty strOrderBy
-            ' makes the command fail.
-            strSql = (strSql & (" ORDER BY " & strOrderBy))
+            ' Appended last because ORDER BY must follow the WHERE clause.
+            strSql = (strSql & (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)))
             Using cmd As New SqlCommand(strSql, scConnection)
                 cmd.CommandTimeout = 60
                 cmd.Parameters.AddRange(aspParams)

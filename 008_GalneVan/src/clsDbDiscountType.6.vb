@@ -56,9 +56,8 @@ Partial Public NotInheritable Class clsDbDiscountType
 
     ''' <summary>
     ''' This runs the same single-id query as GetDataSet, with strOrderBy appended after ORDER BY
-    ''' exactly as given. It must be a non-empty list of DiscountType columns, such as
-    ''' "[fldDiscountTypeDescription] DESC". An empty string leaves a bare ORDER BY, and the call
-    ''' fails with a wrapped syntax error.
+    ''' exactly as given. It must be a list of DiscountType columns, such as
+    ''' "[fldDiscountTypeDescription] DESC".
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal lngfldDiscountTypeID As Long) As clsDsDiscountType
         Using tmrTimer As New TraceObject()
@@ -66,7 +65,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
                 ' Specify SQL Statement to use for selecting rows from this table
                 Dim strSQL As String = "SELECT [fldDiscountTypeID], [fldDiscountTypeDescription], [fldDiscountTypeActive], [fldDiscountTypePercentage], [DiscountTypeManagerOnly] FROM [DiscountType]" & _
-                " WHERE [fldDiscountTypeID] = @fldDiscountTypeID ORDER BY " & strOrderBy
+                " WHERE [fldDiscountTypeID] = @fldDiscountTypeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Apply a dedicated Command object for full control
                 Using scmCommand As New SqlCommand(strSQL, scConnection)
@@ -556,7 +555,7 @@ Partial Public NotInheritable Class clsDbDiscountType
     End Function
 
     ''' <summary>
-    ''' strOrderBy is appended after ORDER BY exactly as given. It must be a non-empty list of
+    ''' strOrderBy is appended after ORDER BY exactly as given. It must be a list of
     ''' DiscountType columns, optionally followed by ASC or DESC, or the query fails with a wrapped
     ''' syntax error.
     ''' </summary>
@@ -564,7 +563,7 @@ Partial Public NotInheritable Class clsDbDiscountType
         Using tmrTimer As New TraceObject
             Try
                 ' Specify SQL Statement to use for selecting rows from this table
-                Dim strSQL As String = "SELECT [fldDiscountTypeID], [fldDiscountTypeDescription], [fldDiscountTypeActive], [fldDiscountTypePercentage], [DiscountTypeManagerOnly] FROM [DiscountType] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldDiscountTypeID], [fldDiscountTypeDescription], [fldDiscountTypeActive], [fldDiscountTypePercentage], [DiscountTypeManagerOnly] FROM [DiscountType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Apply a dedicated Command object for full control
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -668,7 +667,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
                 ' ORDER BY must follow the WHERE clause in T-SQL, so it is added only after the
                 ' filters.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Apply a dedicated Command object for full control
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -37,9 +37,8 @@ Partial Public NotInheritable Class clsDbDiscountType
       Using otrace As New modPerformance.TraceObject
          Try
             Dim strSQL As String
-            ' strOrderBy is added as raw SQL text, so it must be a valid ORDER BY list. An
-            ' empty string gives a syntax error.
-            strSQL = "SELECT [fldDiscountTypeID], [fldDiscountTypeDescription], [fldDiscountTypeActive], [fldDiscountTypePercentage], [DiscountTypeManagerOnly] FROM [DiscountType] ORDER BY " & strOrderBy
+            ' strOrderBy is added as raw SQL text, so it must be a valid ORDER BY list.
+            strSQL = "SELECT [fldDiscountTypeID], [fldDiscountTypeDescription], [fldDiscountTypeActive], [fldDiscountTypePercentage], [DiscountTypeManagerOnly] FROM [DiscountType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60
@@ -116,8 +115,8 @@ Partial Public NotInheritable Class clsDbDiscountType
             If arlstWhere.Count > 0 Then strSQL &= " WHERE " & Join(arlstWhere.ToArray(), " AND ")
             ' The ORDER BY has to come after the WHERE clause. strOrderBy is added as raw SQL
             ' text, so it must be a valid column list such as "[fldDiscountTypeDescription]
-            ' DESC". An empty string gives a syntax error.
-            strSQL &= " ORDER BY " & strOrderBy
+            ' DESC".
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60
@@ -198,7 +197,7 @@ Partial Public NotInheritable Class clsDbDiscountType
 
             If arlstWhere.Count > 0 Then strSQL &= " WHERE " & Join(arlstWhere.ToArray(), " AND ")
             ' ORDER BY is added last so it follows any WHERE clause.
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60

@@ -40,7 +40,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 CheckOrderByClause(strOrderBy)
                 ' strOrderBy is appended as Sql text unchanged, for example "[Created] DESC,
                 ' [Code]".
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 'Execute the command and get the results.
@@ -184,7 +184,7 @@ Partial Public NotInheritable Class clsDbGiftCard
 
                 'Append the OrderBy clause.
                 CheckOrderByClause(strOrderBy)
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the command and get the results.
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -270,10 +270,8 @@ Partial Public NotInheritable Class clsDbGiftCard
             Try
                 Dim strSql As String
 
-                ' A rejected or empty clause ends in the ApplicationException below, as in
-                ' GetDataSetSort.
                 CheckOrderByClause(strOrderBy)
-                strSql = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & strOrderBy
+                strSql = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the command and get the results.
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -693,9 +691,9 @@ Partial Public NotInheritable Class clsDbGiftCard
         Using trace As New TraceObject()
             Try
                 Dim strSql As String
-                ' A rejected or empty clause ends in the ApplicationException below.
+                ' A rejected clause ends in the ApplicationException below.
                 CheckOrderByClause(strOrderBy)
-                strSql = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & strOrderBy
+                strSql = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60

@@ -140,9 +140,8 @@ Partial Public NotInheritable Class clsDbGiftCard
 
                 ' This must follow the WHERE clause, because SQL requires ORDER BY after it.
                 ' strOrderBy is inserted as written, not as a parameter, so it must be a valid
-                ' ORDER BY list such as "[Code] DESC, [Created]". An empty string leaves a bare
-                ' "ORDER BY", which fails when executed and is reported through the Catch below.
-                strSelect += " ORDER BY " & strOrderBy
+                ' ORDER BY list such as "[Code] DESC, [Created]".
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -316,8 +315,8 @@ Partial Public NotInheritable Class clsDbGiftCard
                     strSelect += " WHERE " & Join(strWhere.ToArray(), " AND ")
                 End If
 
-                ' Appended after WHERE. strOrderBy is raw SQL text and must not be empty.
-                strSelect += " ORDER BY " & strOrderBy
+                ' Appended after WHERE. strOrderBy is raw SQL text.
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -436,7 +435,7 @@ Partial Public NotInheritable Class clsDbGiftCard
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal intGiftCardID As Integer) As clsDtGiftCard
 
         ' Filters on one ID and sorts by strOrderBy. strOrderBy goes into the statement as written
-        ' and must be a valid ORDER BY list; an empty string makes execution fail.
+        ' and must be a valid ORDER BY list.
         Using opPerformanceAnalysis As TraceObject = New TraceObject()
 
             Try
@@ -447,7 +446,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 strSelect = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active]" _
                     & " FROM [GiftCard]" _
                     & " WHERE [GiftCardID] = @GiftCardID" _
-                    & " ORDER BY " & strOrderBy
+                    & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -572,7 +571,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 ' Specify the SQL SELECT statement to get the record.
                 strSelect = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active]" _
                     & " FROM [GiftCard]" _
-                    & " ORDER BY " & strOrderBy
+                    & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -725,9 +724,8 @@ Partial Public NotInheritable Class clsDbGiftCard
                     strSelect += " WHERE " & Join(strWhere.ToArray(), " AND ")
                 End If
 
-                ' Must come after the WHERE clause. An empty strOrderBy produces invalid SQL that
-                ' fails on execution.
-                strSelect += " ORDER BY " & strOrderBy
+                ' Must come after the WHERE clause.
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -891,9 +889,9 @@ Partial Public NotInheritable Class clsDbGiftCard
                     strSelect += " WHERE " & Join(strWhere.ToArray(), " AND ")
                 End If
 
-                ' strOrderBy is raw SQL text placed after the WHERE clause and must be a non-empty
+                ' strOrderBy is raw SQL text placed after the WHERE clause and must be an
                 ' ORDER BY list.
-                strSelect += " ORDER BY " & strOrderBy
+                strSelect += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)
@@ -1011,7 +1009,7 @@ Partial Public NotInheritable Class clsDbGiftCard
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal intGiftCardID As Integer) As clsDsGiftCard
 
         ' Filters on one ID and sorts by strOrderBy, which is inserted as written and must be a
-        ' valid, non-empty ORDER BY list.
+        ' valid ORDER BY list.
         Using opPerformanceAnalysis As TraceObject = New TraceObject()
 
             Try
@@ -1022,7 +1020,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 strSelect = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active]" _
                     & " FROM [GiftCard]" _
                     & " WHERE [GiftCardID] = @GiftCardID" _
-                    & " ORDER BY " & strOrderBy
+                    & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Retrieve the requested record from the database.
                 Using scCommand As New SqlCommand(strSelect, scConnection)

@@ -426,12 +426,11 @@ Partial Public NotInheritable Class clsDbGiftCard
         Using moTrace As New modPerformance.TraceObject()
             Try
                 ' strOrderBy is appended verbatim, so it must be a valid ORDER BY list such as
-                ' "[Created] DESC, [Code]". An empty string leaves a bare ORDER BY and the query
-                ' fails.
+                ' "[Created] DESC, [Code]".
                 Dim strSQLSelect As String =
                     "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active]" &
                     " FROM [GiftCard]" &
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60
@@ -547,9 +546,9 @@ Partial Public NotInheritable Class clsDbGiftCard
                 End If
 
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the filter
-                ' is built. strOrderBy is taken verbatim and must not be empty.
+                ' is built. strOrderBy is taken verbatim.
                 strSQLSelect = strSQLSelect &
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60
@@ -680,9 +679,9 @@ Partial Public NotInheritable Class clsDbGiftCard
                 End If
 
                 ' This is appended after the WHERE clause for the same ordering reason as in
-                ' GetDataTableSort. An empty strOrderBy makes the query fail.
+                ' GetDataTableSort.
                 strSQLSelect = strSQLSelect &
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60
@@ -758,13 +757,13 @@ Partial Public NotInheritable Class clsDbGiftCard
 
         Using moTrace As New modPerformance.TraceObject()
             Try
-                ' strOrderBy goes in verbatim after the id filter and must be a valid, non-empty
+                ' strOrderBy goes in verbatim after the id filter and must be a valid
                 ' ORDER BY list.
                 Dim strSQLSelect As String =
                     "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active]" &
                     " FROM [GiftCard]" &
                     " WHERE [GiftCardID] = @GiftCardID" &
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60

@@ -55,9 +55,8 @@ Partial Public NotInheritable Class clsDbGiftCard
         Using poTrace As New TraceObject
             Try
                 Dim strSQL As String
-                ' strOrderBy must be a complete ORDER BY list, for example "[Code] DESC". An
-                ' empty string leaves a bare "ORDER BY " and SQL Server rejects the statement.
-                strSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & strOrderBy
+                ' strOrderBy must be a complete ORDER BY list, for example "[Code] DESC".
+                strSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sdpCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     sdpCommand.CommandTimeout = 60
                     Using adpAdapter As New SqlDataAdapter(sdpCommand)
@@ -150,7 +149,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 End If
                 ' ORDER BY has to follow WHERE, so it is appended only after the conditions
                 ' are joined.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sdpCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     sdpCommand.CommandTimeout = 60
                     sdpCommand.Parameters.AddRange(aspParams)
@@ -242,7 +241,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 If oalSQL.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(oalSQL.ToArray, " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sdpCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     sdpCommand.CommandTimeout = 60
                     sdpCommand.Parameters.AddRange(aspParams)
@@ -442,7 +441,7 @@ Partial Public NotInheritable Class clsDbGiftCard
         Using poTrace As New TraceObject
             Try
                 Dim strSQL As String
-                strSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & strOrderBy
+                strSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ccConnection As New SqlConnection(g_strConnectionString)
                     ccConnection.Open()
                     Using sdpCommand As New SqlCommand(strSQL, ccConnection)
@@ -527,7 +526,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 If oalSQL.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(oalSQL.ToArray, " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ccConnection As New SqlConnection(g_strConnectionString)
                     ccConnection.Open()
                     Using sdpCommand As New SqlCommand(strSQL, ccConnection)

@@ -140,9 +140,8 @@ Partial Public NotInheritable Class clsDbGiftCard
                     lstrSelectSQL &= " WHERE " & Join(lstrWhereSQL.ToArray, " AND ")
                 End If
                 ' strOrderBy is inserted into the SQL text as it stands, so it must be a valid
-                ' ORDER BY list such as "[Code] DESC". An empty string leaves a bare ORDER BY, and
-                ' the query fails.
-                lstrSelectSQL &= " ORDER BY " & strOrderBy
+                ' ORDER BY list such as "[Code] DESC".
+                lstrSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using lscConnection As New SqlConnection(g_strConnectionString)
                     lscConnection.Open()
@@ -233,7 +232,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 Dim lstrSelectSQL As String
                 ' ORDER BY follows the key filter. strOrderBy is inserted as it stands and must be
                 ' a valid ORDER BY list.
-                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & strOrderBy
+                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using lscConnection As New SqlConnection(g_strConnectionString)
                     lscConnection.Open()
@@ -324,7 +323,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 Dim lstrSelectSQL As String
                 ' There is no WHERE clause, so every row is loaded in strOrderBy order. strOrderBy
                 ' must be a valid ORDER BY list.
-                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & strOrderBy
+                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection)
                     scmSelect.CommandTimeout = 60
@@ -436,9 +435,8 @@ Partial Public NotInheritable Class clsDbGiftCard
                 If lstrWhereSQL.Count > 0 Then
                     lstrSelectSQL &= " WHERE " & Join(lstrWhereSQL.ToArray, " AND ")
                 End If
-                ' strOrderBy is inserted as it stands. An empty string leaves a bare ORDER BY, and
-                ' the query fails.
-                lstrSelectSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as it stands.
+                lstrSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection)
                     scmSelect.CommandTimeout = 60
@@ -567,7 +565,7 @@ Partial Public NotInheritable Class clsDbGiftCard
                 If lstrWhereSQL.Count > 0 Then
                     lstrSelectSQL &= " WHERE " & Join(lstrWhereSQL.ToArray, " AND ")
                 End If
-                lstrSelectSQL &= " ORDER BY " & strOrderBy
+                lstrSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection)
                     scmSelect.CommandTimeout = 60
@@ -652,7 +650,7 @@ Partial Public NotInheritable Class clsDbGiftCard
             Try
 
                 Dim lstrSelectSQL As String
-                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & strOrderBy
+                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] WHERE [GiftCardID] = @GiftCardID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection)
                     scmSelect.CommandTimeout = 60
@@ -748,7 +746,7 @@ Partial Public NotInheritable Class clsDbGiftCard
 
                 Dim lstrSelectSQL As String
                 ' strOrderBy is inserted as it stands and must be a valid ORDER BY list.
-                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & strOrderBy
+                lstrSelectSQL = "SELECT [GiftCardID], [Code], [Created], [Activated], [InitialValue], [CurrentValue], [Active] FROM [GiftCard] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60
@@ -866,9 +864,8 @@ Partial Public NotInheritable Class clsDbGiftCard
                 If lstrWhereSQL.Count > 0 Then
                     lstrSelectSQL &= " WHERE " & Join(lstrWhereSQL.ToArray, " AND ")
                 End If
-                ' ORDER BY must come after WHERE, so it is appended last. An empty strOrderBy
-                ' makes the query fail.
-                lstrSelectSQL &= " ORDER BY " & strOrderBy
+                ' ORDER BY must come after WHERE, so it is appended last.
+                lstrSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmSelect As New SqlCommand(lstrSelectSQL, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60

@@ -107,7 +107,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 
 				' The order text is appended as SQL, not as a parameter, so it must be a valid
 				' ORDER BY list such as "[TimestampUTC] DESC".
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()
@@ -227,7 +227,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 					strSQL &= " WHERE " & Join(aslParamPairs.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()
@@ -306,7 +306,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 				Dim strSQL As String
 				' ORDER BY follows the WHERE clause; strOrderBy is inserted as SQL text
 				' unchanged.
-				strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & strOrderBy
+				strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()
@@ -387,7 +387,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 			Dim objDS As clsDsGiftCardLog
 			Try
 				Dim strSQL As String
-				strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] ORDER BY " & strOrderBy
+				strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()
@@ -495,7 +495,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 					strSQL &= " WHERE " & Join(aslParamPairs.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()
@@ -611,7 +611,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 					strSQL &= " WHERE " & Join(aslParamPairs.ToArray, " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using conDatabase As New SqlConnection(modGlobals.g_strConnectionString)
 					conDatabase.Open()

@@ -32,9 +32,8 @@ Partial Public NotInheritable Class clsDbGiftCardLog
           strCommand &= " WHERE " & Join(lstQueryParts.ToArray, " AND ")
         End If
         ' strOrderBy goes into the command text exactly as given, after the WHERE clause, so it
-        ' must be an ORDER BY list this table accepts, such as "[TimestampUTC] DESC". An empty
-        ' string leaves a bare ORDER BY and the query fails.
-        strCommand &= " ORDER BY " & strOrderBy
+        ' must be an ORDER BY list this table accepts, such as "[TimestampUTC] DESC".
+        strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           ' Allows 60 seconds per query instead of the SqlCommand default of 30.
@@ -102,7 +101,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
         Dim strCommand As String
         ' strOrderBy is appended as given after the ID filter, so it must be a valid ORDER BY list
         ' for this table.
-        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & strOrderBy
+        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scmCommand.CommandTimeout = 60
           scmCommand.Parameters.AddWithValue("@GiftCardLogID", guidGiftCardLogID)
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     Using trcTracer As New modPerformance.TraceObject
       Try
         Dim strCommand As String
-        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] ORDER BY " & strOrderBy
+        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scmCommand.CommandTimeout = 60
           Using sdaAdapter As New SqlClient.SqlDataAdapter(scmCommand)
@@ -213,8 +212,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
   End Function
 
   ''' <summary>
-  ''' Exact-match filter as in GetDataSet, followed by the caller's ORDER BY. An empty strOrderBy
-  ''' makes the query fail.
+  ''' Exact-match filter as in GetDataSet, followed by the caller's ORDER BY.
   ''' </summary>
   Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlClient.SqlConnection, ParamArray aspParams As SqlClient.SqlParameter()) As clsDsGiftCardLog
     Using trcTracer As New modPerformance.TraceObject
@@ -230,7 +228,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
         If lstQueryParts.Count > 0 Then
           strCommand &= " WHERE " & Join(lstQueryParts.ToArray, " AND ")
         End If
-        strCommand &= " ORDER BY " & strOrderBy
+        strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scmCommand.CommandTimeout = 60
@@ -313,7 +311,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
         If lstQueryParts.Count > 0 Then
           strCommand &= " WHERE " & Join(lstQueryParts.ToArray, " AND ")
         End If
-        strCommand &= " ORDER BY " & strOrderBy
+        strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scmCommand.CommandTimeout = 60
@@ -367,7 +365,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
     Using trcTracer As New modPerformance.TraceObject
       Try
         Dim strCommand As String
-        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & strOrderBy
+        strCommand = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog] WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scmCommand.CommandTimeout = 60
           scmCommand.Parameters.AddWithValue("@GiftCardLogID", guidGiftCardLogID)

@@ -339,12 +339,11 @@ Partial Public NotInheritable Class clsDbGiftCardLog
             Try
                 ' strOrderBy goes into the SQL text unchanged and unparameterised. It has to be a
                 ' valid ORDER BY list over the selected columns, for example "[TimestampUTC] DESC,
-                ' [SiteName]". An empty string or Nothing leaves a bare "ORDER BY", which is a
-                ' syntax error reported as ApplicationException.
+                ' [SiteName]".
                 Dim strSQL As String = _
                     "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] " & _
                     "FROM [GiftCardLog] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -476,7 +475,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 ' ORDER BY has to come after the WHERE clause. That is why it is added only once
                 ' the filter text has been built, and why it is added even when there are no
                 ' parameters.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -608,7 +607,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 
                 ' strOrderBy is added verbatim after the WHERE clause, with the same requirements
                 ' as in GetDataTableSort.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -707,7 +706,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                     "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] " & _
                     "FROM [GiftCardLog] " & _
                     "WHERE [GiftCardLogID] = @GiftCardLogID " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -791,12 +790,11 @@ Partial Public NotInheritable Class clsDbGiftCardLog
             Dim ds As clsDsGiftCardLog
 
             Try
-                ' The sort clause is built as in GetDataTableSort. An empty strOrderBy fails the
-                ' same way.
+                ' The sort clause is built as in GetDataTableSort.
                 Dim strSQL As String = _
                     "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] " & _
                     "FROM [GiftCardLog] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

@@ -121,10 +121,9 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 				If lstrProcessedFields.Count > 0 Then _
 					strSelectStatement &= " WHERE " & Join(lstrProcessedFields.ToArray(), " AND ")
 
-				' strOrderBy must be a valid ORDER BY list, such as "[TimestampUTC] DESC". An
-				' empty string leaves "ORDER BY " with no column, and the query fails when filled.
+				' strOrderBy must be a valid ORDER BY list, such as "[TimestampUTC] DESC".
 				' The clause must come after WHERE, as SQL requires that order.
-				strSelectStatement &= " ORDER BY " & strOrderBy
+				strSelectStatement &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdSelect As New SqlCommand(strSelectStatement, scConnection, stTransaction)
 					cmdSelect.CommandTimeout = 60
@@ -260,7 +259,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 
 				' The ORDER BY is appended after the WHERE clause, and strOrderBy follows the same
 				' rules as in GetDataSetSort.
-				strSelectStatement &= " ORDER BY " & strOrderBy
+				strSelectStatement &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdSelect As New SqlCommand(strSelectStatement, scConnection, stTransaction)
 					cmdSelect.CommandTimeout = 60
@@ -557,7 +556,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 		Using clsTrace As New modPerformance.TraceObject
 			Try
 				strSelectStatement = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog]" & _
-				" ORDER BY " & strOrderBy
+				" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -676,7 +675,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
 				If lstrProcessedFields.Count > 0 Then _
 					strSelectStatement &= " WHERE " & Join(lstrProcessedFields.ToArray(), " AND ")
 
-				strSelectStatement &= " ORDER BY " & strOrderBy
+				strSelectStatement &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()

@@ -56,9 +56,8 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                     strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
                 End If
                 ' strOrderBy is placed into the SQL text as it stands rather than passed as a
-                ' parameter. It must be a valid ORDER BY list such as "[TimestampUTC] DESC". An
-                ' empty string leaves a bare ORDER BY, and the server rejects the statement.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' parameter. It must be a valid ORDER BY list such as "[TimestampUTC] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' This overload opens and disposes its own connection from g_strConnectionString,
                 ' so it runs outside any transaction the caller holds. Use the scConnection and
@@ -163,10 +162,10 @@ Partial Public NotInheritable Class clsDbGiftCardLog
             Try
                 'Create Sql statement and execute
                 Dim strSQL As String
-                ' strOrderBy follows the WHERE as SQL text as it stands and must be a non-empty,
+                ' strOrderBy follows the WHERE as SQL text as it stands and must be a
                 ' valid ORDER BY list.
                 strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog]" _
-                         & " WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & strOrderBy
+                         & " WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()
 
@@ -246,7 +245,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 'Create Sql statement and execute
                 Dim strSQL As String
                 strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog]" _
-                         & " ORDER BY " & strOrderBy
+                         & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using SQLcmd As New SqlCommand(strSQL, scConnection)
                     SQLcmd.CommandTimeout = 60
                     Using SQLAdapter1 As New SqlDataAdapter(SQLcmd)
@@ -357,9 +356,9 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 If aList.Count > 0 Then
                     strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
                 End If
-                ' strOrderBy becomes SQL text as it stands and must be a non-empty, valid ORDER BY
+                ' strOrderBy becomes SQL text as it stands and must be a valid ORDER BY
                 ' list.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLcmd As New SqlCommand(strSQL, scConnection)
                     SQLcmd.CommandTimeout = 60
@@ -485,9 +484,9 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 If aList.Count > 0 Then
                     strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
                 End If
-                ' strOrderBy becomes SQL text as it stands and must be a non-empty, valid ORDER BY
+                ' strOrderBy becomes SQL text as it stands and must be a valid ORDER BY
                 ' list.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLcmd As New SqlCommand(strSQL, scConnection)
                     SQLcmd.CommandTimeout = 60
@@ -565,7 +564,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 'Create Sql statement and execute
                 Dim strSQL As String
                 strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog]" _
-                         & " WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & strOrderBy
+                         & " WHERE [GiftCardLogID] = @GiftCardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using SQLcmd As New SqlCommand(strSQL, scConnection)
                     SQLcmd.CommandTimeout = 60
                     SQLcmd.Parameters.AddWithValue("@GiftCardLogID", guidGiftCardLogID)
@@ -642,7 +641,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 'Create Sql statement and execute
                 Dim strSQL As String
                 strSQL = "SELECT [GiftCardLogID], [GiftCardID], [TimestampUTC], [Operation], [AmountAdded], [AmountDeducted], [NewBalance], [SiteName] FROM [GiftCardLog]" _
-                         & " ORDER BY " & strOrderBy
+                         & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' stTransaction must belong to scConnection, and the read runs inside it.
                 Using SQLcmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     SQLcmd.CommandTimeout = 60
@@ -759,9 +758,9 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 If aList.Count > 0 Then
                     strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
                 End If
-                ' strOrderBy becomes SQL text as it stands and must be a non-empty, valid ORDER BY
+                ' strOrderBy becomes SQL text as it stands and must be a valid ORDER BY
                 ' list.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' stTransaction must belong to scConnection, and the read runs inside it.
                 Using SQLcmd As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -108,8 +108,8 @@ Partial Public NotInheritable Class clsDbGiftCard
         End If
 
         ' strOrderBy is inserted verbatim after any WHERE clause. It must be a complete ORDER BY
-        ' list such as "[Code] DESC", and an empty string leaves the statement invalid.
-        strSQL &= " ORDER BY " & strOrderBy
+        ' list such as "[Code] DESC".
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
           scCommand.CommandTimeout = 60

@@ -37,11 +37,9 @@ Partial Public NotInheritable Class clsDbOperator
                 ' are always ANDed. Two parameters give " WHERE [fldOperatorActive] =
                 ' @fldOperatorActive AND [fldOperatorName] LIKE @fldOperatorName".
                 If colWhere.Count > 0 Then strSQL &= " WHERE " & Join(colWhere.ToArray, " AND ")
-                ' strOrderBy is appended verbatim, so it must be a non-empty column list such as
-                ' "[fldOperatorName]". An empty string leaves "ORDER BY " with nothing after it.
-                ' The server then rejects the statement, and the caller sees the wrapped
-                ' ApplicationException below.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy is appended verbatim, so it must be a column list such as
+                ' "[fldOperatorName]".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)
@@ -125,10 +123,10 @@ Partial Public NotInheritable Class clsDbOperator
             Try
                 Dim strSQL As String
                 ' Same single-code filter as GetDataTable, followed by the caller's sort.
-                ' strOrderBy has the same non-empty rule as in GetDataTableLikeSort.
+                ' strOrderBy has the same rule as in GetDataTableLikeSort.
                 strSQL = "SELECT [fldOperatorCode], [fldOperatorName], [fldOperatorPassword], [fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], [fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], [fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] FROM [Operator] " & _
                     "WHERE [fldOperatorCode] = @fldOperatorCode " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)
@@ -196,9 +194,9 @@ Partial Public NotInheritable Class clsDbOperator
         Using clsTrace As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
-                ' Whole table, sorted by strOrderBy, which must be a non-empty column list.
+                ' Whole table, sorted by strOrderBy, which must be a column list.
                 strSQL = "SELECT [fldOperatorCode], [fldOperatorName], [fldOperatorPassword], [fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], [fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], [fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] FROM [Operator] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)
@@ -281,8 +279,8 @@ Partial Public NotInheritable Class clsDbOperator
                     colWhere.Add("[" & spParam.ParameterName.Trim("@"c) & "] = " & spParam.ParameterName)
                 Next
                 If colWhere.Count > 0 Then strSQL &= " WHERE " & Join(colWhere.ToArray, " AND ")
-                ' strOrderBy goes in after the WHERE clause and must be a non-empty column list.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy goes in after the WHERE clause and must be a column list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)
@@ -373,9 +371,8 @@ Partial Public NotInheritable Class clsDbOperator
                     End If
                 Next
                 If colWhere.Count > 0 Then strSQL &= " WHERE " & Join(colWhere.ToArray, " AND ")
-                ' The sort is appended after any WHERE clause; an empty strOrderBy makes the
-                ' statement invalid.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' The sort is appended after any WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)
@@ -446,7 +443,7 @@ Partial Public NotInheritable Class clsDbOperator
                 ' Single-code filter plus the caller's sort, returned as a DataSet.
                 strSQL = "SELECT [fldOperatorCode], [fldOperatorName], [fldOperatorPassword], [fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], [fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], [fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] FROM [Operator] " & _
                     "WHERE [fldOperatorCode] = @fldOperatorCode " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnSQL As New SqlConnection(g_strConnectionString)
                     cnSQL.Open()
                     Using cmSQL As New SqlCommand(strSQL, cnSQL)

@@ -83,7 +83,7 @@ Partial Public NotInheritable Class clsDbOperator
                         "[fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], " & _
                         "[fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], " & _
                         "[fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] " & _
-                        "FROM [Operator] ORDER BY " & strOrderBy
+                        "FROM [Operator] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -209,7 +209,7 @@ Partial Public NotInheritable Class clsDbOperator
                 End If
                 ' ORDER BY has to follow WHERE in the SQL text, so it is appended only after the
                 ' conditions are in place.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -346,7 +346,7 @@ Partial Public NotInheritable Class clsDbOperator
                 If lstWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -432,7 +432,7 @@ Partial Public NotInheritable Class clsDbOperator
                             "[fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], " & _
                             "[fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], " & _
                             "[fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] " & _
-                            "FROM [Operator] WHERE [fldOperatorCode] = @fldOperatorCode ORDER BY " & strOrderBy
+                            "FROM [Operator] WHERE [fldOperatorCode] = @fldOperatorCode ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60

@@ -32,9 +32,8 @@ Partial Public NotInheritable Class clsDbOperator
 
                 ' The sort text is appended as written, after the WHERE clause, because T-SQL
                 ' requires that order. It must be a valid ORDER BY list such as
-                ' "[fldOperatorName]". An empty value fails at execution and comes back as an
-                ' ApplicationException.
-                strSql &= " ORDER BY " & strOrderBy
+                ' "[fldOperatorName]".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' If the connection has a pending local transaction, the command must carry it or
                 ' SqlClient throws; otherwise stTransaction is Nothing. If the connection is
@@ -132,7 +131,7 @@ Partial Public NotInheritable Class clsDbOperator
 
                 If alsFilter.Count > 0 Then strSql &= " WHERE " & Join(alsFilter.ToArray(), " AND ")
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -332,7 +331,7 @@ Partial Public NotInheritable Class clsDbOperator
                 Dim strSql As String
                 ' Here ORDER BY follows FROM directly, since there is no filter. The sort text
                 ' must again be a valid column list.
-                strSql = "SELECT [fldOperatorCode], [fldOperatorName], [fldOperatorPassword], [fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], [fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], [fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] FROM [Operator] ORDER BY " & strOrderBy
+                strSql = "SELECT [fldOperatorCode], [fldOperatorName], [fldOperatorPassword], [fldOperatorMaster], [fldOperatorActive], [fldOperatorDomainUser], [fldOperatorMSAGraderCode], [fldOperatorDomainIdentifier], [fldOperatorTimeoutMinutes], [OperatorPreviledge], [OperatorBarcode] FROM [Operator] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scnConnection.Open()
 
@@ -415,7 +414,7 @@ Partial Public NotInheritable Class clsDbOperator
 
                 If alsFilter.Count > 0 Then strSql &= " WHERE " & Join(alsFilter.ToArray(), " AND ")
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scnConnection.Open()
@@ -500,7 +499,7 @@ Partial Public NotInheritable Class clsDbOperator
 
                 If alsFilter.Count > 0 Then strSql &= " WHERE " & Join(alsFilter.ToArray(), " AND ")
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scnConnection.Open()

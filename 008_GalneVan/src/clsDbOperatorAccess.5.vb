@@ -38,9 +38,8 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                stnSqlText &= " WHERE " & Join(alWhereParameters.ToArray, " AND ")
             End If
             ' strOrderBy is appended exactly as written, so it must already be a valid ORDER BY
-            ' list such as "[fldAccessID] DESC". An empty string leaves a bare ORDER BY, and the
-            ' query fails with a syntax error.
-            stnSqlText &= " ORDER BY " & strOrderBy
+            ' list such as "[fldAccessID] DESC".
+            stnSqlText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(stnSqlText, scConnection)
                ' Sixty seconds, double the SqlCommand default of thirty.
                scmCommand.CommandTimeout = 60
@@ -111,7 +110,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
       Using tmMe As New modPerformance.TraceObject()
          Try
-            Dim stnSqlText As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
+            Dim stnSqlText As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(stnSqlText, scConnection)
                scmCommand.CommandTimeout = 60
                scmCommand.Parameters.AddWithValue("@fldOperatorCode", shtfldOperatorCode)
@@ -428,7 +427,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
       Using tmMe As New modPerformance.TraceObject()
          Try
-            Dim stnSqlText As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & strOrderBy
+            Dim stnSqlText As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(stnSqlText, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
                Using sdaAdapter As New SqlDataAdapter(scmCommand)
@@ -504,7 +503,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
             If alWhereParameters.Count > 0 Then
                stnSqlText &= " WHERE " & Join(alWhereParameters.ToArray, " AND ")
             End If
-            stnSqlText &= " ORDER BY " & strOrderBy
+            stnSqlText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(stnSqlText, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
                scmCommand.Parameters.AddRange(aspParams)

@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				End If
 				' The check above is skipped for Nothing, so callers must always pass a column
 				' list here.
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdr As New SqlCommand(strSelectSQL, scConnection, stTransaction)
 					scmdr.CommandTimeout = 60
@@ -195,7 +195,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
-				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
+				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdr As New SqlCommand(strSelectSQL, scConnection, stTransaction)
 					scmdr.CommandTimeout = 60
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
-				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & strOrderBy
+				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdr As New SqlCommand(strSelectSQL, scConnection, stTransaction)
 					scmdr.CommandTimeout = 60
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdr As New SqlCommand(strSelectSQL, scConnection, stTransaction)
 					scmdr.CommandTimeout = 60
@@ -486,7 +486,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdr As New SqlCommand(strSelectSQL, scConnection, stTransaction)
 					scmdr.CommandTimeout = 60

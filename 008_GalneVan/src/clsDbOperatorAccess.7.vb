@@ -45,14 +45,13 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
     ''' <summary>
     ''' strOrderBy is placed after ORDER BY exactly as given. It must therefore be a valid ordering
-    ''' list, such as "[fldOperatorCode], [fldAccessID] DESC". An empty string produces a syntax
-    ''' error when the query runs, and that error surfaces as an ApplicationException.
+    ''' list, such as "[fldOperatorCode], [fldAccessID] DESC".
     ''' </summary>
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String)
 
         Using trace As New TraceObject
             Try
-                Dim strSql As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmdCommand As New SqlCommand(strSql, scConnection)
@@ -140,7 +139,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                 If lstParams.Count > 0 Then strSql &= " WHERE " & Join(lstParams.ToArray, " AND ")
                 ' ORDER BY has to come after any WHERE clause, so it is appended only once the
                 ' conditions are in place.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmdCommand As New SqlCommand(strSql, scConnection)
@@ -230,7 +229,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                     End If
                 Next
                 If lstParams.Count > 0 Then strSql &= " WHERE " & Join(lstParams.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmdCommand As New SqlCommand(strSql, scConnection)
@@ -293,7 +292,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
             Try
                 Dim strSql As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess]" & _
                     " WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmdCommand As New SqlCommand(strSql, scConnection)
@@ -349,7 +348,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
         Using trace As New TraceObject
             Try
-                Dim strSql As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmdCommand As New SqlCommand(strSql, scConnection)
                     cmdCommand.CommandTimeout = 60
                     Using odaAdaptor As New System.Data.SqlClient.SqlDataAdapter(cmdCommand)
@@ -417,7 +416,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                     lstParams.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
                 Next
                 If lstParams.Count > 0 Then strSql &= " WHERE " & Join(lstParams.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmdCommand As New SqlCommand(strSql, scConnection)
                     cmdCommand.CommandTimeout = 60
                     cmdCommand.Parameters.AddRange(aspParams)
@@ -493,7 +492,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                     End If
                 Next
                 If lstParams.Count > 0 Then strSql &= " WHERE " & Join(lstParams.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmdCommand As New SqlCommand(strSql, scConnection)
                     cmdCommand.CommandTimeout = 60
                     cmdCommand.Parameters.AddRange(aspParams)

@@ -11,12 +11,12 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
                 Dim strSQLStatement As String
                 ' Both key values must match, so this yields at most one row when the pair is the
-                ' table's primary key. strOrderBy is inserted as SQL text and must not be empty.
+                ' table's primary key. strOrderBy is inserted as SQL text.
                 strSQLStatement = "SELECT " & _
                                     "[fldOperatorCode], " & _
                                     "[fldAccessID], " & _
                                     "[fldOperatorAccessGranted] " & _
-                                    "FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
+                                    "FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' No transaction is passed here, so SqlClient rejects this command on a connection
                 ' that has a pending local transaction.
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                                     "[fldOperatorCode], " & _
                                     "[fldAccessID], " & _
                                     "[fldOperatorAccessGranted] " & _
-                                    "FROM [OperatorAccess] ORDER BY " & strOrderBy
+                                    "FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQLStatement, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -202,10 +202,9 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                     strSQLStatement = strSQLStatement & " WHERE " & Join(strSQLArray.ToArray, " AND ")
                 End If
 
-                ' ORDER BY is always appended, so strOrderBy must hold at least one column, for
-                ' example "[fldAccessID] DESC". An empty string leaves the statement ending in
-                ' ORDER BY, and the query fails. The text is inserted as SQL, not as a parameter.
-                strSQLStatement = strSQLStatement & " ORDER BY " & strOrderBy
+                ' ORDER BY is always appended, with strOrderBy such as "[fldAccessID] DESC".
+                ' The text is inserted as SQL, not as a parameter.
+                strSQLStatement = strSQLStatement & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQLStatement, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -314,7 +313,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
                     strSQLStatement = strSQLStatement & " WHERE " & Join(strSQLArray.ToArray, " AND ")
                 End If
 
-                strSQLStatement = strSQLStatement & " ORDER BY " & strOrderBy
+                strSQLStatement = strSQLStatement & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQLStatement, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

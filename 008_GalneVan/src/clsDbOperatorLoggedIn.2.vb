@@ -299,7 +299,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
                 ' The ORDER BY text follows the table name directly because no WHERE is built
                 ' here.
-                strSql = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & strOrderBy
+                strSql = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clSqlConnection As _
                         New SqlConnection(g_strConnectionString)
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
                 ' column names.
                 ValidateOrderBy(strOrderBy)
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clSqlConnection As _
                         New SqlConnection(g_strConnectionString)
@@ -651,7 +651,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
                 ' opens.
                 ValidateOrderBy(strOrderBy)
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clSqlConnection As _
                         New SqlConnection(g_strConnectionString)
@@ -787,7 +787,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
                 ValidateOrderBy(strOrderBy)
 
-                strSql = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & strOrderBy
+                strSql = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clSqlConnection As _
                         New SqlConnection(g_strConnectionString)
@@ -957,7 +957,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
                 ' throws before any query is sent.
                 ValidateOrderBy(strOrderBy)
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clSqlConnection As _
                         New SqlConnection(g_strConnectionString)

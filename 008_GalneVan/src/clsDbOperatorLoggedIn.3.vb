@@ -118,8 +118,8 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 			If aCriteria.Count > 0 Then sSQL &= " WHERE " & Join(aCriteria.ToArray(), " AND ")
 
 			' strOrderBy is appended verbatim after any WHERE clause, for example "[LastSeenUTC]
-			' DESC". An empty string leaves a bare "ORDER BY " and Fill fails.
-			sSQL &= " ORDER BY " & strOrderBy
+			' DESC".
+			sSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 			Using scConnection As New SqlConnection(modGlobals.g_strConnectionString)
 				scConnection.Open()
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 			Dim sSQL As String
 
-			sSQL = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & strOrderBy
+			sSQL = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 			Using scmCommand As New SqlCommand(sSQL, scConnection)
 				scmCommand.CommandTimeout = 60 '60 seconds
@@ -655,7 +655,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 			' A sort list that names a column missing from OperatorLoggedIn makes Fill fail, and
 			' the error comes back wrapped in ApplicationException.
-			sSQL &= " ORDER BY " & strOrderBy
+			sSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 			Using scmCommand As New SqlCommand(sSQL, scConnection)
 				scmCommand.CommandTimeout = 60 '60 seconds

@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 			Try
 				' GENERATE SELECT QUERY
 
-				Dim strSelect As String = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & strOrderBy
+				Dim strSelect As String = "SELECT [OperatorCode], [Register], [LastSeenUTC] FROM [OperatorLoggedIn] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' CREATE COMMAND
 
@@ -127,7 +127,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 				' GENERATE ORDERBY CLAUSE
 
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' CREATE COMMAND
 
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class clsDbOperatorLoggedIn
 
 				' GENERATE ORDERBY CLAUSE
 
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' CREATE COMMAND
 

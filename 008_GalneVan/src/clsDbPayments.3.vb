@@ -115,10 +115,10 @@ Partial Public NotInheritable Class clsDbPayments
 			Dim dt As clsDtPayments
 
 			Try
-				' strOrderBy is appended verbatim and must be a non-empty T-SQL sort list, e.g.
+				' strOrderBy is appended verbatim and must be a T-SQL sort list, e.g.
 				' "[fldPaymentDescription] ASC". Otherwise the statement fails and is reported as
 				' ApplicationException.
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)
@@ -223,9 +223,8 @@ Partial Public NotInheritable Class clsDbPayments
 				Next
 				If lstParams.Count > 0 Then strSQL &= " WHERE " & Join(lstParams.ToArray, " AND ")
 				' ORDER BY must follow the WHERE clause, so it is appended only after the filter
-				' is built. strOrderBy is inserted exactly as given. An empty string leaves a bare
-				' ORDER BY, the query fails, and the failure surfaces as ApplicationException.
-				strSQL &= " ORDER BY " & strOrderBy
+				' is built. strOrderBy is inserted exactly as given.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)
@@ -342,7 +341,7 @@ Partial Public NotInheritable Class clsDbPayments
 				If lstParams.Count > 0 Then strSQL &= " WHERE " & Join(lstParams.ToArray, " AND ")
 				' The sort is applied to the filtered set. Filtering follows the same LIKE rule
 				' for string values.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)
@@ -425,7 +424,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Try
 				' The ID filter comes before ORDER BY. At most the rows for one ID are sorted
 				' here, so strOrderBy matters only when an ID appears more than once.
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)
@@ -507,7 +506,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Dim ds As clsDsPayments
 
 			Try
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)
@@ -602,9 +601,8 @@ Partial Public NotInheritable Class clsDbPayments
 					lstParams.Add("[" & sp.ParameterName.Trim(New Char() {"@"c}) & "] = " & sp.ParameterName)
 				Next
 				If lstParams.Count > 0 Then strSQL &= " WHERE " & Join(lstParams.ToArray, " AND ")
-				' The sort is applied after filtering. An empty strOrderBy fails the query as
-				' described above.
-				strSQL &= " ORDER BY " & strOrderBy
+				' The sort is applied after filtering.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConn As New SqlConnection(g_strConnectionString)
 					sqlConn.Open()
 					Using sqlComm As New SqlCommand(strSQL, sqlConn)

@@ -87,9 +87,8 @@ Partial Public NotInheritable Class clsDbPayments
 					strSQL &= " WHERE " & Join(astrStatements.ToArray, " AND ")
 				End If
 				' The sort text goes after the WHERE clause as literal SQL, for example
-				' "[fldPaymentDescription] DESC". An empty string leaves a bare ORDER BY, which
-				' fails and surfaces as an ApplicationException.
-				strSQL &= " ORDER BY " & strOrderBy
+				' "[fldPaymentDescription] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					cmdSelect.Parameters.AddRange(aspParams)
@@ -141,7 +140,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Try
 				' ORDER BY follows the fixed WHERE clause. strOrderBy is inserted as written, so
 				' it must be a valid column list.
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					cmdSelect.Parameters.AddWithValue("@fldPaymentID", lngfldPaymentID)
@@ -192,9 +191,8 @@ Partial Public NotInheritable Class clsDbPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
-				' The sort text is inserted as written; an empty string makes the statement
-				' invalid.
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & strOrderBy
+				' The sort text is inserted as written.
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					Using adpPayments As New SqlDataAdapter(cmdSelect)
@@ -270,7 +268,7 @@ Partial Public NotInheritable Class clsDbPayments
 				End If
 				' ORDER BY must come after WHERE, so it is appended only once the filter is
 				' complete.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					cmdSelect.Parameters.AddRange(aspParams)
@@ -352,7 +350,7 @@ Partial Public NotInheritable Class clsDbPayments
 					strSQL &= " WHERE " & Join(astrStatements.ToArray, " AND ")
 				End If
 				' Appended last so the statement reads SELECT, WHERE, ORDER BY in that order.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					cmdSelect.Parameters.AddRange(aspParams)
@@ -398,7 +396,7 @@ Partial Public NotInheritable Class clsDbPayments
 		Using objTrace As New TraceObject
 			Dim dsPayments As clsDsPayments
 			Try
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdSelect As New SqlCommand(strSQL, scConnection)
 					cmdSelect.CommandTimeout = 60
 					cmdSelect.Parameters.AddWithValue("@fldPaymentID", lngfldPaymentID)

@@ -233,7 +233,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Try
 				' strOrderBy is appended to the SQL as given, so it must be a valid ORDER BY list
 				' such as "[fldPaymentDescription] DESC".
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					sqlCommand.CommandTimeout = 60
 					Using sqlAdapter As New SqlClient.SqlDataAdapter(sqlCommand)
@@ -316,7 +316,7 @@ Partial Public NotInheritable Class clsDbPayments
 				End If
 				' ORDER BY must come after the WHERE clause, so it is appended only once all
 				' conditions are in place.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					sqlCommand.CommandTimeout = 60
 					sqlCommand.Parameters.AddRange(aspParams)
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class clsDbPayments
 				End If
 				' ORDER BY must come after the WHERE clause, so it is appended only once all
 				' conditions are in place.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					sqlCommand.CommandTimeout = 60
 					sqlCommand.Parameters.AddRange(aspParams)
@@ -468,7 +468,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Dim dtReturn As clsDtPayments
 
 			Try
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] WHERE [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using sqlCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					sqlCommand.CommandTimeout = 60
@@ -528,7 +528,7 @@ Partial Public NotInheritable Class clsDbPayments
 			Dim ds As clsDsPayments
 
 			Try
-				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] FROM [Payments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlCommand As New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					sqlCommand.CommandTimeout = 60
 

@@ -100,9 +100,8 @@ Partial Public NotInheritable Class clsDbPayments
                 End If
 
                 ' strOrderBy is appended exactly as given, so it must be complete ORDER BY
-                ' text such as "[fldPaymentDescription] ASC". An empty string leaves a bare
-                ' ORDER BY and the query fails.
-                strSQLSelect &= " ORDER BY " & strOrderBy
+                ' text such as "[fldPaymentDescription] ASC".
+                strSQLSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute command
                 Using cmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
@@ -218,7 +217,7 @@ Partial Public NotInheritable Class clsDbPayments
 
                 ' Same rule as the other sorted variants: strOrderBy must be complete ORDER BY
                 ' text.
-                strSQLSelect &= " ORDER BY " & strOrderBy
+                strSQLSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute command
                 Using cmSelect As New SqlCommand(strSQLSelect, scConnection, stTransaction)
@@ -477,7 +476,7 @@ Partial Public NotInheritable Class clsDbPayments
                 Dim strSQLSelect As String
                 strSQLSelect = "SELECT [fldPaymentID], [fldPaymentDescription], [fldPaymentActive], [fldPaymentProcess], [fldPaymentIncludeInTakings] " & _
                                "FROM [Payments]" & _
-                               " ORDER BY " & strOrderBy
+                               " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -588,7 +587,7 @@ Partial Public NotInheritable Class clsDbPayments
 
                 ' ORDER BY must come after the WHERE clause, so this is appended only once the
                 ' conditions are in place.
-                strSQLSelect &= " ORDER BY " & strOrderBy
+                strSQLSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -710,7 +709,7 @@ Partial Public NotInheritable Class clsDbPayments
 
                 ' Appended after WHERE for the same ordering reason; strOrderBy is used
                 ' verbatim.
-                strSQLSelect &= " ORDER BY " & strOrderBy
+                strSQLSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create connection
                 Using scConnection As New SqlConnection(g_strConnectionString)

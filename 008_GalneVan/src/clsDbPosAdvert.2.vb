@@ -425,9 +425,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
 
                 ' The pattern allows only word characters, whitespace, brackets, commas and dots,
                 ' so "[AdvertLength] DESC, AdvertFileName" passes. A quote, semicolon, hyphen or
-                ' parenthesis throws. Nothing skips the check and an empty string passes it, but
-                ' either way ORDER BY is left with no expression and the server rejects the
-                ' statement.
+                ' parenthesis throws.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
@@ -435,7 +433,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 strSql = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], " & _
                           "[AdvertFileName], [AdvertEnabled] " & _
                           "FROM [PosAdvert] " & _
-                          "ORDER BY " & strOrderBy
+                          "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConn As New SqlConnection(g_strConnectionString)
                     cnConn.Open()
@@ -557,7 +555,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 Using cnConn As New SqlConnection(g_strConnectionString)

@@ -220,8 +220,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
 
   ''' <summary>
   ''' strOrderBy is raw SQL placed after ORDER BY, for example "[AdvertFrequency] DESC,
-  ''' [AdvertFileName]". An empty value passes the check but leaves ORDER BY with nothing after
-  ''' it. The server then rejects the statement and the caller gets an ApplicationException.
+  ''' [AdvertFileName]".
   ''' </summary>
   Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlClient.SqlConnection) As clsDtPosAdvert
     Using _trace As New modPerformance.TraceObject
@@ -229,7 +228,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         ' The check runs inside Try, so its ArgumentException reaches the caller wrapped in an
         ' ApplicationException.
         CheckOrderBy4(strOrderBy)
-        Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy
+        Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
           Using _da As New SqlClient.SqlDataAdapter(_cmd)
@@ -323,7 +322,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         End If
         ' ORDER BY must follow WHERE, so it is appended only after the filter is complete.
         CheckOrderBy4(strOrderBy)
-        _strSelect &= " ORDER BY " & strOrderBy
+        _strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
           _cmd.Parameters.AddRange(aspParams)
@@ -427,7 +426,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         ' The order text is checked only after the filter is built. A parameter name without "@"
         ' therefore fails before the order text is examined.
         CheckOrderBy4(strOrderBy)
-        _strSelect &= " ORDER BY " & strOrderBy
+        _strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
           _cmd.Parameters.AddRange(aspParams)
@@ -482,8 +481,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
   End Function
 
   ''' <summary>
-  ''' Even a filter on a single Guid needs valid order text. Empty text reaches the server as a
-  ''' bare ORDER BY.
+  ''' Even a filter on a single Guid needs valid order text.
   ''' </summary>
   Friend Shared Function GetDataTableSort( _
     strOrderBy As String, _
@@ -496,7 +494,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         '------------------------------------------------------------
         CheckOrderBy4(strOrderBy)
         ' The order text follows the WHERE clause and is checked before being joined in.
-        _strSelect = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] WHERE [AdvertGuid] = @AdvertGuid ORDER BY " & strOrderBy
+        _strSelect = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] WHERE [AdvertGuid] = @AdvertGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         '------------------------------------------------------------
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
@@ -552,7 +550,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         ' The check runs before the statement is built, so rejected text never reaches the
         ' server.
         CheckOrderBy4(strOrderBy)
-        Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy
+        Dim _strSelect As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using _cmd As New SqlClient.SqlCommand(_strSelect, scConnection)
           _cmd.CommandTimeout = 60
           Using _da As New SqlClient.SqlDataAdapter(_cmd)

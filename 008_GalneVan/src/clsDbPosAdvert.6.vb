@@ -21,7 +21,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 Dim strQuery As String = _
                         "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], " & _
                             "[AdvertEnabled] " & _
-                        "FROM [PosAdvert] ORDER BY " & strOrderBy
+                        "FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
 
                 ' Must come after the WHERE clause, because SQL requires ORDER BY to be last.
                 ' Appending it before the filter would make the statement invalid.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -378,7 +378,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 End If
 
                 ' Appended after the WHERE clause for the same reason as in GetDataTableSort.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -499,7 +499,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                             "[AdvertEnabled] " & _
                         "FROM [PosAdvert] " & _
                         "WHERE [AdvertGuid] = @AdvertGuid" & _
-                        " ORDER BY " & strOrderBy
+                        " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -612,7 +612,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 Dim strQuery As String = _
                         "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], " & _
                             "[AdvertEnabled] " & _
-                        "FROM [PosAdvert] ORDER BY " & strOrderBy
+                        "FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -770,7 +770,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
 
                 ' Kept after the WHERE clause, because SQL accepts ORDER BY only at the end of the
                 ' statement.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)
@@ -943,7 +943,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
 
                 ' Added only after all conditions have been joined, since SQL requires ORDER BY to
                 ' come last.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' create command object
                 Using cmSel As New SqlCommand(strQuery, scConnection, stTransaction)

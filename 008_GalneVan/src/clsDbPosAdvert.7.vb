@@ -188,9 +188,8 @@ Partial Public NotInheritable Class clsDbPosAdvert
         Using tTrace As New TraceObject()
             Try
                 ' strOrderBy is inserted verbatim after ORDER BY and must be a valid column list
-                ' with optional directions, such as "[AdvertFileName] ASC". An empty string leaves
-                ' a bare ORDER BY, which fails as a syntax error.
-                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy 
+                ' with optional directions, such as "[AdvertFileName] ASC".
+                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open() 
                     Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
@@ -267,7 +266,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 If lstrWhere.Count > 0 Then strSQLCmd = strSQLCmd & " WHERE " & Join(lstrWhere.ToArray(), " AND ")
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' conditions are in place.
-                strSQLCmd = strSQLCmd & " ORDER BY " & strOrderBy 
+                strSQLCmd = strSQLCmd & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
@@ -357,7 +356,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     End If
                 Next
                 If lstrWhere.Count > 0 Then strSQLCmd = strSQLCmd & " WHERE " & Join(lstrWhere.ToArray(), " AND ")
-                strSQLCmd = strSQLCmd & " ORDER BY " & strOrderBy 
+                strSQLCmd = strSQLCmd & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
@@ -417,7 +416,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         Using tTrace As New TraceObject()
             Try
                 ' Sorting applies only among the rows that share this key.
-                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] WHERE [AdvertGuid] = @AdvertGuid ORDER BY " & strOrderBy 
+                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] WHERE [AdvertGuid] = @AdvertGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open() 
                     Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
@@ -482,7 +481,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
             Try
                 ' strOrderBy goes in verbatim, as in the other sorting overloads, over the
                 ' caller's connection.
-                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & strOrderBy 
+                Dim strSQLCmd As String = "SELECT [AdvertGuid], [AdvertLength], [AdvertFrequency], [AdvertDisplayCount], [AdvertFileName], [AdvertEnabled] FROM [PosAdvert] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
                     sqlCmd.CommandTimeout = 60
                     Using daSQLAdapter As New SqlDataAdapter(sqlCmd)
@@ -559,7 +558,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     End If
                 Next
                 If lstrWhere.Count > 0 Then strSQLCmd = strSQLCmd & " WHERE " & Join(lstrWhere.ToArray(), " AND ")
-                strSQLCmd = strSQLCmd & " ORDER BY " & strOrderBy 
+                strSQLCmd = strSQLCmd & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) 
                 Using sqlCmd As New SqlCommand(strSQLCmd, scConnection)
                     sqlCmd.CommandTimeout = 60
                     sqlCmd.Parameters.AddRange(aspParams) 

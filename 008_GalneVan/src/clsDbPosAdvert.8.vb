@@ -166,11 +166,10 @@ Partial Public NotInheritable Class clsDbPosAdvert
                             Join(lstWhereClauses.ToArray, " AND ")
                 End If
                 ' strOrderBy is inserted verbatim, so it must be a valid ORDER BY list such as
-                ' "[AdvertFileName] DESC". An empty string leaves "ORDER BY" with nothing after
-                ' it, and the query fails at execution.
+                ' "[AdvertFileName] DESC".
                 strSQL = strSQL & " " & _
                         "ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSQL, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -266,7 +265,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                         "FROM [PosAdvert] " & _
                         "WHERE [AdvertGuid] = @AdvertGuid " & _
                         "ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSQL, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -359,7 +358,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                         "[AdvertEnabled] " & _
                         "FROM [PosAdvert] " & _
                         "ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
@@ -497,11 +496,10 @@ Partial Public NotInheritable Class clsDbPosAdvert
                     strSQL = strSQL & " WHERE " & _
                             Join(lstWhereClauses.ToArray, " AND ")
                 End If
-                ' strOrderBy is inserted verbatim; an empty string leaves a dangling "ORDER BY"
-                ' and the query fails.
+                ' strOrderBy is inserted verbatim.
                 strSQL = strSQL & " " & _
                         "ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
@@ -653,10 +651,9 @@ Partial Public NotInheritable Class clsDbPosAdvert
                             Join(lstWhereClauses.ToArray, " AND ")
                 End If
 
-                ' strOrderBy is inserted verbatim after any WHERE clause. An empty value fails at
-                ' execution.
+                ' strOrderBy is inserted verbatim after any WHERE clause.
                 strSQL = strSQL & " ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60

@@ -460,9 +460,8 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     ' strOrderBy is appended to the statement exactly as given, so it must be a
-                    ' column ordering such as "[PrefixMatch] DESC". An empty string leaves a bare
-                    ' ORDER BY and the query fails.
-                    Using cmdCommand As New SqlCommand(strSQL & strOrderBy, scConnection)
+                    ' column ordering such as "[PrefixMatch] DESC".
+                    Using cmdCommand As New SqlCommand(strSQL & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
                         cmdCommand.CommandTimeout = 60
                         Using sdaAdapter As New SqlDataAdapter(cmdCommand)
                             tblResult = New clsDtPosBarcodeFormats
@@ -562,7 +561,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
                 ' ORDER BY is appended only after the WHERE clause is built, because SQL requires
                 ' WHERE to come before ORDER BY.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmdCommand As New SqlCommand(strSQL, scConnection)

@@ -88,9 +88,8 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                     strSql &= " WHERE " & Join(lsParams.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended as written and must be a valid ORDER BY list such as
-                ' "[PrefixMatch], [ID] DESC". An empty string leaves a bare ORDER BY and the query
-                ' fails.
-                strSql &= " ORDER BY " & strOrderBy
+                ' "[PrefixMatch], [ID] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -194,7 +193,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 End If
                 ' strOrderBy is appended as written after the WHERE clause, or straight after the
                 ' table name when there are no parameters.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -261,9 +260,8 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
             Try
                 Dim strSql As String
 
-                ' strOrderBy follows the ID filter as written, and an empty value leaves a bare
-                ' ORDER BY that fails.
-                strSql = "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] WHERE [ID] = @ID ORDER BY " & strOrderBy
+                ' strOrderBy follows the ID filter as written.
+                strSql = "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] WHERE [ID] = @ID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60

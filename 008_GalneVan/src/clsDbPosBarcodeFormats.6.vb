@@ -17,12 +17,10 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
          Try
             ' strOrderBy is inserted as SQL text after ORDER BY, not as a parameter, so it must be
-            ' a valid column list such as "[PrefixMatch], [ID] DESC". An empty string leaves a
-            ' bare ORDER BY, which SQL Server rejects, and that reaches the caller as the wrapped
-            ' ApplicationException.
+            ' a valid column list such as "[PrefixMatch], [ID] DESC".
             strSQL = "SELECT [ID], [PrefixMatch], [DataFormat] " & _
                      "FROM [PosBarcodeFormats] " & _
-                     String.Format("ORDER BY {0}", strOrderBy)
+                     String.Format("ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             ' stTransaction must be Nothing or a transaction of scConnection. If the connection
             ' has a pending transaction and the command is not enlisted in it, execution throws
@@ -171,7 +169,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
             ' ORDER BY follows the WHERE clause, as SQL requires, and strOrderBy follows the same
             ' rules as in the unfiltered overload.
-            strSQL &= String.Format(" ORDER BY {0}", strOrderBy)
+            strSQL &= String.Format(" ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -307,7 +305,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
             End If
 
-            strSQL &= String.Format(" ORDER BY {0}", strOrderBy)
+            strSQL &= String.Format(" ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -403,7 +401,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
             strSQL = "SELECT [ID], [PrefixMatch], [DataFormat] " & _
                      "FROM [PosBarcodeFormats] " & _
                      "WHERE [ID] = @ID " & _
-                     String.Format("ORDER BY {0}", strOrderBy)
+                     String.Format("ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -494,7 +492,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
          Try
             strSQL = "SELECT [ID], [PrefixMatch], [DataFormat] " & _
                      "FROM [PosBarcodeFormats] " & _
-                     String.Format("ORDER BY {0}", strOrderBy)
+                     String.Format("ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -615,7 +613,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
             End If
 
-            strSQL &= String.Format(" ORDER BY {0}", strOrderBy)
+            strSQL &= String.Format(" ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -748,7 +746,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
             End If
 
-            strSQL &= String.Format(" ORDER BY {0}", strOrderBy)
+            strSQL &= String.Format(" ORDER BY {0}", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
             Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 

@@ -212,8 +212,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
     ''' <summary>
     ''' strOrderBy is copied into the SQL text as written, not as a parameter. It must be a valid
-    ''' ORDER BY list for this table, such as "[PrefixMatch] DESC". An empty string leaves a bare
-    ''' ORDER BY and the query fails.
+    ''' ORDER BY list for this table, such as "[PrefixMatch] DESC".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
 
@@ -225,7 +224,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                         "[PrefixMatch], " & _
                         "[DataFormat] " & _
                     "FROM [PosBarcodeFormats]" & _
-                    " ORDER BY " & strOrderBy & _
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) & _
                 ""
 
                 Using cn As New SqlConnection(g_strConnectionString)
@@ -325,7 +324,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 If strWhere.Count > 0 Then strSql &= " WHERE " & Join(strWhere.ToArray, " AND ")
                 ' ORDER BY must come after the WHERE clause, so it is appended only once the
                 ' conditions are in place.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -437,7 +436,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 If strWhere.Count > 0 Then strSql &= " WHERE " & Join(strWhere.ToArray, " AND ")
                 ' Appended after the optional WHERE, so sorting applies whether or not any
                 ' parameters were given.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -514,7 +513,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                         "[DataFormat] " & _
                     "FROM [PosBarcodeFormats]" & _
                     " WHERE [ID] = @ID" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -585,7 +584,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                         "[PrefixMatch], " & _
                         "[DataFormat] " & _
                     "FROM [PosBarcodeFormats]" & _
-                    " ORDER BY " & strOrderBy & _
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) & _
                 ""
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
@@ -675,7 +674,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
                 'If where parameters are supplied then add it to the SQL
                 If strWhere.Count > 0 Then strSql &= " WHERE " & Join(strWhere.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60

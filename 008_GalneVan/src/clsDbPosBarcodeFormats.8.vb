@@ -122,8 +122,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 	 ByVal ParamArray aspParams As SqlParameter())
 
 		' strOrderBy is appended verbatim after ORDER BY, so it must be valid SQL text such as
-		' "[PrefixMatch] DESC". An empty value leaves a bare ORDER BY, and the query fails with a
-		' wrapped exception.
+		' "[PrefixMatch] DESC".
 		Using tpTrace As New TraceObject
 
 			Try
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 				End If
 
 				' Add the ORDER BY clause
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -277,7 +276,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
 				' SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] WHERE [ID] = @ID ORDER BY " & strOrderBy
 				strSql = "" _
-				& "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] WHERE [ID] = @ID ORDER BY " & strOrderBy
+				& "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] WHERE [ID] = @ID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -400,7 +399,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
 				' SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] ORDER BY " & strOrderBy
 				strSql = "" _
-				& "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] ORDER BY " & strOrderBy
+				& "SELECT [ID], [PrefixMatch], [DataFormat] FROM [PosBarcodeFormats] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -556,7 +555,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 				End If
 
 				' Add the ORDER BY clause
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -725,7 +724,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 				End If
 
 				' Add the ORDER BY clause
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)

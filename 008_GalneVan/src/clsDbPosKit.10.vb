@@ -51,7 +51,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
             Try
 
-                Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using oSqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     oSqlCommand.CommandTimeout = 60
                     Using oSqlDataAdapter As New SqlDataAdapter(oSqlCommand)
@@ -146,7 +146,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 End If
 
                 ' ORDER BY must follow the WHERE clause, so it is appended last.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using oSqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     oSqlCommand.CommandTimeout = 60
                     oSqlCommand.Parameters.AddRange(aspParams)
@@ -250,7 +250,7 @@ Partial Public NotInheritable Class clsDbPosKit
                     strSQL &= " WHERE " & Join(arrWhere.ToArray(), " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using oSqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     oSqlCommand.CommandTimeout = 60
                     oSqlCommand.Parameters.AddRange(aspParams)

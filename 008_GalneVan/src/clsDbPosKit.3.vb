@@ -576,13 +576,12 @@ Partial Public NotInheritable Class clsDbPosKit
                 ' Only letters, digits, underscores, brackets, whitespace, commas and dots get
                 ' through. For example "[PosKitSortOrder], PosKitDescription DESC" passes, while
                 ' anything with quotes, parentheses, semicolons or dashes is rejected. Nothing and
-                ' "" also pass, but they leave "ORDER BY " empty, so the statement fails on
-                ' execute and comes back wrapped.
+                ' "" also pass.
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
 
-                Dim strSql As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmConnection As New SqlConnection(g_strConnectionString)
                     scmConnection.Open()

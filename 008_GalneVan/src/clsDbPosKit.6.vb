@@ -66,9 +66,8 @@ Partial Public NotInheritable Class clsDbPosKit
 				End If
 
 				' strOrderBy is appended as raw SQL text, for example "[PosKitSortOrder],
-				' [PosKitDescription]". An empty string leaves a bare ORDER BY, and the query
-				' fails with the wrapped ApplicationException below.
-				strSQL &= " ORDER BY " & strOrderBy
+				' [PosKitDescription]".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					' Sixty seconds, double the thirty-second default of SqlCommand.
@@ -196,7 +195,7 @@ Partial Public NotInheritable Class clsDbPosKit
 							"[PosKitSortOrder] " & _
 							"FROM [PosKit] " & _
 							"WHERE [PosKitID] = @PosKitID " & _
-							"ORDER BY " & strOrderBy
+							"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -311,7 +310,7 @@ Partial Public NotInheritable Class clsDbPosKit
 							"[PosKitBackColor], " & _
 							"[PosKitSortOrder] " & _
 							"FROM [PosKit] " & _
-							"ORDER BY " & strOrderBy
+							"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -454,7 +453,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
 				' This must come after the WHERE clause, because SQL Server rejects ORDER BY
 				' placed before WHERE.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -606,7 +605,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
 				' This is appended after the WHERE clause, or straight after FROM when aspParams
 				' is empty.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -720,7 +719,7 @@ Partial Public NotInheritable Class clsDbPosKit
 							"[PosKitSortOrder] " & _
 							"FROM [PosKit] " & _
 							"WHERE [PosKitID] = @PosKitID " & _
-							"ORDER BY " & strOrderBy
+							"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60

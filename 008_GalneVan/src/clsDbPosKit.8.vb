@@ -21,7 +21,7 @@ Partial Public NotInheritable Class clsDbPosKit
 				' below.
 				CheckOrderByClause(strOrderBy)
 
-				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] WHERE [PosKitID] = @PosKitID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] WHERE [PosKitID] = @PosKitID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' A command on a connection with an open transaction must be given that
 				' transaction, or SqlCommand refuses to execute. The caller owns the connection
@@ -125,7 +125,7 @@ Partial Public NotInheritable Class clsDbPosKit
 			Try
 				CheckOrderByClause(strOrderBy)
 
-				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
 				' Add order by clause
 				CheckOrderByClause(strOrderBy)
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -380,7 +380,7 @@ Partial Public NotInheritable Class clsDbPosKit
 
 				' Add order by clause
 				CheckOrderByClause(strOrderBy)
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -694,7 +694,7 @@ Partial Public NotInheritable Class clsDbPosKit
 			Try
 				CheckOrderByClause(strOrderBy)
 
-				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosKitID], [ProductCode], [PosKitDescription], [PosKitAltDescription], [PosKitStartDate], [PosKitEndDate], [PosKitDateDependent], [PosKitCost], [PosKitAllowInterchange], [PosKitIsActive], [PosKitCreated], [PosKitModified], [PosKitForeColor], [PosKitBackColor], [PosKitSortOrder] FROM [PosKit] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
 

@@ -102,7 +102,7 @@ Partial Public NotInheritable Class clsDbPosKit
     ''' <summary>
     ''' Same as the filtered Fill, plus an ORDER BY. strOrderBy is added to the SQL text as given,
     ''' after the WHERE clause, so it must be a valid ORDER BY list such as "[PosKitSortOrder],
-    ''' [PosKitDescription]". An empty string leaves a bare ORDER BY, which the server rejects.
+    ''' [PosKitDescription]".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
         Using ttTrace As New TraceObject
@@ -146,7 +146,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 End If
 
                 'Build the SORT
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 End If
 
                 'Build the SORT
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -404,7 +404,7 @@ Partial Public NotInheritable Class clsDbPosKit
                     "[PosKitSortOrder] " & _
                     "FROM [PosKit] " & _
                     "WHERE [PosKitID] = @PosKitID " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbPosKit
                     "[PosKitBackColor], " & _
                     "[PosKitSortOrder] " & _
                     "FROM [PosKit] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -638,7 +638,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 End If
 
                 'Build the SORT
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -774,7 +774,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 End If
 
                 'Build the SORT
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -878,7 +878,7 @@ Partial Public NotInheritable Class clsDbPosKit
                     "[PosKitSortOrder] " & _
                     "FROM [PosKit] " & _
                     "WHERE [PosKitID] = @PosKitID " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the SELECT statement
                 Using scCommand As New SqlCommand(strSQL, scConnection)

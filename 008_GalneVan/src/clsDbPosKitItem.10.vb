@@ -23,8 +23,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                              ByVal stTransaction As SqlTransaction, _
                              ByVal ParamArray aspParams() As SqlParameter)
 
-        ' strOrderBy is appended as SQL text after ORDER BY, so it must be a valid column list. An
-        ' empty string leaves ORDER BY with nothing after it and the query fails.
+        ' strOrderBy is appended as SQL text after ORDER BY, so it must be a valid column list.
         Using objPerformanceLog As New modPerformance.TraceObject()
 
             ' Declare local variables
@@ -64,7 +63,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 End If
 
                 ' Add the sort string
-                strCommandText &= " ORDER BY " & strOrderBy
+                strCommandText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create command object and assign parameters
                 Using cmdCommand As New SqlCommand(strCommandText, scConnection, stTransaction)
@@ -192,8 +191,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                              ByVal stTransaction As SqlTransaction, _
                              ByVal ParamArray aspParams() As SqlParameter)
 
-        ' Same matching rules as FillLike, with strOrderBy appended as raw ORDER BY text, which
-        ' must not be empty.
+        ' Same matching rules as FillLike, with strOrderBy appended as raw ORDER BY text.
         Using objPerformanceLog As New modPerformance.TraceObject()
 
             ' Declare local variables
@@ -232,7 +230,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 End If
 
                 ' Add the sort string
-                strCommandText &= " ORDER BY " & strOrderBy
+                strCommandText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create command object and assign parameters
                 Using cmdCommand As New SqlCommand(strCommandText, scConnection, stTransaction)

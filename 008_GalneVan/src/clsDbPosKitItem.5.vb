@@ -304,7 +304,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 ' throws ArgumentException before any SQL is built or run.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
 
-                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlClient.SqlCommand(strSQL, scConnection)
                     scComm.CommandTimeout = 60
                     Using sdaAdapter As New SqlClient.SqlDataAdapter(scComm)
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 ' were.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As New SqlClient.SqlCommand(strSQL, scConnection)
                     scComm.CommandTimeout = 60
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As New SqlClient.SqlCommand(strSQL, scConnection)
                     scComm.CommandTimeout = 60
@@ -550,7 +550,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
 
-                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlClient.SqlCommand(strSQL, scConnection)
                     scComm.CommandTimeout = 60
                     scComm.Parameters.AddWithValue("@PosKitItemID", guidPosKitItemID)

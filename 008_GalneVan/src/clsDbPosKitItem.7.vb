@@ -261,7 +261,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 Dim strSql As String
                 ' The clause is concatenated into the SQL text rather than passed as a parameter,
                 ' because SQL Server parameters carry values, not column names.
-                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & strOrderBy
+                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '' Establish the sql command connection and transaction context 
                 Using sql As New System.Data.SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -403,7 +403,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 If strWhere.Count > 0 Then strSqlCommand &= " WHERE " & Join(strWhere.ToArray(), " AND ")
 
                 '' Add the order by at the end
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '' Establish the sql command connection and transaction context 
                 Using sql As New System.Data.SqlClient.SqlCommand(strSqlCommand, scConnection, stTransaction)
@@ -559,7 +559,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 If strWhere.Count > 0 Then strSqlCommand &= " WHERE " & Join(strWhere.ToArray(), " AND ")
 
                 '' Now add the order by
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '' Establish the sql command connection and transaction context 
                 Using sql As New System.Data.SqlClient.SqlCommand(strSqlCommand, scConnection, stTransaction)
@@ -671,7 +671,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 
                 '' GetData a row of data
                 Dim strSql As String
-                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & strOrderBy
+                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '' Establish the sql command connection and transaction context 
                 Using sql As New System.Data.SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -777,7 +777,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 
                 '' GetData all the data
                 Dim strSql As String
-                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & strOrderBy
+                strSql = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '' Establish the sql command connection and transaction context 
                 Using sql As New System.Data.SqlClient.SqlCommand(strSql, scConnection, stTransaction)

@@ -39,8 +39,8 @@ Partial Public NotInheritable Class clsDbPosKitItem
 				End If
 				' ORDER BY has to follow the WHERE clause. strOrderBy goes into the SQL exactly as
 				' written, so it must be a valid sort list such as "[ProductCode], [PosKitItemQty]
-				' DESC". An empty string leaves a bare ORDER BY that fails when the command runs.
-				Sql = Sql & " ORDER BY " & strOrderBy
+				' DESC".
+				Sql = Sql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using cmdToExecute As SqlCommand = New SqlCommand(Sql, scConnection, stTransaction)
@@ -163,7 +163,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 				End If
 				' The sort is appended after the WHERE clause; the same strOrderBy rules apply as
 				' in GetDataSetSort.
-				Sql = Sql & " ORDER BY " & strOrderBy
+				Sql = Sql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using cmdToExecute As SqlCommand = New SqlCommand(Sql, scConnection, stTransaction)
@@ -396,7 +396,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 			Try
 				' No WHERE clause here; strOrderBy is placed into the SQL as written, under the
 				' same rules as GetDataSetSort.
-				Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cnExecute As New SqlConnection(g_strConnectionString)
 					cnExecute.Open()
 					Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, cnExecute)
@@ -499,8 +499,8 @@ Partial Public NotInheritable Class clsDbPosKitItem
 				If strSqlWhere.Count > 0 Then
 					Sql = Sql & " WHERE " & Join(strSqlWhere.ToArray(), " AND ")
 				End If
-				' strOrderBy must be a valid, non-empty sort list, exactly as in GetDataSetSort.
-				Sql = Sql & " ORDER BY " & strOrderBy
+				' strOrderBy must be a valid sort list, exactly as in GetDataSetSort.
+				Sql = Sql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using cnExecute As New SqlConnection(g_strConnectionString)

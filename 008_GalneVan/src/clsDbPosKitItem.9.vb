@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="aspParams">This array contains a list of parameters to be used as part of a "where" clause.</param>
     ''' <remarks>
     ''' <para>If a string parameter is given, a LIKE comparison will be made, otherwise an equals comparison will be made.</para>
@@ -66,10 +66,8 @@ Partial Public NotInheritable Class clsDbPosKitItem
                     strSQL &= " WHERE " & Join(arrParams.ToArray, " AND ")
                 End If
 
-                ' The sort text is appended as given, after the WHERE clause. If it is empty or
-                ' Nothing, the statement ends in "ORDER BY " and the server rejects it. That
-                ' failure reaches the caller as the wrapped ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' The sort text is appended as given, after the WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 ' This overload opens its own connection from g_strConnectionString. So it runs
@@ -169,7 +167,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="guidPosKitItemID">This value is used as the identification key to get a record or set or records.</param>
     ''' <remarks>In addition to filling in the given dataset, the resultant data will be placed into the "PosKitItem" table of the given dataset. If that table does not exist, it will be created.</remarks>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, strOrderBy As String, ByVal guidPosKitItemID As Guid)
@@ -181,9 +179,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 Const strSelectSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID"
                 Dim strSQL As String
 
-                ' An empty sort text leaves the statement ending in "ORDER BY ", which the server
-                ' rejects.
-                strSQL = strSelectSQL & " ORDER BY " & strOrderBy
+                strSQL = strSelectSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using myConnection As New SqlConnection(g_strConnectionString)
                     myConnection.Open()
@@ -257,7 +253,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="scConnection">A SqlConnection to be used in performing the given selection.</param>
     ''' <remarks>In addition to filling in the given dataset, the resultant data will be placed into the "PosKitItem" table of the given dataset. If that table does not exist, it will be created.</remarks>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, strOrderBy As String, ByVal scConnection As SqlConnection)
@@ -269,7 +265,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 Const strSelectSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem]"
                 Dim strSQL As String
 
-                strSQL = strSelectSQL & " ORDER BY " & strOrderBy
+                strSQL = strSelectSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using myCommand As New SqlCommand(strSQL, scConnection)
                     myCommand.CommandTimeout = 60
@@ -360,7 +356,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="scConnection">A SqlConnection to be used in performing the given selection.</param>
     ''' <param name="aspParams">This array contains a list of parameters to be used as part of a "where" clause.</param>
     ''' <remarks>
@@ -394,7 +390,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                     strSQL &= " WHERE " & Join(arrParams.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 Using myCommand As New SqlCommand(strSQL, scConnection)
@@ -493,7 +489,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="scConnection">A SqlConnection to be used in performing the given selection.</param>
     ''' <param name="aspParams">This array contains a list of parameters to be used as part of a "where" clause.</param>
     ''' <remarks>
@@ -533,7 +529,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                     strSQL &= " WHERE " & Join(arrParams.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 Using myCommand As New SqlCommand(strSQL, scConnection)
@@ -601,7 +597,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="scConnection">A SqlConnection to be used in performing the given selection.</param>
     ''' <param name="guidPosKitItemID">This value is used as the identification key to get a record or set or records.</param>
     ''' <remarks>In addition to filling in the given dataset, the resultant data will be placed into the "PosKitItem" table of the given dataset. If that table does not exist, it will be created.</remarks>
@@ -613,7 +609,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 Const strSelectSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem] WHERE [PosKitItemID] = @PosKitItemID"
                 Dim strSQL As String
 
-                strSQL = strSelectSQL & " ORDER BY " & strOrderBy
+                strSQL = strSelectSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using myCommand As New SqlCommand(strSQL, scConnection)
                     myCommand.CommandTimeout = 60
@@ -680,7 +676,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
     ''' Fills in data from the "PosKitItem" table in the given dataset.
     ''' </summary>
     ''' <param name="dsDataSet">This dataset will be filled in with data.</param>
-    ''' <param name="strOrderBy">This string is to be used as the "order by columns". This parameter cannot be null or an empty string.</param>
+    ''' <param name="strOrderBy">This string is to be used as the "order by columns".</param>
     ''' <param name="scConnection">A SqlConnection to be used in performing the given selection.</param>
     ''' <param name="stTransaction">A SqlTransaction to be used in performing the given selection.</param>
     ''' <remarks>In addition to filling in the given dataset, the resultant data will be placed into the "PosKitItem" table of the given dataset. If that table does not exist, it will be created.</remarks>
@@ -692,7 +688,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
                 Const strSelectSQL As String = "SELECT [PosKitItemID], [PosKitID], [ProductCode], [ProductCategoryID], [ProductTypeID], [ProductLocationID], [ProductGrade], [PosKitItemQty], [PosKitItemTolerance], [PosKitItmeAllowInterchange], [PosKitItemIsActive], [PosKitItemCreated], [PosKitItemModified] FROM [PosKitItem]"
                 Dim strSQL As String
 
-                strSQL = strSelectSQL & " ORDER BY " & strOrderBy
+                strSQL = strSelectSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using myCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     myCommand.CommandTimeout = 60

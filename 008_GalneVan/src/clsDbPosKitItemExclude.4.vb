@@ -54,7 +54,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 ' is thrown inside the Try, so the general handler below wraps it and callers see
                 ' it inside the retrieval error message.
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Each call opens and disposes its own connection built from
                 ' g_strConnectionString, so no connection is shared with the caller.
@@ -150,7 +150,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 ' brackets, dots, commas and whitespace are allowed.
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 ' The ID filter is fixed, so the sort only orders the rows that share this ID.
-                strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -559,7 +559,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 ' This is the same sort check as in GetDataSetLikeSort: only word characters,
                 ' brackets, dots, commas and whitespace are allowed.
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-                strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection)
                     cmdToExecute.CommandTimeout = 60

@@ -38,10 +38,10 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                     strFrom = strFrom + " WHERE " + Join(alCriteria.ToArray(), " AND ")
                 End If
                 ' strOrderBy is appended as SQL text, not as a parameter. It must be a valid ORDER
-                ' BY list such as "[ProductCode], [PosKitItemExcludeCreated] DESC". An empty
-                ' string leaves a bare ORDER BY and the query fails. The clause has to come after
+                ' BY list such as "[ProductCode], [PosKitItemExcludeCreated] DESC".
+                ' The clause has to come after
                 ' the WHERE clause, which is why it is appended last.
-                strFrom = strFrom + " ORDER BY " + strOrderBy
+                strFrom = strFrom + " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strFrom, scConnection)
                     ' Timeout is in seconds; 60 doubles the SqlCommand default of 30.
@@ -153,9 +153,8 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 If alCriteria.Count > 0 Then
                     strFrom = strFrom + " WHERE " + Join(alCriteria.ToArray(), " AND ")
                 End If
-                ' strOrderBy is raw ORDER BY text and must follow the WHERE clause; an empty
-                ' string makes the query fail.
-                strFrom = strFrom + " ORDER BY " + strOrderBy
+                ' strOrderBy is raw ORDER BY text and must follow the WHERE clause.
+                strFrom = strFrom + " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strFrom, scConnection)
                     cmdCommand.CommandTimeout = 60
@@ -221,9 +220,8 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidPosKitItemExcludeID As Guid) As clsDtPosKitItemExclude
         Using t As New modPerformance.TraceObject()
             Try
-                ' strOrderBy follows the WHERE clause as raw SQL text; it must be a valid ORDER BY
-                ' list, and an empty string makes the query fail.
-                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " + strOrderBy
+                ' strOrderBy follows the WHERE clause as raw SQL text.
+                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strCommand, scConnection)
                     cmdCommand.CommandTimeout = 60
@@ -292,7 +290,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
             Try
                 ' With no WHERE clause every row is returned, ordered by strOrderBy, which is
                 ' inserted as raw SQL text.
-                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " + strOrderBy
+                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strCommand, scConnection)
                     cmdCommand.CommandTimeout = 60
@@ -396,8 +394,8 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 If alCriteria.Count > 0 Then
                     strCommand = strCommand + " WHERE " + Join(alCriteria.ToArray, " AND ")
                 End If
-                ' Appended after the WHERE clause; strOrderBy must be a non-empty ORDER BY list.
-                strCommand = strCommand + " ORDER BY " + strOrderBy
+                ' Appended after the WHERE clause; strOrderBy must be an ORDER BY list.
+                strCommand = strCommand + " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strCommand, scConnection)
                     cmdCommand.CommandTimeout = 60
@@ -508,8 +506,8 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 If alCriteria.Count > 0 Then
                     strCommand = strCommand + " WHERE " + Join(alCriteria.ToArray, " AND ")
                 End If
-                ' ORDER BY has to follow the WHERE clause; an empty strOrderBy leaves invalid SQL.
-                strCommand = strCommand + " ORDER BY " + strOrderBy
+                ' ORDER BY has to follow the WHERE clause.
+                strCommand = strCommand + " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strCommand, scConnection)
                     cmdCommand.CommandTimeout = 60
@@ -580,7 +578,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
             Try
                 ' strOrderBy is concatenated after the ID filter as raw SQL and must be a valid
                 ' ORDER BY list.
-                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " + strOrderBy
+                Dim strCommand As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strCommand, scConnection)
                     cmdCommand.CommandTimeout = 60

@@ -398,8 +398,6 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
         ' "[ProductCode] DESC, PosKitItemExcludeCreated" is accepted, but anything containing a
         ' quote, semicolon, parenthesis or hyphen is rejected before the query runs. The clause is
         ' concatenated straight into the SQL text, so this pattern is all that limits its content.
-        ' Nothing or an empty string passes here but leaves a bare ORDER BY, which the server
-        ' rejects, so callers must name at least one column.
         If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
@@ -412,7 +410,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
             "[PosKitItemExcludeCreated], " &
             "[PosKitItemExcludeModified] " &
           "FROM [PosKitItemExclude] " &
-          "ORDER BY " & strOrderBy
+          "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Create command
         Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
           cmdSelect.CommandTimeout = 60
@@ -521,7 +519,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
         End If
         ' ORDER BY is appended after the WHERE clause, as SQL requires. It is checked only after
         ' the parameter loop, so a bad parameter name is reported before a bad sort clause.
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Create command
         Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
           cmdSelect.CommandTimeout = 60
@@ -640,7 +638,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
         End If
         ' As in GetDataTableSort, the clause follows the WHERE clause and has passed the same
         ' character check above.
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Create command
         Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
           cmdSelect.CommandTimeout = 60

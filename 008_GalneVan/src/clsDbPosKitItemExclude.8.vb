@@ -108,7 +108,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				' strOrderBy is appended as SQL text, not as a parameter. It must be a valid ORDER
 				' BY list of this table's columns, for example "[ProductCode] DESC". It has to
 				' come after the WHERE clause.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -239,7 +239,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				End If
 				' The ORDER BY follows the WHERE clause, and strOrderBy is inserted as raw SQL
 				' text.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -335,7 +335,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				Const strTableName As String = "PosKitItemExclude"
 
 				'//create a Select Query clause
-				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -425,7 +425,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				Const strTableName As String = "PosKitItemExclude"
 
 				'//create a Select Query clause
-				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'//define the SqlCommand object
 				Using scmdCommand As New SqlCommand(strSQL, scConnection)
@@ -526,7 +526,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				If alstCriteria.Count > 0 Then
 					strSQL &= " WHERE " & Join(alstCriteria.ToArray, " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				'//define the SqlCommand object
@@ -636,7 +636,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				If alstCriteria.Count > 0 Then
 					strSQL &= " WHERE " & Join(alstCriteria.ToArray, " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				'//define the SqlCommand object
@@ -717,7 +717,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 				Const strTableName As String = "PosKitItemExclude"
 
 				'//create a Select Query clause
-				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] WHERE [PosKitItemExcludeID] = @PosKitItemExcludeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'//define the SqlCommand object
 				Using scmdCommand As New SqlCommand(strSQL, scConnection)

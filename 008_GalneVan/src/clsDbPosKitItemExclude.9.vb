@@ -18,9 +18,9 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
 
             Try
                 '' Build SQL statement and command object
-                Dim strSql As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [PosKitItemExcludeID], [PosKitItemID], [ProductCode], [PosKitItemExcludeIsActive], [PosKitItemExcludeCreated], [PosKitItemExcludeModified] FROM [PosKitItemExclude] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' strOrderBy goes into the statement as SQL text, not as a parameter. It must
-                ' be a valid, non-empty list of sort columns or the command fails when run.
+                ' be a valid list of sort columns or the command fails when run.
                 Using scCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     ' Reads get 60 seconds before timing out, double the ADO.NET default of
                     ' 30.
@@ -141,9 +141,9 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                 Next spParameter
                 If aliParamList.Count > 0 Then strSql &= " WHERE " & Join(aliParamList.ToArray(), " AND ")
                 ' ORDER BY has to come after the optional WHERE clause. strOrderBy is inserted
-                ' as SQL text, so it must be a valid, non-empty sort list or the command
+                ' as SQL text, so it must be a valid sort list or the command
                 ' fails.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -253,7 +253,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
                     End If
                 Next spParameter
                 If aliParamList.Count > 0 Then strSql &= " WHERE " & Join(aliParamList.ToArray(), " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)

@@ -146,9 +146,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       Dim dtData As clsDtPosLoyaltyAppFiles
       Try
         ' strOrderBy is appended verbatim as SQL text, so it must be a valid ORDER BY list for
-        ' these columns, e.g. "[FileName] DESC". An empty value leaves a bare "ORDER BY " and
-        ' causes a syntax error, which is wrapped below.
-        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " & strOrderBy
+        ' these columns, e.g. "[FileName] DESC".
+        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scmdCommand.CommandTimeout = 60   ' in seconds
           Using sdaAdapter As New SqlClient.SqlDataAdapter(scmdCommand)
@@ -228,7 +227,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
         If strConditions.Count > 0 Then strSql &= " WHERE " & Join(strConditions.ToArray, " AND ")
         ' ORDER BY must follow the WHERE clause, so it is appended only after the conditions are
         ' joined.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scmdCommand.CommandTimeout = 60   ' in seconds
           ' Add parameters values
@@ -316,7 +315,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
         If strConditions.Count > 0 Then strSql &= " WHERE " & Join(strConditions.ToArray, " AND ")
         ' Appended after WHERE, for the same reason as in the exact-match sort. strOrderBy is raw
         ' SQL text here as well.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scmdCommand.CommandTimeout = 60   ' in seconds
           ' Add parameters values
@@ -380,7 +379,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       Dim dtData As clsDtPosLoyaltyAppFiles
       Try
         ' The ORDER BY applies only to the rows that match this one identifier.
-        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID ORDER BY " & strOrderBy
+        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scmdCommand.CommandTimeout = 60   ' in seconds
           scmdCommand.Parameters.AddWithValue("@PosLoyaltyAppFileID", guidPosLoyaltyAppFileID)
@@ -441,7 +440,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       Dim dsData As clsDsPosLoyaltyAppFiles
       Try
         ' strOrderBy is appended verbatim, just as in the table-returning sort.
-        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " & strOrderBy
+        Dim strSql As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scmdCommand As New SqlClient.SqlCommand(strSql, scConnection)
           scmdCommand.CommandTimeout = 60   ' in seconds
           Using sdaAdapter As New SqlClient.SqlDataAdapter(scmdCommand)

@@ -221,7 +221,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 		Using objPerformance As New modPerformance.TraceObject
 			Try
 				Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] " & _
-				"FROM [PosLoyaltyAppFiles] ORDER BY " & strOrderBy
+				"FROM [PosLoyaltyAppFiles] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 				If lstrClauses.Count > 0 Then
 					strSQL &= " WHERE " & Join(lstrClauses.ToArray, " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -427,7 +427,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 				If lstrClauses.Count > 0 Then
 					strSQL &= " WHERE " & Join(lstrClauses.ToArray, " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 				Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] " & _
 					"FROM [PosLoyaltyAppFiles] " & _
 					"WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID " & _
-				"ORDER BY " & strOrderBy
+				"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -564,7 +564,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 		Using objPerformance As New modPerformance.TraceObject
 			Try
 				Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] " & _
-				"FROM [PosLoyaltyAppFiles] ORDER BY " & strOrderBy
+				"FROM [PosLoyaltyAppFiles] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60

@@ -24,7 +24,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
         ' Builds a SELECT of all three columns, filtered by equality on each parameter and ordered
         ' by strOrderBy, and adds the rows to the "PosLoyaltyAppFiles" table of dsDataSet. ORDER
         ' BY is always appended and strOrderBy goes into the SQL as written, so it must be a
-        ' non-empty column list.
+        ' column list.
         Using mLog As New modPerformance.TraceObject
             Try
                 '/// Add SELECT Statement
@@ -48,7 +48,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                    strSQL += " WHERE " + Join(strWhere.ToArray, " AND ")
 
                 '/// Add Optional ORDER BY
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -165,7 +165,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     )
 
         ' Combines the LIKE rules of FillLike with the ORDER BY of FillSort. strOrderBy must be a
-        ' non-empty column list because ORDER BY is always appended.
+        ' column list because ORDER BY is always appended.
         Using mLog As New modPerformance.TraceObject
             Try
                 '/// Add SELECT Statement
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                    strSQL += " WHERE " + Join(strWhere.ToArray, " AND ")
 
                 '/// Add Optional ORDER BY
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -274,11 +274,11 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
     )
 
         ' Key lookup with an ORDER BY appended from strOrderBy, which must therefore be a
-        ' non-empty column list.
+        ' column list.
         Using mLog As New modPerformance.TraceObject
             Try
                 '/// Add SELECT Statement
-                Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID ORDER BY " + strOrderBy
+                Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] WHERE [PosLoyaltyAppFileID] = @PosLoyaltyAppFileID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -363,12 +363,12 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       ByVal stTransaction As SqlTransaction _
     )
 
-        ' Loads every row under stTransaction, ordered by strOrderBy, which must be a non-empty
+        ' Loads every row under stTransaction, ordered by strOrderBy, which must be a
         ' column list.
         Using mLog As New modPerformance.TraceObject
             Try
                 '/// Add SELECT Statement
-                Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " + strOrderBy
+                Dim strSQL As String = "SELECT [PosLoyaltyAppFileID], [FileName], [FileData] FROM [PosLoyaltyAppFiles] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -464,7 +464,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       ByVal ParamArray aspParams() As SqlParameter _
     )
 
-        ' Equality filter plus ORDER BY, run under stTransaction. strOrderBy must be a non-empty
+        ' Equality filter plus ORDER BY, run under stTransaction. strOrderBy must be a
         ' column list.
         Using mLog As New modPerformance.TraceObject
             Try
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                    strSQL += " WHERE " + Join(strWhere.ToArray, " AND ")
 
                 '/// Add Optional ORDER BY
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
       ByVal ParamArray aspParams() As SqlParameter _
     )
 
-        ' LIKE filter plus ORDER BY, run under stTransaction. strOrderBy must be a non-empty
+        ' LIKE filter plus ORDER BY, run under stTransaction. strOrderBy must be a
         ' column list.
         Using mLog As New modPerformance.TraceObject
             Try
@@ -610,7 +610,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 If strWhere.Count > 0 Then _
                    strSQL += " WHERE " + Join(strWhere.ToArray, " AND ")
                 '/// Add Optional ORDER BY
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '/// Create Command
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

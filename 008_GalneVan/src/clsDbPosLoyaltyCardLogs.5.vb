@@ -99,9 +99,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
             Dim dtTable As clsDtPosLoyaltyCardLogs
             Try
                 ' strOrderBy is appended verbatim after ORDER BY, so it must be a valid column
-                ' list such as "[CardLogTimestamp] DESC". Nothing or an empty string leaves a bare
-                ' ORDER BY, and the resulting syntax error surfaces as ApplicationException.
-                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & strOrderBy
+                ' list such as "[CardLogTimestamp] DESC".
+                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -207,9 +206,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 ' The WHERE clause must be built before the ORDER BY is appended, because SQL
                 ' requires that order.
                 If asSql.Count > 0 Then strSql &= " WHERE " & Join(asSql.ToArray, " AND ")
-                ' The sort text is appended verbatim, so an empty or invalid strOrderBy makes the
+                ' The sort text is appended verbatim, so an invalid strOrderBy makes the
                 ' query fail.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
@@ -326,7 +325,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 If asSql.Count > 0 Then strSql &= " WHERE " & Join(asSql.ToArray, " AND ")
                 ' This is appended after the WHERE clause, as SQL requires. The sort text itself
                 ' is used verbatim.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
@@ -395,7 +394,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 ' The filter is on the primary key, so at most one row comes back and the ORDER BY
                 ' cannot change the result. strOrderBy must still be valid SQL, or the query
                 ' fails.
-                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] WHERE [CardLogID] = @CardLogID ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] WHERE [CardLogID] = @CardLogID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@CardLogID", guidCardLogID)
@@ -458,9 +457,9 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
         Using ptoTrace As New TraceObject
             Dim dsDataSet As clsDsPosLoyaltyCardLogs
             Try
-                ' The sort text is appended verbatim, so an empty or invalid strOrderBy makes Fill
+                ' The sort text is appended verbatim, so an invalid strOrderBy makes Fill
                 ' fail with an ApplicationException.
-                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -559,9 +558,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 Next
                 ' Conditions are joined with AND, in argument order.
                 If asSql.Count > 0 Then strSql &= " WHERE " & Join(asSql.ToArray, " AND ")
-                ' This must follow the WHERE clause. strOrderBy is used verbatim, so an empty
-                ' string leaves a bare ORDER BY.
-                strSql &= " ORDER BY " & strOrderBy
+                ' This must follow the WHERE clause. strOrderBy is used verbatim.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60

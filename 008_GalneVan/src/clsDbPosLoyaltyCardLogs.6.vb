@@ -168,7 +168,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 End If
                 ' The sort columns must be columns of this query. \w also accepts Unicode
                 ' letters and digits.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmdToExecute As New SqlCommand(strSql, scConnection)
                     cmdToExecute.CommandTimeout = 60
                     cmdToExecute.Parameters.AddRange(aspParams)
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                         "[CardLogDollarsRedeemed], [CardLogPointsRedeemed] " & _
                         "FROM [PosLoyaltyCardLogs] " & _
                         "WHERE [CardLogID] = @CardLogID" & _
-                        " ORDER BY " & strOrderBy
+                        " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmdToExecute As New SqlCommand(strSql, scConnection)
                     cmdToExecute.CommandTimeout = 60
                     cmdToExecute.Parameters.AddWithValue("@CardLogID", guidCardLogID)
@@ -707,7 +707,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                         "[SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], " & _
                         "[CardLogDollarsRedeemed], [CardLogPointsRedeemed] " & _
                         "FROM [PosLoyaltyCardLogs]" & _
-                        " ORDER BY " & strOrderBy
+                        " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' The command must carry the connection's pending transaction, or Nothing when
                 ' there is none.
                 Using cmdToExecute As New SqlCommand(strSql, scConnection, stTransaction)

@@ -119,9 +119,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
     ''' <summary>
     ''' This uses the same equality filter as GetDataTable, with strOrderBy appended verbatim after
-    ''' ORDER BY. It must be a valid ORDER BY list such as "[CardLogTimestamp] DESC". An empty value
-    ''' leaves a bare ORDER BY, which fails to parse and surfaces as the wrapped
-    ''' ApplicationException.
+    ''' ORDER BY. It must be a valid ORDER BY list such as "[CardLogTimestamp] DESC".
     ''' </summary>
     Friend Shared Function GetDataTableSort( _
                 ByVal strOrderBy As String, _
@@ -166,7 +164,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
                 ' ORDER BY must follow the WHERE clause, so it is appended only after every
                 ' parameter predicate is in place.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table
@@ -351,7 +349,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
                 ' strOrderBy is not checked here. Any text that is not a valid ORDER BY list fails
                 ' only when the command executes.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table
@@ -482,7 +480,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                          "[SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], " & _
                          "[CardLogDollarsRedeemed], [CardLogPointsRedeemed] " & _
                          "FROM [PosLoyaltyCardLogs] WHERE [CardLogID] = @CardLogID " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table
@@ -589,7 +587,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
     ''' <summary>
     ''' Returns the unfiltered data set sorted by strOrderBy. That text is appended verbatim and
-    ''' must be a non-empty, valid ORDER BY list.
+    ''' must be a valid ORDER BY list.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosLoyaltyCardLogs
 
@@ -608,7 +606,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                          "[SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], " & _
                          "[CardLogDollarsRedeemed], [CardLogPointsRedeemed] " & _
                          "FROM [PosLoyaltyCardLogs] " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table
@@ -738,7 +736,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
     ''' <summary>
     ''' Returns an equality-filtered data set sorted by strOrderBy. The sort text is appended
-    ''' verbatim and must be a valid, non-empty ORDER BY list.
+    ''' verbatim and must be a valid ORDER BY list.
     ''' </summary>
     Friend Shared Function GetDataSetSort( _
                 ByVal strOrderBy As String, _
@@ -781,7 +779,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 
                 ' This is appended after the WHERE clause so the statement reads SELECT, FROM,
                 ' WHERE, ORDER BY in the order SQL Server requires.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table
@@ -956,9 +954,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                     strSQL &= " WHERE " & Join(astrParams.ToArray(), " AND ")
                 End If
 
-                ' The sort is appended last. An empty strOrderBy leaves a bare ORDER BY, which
-                ' fails to parse and comes back as the wrapped ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' The sort is appended last.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '------------------------------------------------------------------------------------------------------------------
                 'Create command and fill data table

@@ -42,9 +42,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 End If
 
                 ' strOrderBy is appended verbatim after the WHERE clause, so it must be a valid
-                ' ORDER BY list such as "[CardNumber] DESC". An empty string leaves a bare ORDER
-                ' BY, which SQL Server rejects. That error reaches the caller wrapped.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' ORDER BY list such as "[CardNumber] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -206,7 +205,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 
                 ' ORDER BY must come after the WHERE clause, so this append stays after the filter
                 ' is built. strOrderBy has the same requirement as in GetDataTableSort.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 ' Create new SQL connection object
@@ -310,8 +309,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
             Dim objDT As clsDtPosLoyaltyCards
             Try
                 ' strOrderBy follows the fixed WHERE clause verbatim. It must be a valid ORDER BY
-                ' list, and an empty string makes the statement fail when it runs.
-                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & strOrderBy
+                ' list.
+                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -420,7 +419,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 
                 ' strOrderBy is the only variable part of this statement and is appended as-is. It
                 ' must be a valid ORDER BY list such as "[CardIssuedDate] DESC".
-                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -546,9 +545,8 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                     strSQL &= " WHERE " & String.Join(" AND ", lstStringParts.ToArray)
                 End If
 
-                ' strOrderBy must be a valid ORDER BY list. An empty string yields a bare ORDER
-                ' BY, which SQL Server rejects.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy must be a valid ORDER BY list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -686,7 +684,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 
                 ' Appended after the WHERE clause; strOrderBy has the same requirement as the
                 ' other sorted overloads.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -783,7 +781,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
             Dim objDS As clsDsPosLoyaltyCards
             Try
                 ' strOrderBy follows the fixed WHERE clause and must be a valid ORDER BY list.
-                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] WHERE [CardID] = @CardID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create new SQL connection object
                 Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)

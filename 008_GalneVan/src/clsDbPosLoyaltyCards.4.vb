@@ -341,11 +341,10 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <param name="scConnection">SqlConnection</param>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosLoyaltyCards
         ' strOrderBy is appended verbatim after ORDER BY, so it must be a complete sort list such
-        ' as "[CardNumber] DESC". An empty string leaves "ORDER BY " with nothing after it, and
-        ' the query fails; the caller receives that as ApplicationException.
+        ' as "[CardNumber] DESC".
         Using Trace As New modPerformance.TraceObject
             Try
-                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -418,7 +417,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 End If
                 ' The sort is appended after the WHERE clause because SQL requires WHERE to come
                 ' before ORDER BY.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -482,7 +481,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <param name="aspParams">A list of SQL parameters to be used in the where clause of the SQL statement. All string values are treated as a 'like' statement.</param>
     Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosLoyaltyCards
         ' Filters as GetDataTableLike, then appends strOrderBy after the WHERE clause. strOrderBy
-        ' must be a non-empty sort list.
+        ' must be a sort list.
         Using Trace As New modPerformance.TraceObject
             Try
                 Dim listConditions As New List(Of String)
@@ -498,7 +497,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If (listConditions.Count > 0) Then
                     strSQL = strSQL & " WHERE " & Join(listConditions.ToArray, " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)

@@ -298,8 +298,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDtPosLoyaltyCards
 
         ' strOrderBy is appended as SQL text after ORDER BY, so it must be a valid column list
-        ' such as "[CardNumber] DESC". An empty string leaves a bare ORDER BY that the server
-        ' rejects, and the caller receives that as an ApplicationException.
+        ' such as "[CardNumber] DESC".
         Using trcTrace As New TraceObject()
 
             Try
@@ -308,7 +307,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 'Create the sql statement to retrieve the given records.
                 Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] " _
                                         & "FROM [PosLoyaltyCards] " _
-                                        & "ORDER BY " & strOrderBy
+                                        & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Create the command object.
                 Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -433,7 +432,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' filters are joined. strOrderBy is still required when no parameters are
                 ' given.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Create the command object.
                 Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -568,7 +567,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
 
                 ' Appended after the WHERE clause for the same reason as in GetDataTableSort,
                 ' and it must be valid even with no filters.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Create the command object.
                 Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -672,7 +671,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] " _
                                         & "FROM [PosLoyaltyCards] " _
                                         & "WHERE [CardID] = @CardID " _
-                                        & "ORDER BY " & strOrderBy
+                                        & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Create the command object.
                 Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -766,8 +765,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     ''' <returns>The <see cref="clsDbPosLoyaltyCards.clsDsPosLoyaltyCards"></see> object containing the table rows.</returns>
     Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDsPosLoyaltyCards
 
-        ' Same as GetDataSet, with the ORDER BY rules of GetDataTableSort. An empty strOrderBy
-        ' fails on the server.
+        ' Same as GetDataSet, with the ORDER BY rules of GetDataTableSort.
         Using trcTrace As New TraceObject()
 
             Try
@@ -776,7 +774,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 'Create the sql statement to retrieve the given records.
                 Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] " _
                                         & "FROM [PosLoyaltyCards] " _
-                                        & "ORDER BY " & strOrderBy
+                                        & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Create the command object.
                 Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)

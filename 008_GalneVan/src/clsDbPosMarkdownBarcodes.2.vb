@@ -530,7 +530,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         Using toTrace As New TraceObject
             Try
                 ' Create the SQL
-                Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' The value to return
                 Dim dt As clsDtPosMarkdownBarcodes = Nothing
                 ' Create the data set
@@ -649,7 +649,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 ' Add where
                 If aList.Count > 0 Then strSQL &= " WHERE " & Join(aList.ToArray, " AND ")
                 ' Add sort expression
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' The value to return
                 Dim dt As clsDtPosMarkdownBarcodes = Nothing
                 ' Create the data set

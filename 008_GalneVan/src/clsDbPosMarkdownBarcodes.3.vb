@@ -95,9 +95,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Next
                 If aWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aWhere.ToArray, " AND ")
                 ' strOrderBy is appended to the SQL text unchanged, so it must already be a valid
-                ' ORDER BY list of columns, optionally with ASC or DESC. An empty string leaves a
-                ' bare "ORDER BY" and the command fails.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                ' ORDER BY list of columns, optionally with ASC or DESC.
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -165,8 +164,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         Using objTrace As New TraceObject
             Try
                 ' strOrderBy is appended unchanged after the ID filter and must be a valid ORDER
-                ' BY list. An empty string makes the command fail.
-                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE [ID] = @ID ORDER BY " & strOrderBy
+                ' BY list.
+                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE [ID] = @ID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -233,9 +232,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     Friend Shared Function GetDataSetSort(strOrderBy As String) As clsDsPosMarkdownBarcodes
         Using objTrace As New TraceObject
             Try
-                ' strOrderBy is appended unchanged and must be a valid ORDER BY list. An empty
-                ' string makes the command fail.
-                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & strOrderBy
+                ' strOrderBy is appended unchanged and must be a valid ORDER BY list.
+                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -321,7 +319,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                     aWhere.Add("[" & sp.ParameterName.Trim("@"c).Replace("]", "]]") & "] = " & sp.ParameterName)
                 Next
                 If aWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aWhere.ToArray, " AND ")
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -411,7 +409,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                     End If
                 Next
                 If aWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aWhere.ToArray, " AND ")
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -475,7 +473,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         ' data set.
         Using objTrace As New TraceObject
             Try
-                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE [ID] = @ID ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE [ID] = @ID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()

@@ -469,7 +469,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
 
 			Try
 				' Build a simple SQL query string
-				Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Open a SqlCommand and SqlDataAdapter
 				Using cmSqlCommand As New SqlCommand(strSQL, scConnection), adpSqlAdapter As New SqlDataAdapter(cmSqlCommand)
@@ -576,9 +576,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
 			Dim tblPosMarkdownBarcodes As clsDtPosMarkdownBarcodes		' DataTable to be returned
 
 			Try
-				' ORDER BY is appended after the WHERE clause, as SQL syntax requires. strOrderBy
-				' is inserted verbatim, so an empty or invalid value fails with a wrapped syntax
-				' error.
+				' ORDER BY is appended after the WHERE clause, as SQL syntax requires.
 				Dim strSQL As String								' SQL string
 				Dim oParam As SqlParameter							' Reference to a SqlParameter in the array
 				Dim alWhere As New List(Of String)					' List to hold the WHERE parameters
@@ -601,7 +599,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
 				End If
 
 				' Add a sort order
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Open a SqlCommand and SqlDataAdapter
 				Using cmSqlCommand As New SqlCommand(strSQL, scConnection), adpSqlAdapter As New SqlDataAdapter(cmSqlCommand)
@@ -744,7 +742,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
 				End If
 
 				' Add a sort order
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Open a SqlCommand and SqlDataAdapter
 				Using cmSqlCommand As New SqlCommand(strSQL, scConnection), adpSqlAdapter As New SqlDataAdapter(cmSqlCommand)

@@ -27,8 +27,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 ' appear. A list like "[Barcode] DESC, ID" passes, while anything holding a
                 ' quote, semicolon, parenthesis or hyphen is refused. The text is still
                 ' spliced into the SQL verbatim, so every name in it must be a real column of
-                ' this table or the server rejects the query. An empty string also matches the
-                ' pattern and leaves a bare "ORDER BY", which the server rejects. Nothing
+                ' this table or the server rejects the query.
+                ' Nothing
                 ' makes Regex.IsMatch throw. In each case the caller gets the
                 ' ApplicationException built by the general catch below.
                 If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
@@ -40,7 +40,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 strSelect = "SELECT [ID], [Barcode], [Amount], [Enabled] " _
                     & "FROM [PosMarkdownBarcodes] " _
                     & "WHERE [ID] = @ID " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '=====================================================
                 'Run query
@@ -138,14 +138,14 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 'Construct query
                 '=====================================================
                 Dim strSelect As String
-                ' Same character rule as GetDataTableSort; an empty or Nothing sort string
+                ' Same character rule as GetDataTableSort; a Nothing sort string
                 ' ends in the wrapped ApplicationException.
                 If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
                     Throw New System.ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSelect = "SELECT [ID], [Barcode], [Amount], [Enabled] " _
                     & "FROM [PosMarkdownBarcodes] " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '=====================================================
                 'Run query
@@ -274,9 +274,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 End If
                 ' ORDER BY is appended only after the WHERE clause, because SQL requires that
                 ' order; the two blocks can't be swapped. The sort text obeys the same
-                ' character rule as in GetDataTableSort, and an empty string fails the same
-                ' way.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' character rule as in GetDataTableSort.
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '=====================================================
                 'Run query
@@ -415,7 +414,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 End If
                 ' Same ordering rule as GetDataSetSort: WHERE first, then the checked ORDER BY
                 ' text.
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '=====================================================
                 'Run query
@@ -507,7 +506,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 strSelect = "SELECT [ID], [Barcode], [Amount], [Enabled] " _
                     & "FROM [PosMarkdownBarcodes] " _
                     & "WHERE [ID] = @ID " _
-                    & "ORDER BY " & strOrderBy
+                    & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '=====================================================
                 'Run query

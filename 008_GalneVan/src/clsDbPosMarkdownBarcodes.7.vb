@@ -42,10 +42,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 If strWhereList.Count > 0 Then strSql = strSql & " WHERE " & Join(strWhereList.ToArray, " AND ")
 
                 ' strOrderBy is appended exactly as given and must come after the WHERE clause, so
-                ' it has to be a complete sort list such as "[Barcode], [ID] DESC". An empty
-                ' string leaves a bare "ORDER BY ", which SQL Server rejects; the error reaches
-                ' the caller as the ApplicationException below.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                ' it has to be a complete sort list such as "[Barcode], [ID] DESC".
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up command object
                 Using cmdToExecute As New SqlCommand(strSql, scConnection, stTransaction)
@@ -165,7 +163,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Next
                 If strWhereList.Count > 0 Then strSql = strSql & " WHERE " & Join(strWhereList.ToArray, " AND ")
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up command object
                 Using cmdToExecute As New SqlCommand(strSql, scConnection, stTransaction)
@@ -423,7 +421,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 ' Create SQL for parameterized query
                 strSql = "SELECT [ID], [Barcode], [Amount], [Enabled]" & _
                     " FROM [PosMarkdownBarcodes]" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open DB connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -530,7 +528,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Next
                 If strWhereList.Count > 0 Then strSql = strSql & " WHERE " & Join(strWhereList.ToArray, " AND ")
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open DB connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -646,7 +644,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Next
                 If strWhereList.Count > 0 Then strSql = strSql & " WHERE " & Join(strWhereList.ToArray, " AND ")
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open DB connection
                 Using scConnection As New SqlConnection(g_strConnectionString)

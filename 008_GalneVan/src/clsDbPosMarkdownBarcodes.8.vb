@@ -12,9 +12,8 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     Using objTrace As New TraceObject
       Try
         ' strOrderBy goes into the SQL text unchanged and must be a complete ORDER BY list, such
-        ' as "[Barcode] ASC". An empty value leaves "ORDER BY" with nothing after it, and the
-        ' query fails.
-        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE " & "[ID] = @ID" & " ORDER BY " & strOrderBy
+        ' as "[Barcode] ASC".
+        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE " & "[ID] = @ID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Connect to the Database and get a connection.
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
           scConnection.Open()
@@ -89,7 +88,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ' of the first FillSort.
     Using objTrace As New TraceObject
       Try
-        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & strOrderBy
+        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
           ' Allow a 1 minute query.
@@ -186,7 +185,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         End If
         ' This is appended after the WHERE clause; reversing the two steps would produce invalid
         ' SQL.
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
           ' Allow a 1 minute query.
@@ -289,7 +288,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
           strSQL &= " WHERE " & Join(aslConditions.ToArray(), " AND ")
         End If
         ' ORDER BY must come after every LIKE and "=" condition.
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
           ' Allow a 1 minute query.
@@ -351,7 +350,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ' the connection are those of the overloads above.
     Using objTrace As New TraceObject
       Try
-        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE " & "[ID] = @ID" & " ORDER BY " & strOrderBy
+        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] WHERE " & "[ID] = @ID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
           ' Allow a 1 minute query.
@@ -412,7 +411,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
     ' ORDER BY list.
     Using objTrace As New TraceObject
       Try
-        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & strOrderBy
+        Dim strSQL As String = "SELECT [ID], [Barcode], [Amount], [Enabled] FROM [PosMarkdownBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
           ' Allow a 1 minute query.
@@ -503,7 +502,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         If aslConditions.Count > 0 Then
           strSQL &= " WHERE " & Join(aslConditions.ToArray(), " AND ")
         End If
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
           ' Allow a 1 minute query.
@@ -605,7 +604,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
         If aslConditions.Count > 0 Then
           strSQL &= " WHERE " & Join(aslConditions.ToArray(), " AND ")
         End If
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         ' Use base class' connection and transaction
         Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
           ' Allow a 1 minute query.

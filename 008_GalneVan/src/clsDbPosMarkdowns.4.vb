@@ -48,9 +48,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 				End If
 
 				' strOrderBy is inserted into the SQL text as it stands, not as a parameter, so it
-				' must be a complete ORDER BY list such as "[POSMarkdownName]". An empty value
-				' leaves a bare ORDER BY and the query fails.
-				strSql &= " ORDER BY " & strOrderBy
+				' must be a complete ORDER BY list such as "[POSMarkdownName]".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using osqlConnection As New SqlConnection(g_strConnectionString)
@@ -149,7 +148,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 #Enable Warning IDE0017 ' Simplify object initialization
 
 				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], " &
-						 "[POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+						 "[POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using osqlConnection As New SqlConnection(g_strConnectionString)
 					osqlConnection.Open()
@@ -558,7 +557,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 			Try
 				Dim strSql As String
 				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], " &
-						 "[POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+						 "[POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using oSqlCommand As New SqlCommand(strSql, scConnection)
 					oSqlCommand.CommandTimeout = 60

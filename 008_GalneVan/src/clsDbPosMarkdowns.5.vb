@@ -31,9 +31,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                 End If
 
                 ' strOrderBy is appended as given and must be valid ORDER BY text, such as
-                ' "[POSMarkdownName] ASC". An empty string leaves "ORDER BY " dangling, and the
-                ' query then fails inside the Try.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                ' "[POSMarkdownName] ASC".
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     ' Allows 60 seconds per query instead of the SqlCommand default of 30.
@@ -164,7 +163,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 
                 ' The sort is added after the WHERE clause because ORDER BY must come last in the
                 ' statement.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60
@@ -240,7 +239,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
         Using Profiler As New TraceObject()
             Try
                 Dim strSql As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM " &
-                                       "[PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+                                       "[PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60
@@ -312,7 +311,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDsPosMarkdowns
         Using Profiler As New TraceObject()
             Try
-                Dim strSql As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60
@@ -415,7 +414,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                     strSql = strSql & " WHERE " & Join(strTemp.ToArray, " AND ")
                 End If
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60
@@ -526,7 +525,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                     strSql = strSql & " WHERE " & Join(strTemp.ToArray, " AND ")
                 End If
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60
@@ -600,7 +599,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
         Using Profiler As New TraceObject()
             Try
                 Dim strSql As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM " &
-                               "[PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+                               "[PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdCommand As New SqlCommand(strSql, scConnection)
                     scmdCommand.CommandTimeout = 60

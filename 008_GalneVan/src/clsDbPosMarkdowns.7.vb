@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 			Try
 				' strOrderBy is placed into the SQL as raw text, not as a parameter. It must be a
 				' valid ORDER BY list over this table's columns, such as "[POSMarkdownName] ASC".
-				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' When stTransaction is not Nothing, it must belong to scConnection. If
 				' scConnection has a pending transaction, stTransaction must be that transaction,
@@ -80,9 +80,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 	Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDsPosMarkdowns
 		Using Perf As New modPerformance.TraceObject()
 			Try
-				' strOrderBy is placed into the SQL as raw text after ORDER BY. An empty value
-				' leaves "ORDER BY" with nothing after it, and SQL Server rejects that.
-				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+				' strOrderBy is placed into the SQL as raw text after ORDER BY.
+				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -173,7 +172,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 				End If
 				' The ORDER BY has to follow the WHERE clause, so it is appended only after all
 				' the filters.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -265,7 +264,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 				If lstWhere.Count > 0 Then
 					strSQL &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -479,7 +478,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String)
 		Using Perf As New modPerformance.TraceObject()
 			Try
-				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cnConnection As New SqlConnection(g_strConnectionString)
 					cnConnection.Open()

@@ -53,9 +53,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 				' With no parameters there is no WHERE clause, and the whole table is read.
 				If aMatches.Count > 0 Then strSql &= " WHERE " & String.Join(" AND ", aMatches.ToArray)
 				' ORDER BY has to come after the WHERE clause. strOrderBy must be a valid ORDER BY
-				' list such as "[POSMarkdownName] DESC". An empty string leaves a bare ORDER BY,
-				' and the query fails.
-				strSql &= " ORDER BY " & strOrderBy
+				' list such as "[POSMarkdownName] DESC".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -186,7 +185,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 					End If
 				Next spParam
 				If aMatches.Count > 0 Then strSql &= " WHERE " & String.Join(" AND ", aMatches.ToArray)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -281,7 +280,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 
 				' ORDER BY is kept even though the filter is on a single key, so strOrderBy must
 				' still be a valid list.
-				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -370,7 +369,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 
 				Dim strSql As String
 
-				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
@@ -469,7 +468,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 					aMatches.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
 				Next spParam
 				If aMatches.Count > 0 Then strSql &= " WHERE " & String.Join(" AND ", aMatches.ToArray)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
@@ -575,7 +574,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 					End If
 				Next spParam
 				If aMatches.Count > 0 Then strSql &= " WHERE " & String.Join(" AND ", aMatches.ToArray)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
@@ -659,7 +658,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 
 				Dim strSql As String
 
-				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & strOrderBy
+				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] WHERE [POSMarkdownID] = @POSMarkdownID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSql, scConnection)
 					scCommand.CommandTimeout = 60
@@ -744,7 +743,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
 
 				Dim strSql As String
 
-				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & strOrderBy
+				strSql = "SELECT [POSMarkdownID], [POSMarkdownName], [POSMarkdownType], [POSMarkdownAmount], [POSMarkdownEnabled] FROM [PosMarkdowns] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

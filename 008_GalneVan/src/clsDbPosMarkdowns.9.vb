@@ -82,9 +82,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                 End If
 
                 ' strOrderBy is inserted into the SQL text verbatim and is not parameterized. It
-                ' must be a valid ORDER BY list such as "[POSMarkdownName] DESC". An empty string
-                ' leaves a dangling ORDER BY, and the resulting SQL error is rethrown wrapped.
-                strSqlText &= " ORDER BY " & strOrderBy
+                ' must be a valid ORDER BY list such as "[POSMarkdownName] DESC".
+                strSqlText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSqlCommand As New SqlCommand(strSqlText, scConnection, stTransaction)
                     cmSqlCommand.CommandTimeout = 60
@@ -179,8 +178,8 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
                 End If
 
                 ' strOrderBy is inserted into the SQL text verbatim and is not parameterized. It
-                ' must be a valid ORDER BY list; an empty string produces invalid SQL.
-                strSqlText &= " ORDER BY " & strOrderBy
+                ' must be a valid ORDER BY list.
+                strSqlText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSqlCommand As New SqlCommand(strSqlText, scConnection, stTransaction)
                     cmSqlCommand.CommandTimeout = 60

@@ -52,8 +52,8 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 		Using objPerfTrace As New modPerformance.TraceObject
 			Try
 				Const strSQL = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], [PriceIncTax], [Enabled], [IsDeleted] FROM [PosOnSpecial] ORDER BY "
-				' strOrderBy goes in as SQL text and must be a non-empty ORDER BY list.
-				Using scmdDb As New SqlCommand(strSQL & strOrderBy, scConnection)
+				' strOrderBy goes in as SQL text and must be an ORDER BY list.
+				Using scmdDb As New SqlCommand(strSQL & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 					scmdDb.CommandTimeout = 60
 
 					Using sdaDb As New SqlDataAdapter(scmdDb)
@@ -147,9 +147,8 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 				If astrConditions.Count > 0 Then strSQL &= " WHERE " & Join(astrConditions.ToArray, " AND ")
 
 				' Appended last, as raw SQL text after any WHERE clause. strOrderBy must be a
-				' valid ORDER BY list, such as "[DateStart] DESC". An empty string leaves a bare
-				' ORDER BY, which fails on execution and is reported through the general catch.
-				strSQL &= " ORDER BY " & strOrderBy
+				' valid ORDER BY list, such as "[DateStart] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdDb As New SqlCommand(strSQL, scConnection)
 					scmdDb.CommandTimeout = 60
@@ -250,7 +249,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 				' Add condition to SQL statement if required
 				If astrConditions.Count > 0 Then strSQL &= " WHERE " & Join(astrConditions.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdDb As New SqlCommand(strSQL, scConnection)
 					scmdDb.CommandTimeout = 60
@@ -313,7 +312,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 				' The ID filter comes before ORDER BY, so strOrderBy only orders rows sharing that
 				' ID.
 				Const strSQL = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], [PriceIncTax], [Enabled], [IsDeleted] FROM [PosOnSpecial] WHERE [ID] = @ID ORDER BY "
-				Using scmdDb As New SqlCommand(strSQL & strOrderBy, scConnection)
+				Using scmdDb As New SqlCommand(strSQL & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 					scmdDb.CommandTimeout = 60
 					scmdDb.Parameters.AddWithValue("@ID", intID)
 
@@ -376,7 +375,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 		Using objPerfTrace As New modPerformance.TraceObject
 			Try
 				Const strSQL = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], [PriceIncTax], [Enabled], [IsDeleted] FROM [PosOnSpecial] ORDER BY "
-				Using scmdDb As New SqlCommand(strSQL & strOrderBy, scConnection)
+				Using scmdDb As New SqlCommand(strSQL & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 					scmdDb.CommandTimeout = 60
 
 					Using sdaDb As New SqlDataAdapter(scmdDb)
@@ -459,7 +458,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 				' Add condition to SQL statement if required
 				If astrConditions.Count > 0 Then strSQL &= " WHERE " & Join(astrConditions.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdDb As New SqlCommand(strSQL, scConnection)
 					scmdDb.CommandTimeout = 60
@@ -552,7 +551,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 				' Add condition to SQL statement if required
 				If astrConditions.Count > 0 Then strSQL &= " WHERE " & Join(astrConditions.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdDb As New SqlCommand(strSQL, scConnection)
 					scmdDb.CommandTimeout = 60

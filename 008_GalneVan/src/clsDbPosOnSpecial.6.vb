@@ -63,7 +63,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
         Using objPerformance As New TraceObject()
             Try
                 Dim strSQL As String = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], [PriceIncTax], [Enabled], [IsDeleted] " & _
-                    "FROM [PosOnSpecial] WHERE [ID] = @ID ORDER BY " & strOrderBy
+                    "FROM [PosOnSpecial] WHERE [ID] = @ID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -539,7 +539,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
         Using objPerformance As New TraceObject()
             Try
                 Dim strSQL As String = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], [PriceIncTax], [Enabled], [IsDeleted] " & _
-                    "FROM [PosOnSpecial] ORDER BY " & strOrderBy
+                    "FROM [PosOnSpecial] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60
@@ -650,8 +650,8 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
                 End If
 
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
-                ' filters. strOrderBy must not be empty.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' filters.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60

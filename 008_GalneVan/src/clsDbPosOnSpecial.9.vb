@@ -4,15 +4,14 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
 
     ''' <summary>
     ''' Shared data access for the PosOnSpecial table. This overload loads every row, sorted.
-    ''' strOrderBy goes into the statement text unchanged, so it must be a valid, non-empty
-    ''' ORDER BY list such as "[DateStart] DESC, [ProductCode]". An empty value leaves a bare
-    ''' ORDER BY and the query fails.
+    ''' strOrderBy goes into the statement text unchanged, so it must be a valid
+    ''' ORDER BY list such as "[DateStart] DESC, [ProductCode]".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
         Using clsTrace As New modPerformance.TraceObject()
             Try
                 Dim strSQL As String = "SELECT [ID], [ProductCode], [DateStart], [DateEnd], " & _
-                                       "[PriceIncTax], [Enabled], [IsDeleted] FROM [PosOnSpecial] ORDER BY " & strOrderBy
+                                       "[PriceIncTax], [Enabled], [IsDeleted] FROM [PosOnSpecial] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     ' Sixty seconds replaces the SqlCommand default of thirty for this query.
@@ -99,7 +98,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
                 Next
                 If lstWheres.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstWheres.ToArray, " AND ")
                 ' ORDER BY must follow WHERE, so it is appended after the filter.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60
@@ -185,7 +184,7 @@ Partial Public NotInheritable Class clsDbPosOnSpecial
                     End If
                 Next
                 If lstWheres.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstWheres.ToArray, " AND ")
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60

@@ -21,8 +21,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 	''' <summary>
 	''' Loads rows matching every supplied parameter with an exact '=' test, sorted by strOrderBy.
 	''' strOrderBy is added to the SQL as text, not as a parameter, so it must be a valid ORDER BY
-	''' list such as "[TransactionTimestamp] DESC". An empty string leaves a bare ORDER BY, which
-	''' fails and comes back wrapped in an ApplicationException.
+	''' list such as "[TransactionTimestamp] DESC".
 	''' </summary>
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String,
 												   ByVal ParamArray aspParams() As SqlParameter
@@ -68,7 +67,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				End If
 
 				' append order by
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)
@@ -216,7 +215,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				End If
 
 				' append order by
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)
@@ -320,7 +319,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 												   "[TransactionAmountRounded]" &
 														" FROM [PosPaymentsTransaction]" &
 														" WHERE [TransactionGuid] = @TransactionGuid" &
-														" ORDER BY " & strOrderBy
+														" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)
@@ -402,7 +401,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 
 
 	''' <summary>
-	''' Loads every row, sorted by strOrderBy, into the data set. An empty or invalid strOrderBy
+	''' Loads every row, sorted by strOrderBy, into the data set. An invalid strOrderBy
 	''' makes the query fail.
 	''' </summary>
 	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String
@@ -424,7 +423,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 												   "[TransactionReversal], " &
 												   "[TransactionReversalOf], " &
 												   "[TransactionAmountRounded]" &
-														" FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
+														" FROM [PosPaymentsTransaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)
@@ -547,7 +546,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				End If
 
 				' append order by
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)
@@ -678,7 +677,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 					strSql &= " WHERE " & Join(listComponentsOfWhereClause.ToArray, " AND ")
 				End If
 				' append order by
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Execute query
 				Using conn As New SqlConnection(g_strConnectionString)

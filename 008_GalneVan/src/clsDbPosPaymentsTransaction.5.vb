@@ -39,7 +39,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 ' The key filter is passed as a parameter, but the sort text is joined in as
                 ' written. The WHERE clause comes before ORDER BY, so at most the rows with this
                 ' key are sorted.
-                Dim strSQL As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(modGlobals.g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -517,7 +517,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 ' before the command runs.
                 CheckOrderBy(strOrderBy)
                 ' Every row comes back, in the caller's order.
-                Dim strSQL As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -626,7 +626,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 ' The parameter names are checked first, so a bad name is reported ahead of a bad
                 ' sort order.
                 CheckOrderBy(strOrderBy)
-                strSQL += " ORDER BY " & strOrderBy
+                strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     ' The parameters are attached after the SQL text is final. Their names must

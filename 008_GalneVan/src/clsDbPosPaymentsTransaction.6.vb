@@ -119,10 +119,10 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended as raw SQL text, not as a parameter, so it must be a
-                ' valid ORDER BY list such as "[TransactionTimestamp] DESC". An empty string
-                ' yields a syntax error, which is reported as ApplicationException. It must come
+                ' valid ORDER BY list such as "[TransactionTimestamp] DESC".
+                ' It must come
                 ' after the WHERE clause.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     "[TransactionReversal], " &
                     "[TransactionReversalOf], " &
                     "[TransactionAmountRounded] " &
-                    "FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & strOrderBy
+                    "FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@TransactionGuid", guidTransactionGuid)
@@ -283,7 +283,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     "[TransactionReversal], " &
                     "[TransactionReversalOf], " &
                     "[TransactionAmountRounded] " &
-                    "FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
+                    "FROM [PosPaymentsTransaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -384,7 +384,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 End If
                 ' The ORDER BY is added only after the WHERE clause has been built, since SQL
                 ' requires that order.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -490,7 +490,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 If lstWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     "[TransactionReversal], " &
                     "[TransactionReversalOf], " &
                     "[TransactionAmountRounded] " &
-                    "FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & strOrderBy
+                    "FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@TransactionGuid", guidTransactionGuid)

@@ -31,10 +31,9 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 Next
                 ' An empty parameter list leaves out the WHERE clause, so the whole table is read.
                 If strWhereFields.Count > 0 Then strSql &= " WHERE " & Join(strWhereFields.ToArray, " AND ")
-                ' strOrderBy is appended as given, so it must be a non-empty, valid ORDER BY list
-                ' such as "[TransactionTimestamp] DESC". An empty string leaves "ORDER BY" with
-                ' nothing after it, and the query fails.
-                strSql &= " ORDER BY " & strOrderBy
+                ' strOrderBy is appended as given, so it must be a valid ORDER BY list
+                ' such as "[TransactionTimestamp] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     ' 60 seconds, double the SqlCommand default of 30.
                     scmCommand.CommandTimeout = 60
@@ -99,9 +98,9 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidTransactionGuid As Guid) As clsDtPosPaymentsTransaction
         Using trace As New modPerformance.TraceObject
             Try
-                ' strOrderBy is concatenated into the SQL unchanged, so it must be a non-empty,
+                ' strOrderBy is concatenated into the SQL unchanged, so it must be a
                 ' valid ORDER BY list.
-                Dim strSql As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     scmCommand.Parameters.AddWithValue("@TransactionGuid", guidTransactionGuid)
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDsPosPaymentsTransaction
         Using trace As New modPerformance.TraceObject
             Try
-                Dim strSql As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scmCommand)
@@ -226,7 +225,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     strWhereFields.Add("[" & spParam.ParameterName.Trim(New Char() {"@"c}) & "] = " & spParam.ParameterName)
                 Next
                 If strWhereFields.Count > 0 Then strSql &= " WHERE " & Join(strWhereFields.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     scmCommand.Parameters.AddRange(aspParams)
@@ -285,8 +284,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
     End Function
 
     ''' <summary>
-    ''' Pattern filter as in GetDataSetLike, plus ORDER BY with strOrderBy appended as given. An
-    ''' empty strOrderBy makes the query fail.
+    ''' Pattern filter as in GetDataSetLike, plus ORDER BY with strOrderBy appended as given.
     ''' </summary>
     Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsPosPaymentsTransaction
         Using trace As New modPerformance.TraceObject
@@ -303,7 +301,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     End If
                 Next
                 If strWhereFields.Count > 0 Then strSql &= " WHERE " & Join(strWhereFields.ToArray, " AND ")
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     scmCommand.Parameters.AddRange(aspParams)

@@ -150,10 +150,8 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                 End If
 
                 ' strOrderBy is appended as written, so it must be a complete SQL ORDER BY list
-                ' such as "[TransactionTimestamp] DESC". An empty or Nothing value leaves "ORDER
-                ' BY" with nothing after it, which SQL Server rejects, and the caller receives
-                ' that as an ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' such as "[TransactionTimestamp] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As SqlCommand = scConnection.CreateCommand
                     cmdCommand.CommandText = strSQL
@@ -257,7 +255,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                          "[TransactionReversed], " & _
                          "[TransactionReversal], " & _
                          "[TransactionReversalOf], " & _
-                         "[TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & strOrderBy
+                         "[TransactionAmountRounded] FROM [PosPaymentsTransaction] WHERE [TransactionGuid] = @TransactionGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As SqlCommand = scConnection.CreateCommand
                     cmdCommand.CommandText = strSQL
@@ -357,7 +355,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                          "[TransactionReversed], " & _
                          "[TransactionReversal], " & _
                          "[TransactionReversalOf], " & _
-                         "[TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
+                         "[TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60
@@ -491,7 +489,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     strSQL &= " WHERE " & Join(lstConditions.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60
@@ -634,7 +632,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
                     strSQL &= " WHERE " & Join(lstConditions.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60

@@ -338,9 +338,8 @@ Partial Public NotInheritable Class clsDbPosPermissions
 	End Function
 
 	''' <summary>
-	''' strOrderBy is appended as SQL text, so it must be a non-empty ORDER BY list such as
-	''' "[PermissionName] DESC". An empty string leaves "ORDER BY" with nothing after it, and the
-	''' server rejects it.
+	''' strOrderBy is appended as SQL text, so it must be an ORDER BY list such as
+	''' "[PermissionName] DESC".
 	''' </summary>
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtPosPermissions
 
@@ -351,7 +350,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 			Dim strSQL As String
 
 			strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions]" _
-				& " ORDER BY " & strOrderBy
+				& " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 			Try
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -462,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 				' ORDER BY has to follow the WHERE clause, so it is appended only after the filter
 				' is built.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -580,7 +579,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 					strSQL &= " WHERE " & Join(aListFields.ToArray(), " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -672,7 +671,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 			Dim strSQL As String
 
 			strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions]" _
-				& " WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & strOrderBy
+				& " WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 			Try
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()

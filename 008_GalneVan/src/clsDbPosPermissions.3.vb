@@ -35,7 +35,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 CheckOrderBy(strOrderBy)
 
                 '---get the SQL---
-                Dim strSql As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " + strOrderBy
+                Dim strSql As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     ' The connection is opened explicitly, so Fill leaves it open, and the Using
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 If lspParamList.Count > 0 Then strSql += " WHERE " + String.Join(" AND ", lspParamList.ToArray)
                 ' The ORDER BY follows the WHERE clause and holds text that has already passed
                 ' CheckOrderBy.
-                strSql += " ORDER BY " + strOrderBy
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                     End If
                 Next
                 If lspParamList.Count > 0 Then strSql += " WHERE " + String.Join(" AND ", lspParamList.ToArray)
-                strSql += " ORDER BY " + strOrderBy
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -392,7 +392,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 CheckOrderBy(strOrderBy)
 
                 '---define the SQL command---
-                Dim strSql As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " + strOrderBy
+                Dim strSql As String = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

@@ -43,9 +43,8 @@ Partial Public NotInheritable Class clsDbPosPermissions
 					strSql &= " WHERE " & Join(astrParamNames.ToArray, " AND ")
 				End If
 				' strOrderBy is placed into the SQL text as given, after the WHERE clause. It must
-				' be a valid ORDER BY list such as "[PermissionName] DESC". An empty value leaves
-				' a bare ORDER BY that fails to parse.
-				strSql &= " ORDER BY " & strOrderBy
+				' be a valid ORDER BY list such as "[PermissionName] DESC".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' stTransaction may be Nothing. If scConnection has a pending local transaction,
 				' though, the command must carry that transaction or execution throws.
 				Using sccCmd As New SqlCommand(strSql, scConnection, stTransaction)
@@ -125,7 +124,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 					"[PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] " & _
 					"FROM [PosPermissions] " & _
 					"WHERE [PosPermissionID] = @PosPermissionID " & _
-					"ORDER BY " & strOrderBy
+					"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sccCmd As New SqlCommand(strSql, scConnection, stTransaction)
 					sccCmd.CommandTimeout = 60
 					sccCmd.Parameters.AddWithValue("@PosPermissionID", guidPosPermissionID)
@@ -189,7 +188,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 				' strOrderBy is placed into the SQL text as given and must be a valid ORDER BY
 				' list.
-				strSql = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & strOrderBy
+				strSql = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sccCmd As New SqlCommand(strSql, scConnection, stTransaction)
 					sccCmd.CommandTimeout = 60
 					Using sdaAdapter As New SqlDataAdapter(sccCmd)
@@ -273,7 +272,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If (astrParamNames.Count > 0) Then
 					strSql &= " WHERE " & Join(astrParamNames.ToArray, " AND ")
 				End If
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sccCmd As New SqlCommand(strSql, scConnection, stTransaction)
 					sccCmd.CommandTimeout = 60
 					sccCmd.Parameters.AddRange(aspParams)
@@ -364,7 +363,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If (astrParamNames.Count > 0) Then
 					strSql &= " WHERE " & Join(astrParamNames.ToArray, " AND ")
 				End If
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sccCmd As New SqlCommand(strSql, scConnection, stTransaction)
 					sccCmd.CommandTimeout = 60
 					sccCmd.Parameters.AddRange(aspParams)
@@ -586,7 +585,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 
 				' strOrderBy is placed into the SQL text as given, so it must name columns of
 				' [PosPermissions].
-				strSql = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & strOrderBy
+				strSql = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sccConn As New SqlClient.SqlConnection(g_strConnectionString)
 					sccConn.Open()
 					Using sccCmd As New SqlClient.SqlCommand(strSql, sccConn)

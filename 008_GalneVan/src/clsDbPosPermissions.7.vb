@@ -92,9 +92,8 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 Next
                 If astrWhere.Count > 0 Then strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
                 ' strOrderBy is appended verbatim after any WHERE clause, so it must be a valid
-                ' ORDER BY list for this table, such as "[PermissionName] DESC". An empty string
-                ' leaves a bare ORDER BY and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' ORDER BY list for this table, such as "[PermissionName] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -191,7 +190,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                     End If
                 Next
                 If astrWhere.Count > 0 Then strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -256,7 +255,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 Dim strSQL As String
                 ' The ORDER BY follows the fixed WHERE clause, and strOrderBy is appended
                 ' verbatim.
-                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -320,7 +319,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 Dim strSQL As String
                 ' There is no WHERE clause, so all rows are returned in the order strOrderBy
                 ' gives.
-                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
 
@@ -403,7 +402,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                 If astrWhere.Count > 0 Then strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
                 ' strOrderBy is appended verbatim after any WHERE clause built from the
                 ' parameters.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -492,7 +491,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
                     End If
                 Next
                 If astrWhere.Count > 0 Then strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -550,7 +549,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
         Using objTracer As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
-                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] WHERE [PosPermissionID] = @PosPermissionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@PosPermissionID", guidPosPermissionID)
@@ -611,7 +610,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
         Using objTracer As New modPerformance.TraceObject
             Try
                 Dim strSQL As String
-                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & strOrderBy
+                strSQL = "SELECT [PosPermissionID], [PrivilegeID], [PermissionName], [PermissionGranted] FROM [PosPermissions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' The command is enlisted in stTransaction for the same reason as in the unsorted
                 ' transaction overload.
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)

@@ -130,11 +130,10 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If asWhere.Count > 0 Then strSQL &= " WHERE " & Join(asWhere.ToArray, " AND ")
 
 				' Add the ORDER BY clause
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' strOrderBy is appended as written, not passed as a parameter, so it must be a
-				' valid ORDER BY list such as "[PermissionName] DESC". An empty value leaves a
-				' bare ORDER BY, which SQL Server rejects.
+				' valid ORDER BY list such as "[PermissionName] DESC".
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddRange(aspParams)
@@ -251,10 +250,9 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If asWhere.Count > 0 Then strSQL &= " WHERE " & Join(asWhere.ToArray, " AND ")
 
 				' Add the ORDER BY clause
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
-				' strOrderBy is appended as written, so it must be a valid ORDER BY list. An empty
-				' value leaves a bare ORDER BY, which SQL Server rejects.
+				' strOrderBy is appended as written, so it must be a valid ORDER BY list.
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddRange(aspParams)

@@ -129,9 +129,8 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 					strSQL += " WHERE " & Join(lstWhereClauses.ToArray(), " AND ")
 				End If
 				' strOrderBy is appended as SQL text, not as a parameter, so it must be a valid
-				' column list such as "[Name] ASC, [StartDate] DESC". An empty string leaves a
-				' bare ORDER BY and the query fails.
-				strSQL += " ORDER BY " & strOrderBy
+				' column list such as "[Name] ASC, [StartDate] DESC".
+				strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill dataset
 				Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -208,7 +207,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 				Dim strSQL As String
 
 				'Create SQL statement
-				strSQL = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & strOrderBy
+				strSQL = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill dataset
 				Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -641,7 +640,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 				Dim strSQL As String
 
 				'Create SQL statement
-				strSQL = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] ORDER BY " & strOrderBy
+				strSQL = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill datatable
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)

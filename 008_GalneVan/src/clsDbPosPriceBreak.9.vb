@@ -208,7 +208,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Add ORDER BY clause
-                strSQL = String.Concat(strSQL, " ORDER BY ", strOrderBy)
+                strSQL = String.Concat(strSQL, " ORDER BY ", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
                 'Fill data
                 Using cmdCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
                 'Fill from table
                 strSQL _
-                    = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & strOrderBy
+                    = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] WHERE [PriceBreakID] = @PriceBreakID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Fill data
                 Using cmdCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -457,7 +457,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
 
                 'Fill from table
                 strSQL _
-                    = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] ORDER BY " & strOrderBy
+                    = "SELECT [PriceBreakID], [Name], [CategoryID], [TypeID], [LocationID], [Grade], [Package], [ShelfSize], [StartDate], [EndDate], [AvailableDays], [Active] FROM [PosPriceBreak] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Fill data
                 Using cmdCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
@@ -654,7 +654,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Add ORDER BY clause
-                strSQL = String.Concat(strSQL, " ORDER BY ", strOrderBy)
+                strSQL = String.Concat(strSQL, " ORDER BY ", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
                 'Fill data
                 Using cmdCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
@@ -864,7 +864,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Add ORDER BY clause
-                strSQL = String.Concat(strSQL, " ORDER BY ", strOrderBy)
+                strSQL = String.Concat(strSQL, " ORDER BY ", If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
 
                 'Fill data
                 Using cmdCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)

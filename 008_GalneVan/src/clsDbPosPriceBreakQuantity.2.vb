@@ -421,9 +421,8 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 ' strOrderBy is appended verbatim, so it must be a valid ORDER BY list such as
-                ' "[BreakQuantity] DESC". A value of Nothing or a blank value leaves a bare ORDER
-                ' BY, which the server rejects.
-                Dim strSql As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & strOrderBy
+                ' "[BreakQuantity] DESC".
+                Dim strSql As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)
@@ -520,7 +519,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 ' ORDER BY must follow the WHERE clause, so it is appended last.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlClient.SqlCommand(strSql, scConnection)

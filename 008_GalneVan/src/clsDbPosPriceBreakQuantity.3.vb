@@ -47,9 +47,8 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     strQuery &= " WHERE " & Join(colstrQueryParams.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended verbatim and must be a complete ORDER BY list, such as
-                ' "[BreakQuantity] ASC". An empty string leaves ORDER BY with nothing after it,
-                ' and the query fails with a wrapped error.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' "[BreakQuantity] ASC".
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
@@ -137,14 +136,14 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 
     ''' <summary>
     ''' Same lookup as GetDataTable(Guid), but with strOrderBy appended verbatim after the WHERE
-    ''' clause. An empty strOrderBy makes the query fail.
+    ''' clause.
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal guidPriceBreakQuantityID As Guid) As clsDtPosPriceBreakQuantity
         Using otpEnter As New TraceObject
             Dim dtPosPriceBreakQuantity As clsDtPosPriceBreakQuantity
             Try
                 ' Generate SQL query
-                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
                     Using cmCloud As New SqlCommand(strQuery, cnCloud)
@@ -215,14 +214,14 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 
 
     ''' <summary>
-    ''' Returns all rows, ordered by strOrderBy, which is appended verbatim and must not be empty.
+    ''' Returns all rows, ordered by strOrderBy, which is appended verbatim.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsPosPriceBreakQuantity
         Using otpEnter As New TraceObject
             Dim dsPosPriceBreakQuantity As clsDsPosPriceBreakQuantity
             Try
                 ' Generate SQL query
-                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
                     Using cmCloud As New SqlCommand(strQuery, cnCloud)
@@ -330,7 +329,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                 If colstrQueryParams.Count > 0 Then
                     strQuery &= " WHERE " & Join(colstrQueryParams.ToArray, " AND ")
                 End If
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
@@ -441,7 +440,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                 If colstrQueryParams.Count > 0 Then
                     strQuery &= " WHERE " & Join(colstrQueryParams.ToArray, " AND ")
                 End If
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
@@ -520,7 +519,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
             Dim dsPosPriceBreakQuantity As clsDsPosPriceBreakQuantity
             Try
                 ' Generate SQL query
-                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnCloud As New SqlConnection(g_strConnectionString)
                     cnCloud.Open()
                     Using cmCloud As New SqlCommand(strQuery, cnCloud)

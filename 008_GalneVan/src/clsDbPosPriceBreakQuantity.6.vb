@@ -47,9 +47,8 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                 End If
 
                 ' strOrderBy is appended verbatim and must be a valid ORDER BY list, such as
-                ' "[BreakQuantity] DESC". An empty string gives a SQL syntax error, which
-                ' surfaces as the ApplicationException below.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' "[BreakQuantity] DESC".
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' When the connection has a pending local transaction, SqlClient refuses to
                 ' run a command that is not enlisted in it. Passing stTransaction here lets
@@ -208,7 +207,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     strSelect &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
 
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmSelect As New SqlCommand(strSelect, scConnection, stTransaction)
 
@@ -534,8 +533,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 
     ''' <summary>
     ''' Loads all rows into the supplied data set, ordered by strOrderBy. strOrderBy is appended
-    ''' verbatim, so it must be a valid ORDER BY list; an empty string fails as a SQL syntax
-    ''' error.
+    ''' verbatim, so it must be a valid ORDER BY list.
     ''' </summary>
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String)
 
@@ -547,7 +545,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 
                 strSelect = _
                     "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] " & _
-                    "FROM [PosPriceBreakQuantity] ORDER BY " & strOrderBy
+                    "FROM [PosPriceBreakQuantity] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
 
@@ -688,7 +686,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     strSelect &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
 
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
 
@@ -836,7 +834,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
                     strSelect &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
 
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnConnection As New SqlConnection(g_strConnectionString)
 

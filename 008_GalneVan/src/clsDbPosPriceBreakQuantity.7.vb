@@ -50,7 +50,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 			Try
 				' A key filter returns at most one row, so the ordering has no visible effect.
 				' strOrderBy must still be valid SQL for the query to run.
-				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & strOrderBy
+				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scDbConn As New SqlConnection(g_strConnectionString)
 					scDbConn.Open()
 					Using scCommand As New SqlCommand(strSelectCmd, scDbConn)
@@ -118,7 +118,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 				' Without a WHERE clause every row comes back in the given order. strOrderBy goes
 				' in verbatim after ORDER BY and must name columns of this table, or the query
 				' fails when it executes.
-				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & strOrderBy
+				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSelectCmd, scConnection)
 					scCommand.CommandTimeout = 60
@@ -207,9 +207,9 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 				Next
 				If asWhere.Count > 0 Then strSelectCmd &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				' ORDER BY has to follow the WHERE clause, so it is appended only after the
-				' conditions. strOrderBy is inserted verbatim, so an empty or invalid value fails
+				' conditions. strOrderBy is inserted verbatim, so an invalid value fails
 				' when the command executes and is wrapped below.
-				strSelectCmd &= " ORDER BY " & strOrderBy
+				strSelectCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSelectCmd, scConnection)
 					scCommand.CommandTimeout = 60
@@ -302,7 +302,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 				If asWhere.Count > 0 Then strSelectCmd &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				' Ordering is appended last so it follows any WHERE clause. With no parameters,
 				' the statement is a plain ordered select of the whole table.
-				strSelectCmd &= " ORDER BY " & strOrderBy
+				strSelectCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSelectCmd, scConnection)
 					scCommand.CommandTimeout = 60
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal guidPriceBreakQuantityID As Guid)
 		Using LogPerf As New GalneVan.modPerformance.TraceObject
 			Try
-				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & strOrderBy
+				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] WHERE [PriceBreakQuantityID] = @PriceBreakQuantityID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSelectCmd, scConnection)
 					scCommand.CommandTimeout = 60
@@ -428,7 +428,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
 		Using LogPerf As New GalneVan.modPerformance.TraceObject
 			Try
-				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & strOrderBy
+				Dim strSelectCmd As String = "SELECT [PriceBreakQuantityID], [PriceBreakID], [BreakQuantity], [PriceEachIncGst], [Active] FROM [PosPriceBreakQuantity] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Ordering over the whole table runs inside the caller's transaction, so it sees
 				' that transaction's uncommitted changes.
@@ -509,7 +509,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 					asWhere.Add("[" & spParam.ParameterName.Trim("@"c) & "] = " & spParam.ParameterName)
 				Next
 				If asWhere.Count > 0 Then strSelectCmd &= " WHERE " & Join(asWhere.ToArray, " AND ")
-				strSelectCmd &= " ORDER BY " & strOrderBy
+				strSelectCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSelectCmd, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

@@ -43,9 +43,8 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 				If lstrWhereClauses.Count > 0 Then
 					strSql &= " WHERE " & Join(lstrWhereClauses.ToArray, " AND ")
 				End If
-				' strOrderBy must name at least one column, because " ORDER BY " is always
-				' appended.
-				strSql &= " ORDER BY " & strOrderBy
+				' " ORDER BY " is always appended.
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create a SqlCommand
 				Using cmdExisting As New SqlCommand(strSql, scConnection, stTransaction)

@@ -680,7 +680,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                                "[Active] " & _
                        "FROM " & _
                                "[PosPrinter] " & _
-                       "ORDER BY " & strOrderBy
+                       "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute The Query To Populate The Data Table
                 Using scCommand As New SqlCommand(strSql, scConnection)
@@ -845,7 +845,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' Order By
-                strSql += " ORDER BY " & strOrderBy
+                strSql += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute The Query To Populate The Data Table
                 Using scCommand As New SqlCommand(strSql, scConnection)
@@ -1016,7 +1016,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' Order By
-                strSql += " ORDER BY " & strOrderBy
+                strSql += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute The Query To Populate The Data Table
                 Using scCommand As New SqlCommand(strSql, scConnection)

@@ -316,10 +316,10 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
             Dim objDt As clsDtPosPrinterCategories
 
             Try
-                ' strOrderBy becomes part of the SQL text as written. It must be a non-empty list
+                ' strOrderBy becomes part of the SQL text as written. It must be a list
                 ' of valid columns, such as "[CategoryID] DESC", or the command fails and the
                 ' error is wrapped below.
-                Dim strSql As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using Cnct As New SqlConnection(g_strConnectionString)
                     Cnct.Open()
@@ -438,7 +438,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
 
                 ' ORDER BY must come after the WHERE clause. Callers pass only the column list,
                 ' because the keyword is added here.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using Cnct As New SqlConnection(g_strConnectionString)
                     Cnct.Open()
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         ByVal ParamArray aspParams() As SqlParameter _
         ) As clsDtPosPrinterCategories
         ' This works like GetDataTableLike with the ORDER BY rules of GetDataTableSort. strOrderBy
-        ' must be a non-empty column list.
+        ' must be a column list.
         Using objMethodBenchmark As New modPerformance.TraceObject()
             Dim objDt As clsDtPosPrinterCategories
 
@@ -572,7 +572,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
 
                 ' ORDER BY is appended after the WHERE clause, so strOrderBy holds only the column
                 ' list without the keyword.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using Cnct As New SqlConnection(g_strConnectionString)
                     Cnct.Open()
@@ -659,7 +659,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
 
             Try
                 ' The ORDER BY applies only to the rows matching the identifier.
-                Dim strSql As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using Cnct As New SqlConnection(g_strConnectionString)
                     Cnct.Open()

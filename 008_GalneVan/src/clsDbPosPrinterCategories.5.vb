@@ -44,9 +44,8 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                     strSql &= " WHERE " & Join(alWhere.ToArray(), " AND ")
                 End If
                 ' strOrderBy is inserted into the SQL text verbatim and must be a complete ORDER
-                ' BY list such as "[CategoryID] DESC". An empty string makes the statement fail,
-                ' and that surfaces as the wrapped ApplicationException.
-                strSql &= " ORDER BY " & strOrderBy
+                ' BY list such as "[CategoryID] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSql, scConnection)
                     ' This allows 60 seconds per command instead of the SqlCommand default of 30.
@@ -116,7 +115,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
             Try
                 Dim strSql As String
 
-                strSql = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & strOrderBy
+                strSql = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmd As New SqlCommand(strSql, scConnection)
                     cmd.CommandTimeout = 60
                     cmd.Parameters.AddWithValue("@PosPrinterCategoryID", guidPosPrinterCategoryID)
@@ -455,7 +454,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
             Try
                 Dim strFields As String
 
-                strFields = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & strOrderBy
+                strFields = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmd As New SqlCommand(strFields, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
                     Using da As New SqlDataAdapter(cmd)
@@ -535,7 +534,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                 If alWhere.Count > 0 Then
                     strSql &= " WHERE " & Join(alWhere.ToArray(), " AND ")
                 End If
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSql, scConnection, stTransaction)
                     cmd.CommandTimeout = 60

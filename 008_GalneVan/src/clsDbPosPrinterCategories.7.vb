@@ -61,9 +61,8 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         Using tr = New TraceObject()
             Try
                 ' strOrderBy is appended verbatim, so it must be a complete ORDER BY list such as
-                ' "[PosPrinterID], [CategoryID]"; an empty value leaves a bare ORDER BY and the
-                ' query fails.
-                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & strOrderBy
+                ' "[PosPrinterID], [CategoryID]".
+                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cnMain As New SqlConnection(g_strConnectionString)
@@ -195,9 +194,8 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                 End If
 
                 ' strOrderBy is appended as given after the WHERE, so it must be text SQL Server
-                ' accepts after ORDER BY, such as "[CategoryID] DESC". An empty or Nothing value
-                ' leaves a bare ORDER BY and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' accepts after ORDER BY, such as "[CategoryID] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnMain As New SqlConnection(g_strConnectionString)
                     cnMain.Open()
@@ -335,7 +333,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                 End If
 
                 ' Added after the WHERE so the ordering applies to the filtered rows.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cnMain As New SqlConnection(g_strConnectionString)
                     cnMain.Open()
@@ -415,9 +413,8 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         ' shares the ID.
         Using tr = New TraceObject()
             Try
-                ' strOrderBy must be valid after ORDER BY; an empty value makes the statement
-                ' fail.
-                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & strOrderBy
+                ' strOrderBy must be valid after ORDER BY.
+                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cnMain As New SqlConnection(g_strConnectionString)
@@ -485,7 +482,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         ' Unfiltered, ordered load on the caller's connection; strOrderBy is appended as given.
         Using tr = New TraceObject()
             Try
-                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -595,8 +592,8 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                     strSQL &= " WHERE " & Join(colParamFields.ToArray, " AND ")
                 End If
 
-                ' Must follow the WHERE; an empty strOrderBy makes the statement fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' Must follow the WHERE.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -721,7 +718,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
                 End If
 
                 ' strOrderBy goes after the WHERE so the ordering applies to the filtered rows.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
@@ -794,7 +791,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         ' BY.
         Using tr = New TraceObject()
             Try
-                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID] FROM [PosPrinterCategories] WHERE [PosPrinterCategoryID] = @PosPrinterCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create ADO.NET objects
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)

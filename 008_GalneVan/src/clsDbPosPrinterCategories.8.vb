@@ -70,7 +70,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Dim strSQL As String = "SELECT [PosPrinterCategoryID], [PosPrinterID], [CategoryID]" _
-            & " FROM [PosPrinterCategories] ORDER BY " & strOrderBy
+            & " FROM [PosPrinterCategories] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
           sqlCommand.CommandTimeout = 60
           Using sqlDataAdapter As New SqlDataAdapter(sqlCommand)
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
           sqlCommand.CommandTimeout = 60
@@ -274,7 +274,7 @@ Partial Public NotInheritable Class clsDbPosPrinterCategories
         If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlCommand As New SqlCommand(strSQL, scConnection, stTransaction)
           sqlCommand.CommandTimeout = 60

@@ -72,8 +72,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
     Friend Shared Sub FillSort(ByVal dsDataSet As Data.DataSet, ByVal strOrderBy As String)
         Using Trace As New modPerformance.TraceObject
             Try
-                ' strOrderBy is appended directly after the table name. An empty value leaves a
-                ' bare ORDER BY, and the query fails.
+                ' strOrderBy is appended directly after the table name.
                 Dim strSQL As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], " & _
                         "[ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], " & _
                         "[ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], " & _
@@ -81,7 +80,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                         "[ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], " & _
                         "[ProductMenuBackgroundColor] " & _
                     "FROM [PosProductMenu] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -205,9 +204,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
                 ' ORDER BY must follow the WHERE clause. strOrderBy becomes part of the statement
                 ' text, so it has to be a valid sort list over the selected columns, such as
-                ' "[ProductMenuPage], [ProductMenuYPos]". An empty value leaves a bare ORDER BY
-                ' and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' "[ProductMenuPage], [ProductMenuYPos]".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -331,8 +329,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 End If
 
                 ' As in FillSort, strOrderBy must follow the WHERE clause and be a valid sort
-                ' list. An empty value makes the statement fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -412,7 +410,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
     Friend Shared Sub FillSort(ByVal dsDataSet As Data.DataSet, ByVal strOrderBy As String, ByVal guidProductMenuGuid As Guid)
         Using Trace As New modPerformance.TraceObject
             Try
-                ' The key filter comes before ORDER BY, and strOrderBy must be a non-empty sort
+                ' The key filter comes before ORDER BY, and strOrderBy must be a sort
                 ' list or the statement fails.
                 Dim strSQL As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], " & _
                         "[ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], " & _
@@ -422,7 +420,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                         "[ProductMenuBackgroundColor] " & _
                     "FROM [PosProductMenu] " & _
                         "WHERE [ProductMenuGuid] = @ProductMenuGuid " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -506,7 +504,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                         "[ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], " & _
                         "[ProductMenuBackgroundColor] " & _
                     "FROM [PosProductMenu] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -612,8 +610,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 End If
 
                 ' As in the other sorted overloads, the ORDER BY text follows the WHERE clause. It
-                ' must be a non-empty sort list.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' must be a sort list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' The caller owns the connection and its open or closed state, exactly as in the
                 ' other caller-connection overloads.

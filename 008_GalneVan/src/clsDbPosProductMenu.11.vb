@@ -94,10 +94,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                     strSql = strSql + " WHERE " + Join(alstClauses.ToArray(), " AND ")
                 End If
                 ' strOrderBy is inserted as SQL text, not as a parameter, so it must be a valid
-                ' ORDER BY list such as "[ProductMenuPage], [ProductMenuYPos]". An empty or
-                ' Nothing value leaves a bare ORDER BY. The server rejects that, and it surfaces
-                ' as the wrapped error.
-                strSql = strSql + " ORDER BY " + strOrderBy
+                ' ORDER BY list such as "[ProductMenuPage], [ProductMenuYPos]".
+                strSql = strSql + " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using saCommand As New SqlCommand(strSql, scConnection)
                     ' Sixty seconds, twice the ADO.NET default of thirty.
@@ -241,7 +239,6 @@ Partial Public NotInheritable Class clsDbPosProductMenu
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, _
                                     ByVal guidProductMenuGuid As Guid)
         ' Same key lookup as Fill, with strOrderBy appended as raw SQL text after the key filter.
-        ' An empty value leaves a bare ORDER BY, which fails.
         Using traceObject As New modPerformance.TraceObject
             Try
                 ' Create select command.
@@ -265,7 +262,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                         & "[ProductMenuOutlineSize], " _
                         & "[ProductMenuBackgroundColor] " _
                         & "FROM [PosProductMenu] " _
-                        & "WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " & strOrderBy
+                        & "WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using saCommand As New SqlCommand(sSql, scConnection)
                     saCommand.CommandTimeout = 60
 
@@ -414,7 +411,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                         & "[ProductMenuFontOutlineColor], " _
                         & "[ProductMenuOutlineSize], " _
                         & "[ProductMenuBackgroundColor] " _
-                        & "FROM [PosProductMenu] ORDER BY " & strOrderBy
+                        & "FROM [PosProductMenu] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Enlisted in stTransaction, which must belong to this open connection.
                 Using saCommand As New SqlCommand(sSql, scConnection, stTransaction)
                     saCommand.CommandTimeout = 60
@@ -602,9 +599,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 If (alstClauses.Count > 0) Then
                     strSql = strSql + " WHERE " + Join(alstClauses.ToArray(), " AND ")
                 End If
-                ' strOrderBy must be a valid column list. An empty value leaves a bare ORDER BY
-                ' and fails.
-                strSql = strSql + " ORDER BY " & strOrderBy
+                ' strOrderBy must be a valid column list.
+                strSql = strSql + " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using saCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     saCommand.CommandTimeout = 60
@@ -777,7 +773,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 End If
                 ' Appended after the WHERE clause, because ORDER BY must come last in the
                 ' statement.
-                strSql = strSql + " ORDER BY " & strOrderBy
+                strSql = strSql + " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using saCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     saCommand.CommandTimeout = 60

@@ -468,7 +468,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
             Dim dtTable As clsDtPosProductMenu
             Try
                 '## Define our SQL string ...
-                Dim strSql As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '## Open our connection ...
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -607,9 +607,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 ' The ORDER BY text goes after the WHERE clause because SQL requires it last. It
                 ' is inserted verbatim, not as a parameter, so it must be valid ORDER BY syntax
                 ' naming PosProductMenu columns, such as "[ProductMenuPage], [ProductMenuYPos]
-                ' DESC". An empty string leaves a bare ORDER BY, which fails on the server and
-                ' arrives as the wrapped ApplicationException below.
-                strSql &= " ORDER BY " & strOrderBy
+                ' DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '## Open our connection ...
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -758,9 +757,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 If (lstrClause.Count > 0) Then
                     strSql &= " WHERE " & Join(lstrClause.ToArray(), " AND ")
                 End If
-                ' strOrderBy is appended after any WHERE clause and inserted unchanged. An empty
-                ' value leaves a bare ORDER BY that the server rejects.
-                strSql &= " ORDER BY " & strOrderBy
+                ' strOrderBy is appended after any WHERE clause and inserted unchanged.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '## Open our connection ...
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()

@@ -68,9 +68,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 				' A null sort becomes an empty string and passes this check. Only word characters,
 				' whitespace, square brackets, commas and dots get through, so "[ProductMenuPage],
 				' [ProductMenuYPos] DESC" is accepted while quotes, semicolons, dashes and
-				' parentheses are rejected. An empty sort still leaves ORDER BY with nothing after
-				' it, which SQL Server refuses and which reaches the caller as the
-				' ApplicationException below.
+				' parentheses are rejected.
 				If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
 					' This is thrown inside the Try, so the caller receives it wrapped in an
 					' ApplicationException, with this exception as InnerException.
@@ -83,7 +81,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					"[ProductMenuOutlineSize], [ProductMenuBackgroundColor] " & _
 					"FROM [PosProductMenu] " & _
 					"WHERE [ProductMenuGuid] = @ProductMenuGuid " & _
-					"ORDER BY " & strOrderBy
+					"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cn As New SqlConnection(g_strConnectionString)
 					cn.Open()
@@ -173,7 +171,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					"[ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], " & _
 					"[ProductMenuOutlineSize], [ProductMenuBackgroundColor] " & _
 					"FROM [PosProductMenu] " & _
-					"ORDER BY " & strOrderBy
+					"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cn As New SqlConnection(g_strConnectionString)
 					cn.Open()
@@ -299,7 +297,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cn As New SqlConnection(g_strConnectionString)
 					cn.Open()
@@ -422,13 +420,12 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					strSQL = strSQL & " WHERE " & Join(lstWhereClauseParts.ToArray, " AND ")
 				End If
 
-				' The same sort check as GetDataSetSort is used here. A null or empty sort passes
-				' it but leaves an empty ORDER BY.
+				' The same sort check as GetDataSetSort is used here.
 				If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],.]*$") Then
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cn As New SqlConnection(g_strConnectionString)
 					cn.Open()
@@ -518,7 +515,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 					"[ProductMenuOutlineSize], [ProductMenuBackgroundColor] " & _
 					"FROM [PosProductMenu] " & _
 					"WHERE [ProductMenuGuid] = @ProductMenuGuid " & _
-					"ORDER BY " & strOrderBy
+					"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cn As New SqlConnection(g_strConnectionString)
 					cn.Open()

@@ -320,9 +320,8 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
 	' get a typed data table object of all records sorted as requested
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosProductMenu
-		' strOrderBy is inserted into the SQL as text. It must be a non-empty ORDER BY list such
-		' as "[ProductMenuPage], [ProductMenuYPos]". An empty string leaves a bare "ORDER BY" and
-		' the query fails.
+		' strOrderBy is inserted into the SQL as text. It must be an ORDER BY list such
+		' as "[ProductMenuPage], [ProductMenuYPos]".
 		Using tTrace As New modPerformance.TraceObject()
 			Dim dtResult As clsDtPosProductMenu
 
@@ -330,7 +329,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
 				Dim strSQL As String
 
-				strSQL = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " & strOrderBy
+				strSQL = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using sqcCommand As New SqlCommand(strSQL, scConnection)
 					sqcCommand.CommandTimeout = 60
@@ -406,7 +405,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 	' get a typed data table object of all records from an array of parameters sorted as requested
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosProductMenu
 		' Exact-match filter followed by a sort. The ORDER BY text is appended after the WHERE
-		' clause, as SQL requires, and must be a non-empty column list.
+		' clause, as SQL requires, and must be a column list.
 		Using tTrace As New modPerformance.TraceObject()
 			Dim dtResult As clsDtPosProductMenu
 
@@ -432,7 +431,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 				If alWhere.Count > 0 Then strSQL &= " WHERE " & Join(alWhere.ToArray, " AND ")
 
 				'Add Sort Order
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using sqcCommand As New SqlCommand(strSQL, scConnection)
 					sqcCommand.CommandTimeout = 60
@@ -513,7 +512,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 	' get a typed data table object of all records from an array of parameters with Like sorted as requested
 	Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDtPosProductMenu
 		' LIKE filter followed by a sort. strOrderBy is appended after the WHERE clause and must
-		' be a non-empty ORDER BY list.
+		' be an ORDER BY list.
 		Using tTrace As New modPerformance.TraceObject()
 			Dim dtResult As clsDtPosProductMenu
 
@@ -544,7 +543,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 				If alWhere.Count > 0 Then strSQL &= " WHERE " & Join(alWhere.ToArray, " AND ")
 
 				'Add Sort Order
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using sqcCommand As New SqlCommand(strSQL, scConnection)
 					sqcCommand.CommandTimeout = 60

@@ -49,15 +49,14 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
     ''' <summary>
     ''' Same query as GetDataTable, but sorted. strOrderBy is inserted into the SQL text as written,
-    ''' so it must be a valid ORDER BY list such as "[ProductMenuPage], [ProductMenuYPos]". An empty
-    ''' string leaves a bare ORDER BY, and the call then fails with an ApplicationException.
+    ''' so it must be a valid ORDER BY list such as "[ProductMenuPage], [ProductMenuYPos]".
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection _
                , ByVal guidProductMenuGuid As Guid) As clsDtPosProductMenu
         Using objPerfTrace As New TraceObject()
             Try
                 Dim strSql As String
-                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " + strOrderBy
+                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlCommand(strSql, scConnection)
                     scComm.CommandTimeout = 60
                     scComm.Parameters.AddWithValue("@ProductMenuGuid", guidProductMenuGuid)
@@ -113,7 +112,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
         Using objPerfTrace As New TraceObject()
             Try
                 Dim strSql As String
-                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " + strOrderBy
+                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlCommand(strSql, scConnection)
                     scComm.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scComm)
@@ -198,7 +197,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 End If
                 ' ORDER BY must follow the WHERE clause, so it is appended after the filters.
                 ' strOrderBy is used exactly as written.
-                strSql += " ORDER BY " + strOrderBy
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlCommand(strSql, scConnection)
                     scComm.CommandTimeout = 60
                     scComm.Parameters.AddRange(aspParams)
@@ -292,7 +291,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                     strSql += " WHERE " + Join(lWhereClauses.ToArray, " AND ")
                 End If
                 ' Appended after the filters, since ORDER BY must come last.
-                strSql += " ORDER BY " + strOrderBy
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlCommand(strSql, scConnection)
                     scComm.CommandTimeout = 60
                     scComm.Parameters.AddRange(aspParams)
@@ -348,7 +347,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
         Using objPerfTrace As New TraceObject()
             Try
                 Dim strSql As String
-                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " + strOrderBy
+                strSql = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scComm As New SqlCommand(strSql, scConnection)
                     scComm.CommandTimeout = 60
                     scComm.Parameters.AddWithValue("@ProductMenuGuid", guidProductMenuGuid)

@@ -362,9 +362,9 @@ Partial Public NotInheritable Class clsDbPosProductMenu
          Try
             Dim strSQL As String
 
-            ' strOrderBy is appended verbatim after ORDER BY, so it must be a non-empty, valid
+            ' strOrderBy is appended verbatim after ORDER BY, so it must be a valid
             ' sort list such as "[ProductMenuPage], [ProductMenuYPos]".
-            strSQL = strSelect & " ORDER BY " & strOrderBy
+            strSQL = strSelect & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60
@@ -474,7 +474,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
             End If
 
             ' ORDER BY has to come after the WHERE clause, so it is appended last.
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60
@@ -592,7 +592,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
             End If
 
             ' Appended after the WHERE clause, as SQL requires.
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                scCommand.CommandTimeout = 60

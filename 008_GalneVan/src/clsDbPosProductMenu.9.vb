@@ -60,7 +60,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
         Using toTrace As New modPerformance.TraceObject
             Try
                 Dim strQuery As String = _
-                    "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid" & " ORDER BY " & strOrderBy
+                    "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu] WHERE [ProductMenuGuid] = @ProductMenuGuid" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strQuery, scConnection, stTransaction)
 
                     scCommand.CommandTimeout = 60
@@ -126,7 +126,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
         Using toTrace As New modPerformance.TraceObject
             Try
-                Dim strQuery As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu]" & " ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [ProductMenuGuid], [ProductMenuParentGuid], [ProductMenuPage], [ProductMenuXPos], [ProductMenuYPos], [ProductMenuWidth], [ProductMenuHeight], [ProductMenuText], [ProductMenuImage], [ProductMenuProductCode], [ProductMenuFont], [ProductMenuFontSize], [ProductMenuFontStyle], [ProductMenuFontAlignment], [ProductMenuFontColor], [ProductMenuFontOutlineColor], [ProductMenuOutlineSize], [ProductMenuBackgroundColor] FROM [PosProductMenu]" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strQuery, scConnection, stTransaction)
 
                     scCommand.CommandTimeout = 60
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                 End If
 
                 ' ORDER BY is appended after the WHERE clause, as SQL requires.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strQuery, scConnection, stTransaction)
 
                     scCommand.CommandTimeout = 60
@@ -351,7 +351,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
                     strQuery &= " WHERE " & Join(alstrWhere.ToArray, " AND ")
                 End If
 
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strQuery, scConnection, stTransaction)
 
                     scCommand.CommandTimeout = 60

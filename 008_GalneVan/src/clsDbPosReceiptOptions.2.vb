@@ -539,10 +539,9 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 
                 ' strOrderBy is inserted into the SQL text, not passed as a parameter, so it must
                 ' be a complete ORDER BY list such as "[ReceiptOptionSortOrder],
-                ' [ReceiptOptionName] DESC". An empty string or Nothing leaves ORDER BY with
-                ' nothing after it, and the query fails.
+                ' [ReceiptOptionName] DESC".
                 Dim strSql = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue]" & _
-                    " FROM [PosReceiptOptions] ORDER BY " & strOrderBy
+                    " FROM [PosReceiptOptions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'execute the SQL command
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -702,7 +701,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 
                 ' SQL requires ORDER BY after WHERE, so the sort is appended only once the filter
                 ' clause is complete.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'execute the SQL command
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -870,8 +869,8 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 End If
 
                 ' As in GetDataTableSort, strOrderBy goes into the SQL text verbatim and must be a
-                ' non-empty, valid ORDER BY list.
-                strSql &= " ORDER BY " & strOrderBy
+                ' valid ORDER BY list.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'execute the SQL command
                 Using scConnection As New SqlConnection(g_strConnectionString)

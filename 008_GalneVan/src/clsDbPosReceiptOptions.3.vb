@@ -66,7 +66,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions]" & _
                     " WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
         Using objTrace As New modPerformance.TraceObject()
             Try
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-                Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -243,7 +243,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 ' The ORDER BY text is checked after the WHERE text is built but before any
                 ' connection is opened. A failure surfaces wrapped in ApplicationException.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 End If
 
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -417,7 +417,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
         Using objTrace As New modPerformance.TraceObject()
             Try
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-                Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

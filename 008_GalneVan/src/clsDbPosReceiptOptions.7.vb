@@ -240,9 +240,8 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
         Dim strSQL As String
 
         ' strOrderBy is appended as SQL text, not as a parameter. It must be a valid ORDER BY
-        ' list such as "[ReceiptOptionSortOrder], [ReceiptOptionName]". An empty string leaves a
-        ' bare "ORDER BY " and the query fails.
-        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & strOrderBy
+        ' list such as "[ReceiptOptionSortOrder], [ReceiptOptionName]".
+        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlConnection As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
           sqlConnection.Open()
@@ -343,7 +342,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 
         ' ORDER BY must follow the WHERE clause, so it is appended only after the filters are
         ' joined.
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlConnection As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
           sqlConnection.Open()
@@ -452,7 +451,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
           strSQL &= " WHERE " & Join(lststrWhere.ToArray, " AND ")
         End If
 
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlConnection As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
           sqlConnection.Open()
@@ -524,7 +523,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
 
         ' strOrderBy follows the WHERE clause as raw SQL text, so it must be a valid column
         ' list.
-        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName ORDER BY " & strOrderBy
+        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlConnection As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
           sqlConnection.Open()
@@ -588,8 +587,8 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
       Try
         Dim strSQL As String
 
-        ' strOrderBy is raw SQL text here as well; an empty value makes the query fail.
-        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & strOrderBy
+        ' strOrderBy is raw SQL text here as well.
+        strSQL = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] FROM [PosReceiptOptions] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using sqlCmd As New SqlClient.SqlCommand(strSQL, scConnection)
           sqlCmd.CommandTimeout = 60

@@ -43,9 +43,8 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 ' @ReceiptOptionSortOrder".
                 If asConditions.Count > 0 Then strQuery &= " WHERE " & Join(asConditions.ToArray, " AND ")
                 ' strOrderBy is appended verbatim as SQL text, not passed as a parameter, so it
-                ' must be a valid ORDER BY list. An empty string leaves a bare ORDER BY and the
-                ' query fails with the wrapped ApplicationException.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' must be a valid ORDER BY list.
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection)
                     ' Measured in seconds; the SqlCommand default is 30.
@@ -161,7 +160,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 Next tpParam
 
                 If asConditions.Count > 0 Then strQuery &= " WHERE " & Join(asConditions.ToArray, " AND ")
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection)
                     scCmd.CommandTimeout = 60
@@ -272,7 +271,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] " & _
                     "FROM [PosReceiptOptions] " & _
                     "WHERE [ReceiptName] = @ReceiptName AND [ReceiptOptionName] = @ReceiptOptionName " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection)
                     scCmd.CommandTimeout = 60
@@ -371,7 +370,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 ' Every row, ordered by strOrderBy, which is appended verbatim as SQL text.
                 Dim strQuery As String = "SELECT [ReceiptName], [ReceiptOptionName], [ReceiptOptionSortOrder], [ReceiptOptionValue] " & _
                     "FROM [PosReceiptOptions] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
@@ -476,7 +475,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 Next tpParam
 
                 If asConditions.Count > 0 Then strQuery &= " WHERE " & Join(asConditions.ToArray, " AND ")
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
@@ -577,7 +576,7 @@ Partial Public NotInheritable Class clsDbPosReceiptOptions
                 Next tpParam
 
                 If asConditions.Count > 0 Then strQuery &= " WHERE " & Join(asConditions.ToArray, " AND ")
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlCommand(strQuery, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60

@@ -317,8 +317,7 @@ NotInheritable Partial Public Class clsDbPosReceipts
 
 	''' <summary>
 	''' strOrderBy is appended to the SQL text as given, so it must be a valid ORDER BY list of
-	''' these columns, for example "[ReceiptSortOrder], [ReceiptName]". An empty string leaves
-	''' "ORDER BY" with no list, and the query fails.
+	''' these columns, for example "[ReceiptSortOrder], [ReceiptName]".
 	''' </summary>
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String _
 	 , ByVal scConnection As SqlClient.SqlConnection _
@@ -328,7 +327,7 @@ NotInheritable Partial Public Class clsDbPosReceipts
 			Try
 				Dim strSelect As String
 
-				strSelect = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & strOrderBy
+				strSelect = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlClient.SqlCommand(strSelect, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -409,7 +408,7 @@ NotInheritable Partial Public Class clsDbPosReceipts
 				End If
 				' ORDER BY must follow the WHERE clause, so it is appended after the filters are
 				' joined.
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlClient.SqlCommand(strSelect, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -499,7 +498,7 @@ NotInheritable Partial Public Class clsDbPosReceipts
 				If astrFilters.Count > 0 Then
 					strSelect &= " WHERE " & Join(astrFilters.ToArray, " AND ")
 				End If
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlClient.SqlCommand(strSelect, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -567,7 +566,7 @@ NotInheritable Partial Public Class clsDbPosReceipts
 				strSelect = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt]" _
 				 & " FROM [PosReceipts]" _
 				 & " WHERE [ReceiptName] = @ReceiptName" _
-				 & " ORDER BY " + strOrderBy
+				 & " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlClient.SqlCommand(strSelect, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60

@@ -18,9 +18,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
     ''' -----------------------------------------------------------------------------
     Private Shared Sub ValidateReceiptsOrderBy(ByVal strOrderBy As String)
 
-        ' Nothing skips the check, and an empty string matches the pattern, so both reach the
-        ' ORDER BY text unchanged; the query then ends in a bare ORDER BY, which the server
-        ' rejects and the caller's catch wraps. The pattern admits a comma-separated list of
+        ' Nothing skips the check, and an empty string matches the pattern. The pattern admits a comma-separated list of
         ' plain or bracketed names, optionally dotted, each optionally followed by ASC or
         ' DESC, so "[ReceiptSortOrder]
         ' DESC, ReceiptName" passes while "LEN(ReceiptName)" fails at the parentheses.
@@ -126,7 +124,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 ' strOrderBy goes into the SQL text as it is, so only the check above limits
                 ' its characters. It must still name columns of PosReceipts, or the server
                 ' rejects the query.
-                strSql = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & strOrderBy
+                strSql = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Perform request.
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
@@ -272,7 +270,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 ValidateReceiptsOrderBy(strOrderBy)
                 ' ORDER BY has to follow the WHERE clause, so this append must stay after the
                 ' filters are joined.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Perform request.
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
@@ -428,7 +426,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 ValidateReceiptsOrderBy(strOrderBy)
                 ' The sort is appended after the LIKE and '=' conditions, because ORDER BY
                 ' must be the final clause.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Perform request.
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
@@ -772,7 +770,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 
                 ' Set up SQL request.
                 Dim strSql As String
-                strSql = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & strOrderBy
+                strSql = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Perform request.
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -907,7 +905,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 ValidateReceiptsOrderBy(strOrderBy)
                 ' The sort clause follows the filters because SQL requires ORDER BY after
                 ' WHERE.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Perform request.
                 Using scConnection As New SqlConnection(g_strConnectionString)

@@ -14,9 +14,8 @@ Partial Public NotInheritable Class clsDbPosReceipts
     Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Opens its own connection and filters by LIKE for String values and "=" for others, then
-        ' sorts. strOrderBy is appended verbatim after the WHERE clause, so it must be a non-empty
-        ' ORDER BY list such as "[ReceiptSortOrder], [ReceiptName]". An empty value leaves a bare
-        ' ORDER BY and the command fails.
+        ' sorts. strOrderBy is appended verbatim after the WHERE clause, so it must be an
+        ' ORDER BY list such as "[ReceiptSortOrder], [ReceiptName]".
         Using tpTrace As New TraceObject
 
             Try
@@ -62,7 +61,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 End If
 
                 ' Add ORDER BY
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -172,7 +171,6 @@ Partial Public NotInheritable Class clsDbPosReceipts
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal strReceiptName As String)
 
         ' Same lookup as Fill by name, with strOrderBy appended verbatim after the WHERE clause.
-        ' An empty strOrderBy leaves a bare ORDER BY and the command fails.
         Using tpTrace As New TraceObject
 
             Try
@@ -180,7 +178,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 Dim strSQL As String
 
                 ' Build SQL
-                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] WHERE [ReceiptName] = @ReceiptName ORDER BY " & strOrderBy
+                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] WHERE [ReceiptName] = @ReceiptName ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -266,8 +264,8 @@ Partial Public NotInheritable Class clsDbPosReceipts
     ''' <remarks></remarks>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
 
-        ' Every row over the caller's connection, with strOrderBy appended verbatim. It must be a
-        ' non-empty ORDER BY list.
+        ' Every row over the caller's connection, with strOrderBy appended verbatim. It must be an
+        ' ORDER BY list.
         Using tpTrace As New TraceObject
 
             Try
@@ -275,7 +273,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 Dim strSQL As String
 
                 ' Build SQL
-                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & strOrderBy
+                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -400,7 +398,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 End If
 
                 ' Add ORDER BY
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -534,7 +532,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 End If
 
                 ' Add ORDER BY
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -627,7 +625,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 Dim strSQL As String
 
                 ' Build SQL
-                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] WHERE [ReceiptName] = @ReceiptName ORDER BY " & strOrderBy
+                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] WHERE [ReceiptName] = @ReceiptName ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -720,7 +718,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 Dim strSQL As String
 
                 ' Build SQL
-                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & strOrderBy
+                strSQL = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] FROM [PosReceipts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -844,7 +842,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 End If
 
                 ' Add ORDER BY
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Set up database command
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -38,7 +38,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
                 If aList.Count > 0 Then strSql &= " WHERE " & Join(aList.ToArray(), " AND ")
 
                 ' Add ORDER BY
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create the SqlCommand object and fill the SqlDataAdapter
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)

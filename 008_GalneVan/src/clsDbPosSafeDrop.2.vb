@@ -621,8 +621,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
             Try
 
                 ' strOrderBy is appended as given and must be a complete SQL sort list, such as
-                ' "[SafeDropDate] DESC, [SafeDropUser]". An empty string leaves "ORDER BY " with
-                ' nothing after it, and the statement fails.
+                ' "[SafeDropDate] DESC, [SafeDropUser]".
                 strSQLStatement = _
                     "SELECT [SafeDropGuid]," & _
                     " [SafeDropDate]," & _
@@ -631,7 +630,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                     " [SafeDropTerminal]," & _
                     " [SafeDropAmount]" & _
                     " FROM [PosSafeDrop]" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -786,7 +785,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
                 ' ORDER BY must follow WHERE in SQL, so it is appended only after the filter is in
                 ' place. The same rules for strOrderBy apply as in the unfiltered sort.
-                strSQLStatement &= " ORDER BY " & strOrderBy
+                strSQLStatement &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

@@ -307,15 +307,14 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
     ''' <summary>
     ''' strOrderBy is inserted into the SQL text as written, not passed as a parameter. It must be a
-    ''' valid ORDER BY list such as "[SafeDropDate] DESC, [SafeDropTerminal]". An empty string makes
-    ''' the statement invalid and ends in the wrapped ApplicationException.
+    ''' valid ORDER BY list such as "[SafeDropDate] DESC, [SafeDropTerminal]".
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosSafeDrop
         Using oTrace As New TraceObject()
             Dim dtRet As clsDtPosSafeDrop
             Try
                 Dim strSql As String
-                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & strOrderBy
+                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -399,7 +398,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 End If
                 ' ORDER BY must come after WHERE in the SQL grammar, so it is appended only once
                 ' the conditions are in place.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -490,7 +489,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                     strSql = strSql & " WHERE " & String.Join(" AND ", aslsWheres.ToArray())
                 End If
                 ' Appended after the WHERE clause, as SQL requires.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60

@@ -150,14 +150,13 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
     End Function
     ''' <summary>
     ''' strOrderBy is appended as SQL text, so it must be a valid ORDER BY list such as
-    ''' "[SafeDropDate] DESC, [SafeDropAmount]". An empty string leaves "ORDER BY " with nothing
-    ''' after it, which is a syntax error reported as ApplicationException.
+    ''' "[SafeDropDate] DESC, [SafeDropAmount]".
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDbPosSafeDrop.clsDtPosSafeDrop
         Using [to] As New TraceObject
             Try
                 Dim strSql As String
-                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & strOrderBy
+                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     Using daAdapter As New SqlDataAdapter(scCommand)
@@ -228,7 +227,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 End If
                 ' ORDER BY is appended after the WHERE clause because SQL requires it to follow
                 ' WHERE.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -310,7 +309,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 If (aParams.Count > 0) Then
                     strSql &= " WHERE " & Join(aParams.ToArray, " AND ")
                 End If
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -371,7 +370,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
         Using [to] As New TraceObject
             Try
                 Dim strSql As String
-                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] WHERE [SafeDropGuid] = @SafeDropGuid ORDER BY " & strOrderBy
+                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] WHERE [SafeDropGuid] = @SafeDropGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@SafeDropGuid", guidSafeDropGuid)
@@ -424,7 +423,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
         Using [to] As New TraceObject
             Try
                 Dim strSql As String
-                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & strOrderBy
+                strSql = "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] FROM [PosSafeDrop] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     Using daAdapter As New SqlDataAdapter(scCommand)

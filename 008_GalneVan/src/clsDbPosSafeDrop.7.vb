@@ -71,8 +71,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                                ByVal guidSafeDropGuid As System.Guid)
 
         ' strOrderBy is appended verbatim after "ORDER BY ", so it must be a complete sort list
-        ' such as "[SafeDropDate] DESC, [SafeDropAmount]". An empty string leaves a bare ORDER BY,
-        ' and the query then fails as a syntax error reported as an ApplicationException.
+        ' such as "[SafeDropDate] DESC, [SafeDropAmount]".
         Using objTrace As TraceObject = New TraceObject()
             Try
                 Const strSELECT As String = "SELECT " & _
@@ -91,7 +90,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
                     ' The constant already ends with "ORDER BY " and its trailing space, so the
                     ' sort text needs no leading space.
-                    Using scCommand As SqlCommand = New SqlCommand(strSELECT & strOrderBy, scConnection)
+                    Using scCommand As SqlCommand = New SqlCommand(strSELECT & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
                         scCommand.CommandTimeout = 60
                         scCommand.Parameters.AddWithValue("@SafeDropGuid", guidSafeDropGuid)
 
@@ -163,7 +162,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                                ByVal scConnection As SqlConnection)
 
         ' Unfiltered read on the caller's connection with the sort text appended. The same rule
-        ' applies: strOrderBy must be a complete, non-empty ORDER BY list.
+        ' applies: strOrderBy must be a complete ORDER BY list.
         Using objTrace As TraceObject = New TraceObject()
             Try
                 Const strSELECT As String = "SELECT " & _
@@ -176,7 +175,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                                             "FROM [PosSafeDrop] " & _
                                             "ORDER BY "
 
-                Using scCommand As SqlCommand = New SqlCommand(strSELECT & strOrderBy, scConnection)
+                Using scCommand As SqlCommand = New SqlCommand(strSELECT & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
                     scCommand.CommandTimeout = 60
 
                     Using daDatabaseAdaptor As SqlDataAdapter = New SqlDataAdapter(scCommand)
@@ -298,7 +297,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
                 ' SQL requires ORDER BY after WHERE, so the sort text is appended only once the
                 ' filter is complete.
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlCommand = New SqlCommand(strSELECT, scConnection)
                     scCommand.CommandTimeout = 60
@@ -422,7 +421,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
                 ' Appended after the WHERE clause, so a sort with no filter still produces valid
                 ' SQL.
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlCommand = New SqlCommand(strSELECT, scConnection)
                     scCommand.CommandTimeout = 60
@@ -507,7 +506,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                                             "WHERE [SafeDropGuid] = @SafeDropGuid " & _
                                             "ORDER BY "
 
-                Using scCommand As SqlCommand = New SqlCommand(strSELECT & strOrderBy, scConnection)
+                Using scCommand As SqlCommand = New SqlCommand(strSELECT & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@SafeDropGuid", guidSafeDropGuid)
 
@@ -590,7 +589,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 
                 ' The transaction is attached before the adapter runs the command. Attaching it
                 ' later would not affect a command that has already executed.
-                Using scCommand As SqlCommand = New SqlCommand(strSELECT & strOrderBy, scConnection, stTransaction)
+                Using scCommand As SqlCommand = New SqlCommand(strSELECT & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
 
                     Using daDatabaseAdaptor As SqlDataAdapter = New SqlDataAdapter(scCommand)
@@ -700,9 +699,8 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                     strSELECT = strSELECT & " WHERE " & Join(aList.ToArray, " AND ")
                 End If
 
-                ' The order is SELECT, then optional WHERE, then ORDER BY. strOrderBy must be
-                ' non-empty.
-                strSELECT = strSELECT & " ORDER BY " & strOrderBy
+                ' The order is SELECT, then optional WHERE, then ORDER BY.
+                strSELECT = strSELECT & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlCommand = New SqlCommand(strSELECT, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

@@ -49,10 +49,9 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
 					strFill &= " WHERE " & Join(lst.ToArray, " AND ")
 				End If
 
-				' strOrderBy is appended exactly as given, so it must be non-empty ORDER BY
-				' text such as "[SafeDropDate] DESC". An empty value leaves a dangling ORDER
-				' BY and the command fails.
-				strFill &= " ORDER BY " & strOrderBy
+				' strOrderBy is appended exactly as given, so it must be ORDER BY
+				' text such as "[SafeDropDate] DESC".
+				strFill &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strFill, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

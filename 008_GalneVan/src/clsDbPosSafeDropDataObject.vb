@@ -30,7 +30,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 ' methods.
                 Dim strSql As String = _
                 "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount] " & _
-                "FROM [PosSafeDrop] WHERE [SafeDropGuid] = @SafeDropGuid ORDER BY " & strOrderBy
+                "FROM [PosSafeDrop] WHERE [SafeDropGuid] = @SafeDropGuid ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     ' Allows 60 seconds for the query instead of the SqlClient default of 30.
@@ -109,7 +109,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
             Try
                 Dim strSql As String = _
                         "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount]" & _
-                        " FROM [PosSafeDrop] ORDER BY " & strOrderBy
+                        " FROM [PosSafeDrop] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
@@ -215,9 +215,8 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 End If
                 ' strOrderBy is pasted into the statement as SQL text, not bound as a parameter,
                 ' and it follows the WHERE clause. It must be a valid column list such as
-                ' "[SafeDropDate] DESC". An empty string leaves a bare ORDER BY, which fails on
-                ' the server and is rethrown wrapped.
-                strSql &= " ORDER BY " & strOrderBy
+                ' "[SafeDropDate] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -320,7 +319,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                 If aslWhere.Count > 0 Then
                     strSql &= " WHERE " & Join(aslWhere.ToArray, " AND ")
                 End If
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -396,7 +395,7 @@ Partial Public NotInheritable Class clsDbPosSafeDrop
                         "SELECT [SafeDropGuid], [SafeDropDate], [SafeDropShiftID], [SafeDropUser], [SafeDropTerminal], [SafeDropAmount]" & _
                         " FROM [PosSafeDrop]" & _
                         " WHERE [SafeDropGuid] = @SafeDropGuid" & _
-                        " ORDER BY " & strOrderBy
+                        " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60

@@ -45,9 +45,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 				If aspqParams.Count > 0 Then _
 					strSQL &= " WHERE " & Join(aspqParams.ToArray(), " AND ")
 				' strOrderBy goes into the SQL text as given, not as a parameter. It must be a
-				' valid ORDER BY list such as "[SaleNotesTemplateText] DESC". An empty value
-				' leaves ORDER BY with nothing after it, and the query fails.
-				strSQL &= " ORDER BY " & strOrderBy
+				' valid ORDER BY list such as "[SaleNotesTemplateText] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)
@@ -142,7 +141,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 	''' <summary>
 	''' Works like the id lookup, with strOrderBy appended to the SQL unchanged. It must be a
-	''' non-empty, valid ORDER BY list.
+	''' valid ORDER BY list.
 	''' </summary>
 	Friend Shared Function GetDataTableSort(strOrderBy As String, intSaleNotesTemplateID As Integer) As clsDtPosSaleNotesTemplates
 
@@ -150,7 +149,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 			Try
 
-				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)
@@ -240,7 +239,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 			Try
 
-				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)
@@ -355,7 +354,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 				Next
 				If aspqParams.Count > 0 Then _
 					strSQL &= " WHERE " & Join(aspqParams.ToArray(), " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)
@@ -477,7 +476,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 				Next
 				If aspqParams.Count > 0 Then _
 					strSQL &= " WHERE " & Join(aspqParams.ToArray(), " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)
@@ -557,7 +556,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 	End Function
 
 	''' <summary>
-	''' Id lookup sorted by strOrderBy, which must be a non-empty, valid ORDER BY list.
+	''' Id lookup sorted by strOrderBy, which must be a valid ORDER BY list.
 	''' </summary>
 	Friend Shared Function GetDataSetSort(strOrderBy As String, intSaleNotesTemplateID As Integer) As clsDsPosSaleNotesTemplates
 
@@ -565,7 +564,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
 			Try
 
-				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'# Create connection
 				Using objConnection As New SqlConnection(g_strConnectionString)

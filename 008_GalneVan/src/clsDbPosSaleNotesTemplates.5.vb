@@ -61,7 +61,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
         Using TraceObject As New modPerformance.TraceObject()
             Try
                 Dim strSql = _
-                    "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
+                    "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SqlCommand As New SqlCommand(strSql, scConnection)
                     SqlCommand.CommandTimeout = 60
@@ -168,10 +168,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 If lstWhere.Count > 0 Then strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 ' ORDER BY has to come after WHERE. strOrderBy is copied into the text as given,
-                ' so it must be a valid ORDER BY list such as "[SaleNotesTemplateText] DESC". An
-                ' empty string makes invalid SQL, which surfaces as the wrapped
-                ' ApplicationException.
-                strSql &= " ORDER BY " & strOrderBy
+                ' so it must be a valid ORDER BY list such as "[SaleNotesTemplateText] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SqlCommand As New SqlCommand(strSql, scConnection)
                     SqlCommand.CommandTimeout = 60
@@ -280,7 +278,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 If lstWhere.Count > 0 Then strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 ' The sort clause goes last, after any WHERE. strOrderBy must be a valid column
                 ' list, because it is not passed as a parameter.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SqlCommand As New SqlCommand(strSql, scConnection)
                     SqlCommand.CommandTimeout = 60
@@ -360,7 +358,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 Dim strSql = _
                     "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates]" & _
                     " WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SqlCommand As New SqlCommand(strSql, scConnection)
                     SqlCommand.CommandTimeout = 60

@@ -282,7 +282,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 ' database and comes out as the wrapped ApplicationException below.
                 CheckOrderBy(strOrderBy)
 
-                Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Set up command
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -438,7 +438,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 ' must come last in the statement.
                 CheckOrderBy(strOrderBy)
 
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Set up the command object
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -607,7 +607,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 ' ORDER BY follows any WHERE clause. With no filter parameters the whole table is
                 ' sorted.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Set up the command object
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -716,7 +716,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 CheckOrderBy(strOrderBy)
 
                 ' The sort applies only to the rows sharing the one requested ID.
-                Dim strSQL = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy
+                Dim strSQL = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Set up command
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -820,7 +820,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
             Try
                 CheckOrderBy(strOrderBy)
 
-                Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Set up command
                 Using cmCommand As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -47,10 +47,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                 End If
 
                 ' strOrderBy is appended verbatim and has to come after the WHERE clause. It must
-                ' be a valid ORDER BY list, such as "[SaleNotesTemplateText] DESC". An empty
-                ' string leaves "ORDER BY " with nothing after it; SQL Server rejects that, and
-                ' the error arrives as the wrapped ApplicationException.
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                ' be a valid ORDER BY list, such as "[SaleNotesTemplateText] DESC".
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' When scConnection has a pending local transaction, SqlCommand requires
                 ' stTransaction to be that transaction. Nothing is accepted only when no
@@ -194,9 +192,9 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                     strSqlCommand &= " WHERE " & Join(lstConditions.ToArray, " AND ")
                 End If
 
-                ' strOrderBy is added after the WHERE clause, as SQL requires. An empty or invalid
+                ' strOrderBy is added after the WHERE clause, as SQL requires. An invalid
                 ' list fails the whole query.
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand As New SqlCommand(strSqlCommand, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60
@@ -475,9 +473,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
         ' connection.
         Using clsPerformance As New TraceObject
             Try
-                ' strOrderBy is concatenated verbatim and must be a valid ORDER BY list. An empty
-                ' string produces a syntax error, reported as an ApplicationException.
-                Dim strSqlCommand = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy
+                ' strOrderBy is concatenated verbatim and must be a valid ORDER BY list.
+                Dim strSqlCommand = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using dbConn As New SqlConnection(g_strConnectionString)
                     dbConn.Open()
@@ -590,7 +587,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 ' ORDER BY must follow the WHERE clause, so this append comes after the conditions
                 ' are joined.
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using dbConn As New SqlConnection(g_strConnectionString)
                     dbConn.Open()
@@ -707,9 +704,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
                     strSqlCommand &= " WHERE " & Join(lstConditions.ToArray, " AND ")
                 End If
 
-                ' Appended after the conditions because ORDER BY must follow WHERE. An empty
-                ' strOrderBy fails the query.
-                strSqlCommand &= " ORDER BY " & strOrderBy
+                ' Appended after the conditions because ORDER BY must follow WHERE.
+                strSqlCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using dbConn As New SqlConnection(g_strConnectionString)
                     dbConn.Open()

@@ -24,7 +24,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
             ' Retrieve all rows and columns from the PosSaleNotesTemplates table.
             ' Load into the PosSaleNotesTemplates table of dsDataSet dataset.
             Try
-                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy     ' Must quote the column name.
+                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)     ' Must quote the column name.
 
                 Using scConn As New SqlClient.SqlConnection(g_strConnectionString)
                     ' The connection is closed and disposed when the Using block ends, even if the
@@ -109,9 +109,8 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
             ' Load into the PosSaleNotesTemplates table of dsDataSet dataset.
             Try
                 ' strOrderBy is appended as given, so it must be a complete ORDER BY list of this
-                ' table's columns, e.g. "[SaleNotesTemplateText] DESC". An empty string leaves a
-                ' bare ORDER BY and the query fails.
-                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy     ' Must quote the column name.
+                ' table's columns, e.g. "[SaleNotesTemplateText] DESC".
+                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)     ' Must quote the column name.
 
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection)
                     scCmd.CommandTimeout = 60
@@ -212,7 +211,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
                 ' filters are built.
-                strSQLText &= " ORDER BY " & strOrderBy
+                strSQLText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection)
                     scCmd.CommandTimeout = 60
@@ -314,7 +313,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 If astrWhereClause.Count > 0 Then strSQLText &= " WHERE " & Join(astrWhereClause.ToArray(), " AND ")
 
-                strSQLText &= " ORDER BY " & strOrderBy
+                strSQLText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection)
                     scCmd.CommandTimeout = 60
@@ -385,7 +384,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
             ' Load into the PosSaleNotesTemplates table of dsDataSet dataset.
             Try
 
-                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & strOrderBy     ' Must quote the column name.
+                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] WHERE [SaleNotesTemplateID] = @SaleNotesTemplateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)     ' Must quote the column name.
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection)
                     scCmd.CommandTimeout = 60
                     scCmd.Parameters.AddWithValue("@SaleNotesTemplateID", intSaleNotesTemplateID)
@@ -457,7 +456,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
             ' Load into the PosSaleNotesTemplates table of dsDataSet dataset.
             Try
 
-                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & strOrderBy     ' Must quote the column name.
+                Dim strSQLText As String = "SELECT [SaleNotesTemplateID], [SaleNotesTemplateText] FROM [PosSaleNotesTemplates] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)     ' Must quote the column name.
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
                     Using sdaAdapter As New SqlClient.SqlDataAdapter(scCmd)
@@ -544,7 +543,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 If astrWhereClause.Count > 0 Then strSQLText &= " WHERE " & Join(astrWhereClause.ToArray(), " AND ")
 
-                strSQLText &= " ORDER BY " & strOrderBy
+                strSQLText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60
@@ -641,7 +640,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
 
                 If astrWhereClause.Count > 0 Then strSQLText &= " WHERE " & Join(astrWhereClause.ToArray(), " AND ")
 
-                strSQLText &= " ORDER BY " & strOrderBy
+                strSQLText &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCmd As New SqlClient.SqlCommand(strSQLText, scConnection, stTransaction)
                     scCmd.CommandTimeout = 60

@@ -351,7 +351,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
             Dim dtTable As clsDtPosSpecialProducts
             Try
                 ' Build SQL query
-                Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Execute query
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 End If
                 ' ORDER BY must follow the WHERE clause, so it is added only after the filter is
                 ' built. strOrderBy goes in verbatim and must be a valid sort list.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Execute query
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -552,7 +552,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 End If
                 ' ORDER BY has to come after WHERE, so it is appended last. strOrderBy is inserted
                 ' verbatim.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' Execute query
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

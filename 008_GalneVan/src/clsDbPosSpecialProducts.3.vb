@@ -16,7 +16,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 ' valid sort syntax.
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
                     "FROM [PosSpecialProducts] " & _
-                    "WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & strOrderBy
+                    "WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)
@@ -97,7 +97,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
             Dim ds As clsDsPosSpecialProducts = Nothing
             Try
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
-                    "FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+                    "FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)
@@ -194,10 +194,8 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                     strSql = strSql & " WHERE " & Join(aclsParts.ToArray(), " AND ")
                 End If
                 ' ORDER BY has to come after WHERE. strOrderBy goes into the SQL text unchanged,
-                ' so it must be valid sort syntax such as '[SpecialProductQuantity] DESC'. An
-                ' empty string makes the statement fail, and that failure reaches the caller as
-                ' the wrapped ApplicationException.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                ' so it must be valid sort syntax such as '[SpecialProductQuantity] DESC'.
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)
@@ -301,7 +299,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 End If
                 ' ORDER BY is appended after the optional WHERE clause. The same rules for
                 ' strOrderBy apply as in GetDataSetSort.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)
@@ -369,7 +367,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
             Dim ds As clsDsPosSpecialProducts = Nothing
             Try
                 Dim strSql As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] " & _
-                    "FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & strOrderBy
+                    "FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)

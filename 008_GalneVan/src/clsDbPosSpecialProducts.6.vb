@@ -92,13 +92,13 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				If asWhere.Count > 0 Then strCommand &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				' Only word characters, brackets, whitespace, commas and dots pass. So
 				' "[SpecialProductQuantity] DESC, SpecialProductID" is accepted, while quotes,
-				' parentheses, semicolons and dashes are rejected. An empty string also passes and
-				' leaves a bare ORDER BY. Nothing makes Regex.IsMatch throw, and that exception is
+				' parentheses, semicolons and dashes are rejected.
+				' Nothing makes Regex.IsMatch throw, and that exception is
 				' wrapped below.
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 				' The sort text is the only part of the statement not passed as a parameter, so
 				' the check above must stay ahead of this concatenation.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)
@@ -197,7 +197,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				' Same character rule as GetDataTableSort; the check must stay before ORDER BY is
 				' appended.
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)
@@ -274,7 +274,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				'define sql select command and parameters
-				Dim strCommand As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & strOrderBy
+				Dim strCommand As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				'define sql select command
-				Dim strCommand As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+				Dim strCommand As String = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)
@@ -437,7 +437,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				Next
 				If asWhere.Count > 0 Then strCommand &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				If asWhere.Count > 0 Then strCommand &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				' Must precede the concatenation below; the sort text is never parameterised.
 				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'instantiate command object
 				Using cmdSelect As SqlCommand = New SqlCommand(strCommand, scConnection, stTransaction)

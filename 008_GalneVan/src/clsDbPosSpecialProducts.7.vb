@@ -203,8 +203,8 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
     End Sub
 
     ''' <summary>
-    ''' Loads every row sorted by strOrderBy on its own connection. strOrderBy must hold at least
-    ''' one sort column, because it is appended after ORDER BY as given. The pattern admits only
+    ''' Loads every row sorted by strOrderBy on its own connection. strOrderBy is appended after
+    ''' ORDER BY as given. The pattern admits only
     ''' word characters, whitespace, brackets, commas and dots. For example,
     ''' "[SpecialProductQuantity] DESC, SpecialProductProductCode" passes, while quotes, semicolons,
     ''' dashes and parentheses cause a throw before any connection is opened.
@@ -218,7 +218,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Initialise SQL string
-                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -334,7 +334,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Add ORDER BY clause
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -455,7 +455,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Add ORDER BY clause
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Initialise SQL string
-                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & strOrderBy
+                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Initialise SQL string
-                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+                strSql = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' The ORDER BY check above has already run, so an invalid sort never reaches the
                 ' caller's connection.
@@ -701,7 +701,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
                 If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
                 ' Add ORDER BY clause
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSql, scConnection)
                     scmCommand.CommandTimeout = 60

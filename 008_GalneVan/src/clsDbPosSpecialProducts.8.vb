@@ -103,9 +103,8 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 				End If
 
 				' strOrderBy is appended exactly as given, with no parameter or quoting, so it
-				' must be a complete ORDER BY list such as "[SpecialProductQuantity] DESC". An
-				' empty string leaves a bare ORDER BY and the query fails.
-				strQuery &= " ORDER BY " & strOrderBy
+				' must be a complete ORDER BY list such as "[SpecialProductQuantity] DESC".
+				strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As SqlCommand = New SqlCommand (strQuery, scConnection)
 					scmdCommand.CommandTimeout = 60
@@ -161,7 +160,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 		Using toTrace As New modPerformance.TraceObject ()
 			Try
 				Dim strQuery As String
-				strQuery = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & strOrderBy
+				strQuery = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] WHERE [SpecialProductID] = @SpecialProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As SqlCommand = New SqlCommand (strQuery, scConnection)
 					scmdCommand.CommandTimeout = 60
@@ -221,7 +220,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 		Using toTrace As New modPerformance.TraceObject ()
 			Try
 				Dim strQuery As String
-				strQuery = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & strOrderBy
+				strQuery = "SELECT [SpecialProductID], [SpecialProductSpecialID], [SpecialProductProductCode], [SpecialProductQuantity] FROM [PosSpecialProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As SqlCommand = New SqlCommand (strQuery, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60
@@ -309,7 +308,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 					strQuery &= " WHERE " & Join (acParams.ToArray (), " AND ")
 				End If
 
-				strQuery &= " ORDER BY " & strOrderBy
+				strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As SqlCommand = New SqlCommand (strQuery, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60
@@ -407,7 +406,7 @@ Partial Public NotInheritable Class clsDbPosSpecialProducts
 					strQuery &= " WHERE " & Join (acParams.ToArray (), " AND ")
 				End If
 
-				strQuery &= " ORDER BY " & strOrderBy
+				strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As SqlCommand = New SqlCommand (strQuery, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60

@@ -116,9 +116,8 @@ Partial Public NotInheritable Class clsDbPosSpecials
 				If 0 < strParamPairs.Count Then strSQL &= " WHERE " & Join(strParamPairs.ToArray, " AND ")
 
 				' strOrderBy is appended exactly as written, so it must be a valid column list
-				' such as "[SpecialName] DESC". An empty string leaves a bare ORDER BY, and the
-				' query fails with the wrapped error.
-				strSQL &= " ORDER BY " & strOrderBy
+				' such as "[SpecialName] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -240,7 +239,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 
 				If 0 < strParamPairs.Count Then strSQL &= " WHERE " & Join(strParamPairs.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -344,7 +343,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 				 "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] " & _
 				 "FROM [PosSpecials] " & _
 				 "WHERE [SpecialID] = @SpecialID " & _
-				 "ORDER BY " & strOrderBy
+				 "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()

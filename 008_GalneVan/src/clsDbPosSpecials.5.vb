@@ -308,7 +308,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
         Using trcObject As New modPerformance.TraceObject()
             Try
                 ' Create the DataTable
-                Dim strSql As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scmCommand)
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                 End If
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the filter
                 ' is complete.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     scmCommand.Parameters.AddRange(aspParams)
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                 If alstrWhere.Count > 0 Then
                     strSql &= " WHERE " & Join(alstrWhere.ToArray(), " AND ")
                 End If
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
                     scmCommand.Parameters.AddRange(aspParams)

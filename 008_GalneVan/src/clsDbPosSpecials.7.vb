@@ -73,8 +73,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 
     ''' <summary>
     ''' Same filtering as FillLike, plus strOrderBy, which is appended unchanged after " ORDER BY ".
-    ''' It must be valid clause text such as "[SpecialName] DESC"; an empty string leaves a bare
-    ''' ORDER BY and the query fails.
+    ''' It must be valid clause text such as "[SpecialName] DESC".
     ''' </summary>
     Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, ParamArray aspParams As SqlParameter())
         Using objTrace As New modPerformance.TraceObject()
@@ -97,7 +96,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                     strSQL = strSQL & " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
                 ' The sort goes after the WHERE clause, which SQL requires.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConn As New SqlConnection(modGlobals.g_strConnectionString)
                     scConn.Open()
                     Using scCommand As New SqlCommand(strSQL, scConn)
@@ -156,7 +155,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, guidSpecialID As Guid)
         Using objTrace As New modPerformance.TraceObject()
             Try
-                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] WHERE [SpecialID] = @SpecialID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] WHERE [SpecialID] = @SpecialID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConn As New SqlConnection(modGlobals.g_strConnectionString)
                     scConn.Open()
                     Using scCommand As New SqlCommand(strSQL, scConn)
@@ -205,12 +204,12 @@ Partial Public NotInheritable Class clsDbPosSpecials
     End Sub
 
     ''' <summary>
-    ''' All rows on the caller's connection, sorted by strOrderBy, which must not be empty.
+    ''' All rows on the caller's connection, sorted by strOrderBy.
     ''' </summary>
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
         Using objTrace As New modPerformance.TraceObject()
             Try
-                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -282,7 +281,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                 If lstWhere.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -364,7 +363,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                 If lstWhere.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -413,7 +412,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, guidSpecialID As Guid)
         Using objTrace As New modPerformance.TraceObject()
             Try
-                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] WHERE [SpecialID] = @SpecialID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] WHERE [SpecialID] = @SpecialID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@SpecialID", guidSpecialID)
@@ -464,7 +463,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
     Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction)
         Using objTrace As New modPerformance.TraceObject()
             Try
-                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [SpecialID], [SpecialName], [SpecialTotal], [SpecialEnabled] FROM [PosSpecials] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -538,7 +537,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
                 If lstWhere.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     ' Nothing here clears these parameters, so the objects the caller passed stay

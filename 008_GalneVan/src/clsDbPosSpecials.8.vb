@@ -74,8 +74,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 
 	''' <summary>
 	''' Works like FillLike but adds an ORDER BY clause. strOrderBy is inserted as SQL text, not as
-	''' a parameter, so it must be a valid ORDER BY list such as "[SpecialName] ASC". If it is
-	''' empty, the SQL ends in "ORDER BY" and the query fails.
+	''' a parameter, so it must be a valid ORDER BY list such as "[SpecialName] ASC".
 	''' </summary>
 	Friend Shared Sub FillLikeSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction, ParamArray aspParams() As SqlParameter)
 		Using tmrTrace As New TraceObject
@@ -103,7 +102,7 @@ Partial Public NotInheritable Class clsDbPosSpecials
 				End If
 
 				' Add the ORDER BY clause.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Perform the select.
 				Using cmdCommand As New SqlCommand(strSQL, scConnection, stTransaction)

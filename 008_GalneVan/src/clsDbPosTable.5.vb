@@ -93,11 +93,10 @@ Partial Public NotInheritable Class clsDbPosTable
             Try
 
                 ' strOrderBy is placed after ORDER BY exactly as given, for example "[SortOrder],
-                ' [Name]". An empty or blank value leaves a bare ORDER BY, which the server
-                ' rejects, and the caller receives the wrapped ApplicationException.
+                ' [Name]".
                 Dim strSQL As String = "SELECT [PosTableID], [Location], [Name], " & _
                             "[Capacity], [Active], [SortOrder] FROM [PosTable] " & _
-                            "WHERE [PosTableID] = @PosTableID ORDER BY " & strOrderBy
+                            "WHERE [PosTableID] = @PosTableID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
 
@@ -719,7 +718,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 ' parameters.
                 Dim strSQL As String = "SELECT [PosTableID], [Location], [Name], " & _
                                 "[Capacity], [Active], [SortOrder] " & _
-                                "FROM [PosTable] ORDER BY " & strOrderBy
+                                "FROM [PosTable] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -860,7 +859,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the
                 ' filters are in place. With no parameters the text is "... FROM [PosTable] ORDER
                 ' BY " plus strOrderBy.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 

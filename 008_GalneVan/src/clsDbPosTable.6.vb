@@ -16,8 +16,7 @@ Partial Public NotInheritable Class clsDbPosTable
         ' Filters on every supplied parameter, joined with AND, then sorts by strOrderBy. String
         ' values match with LIKE and all other values with equality. No parameters means every row
         ' is returned. strOrderBy is appended to the statement as raw SQL text, so it must be a
-        ' non-empty column list such as "[SortOrder], [Name]". An empty value leaves a bare ORDER
-        ' BY and the query fails.
+        ' column list such as "[SortOrder], [Name]".
         Using trceobj As New TraceObject
             Try
                 Dim spParam As SqlParameter
@@ -56,7 +55,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Add the ORDER BY statement
-                strSqlStatement = strSqlStatement & " ORDER BY " & strOrderBy
+                strSqlStatement = strSqlStatement & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Execute it
                 Using cmdSelect As New SqlCommand(strSqlStatement, scConnection, stTransaction)
@@ -146,13 +145,13 @@ Partial Public NotInheritable Class clsDbPosTable
     ''' <returns>A populated data table of PosTable records</returns>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal guidPosTableID As System.Guid) As clsDbPosTable.clsDtPosTable
         ' Same single-ID lookup as GetDataTable, with strOrderBy appended verbatim as SQL text. It
-        ' must be a non-empty ORDER BY list or the statement fails.
+        ' must be an ORDER BY list or the statement fails.
         Using trceobj As New TraceObject
             Try
 
                 ' Build the SQL statement
                 Dim strSqlStatement As String
-                strSqlStatement = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID" & " ORDER BY " & strOrderBy
+                strSqlStatement = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSqlStatement, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60
@@ -224,7 +223,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 strSqlStatement = "SELECT [PosTableID], [Location], " &
                             "[Name], [Capacity], [Active], [SortOrder] " &
                             "FROM [PosTable]" &
-                            " ORDER BY " & strOrderBy
+                            " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSqlStatement, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60
@@ -329,7 +328,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Add the ORDER BY statement
-                strSqlStatement = strSqlStatement & " ORDER BY " & strOrderBy
+                strSqlStatement = strSqlStatement & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSqlStatement, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60
@@ -440,7 +439,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Add the ORDER BY statement
-                strSqlStatement = strSqlStatement & " ORDER BY " & strOrderBy
+                strSqlStatement = strSqlStatement & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSqlStatement, scConnection, stTransaction)
                     cmdSelect.CommandTimeout = 60
@@ -691,13 +690,13 @@ Partial Public NotInheritable Class clsDbPosTable
     ''' <param name="dsDataSet">The dataset you wish to fill</param>
     ''' <remarks>This method reads a list of all PosTable records</remarks>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
-        ' Same as Fill, but sorted by strOrderBy. strOrderBy is inserted verbatim and must be a
-        ' non-empty ORDER BY list.
+        ' Same as Fill, but sorted by strOrderBy. strOrderBy is inserted verbatim and must be an
+        ' ORDER BY list.
         Using trceobj As New TraceObject
             Try
                 ' Build the SQL statement
                 Dim strSqlStatement As String
-                strSqlStatement = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & strOrderBy
+                strSqlStatement = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqlConnection As New SqlConnection(g_strConnectionString)
                     sqlConnection.Open()

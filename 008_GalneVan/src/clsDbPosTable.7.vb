@@ -93,7 +93,7 @@ Partial Public NotInheritable Class clsDbPosTable
 	''' <param name="aspParams">Criteria for selecting rows.</param>
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
 		' Same filtering as Fill, with strOrderBy added as text after the WHERE clause, for
-		' example "[SortOrder], [Name]". The value is not checked here, so an empty or misspelled
+		' example "[SortOrder], [Name]". The value is not checked here, so a misspelled
 		' value only fails when SQL Server parses the statement.
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class clsDbPosTable
 				End If
 
 				'Add orderby statement
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Open connection.
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -225,8 +225,7 @@ Partial Public NotInheritable Class clsDbPosTable
 	''' <param name="strOrderBy">String containing the column names to order by with spaces and commas between each column name.</param>
 	''' <param name="aspParams">Criteria for selecting rows.</param>
 	Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams As SqlParameter())
-		' Combines FillLike's filtering with FillSort's ORDER BY. strOrderBy must not be empty,
-		' since " ORDER BY " with nothing after it is a syntax error.
+		' Combines FillLike's filtering with FillSort's ORDER BY.
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
 				Dim strSQL As String
@@ -252,7 +251,7 @@ Partial Public NotInheritable Class clsDbPosTable
 				End If
 
 				'Add orderby statement
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Open connection.
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -338,7 +337,7 @@ Partial Public NotInheritable Class clsDbPosTable
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
 				Dim strSQL As String
-				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -406,7 +405,7 @@ Partial Public NotInheritable Class clsDbPosTable
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
 				Dim strSQL As String
-				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -508,7 +507,7 @@ Partial Public NotInheritable Class clsDbPosTable
 				End If
 
 				'Add orderby statement
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Create SqlCommand object.
 				Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -621,7 +620,7 @@ Partial Public NotInheritable Class clsDbPosTable
 				End If
 
 				'Add orderby statement
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Create SqlCommand object.
 				Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -688,7 +687,7 @@ Partial Public NotInheritable Class clsDbPosTable
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
 				Dim strSQL As String
-				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] WHERE [PosTableID] = @PosTableID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -753,7 +752,7 @@ Partial Public NotInheritable Class clsDbPosTable
 		Using pfmTrace As TraceObject = New TraceObject
 			Try
 				Dim strSQL As String
-				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & strOrderBy
+				strSQL = "SELECT [PosTableID], [Location], [Name], [Capacity], [Active], [SortOrder] FROM [PosTable] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

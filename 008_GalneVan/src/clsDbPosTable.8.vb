@@ -50,7 +50,7 @@ Partial Public NotInheritable Class clsDbPosTable
 	End Sub
 	''' <summary>
 	''' Same as Fill, but strOrderBy is inserted verbatim after ORDER BY. It must be a valid column
-	''' list, for example "[SortOrder], [Name]", and cannot be empty.
+	''' list, for example "[SortOrder], [Name]".
 	''' </summary>
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal ParamArray aspParams As SqlClient.SqlParameter())
 		Using o As New modPerformance.TraceObject
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class clsDbPosTable
 					aslFilter.Add("[" & sp.ParameterName.Trim("@"c) & "] = " & sp.ParameterName)
 				Next
 				If aslFilter.Count > 0 Then strSql &= " WHERE " & Join(aslFilter.ToArray, " AND ")
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmdCommand.CommandTimeout = 60
@@ -141,7 +141,7 @@ Partial Public NotInheritable Class clsDbPosTable
 					End If
 				Next
 				If aslFilter.Count > 0 Then strSql &= " WHERE " & Join(aslFilter.ToArray, " AND ")
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmdCommand.CommandTimeout = 60

@@ -18,7 +18,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
     ' in the order strOrderBy gives.
     Using cboSql As New modPerformance.TraceObject
       Try
-        Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & strOrderBy
+        Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlCommand(strSql, scConnection)
           ' Sixty seconds, double the 30-second default of SqlCommand, so a slow server gets more
           ' time before the read fails with a timeout.
@@ -121,7 +121,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
         If aliParams.Count > 0 Then strSql &= " WHERE " & Join(aliParams.ToArray, " AND ")
         ' ORDER BY must follow the WHERE clause in T-SQL, so it is appended only after all filter
         ' conditions are in place.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddRange(aspParams)
@@ -216,7 +216,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
         Next
         If aliParams.Count > 0 Then strSql &= " WHERE " & Join(aliParams.ToArray, " AND ")
         ' This is appended after the WHERE clause for the same reason as in GetDataSetSort.
-        strSql &= " ORDER BY " & strOrderBy
+        strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddRange(aspParams)
@@ -286,7 +286,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
     ' Filters by ID and then applies the caller's sort order.
     Using cboSql As New modPerformance.TraceObject
       Try
-        Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & strOrderBy
+        Dim strSql As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddWithValue("@DenominationID", intDenominationID)

@@ -295,14 +295,13 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
     ''' <param name="strOrderBy">Field(s) to sort by</param>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         ' strOrderBy is appended verbatim after ORDER BY, so it must be a complete ORDER BY list,
-        ' for example "[SortIndex], [Name] DESC". An empty string makes the statement invalid, and
-        ' the error surfaces as an ApplicationException.
+        ' for example "[SortIndex], [Name] DESC".
         Using objTrace As New TraceObject
 
             Try
                 '----- Create the SQL Select statement
                 Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] " &
-                    "FROM [PosTillCountDenominations]" & " ORDER BY " & strOrderBy
+                    "FROM [PosTillCountDenominations]" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '----- Create a connection and execute the command
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -409,7 +408,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
                 If lsWHERE.Count > 0 Then strSQL &= " WHERE " & Join(lsWHERE.ToArray, " AND ")
                 ' ORDER BY is appended after the WHERE clause because SQL requires it to come
                 ' last.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '----- Create a connection and execute the command
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -517,7 +516,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
                 If lsWHERE.Count > 0 Then strSQL &= " WHERE " & Join(lsWHERE.ToArray, " AND ")
                 ' As in FillSort, the ORDER BY text goes last, after any WHERE clause, and is used
                 ' exactly as passed.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '----- Create a connection and execute the command
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -604,7 +603,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
             Try
                 '----- Create the SQL Select statement
                 Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] " &
-                    "FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID" & " ORDER BY " & strOrderBy
+                    "FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '----- Create a connection and execute the command
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -689,7 +688,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
                 '----- Create the SQL Select statement
                 Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] " &
                     "FROM [PosTillCountDenominations]" &
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 '----- Execute the command
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     cmdSelect.CommandTimeout = 60

@@ -28,7 +28,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 				If aWhere.Count > 0 Then strSQL &= " WHERE " & Join(aWhere.ToArray, " AND ")
 				' strOrderBy is inserted as SQL text after the WHERE clause, not as a parameter,
 				' so it must be a valid ORDER BY list such as "[SortIndex], [Name]".
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection)
 					' The query time limit is in seconds. A query that runs longer raises a
 					' timeout, which is wrapped below like any other error.
@@ -108,7 +108,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 				Next
 				If aWhere.Count > 0 Then strSQL &= " WHERE " & Join(aWhere.ToArray, " AND ")
 				' ORDER BY must follow the WHERE clause, so it is appended last.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection)
 					scmCommand.CommandTimeout = 60
 					scmCommand.Parameters.AddRange(aspParams)
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal intDenominationID As Integer)
 		Using tmrTiming As New TraceObject
 			Try
-				Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] WHERE [DenominationID] = @DenominationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection)
 					scmCommand.CommandTimeout = 60
 					scmCommand.Parameters.AddWithValue("@DenominationID", intDenominationID)
@@ -213,7 +213,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction)
 		Using tmrTiming As New TraceObject
 			Try
-				Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [DenominationID], [Name], [Value], [SortIndex] FROM [PosTillCountDenominations] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60
 					Using sdaAdapter As New SqlDataAdapter(scmCommand)
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 					aWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] = " & spParameter.ParameterName)
 				Next
 				If aWhere.Count > 0 Then strSQL &= " WHERE " & Join(aWhere.ToArray, " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60
 					scmCommand.Parameters.AddRange(aspParams)
@@ -339,7 +339,7 @@ Partial Public NotInheritable Class clsDbPosTillCountDenominations
 					aWhere.Add("[" & spParameter.ParameterName.Trim("@"c) & "] " & If(TypeOf spParameter.Value Is String, "LIKE", "=") & " " & spParameter.ParameterName)
 				Next
 				If aWhere.Count > 0 Then strSQL &= " WHERE " & Join(aWhere.ToArray, " AND ")
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60
 					scmCommand.Parameters.AddRange(aspParams)

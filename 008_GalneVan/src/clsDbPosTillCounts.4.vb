@@ -49,7 +49,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                     strSQL &= " WHERE " & Join(aList.ToArray(), " AND ")
                 End If
                 'Add the order by
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -137,7 +137,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
 
     ''' <summary>
     ''' Same query as GetDataSet(Integer) with strOrderBy appended after the WHERE. The same rule
-    ''' holds: strOrderBy must be a valid sort list, and an empty value makes the query fail.
+    ''' holds: strOrderBy must be a valid sort list.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal intTillCountID As Integer) As clsDsPosTillCounts
 
@@ -157,7 +157,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
              "FROM [PosTillCounts] " & _
              "WHERE [TillCountID] = @TillCountID"
                 'Add the order by
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSQL, scConnection)
@@ -653,7 +653,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                     "[TotalValue] " & _
                 "FROM [PosTillCounts]"
                 'Add the order by
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -767,7 +767,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                     strSQL &= " WHERE " & Join(aList.ToArray(), " AND ")
                 End If
                 'Add the order by
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60

@@ -270,7 +270,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                 If strOrderBy IsNot Nothing AndAlso (strOrderBy.IndexOfAny(New Char() {";"c, "'"c, """"c}) >= 0 OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 ' The expression is placed in the command text, not passed as a parameter, so
                 ' it must name columns of PosTillCounts as SQL Server expects them.
-                Dim strSqlCommand As String = "SELECT [TillCountID], [fldSalesShiftID], [DenominationID], [Count], [Value], [TotalValue] FROM [PosTillCounts] ORDER BY " & strOrderBy
+                Dim strSqlCommand As String = "SELECT [TillCountID], [fldSalesShiftID], [DenominationID], [Count], [Value], [TotalValue] FROM [PosTillCounts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmCommand As New SqlCommand(strSqlCommand, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
                     Using daDataAdapter As New SqlClient.SqlDataAdapter(cmCommand)
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                 If strOrderBy IsNot Nothing AndAlso (strOrderBy.IndexOfAny(New Char() {";"c, "'"c, """"c}) >= 0 OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 ' ORDER BY always follows the WHERE part, which is the order SQL Server
                 ' requires.
-                strSQLCommand &= " ORDER BY " & strOrderBy
+                strSQLCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmCommand As New SqlCommand(strSQLCommand, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
                     cmCommand.Parameters.AddRange(aspParams)
@@ -442,7 +442,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                 ' The sort text is checked only after the filter is built, so a refused
                 ' expression still fails before any command is created.
                 If strOrderBy IsNot Nothing AndAlso (strOrderBy.IndexOfAny(New Char() {";"c, "'"c, """"c}) >= 0 OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
-                strSQLCommand &= " ORDER BY " & strOrderBy
+                strSQLCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmCommand As New SqlCommand(strSQLCommand, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
                     cmCommand.Parameters.AddRange(aspParams)
@@ -508,7 +508,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
                 ' same refused characters as the other sort overloads.
                 If strOrderBy IsNot Nothing AndAlso (strOrderBy.IndexOfAny(New Char() {";"c, "'"c, """"c}) >= 0 OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 ' The sort only orders rows that share this TillCountID.
-                Dim strSqlCommand As String = "SELECT [TillCountID], [fldSalesShiftID], [DenominationID], [Count], [Value], [TotalValue] FROM [PosTillCounts] WHERE [TillCountID] = @TillCountID ORDER BY " & strOrderBy
+                Dim strSqlCommand As String = "SELECT [TillCountID], [fldSalesShiftID], [DenominationID], [Count], [Value], [TotalValue] FROM [PosTillCounts] WHERE [TillCountID] = @TillCountID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmCommand As New SqlCommand(strSqlCommand, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60
                     cmCommand.Parameters.AddWithValue("@TillCountID", intTillCountID)

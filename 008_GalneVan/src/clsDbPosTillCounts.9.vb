@@ -37,9 +37,8 @@ Partial Public NotInheritable Class clsDbPosTillCounts
     If lstWhere.Count > 0 Then
      strSQL = strSQL & " WHERE " & Join(lstWhere.ToArray(), " AND ")
     End If
-    ' strOrderBy is appended verbatim, so it must be a non-empty column list. An empty value
-    ' leaves a bare ORDER BY and the query fails.
-    strSQL = strSQL & " ORDER BY " & strOrderBy
+    ' strOrderBy is appended verbatim, so it must be a column list.
+    strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
     Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
      cmd.CommandTimeout = 60

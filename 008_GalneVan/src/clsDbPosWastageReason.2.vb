@@ -562,10 +562,9 @@ Partial Public NotInheritable Class clsDbPosWastageReason
             Try
 
                 ' strOrderBy is appended to the SQL text as is. It must be a T-SQL ORDER BY list
-                ' over the table's columns, for example "[Text], [WastageReasonID] DESC". An empty
-                ' string leaves a bare ORDER BY, and the query fails.
+                ' over the table's columns, for example "[Text], [WastageReasonID] DESC".
                 Dim strSql As String = "SELECT [WastageReasonID], [Text], [Enabled]" &
-                    " FROM [PosWastageReason] ORDER BY " & strOrderBy
+                    " FROM [PosWastageReason] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqlcSqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlcSqlConnection.Open()
@@ -701,8 +700,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                     strSql &= " WHERE " & Join(alstrWhere.ToArray, " AND ")
                 End If
                 ' ORDER BY must follow the WHERE clause in SQL, so it is appended last. strOrderBy
-                ' goes into the text unchanged and must not be empty.
-                strSql &= " ORDER BY " & strOrderBy
+                ' goes into the text unchanged.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqlcSqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlcSqlConnection.Open()
@@ -849,7 +848,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 End If
                 ' Appended after the WHERE clause, as SQL requires. strOrderBy must be a valid
                 ' T-SQL ORDER BY list, since it is not parameterised.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqlcSqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlcSqlConnection.Open()

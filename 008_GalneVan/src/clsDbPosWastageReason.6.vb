@@ -94,9 +94,9 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                     strSQL &= " WHERE " & Join(astrWhereParts.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended as-is, so it must be a complete ordering list such as
-                ' "[Text] DESC". An empty string leaves a bare ORDER BY and the query fails. It
+                ' "[Text] DESC". It
                 ' goes after the WHERE clause because SQL requires that order.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60
@@ -196,8 +196,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                     strSQL &= " WHERE " & Join(astrWhereParts.ToArray, " AND ")
                 End If
                 ' The same rules for strOrderBy apply here as in GetDataTableSort: it is appended
-                ' as-is and must be non-empty.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' as-is.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60
@@ -275,7 +275,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 Dim strSQL As String = "SELECT [WastageReasonID], [Text], [Enabled]" &
                 " FROM [PosWastageReason]" &
                 " WHERE [WastageReasonID] = @WastageReasonID" &
-                " ORDER BY " & strOrderBy
+                " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
                 Dim strSQL As String = "SELECT [WastageReasonID], [Text], [Enabled]" &
                 " FROM [PosWastageReason]" &
-                " ORDER BY " & strOrderBy
+                " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60
@@ -443,7 +443,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 End If
                 ' Appended after the optional WHERE clause. It is required even when no parameters
                 ' are given.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 End If
                 ' This comes after the WHERE clause, with the same verbatim rules as in
                 ' GetDataTableSort.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scComm As System.Data.SqlClient.SqlCommand = New System.Data.SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scComm.CommandTimeout = 60

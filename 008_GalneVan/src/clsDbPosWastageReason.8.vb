@@ -54,9 +54,8 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 End If
 
                 ' strOrderBy is inserted as SQL text, not as a parameter, so it must be a column
-                ' list such as "[Text] DESC". An empty string leaves ORDER BY with nothing after
-                ' it, and SQL Server rejects the statement.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                ' list such as "[Text] DESC".
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' The caller's SqlParameter objects are added to this command and stay attached to
                 ' it after the call. ADO.NET refuses a parameter that already belongs to another
@@ -143,13 +142,13 @@ Partial Public NotInheritable Class clsDbPosWastageReason
     ''' <param name="intWastageReasonID">The Primary Key value to match on.</param>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal intWastageReasonID As Integer)
         ' Same as Fill by ID, but appends strOrderBy verbatim after the WHERE clause, so it must
-        ' be a non-empty field list.
+        ' be a field list.
         Using objTrace As New modPerformance.TraceObject()
             Try
                 Dim strSql As String
 
                 ' Build command text
-                strSql = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID ORDER BY " & strOrderBy
+                strSql = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] WHERE [WastageReasonID] = @WastageReasonID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sCmd As New SqlCommand(strSql, scConnection)
                     sCmd.CommandTimeout = 60
@@ -225,7 +224,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                 Dim strSql As String
 
                 ' Build command text
-                strSql = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & strOrderBy
+                strSql = "SELECT [WastageReasonID], [Text], [Enabled] FROM [PosWastageReason] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sCmd As New SqlCommand(strSql, scConnection, stTransaction)
                     sCmd.CommandTimeout = 60
@@ -330,7 +329,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 
                 ' ORDER BY is appended only after the WHERE clause, because SQL Server requires
                 ' that order.
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sCmd As New SqlCommand(strSql, scConnection, stTransaction)
                     sCmd.CommandTimeout = 60
@@ -442,7 +441,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
                     strSql = strSql & " WHERE " & String.Join(" AND ", liWhere.ToArray())
                 End If
 
-                strSql = strSql & " ORDER BY " & strOrderBy
+                strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sCmd As New SqlCommand(strSql, scConnection, stTransaction)
                     sCmd.CommandTimeout = 60

@@ -56,7 +56,7 @@ Partial Public NotInheritable Class clsDbProduct
                    "[ProductIsSynch], [ProductLabel], [ProductPrice2], [ProductPosForeColor], [ProductPosBackColor], [ProductPosSortOrder], [ProductMinPrice] " & _
                    "FROM [Product] " & _
                    "WHERE [fldProductCode] = @fldProductCode " & _
-                   "ORDER BY " & strOrderBy
+                   "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
         Using cmdSelect As New SqlCommand(strSQL, scConnection)

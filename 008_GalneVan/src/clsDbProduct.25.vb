@@ -79,9 +79,8 @@ Partial Public NotInheritable Class clsDbProduct
             Next
             If liParams.Count > 0 Then strSQL += " WHERE " & Join(liParams.ToArray, " AND ")
             ' strOrderBy is appended verbatim after the WHERE clause, so it must be a complete
-            ' ORDER BY list such as "[fldProductDescription], [fldProductCode] DESC". An empty
-            ' string or Nothing leaves a bare ORDER BY and the query fails.
-            strSQL += " ORDER BY " & strOrderBy
+            ' ORDER BY list such as "[fldProductDescription], [fldProductCode] DESC".
+            strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
                scmCommand.Parameters.AddRange(aspParams)
@@ -165,7 +164,7 @@ Partial Public NotInheritable Class clsDbProduct
                End If
             Next
             If liParams.Count > 0 Then strSQL += " WHERE " & Join(liParams.ToArray, " AND ")
-            strSQL += " ORDER BY " & strOrderBy
+            strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
                scmCommand.Parameters.AddRange(aspParams)

@@ -223,10 +223,8 @@ Partial Public NotInheritable Class clsDbProduct
 				' strOrderBy is inserted as raw SQL text. The pattern above admits only word
 				' characters, brackets, dots, commas and whitespace, so "fldProductCode DESC,
 				' [fldProductDescription]" passes, while quotes, semicolons, dashes and
-				' parentheses are rejected. It must name at least one column. Nothing or an empty
-				' string passes the check but leaves "ORDER BY" with nothing after it, and the
-				' server rejects the statement.
-				strSQL &= " ORDER BY " & strOrderBy
+				' parentheses are rejected.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cnSql As SqlConnection = New SqlConnection(g_strConnectionString)
 
 					cnSql.Open()
@@ -374,8 +372,7 @@ Partial Public NotInheritable Class clsDbProduct
 				' Only column names, brackets, commas and sort directions are allowed
 				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 				' The ORDER BY rules are the same as in FillLikeSort. Here the check runs before
-				' the SQL is built, and an empty strOrderBy still ends the statement with a bare
-				' ORDER BY that the server rejects.
+				' the SQL is built.
 				strSQL = "SELECT [fldProductCode], [fldProductEANBarcode], [fldProductGeneralStatement], " _
 						& "[fldProductDescription], [fldProductFixWeight], [fldProductMinWeight], " _
 						& "[fldProductMaxWeight], [fldProductMSAGrade], [fldProductHungStyle], [fldMSAGrillGradeID], " _
@@ -407,7 +404,7 @@ Partial Public NotInheritable Class clsDbProduct
 						& "[fldProductFrozen], [fldProductExport], [fldProductCustom4], [fldProductCustom5], " _
 						& "[ProductIsSynch], [ProductLabel], [ProductPrice2], [ProductPosForeColor], " _
 						& "[ProductPosBackColor], [ProductPosSortOrder], [ProductMinPrice] " _
-						& "FROM [Product] WHERE [fldProductCode] = @fldProductCode ORDER BY " & strOrderBy
+						& "FROM [Product] WHERE [fldProductCode] = @fldProductCode ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cnSql As SqlConnection = New SqlConnection(g_strConnectionString)
 
@@ -571,7 +568,7 @@ Partial Public NotInheritable Class clsDbProduct
 						& "[fldProductFrozen], [fldProductExport], [fldProductCustom4], [fldProductCustom5], " _
 						& "[ProductIsSynch], [ProductLabel], [ProductPrice2], [ProductPosForeColor], " _
 						& "[ProductPosBackColor], [ProductPosSortOrder], [ProductMinPrice] " _
-						& "FROM [Product] ORDER BY " & strOrderBy
+						& "FROM [Product] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' Connection handling here is the same as in the Fill overload that takes a
 				' connection.
 				Using cmSql As SqlCommand = New SqlCommand(strSQL, scConnection)

@@ -40,8 +40,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
                     strSql += " WHERE " & Join(asPredicates.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended exactly as given, e.g. "[ProductCode], [ProductCreated]
-                ' DESC". An empty string leaves a bare ORDER BY, which the server rejects.
-                strSql += " ORDER BY " + strOrderBy
+                ' DESC".
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -180,9 +180,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
                 If asPredicates.Count > 0 Then
                     strSql += " WHERE " & Join(asPredicates.ToArray, " AND ")
                 End If
-                ' The sort list is appended after the WHERE clause exactly as given. An empty
-                ' string is rejected by the server.
-                strSql += " ORDER BY " + strOrderBy
+                ' The sort list is appended after the WHERE clause exactly as given.
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -264,9 +263,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
 
             Try
 
-                ' strOrderBy is concatenated exactly as given. An empty string leaves a bare ORDER
-                ' BY, which the server rejects.
-                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & strOrderBy
+                ' strOrderBy is concatenated exactly as given.
+                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
                     Using cmd As New SqlCommand(strSql, cn)
@@ -352,9 +350,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
 
             Try
 
-                ' The sort list is appended exactly as given, e.g. "[ProductCreated] DESC". An
-                ' empty string leaves a bare ORDER BY, which the server rejects.
-                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & strOrderBy
+                ' The sort list is appended exactly as given, e.g. "[ProductCreated] DESC".
+                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
                     Using cmd As New SqlCommand(strSql, cn)
@@ -472,7 +469,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                 End If
                 ' The sort list follows the WHERE clause when there is one, and follows FROM
                 ' directly otherwise.
-                strSql += " ORDER BY " + strOrderBy
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -592,9 +589,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
                 If asPredicates.Count > 0 Then
                     strSql += " WHERE " & Join(asPredicates.ToArray, " AND ")
                 End If
-                ' Appended exactly as given after the optional WHERE clause. An empty sort list
-                ' produces SQL the server rejects.
-                strSql += " ORDER BY " + strOrderBy
+                ' Appended exactly as given after the optional WHERE clause.
+                strSql += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()

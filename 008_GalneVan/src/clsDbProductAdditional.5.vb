@@ -38,7 +38,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                                           "[ProductAdditionalLabelName2], " & _
                                           "[ProductCreated], [VehicleID] " & _
                                           "FROM [ProductAdditional] " & _
-                                          "WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & strOrderBy
+                                          "WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             ' Opens and closes its own connection for this call, so nothing is held after the
             ' method returns.
             Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -455,7 +455,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                                           "[ProductCoOLDescription], [ProductCoOLLogo], " & _
                                           "[ProductAdditionalLabelName1], [ProductAdditionalLabelName2], " & _
                                    "[ProductCreated], [VehicleID] " & _
-                                   "FROM [ProductAdditional] ORDER BY " & strOrderBy
+                                   "FROM [ProductAdditional] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
                Using sdAdapter As New SqlClient.SqlDataAdapter(scCommand)
@@ -546,7 +546,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
             If Not IsSafeOrderBy(strOrderBy) Then
                Throw New ApplicationException("Invalid sort order: " & strOrderBy)
             End If
-            strSQL = strSQL & " ORDER BY " & strOrderBy
+            strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
                scCommand.Parameters.AddRange(aspParams)

@@ -320,14 +320,11 @@ Partial Public NotInheritable Class clsDbProductAdditional
             Try
                 ' Reject sort orders that could alter the statement
                 If strOrderBy IsNot Nothing AndAlso (strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then
-                    ' Nothing or empty text passes this check but leaves "ORDER BY" with nothing
-                    ' after it. The server rejects that statement, and the failure surfaces as the
-                    ' wrapped exception below.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
 
                 ' Perform the query
-                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
 
@@ -431,7 +428,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                 End If
 
                 ' Sort
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -547,7 +544,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
                 End If
 
                 ' Sort
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

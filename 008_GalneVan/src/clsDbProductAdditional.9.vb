@@ -87,9 +87,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
 				If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray, " AND ")
 
 				' strOrderBy is appended as given, after the WHERE clause. It must be a complete
-				' ORDER BY list such as "[ProductCode], [ProductLogDateTime] DESC". An empty
-				' string leaves "ORDER BY" with nothing after it, and the query fails.
-				strSQL &= " ORDER BY " & strOrderBy
+				' ORDER BY list such as "[ProductCode], [ProductLogDateTime] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -188,8 +187,8 @@ Partial Public NotInheritable Class clsDbProductAdditional
 				Next
 				If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray, " AND ")
 
-				' strOrderBy is appended as given and must be a complete, non-empty ORDER BY list.
-				strSQL &= " ORDER BY " & strOrderBy
+				' strOrderBy is appended as given and must be a complete ORDER BY list.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -257,7 +256,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		' given.
 		Using tpTracePoint As New modPerformance.TraceObject()
 			Try
-				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
 					scConnection.Open()
@@ -322,7 +321,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		' FROM directly because there is no WHERE clause.
 		Using tpTracePoint As New modPerformance.TraceObject()
 			Try
-				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
 					cmSQL.CommandTimeout = 60
@@ -404,7 +403,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 				Next
 				If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
 					cmSQL.CommandTimeout = 60
@@ -493,7 +492,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 				Next
 				If astrWheres.Count > 0 Then strSQL &= " WHERE " & Join(astrWheres.ToArray, " AND ")
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
 					cmSQL.CommandTimeout = 60
@@ -552,7 +551,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
 		' Guid lookup with strOrderBy appended as given, on the caller's connection.
 		Using tpTracePoint As New modPerformance.TraceObject()
 			Try
-				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [ProductAdditionalID], [ProductLogDateTime], [ProductCode], [FreightCost], [ProductCoOLPercentage], [ProductCoOLDescription], [ProductCoOLLogo], [ProductAdditionalLabelName1], [ProductAdditionalLabelName2], [ProductCreated], [VehicleID] FROM [ProductAdditional] WHERE [ProductAdditionalID] = @ProductAdditionalID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmSQL As New System.Data.SqlClient.SqlCommand(strSQL, scConnection)
 					cmSQL.CommandTimeout = 60

@@ -27,7 +27,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                     "[fldProductAltSupplier], " & _
                     "[fldProductAltSupplierCode] " & _
                     "FROM [ProductBarcodes]" & _
-                    " WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & strOrderBy
+                    " WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 ' The connection is opened and disposed within this call. The Using also closes it
@@ -118,7 +118,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                     "[fldProductAltSupplier], " & _
                     "[fldProductAltSupplierCode] " & _
                     "FROM [ProductBarcodes]" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -229,7 +229,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 ' strOrderBy is appended after the WHERE clause as raw SQL text, not as a
                 ' parameter, so it must already be a complete ORDER BY list such as
                 ' "[fldProductAltSupplier] DESC, [fldProductCode]".
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scCommand As New SqlCommand(strSql, scConnection)
@@ -341,7 +341,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
                 ' The ORDER BY is appended after the optional WHERE, so the clause order stays
                 ' valid whether or not any filter was added.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                     "[fldProductAltSupplier], " & _
                     "[fldProductAltSupplierCode] " & _
                     "FROM [ProductBarcodes]" & _
-                    " WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & strOrderBy
+                    " WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

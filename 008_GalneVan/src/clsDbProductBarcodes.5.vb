@@ -38,9 +38,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                     strCmd &= " WHERE " & Join(astrCriteria.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended as is after ORDER BY, so it must be a complete sort list
-                ' such as "[fldProductCode], [fldProductAltBarcodes] DESC". An empty string leaves
-                ' a bare ORDER BY and the query fails.
-                strCmd &= " ORDER BY " & strOrderBy
+                ' such as "[fldProductCode], [fldProductAltBarcodes] DESC".
+                strCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmSelect As New SqlCommand(strCmd, scConnection)
                     ' In seconds, double the SqlCommand default of 30.
                     scmSelect.CommandTimeout = 60
@@ -144,7 +143,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 End If
                 ' Appended after the WHERE, so the sort applies to the filtered rows. The same
                 ' rule on strOrderBy holds as in GetDataSetSort.
-                strCmd &= " ORDER BY " & strOrderBy
+                strCmd &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmSelect As New SqlCommand(strCmd, scConnection)
                     scmSelect.CommandTimeout = 60
 
@@ -215,7 +214,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 Dim strCmd As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] " & _
                                        "FROM [ProductBarcodes] " & _
                                        "WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes " & _
-                                       "ORDER BY " & strOrderBy
+                                       "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmSelect As New SqlCommand(strCmd, scConnection)
                     scmSelect.CommandTimeout = 60
 

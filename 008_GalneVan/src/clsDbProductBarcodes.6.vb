@@ -14,9 +14,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
             Try
 
-                ' strOrderBy is inserted verbatim after ORDER BY. An empty value is a syntax
-                ' error, which is reported through the general Catch.
-                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & strOrderBy
+                ' strOrderBy is inserted verbatim after ORDER BY.
+                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     ' Sixty seconds, which is twice the SqlCommand default of thirty.
@@ -126,10 +125,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 End If
 
                 ' ORDER BY must come after the WHERE clause. strOrderBy is inserted verbatim, so
-                ' it must be a valid order list such as "[fldProductCode] DESC". An empty string
-                ' leaves "ORDER BY " with nothing after it, and the syntax error surfaces as the
-                ' wrapped ApplicationException.
-                strSql &= " ORDER BY " & strOrderBy
+                ' it must be a valid order list such as "[fldProductCode] DESC".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -230,8 +227,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                     strSql &= " WHERE " & Join(lsParamList.ToArray, " AND ")
                 End If
 
-                ' strOrderBy is inserted verbatim; an empty value fails as a syntax error.
-                strSql &= " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted verbatim.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -301,7 +298,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
             Try
 
                 ' Same key lookup, with strOrderBy inserted verbatim after the WHERE clause.
-                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@fldProductCode", strfldProductCode)
@@ -367,14 +364,13 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
             Try
 
-                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
 
                     Using sdaAdapter As New SqlClient.SqlDataAdapter(scCommand)
                         Dim dsResult As New clsDsProductBarcodes
-                        ' Rows go into the "ProductBarcodes" table after ORDER BY is applied. An
-                        ' empty strOrderBy fails as a syntax error.
+                        ' Rows go into the "ProductBarcodes" table after ORDER BY is applied.
                         sdaAdapter.Fill(dsResult, "ProductBarcodes")
                         Return dsResult
                     End Using
@@ -456,7 +452,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 End If
 
                 ' ORDER BY follows the optional WHERE clause, with strOrderBy inserted as given.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -551,7 +547,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
                 End If
 
                 ' strOrderBy is appended verbatim after any WHERE clause.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

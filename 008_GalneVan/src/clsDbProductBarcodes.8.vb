@@ -33,8 +33,8 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
 				' strOrderBy goes into the SQL text exactly as written, not as a parameter. It
 				' must be a valid ORDER BY list such as "[fldProductCode], [fldProductAltBarcodes]
-				' DESC". An empty string leaves a bare ORDER BY and the query fails.
-				strSQL &= " ORDER BY " & strOrderBy
+				' DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					' 60 seconds, double the SqlCommand default of 30.
@@ -142,7 +142,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 					strSQL &= " WHERE " & Join(aWheres.ToArray(), " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -203,7 +203,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
 		Using objPerformance As New TraceObject
 			Try
-				Dim strSQL As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] WHERE [fldProductCode] = @fldProductCode AND [fldProductAltBarcodes] = @fldProductAltBarcodes ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection)
 					scCommand.CommandTimeout = 60
@@ -260,7 +260,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 
 		Using objPerformance As New TraceObject
 			Try
-				Dim strSQL As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldProductCode], [fldProductAltBarcodes], [fldProductAltSupplier], [fldProductAltSupplierCode] FROM [ProductBarcodes] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -341,7 +341,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 					strSQL &= " WHERE " & Join(aWheres.ToArray(), " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 					strSQL &= " WHERE " & Join(aWheres.ToArray(), " AND ")
 				End If
 
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

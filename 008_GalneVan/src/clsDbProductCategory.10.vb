@@ -103,7 +103,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				' sort order therefore reaches the caller as an ApplicationException whose inner
 				' exception is the ArgumentException.
 				CheckOrderBy(strOrderBy)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCommand As SqlCommand = New SqlCommand(strSql, scConnection)
 					scmCommand.CommandTimeout = 60 ' Longer timeout for bulk queries
@@ -168,7 +168,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				CheckOrderBy(strOrderBy)
 				' The sort order is added to the SQL text, not sent as a parameter, so the
 				' CheckOrderBy call above it must stay ahead of this line.
-				Dim strSql As String = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As SqlCommand = New SqlCommand(strSql, scConnection)
 					scmCommand.CommandTimeout = 60 ' Longer timeout for bulk queries
 					scmCommand.Parameters.AddWithValue("@fldProductCategoryID", lngfldProductCategoryID)
@@ -230,7 +230,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				CheckOrderBy(strOrderBy)
 				' The sort order is added to the SQL text here, so it must pass CheckOrderBy
 				' first.
-				Dim strSql As String = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & strOrderBy
+				Dim strSql As String = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60 ' Longer timeout for bulk queries
 					Using sdaDataAdapter As SqlDataAdapter = New SqlDataAdapter(scmCommand)
@@ -322,7 +322,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				Next
 				If (lstWhere.Count > 0) Then strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 				CheckOrderBy(strOrderBy)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60 ' Longer timeout for bulk queries
@@ -420,7 +420,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				Next
 				If (lstWhere.Count > 0) Then strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 				CheckOrderBy(strOrderBy)
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmCommand As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
 					scmCommand.CommandTimeout = 60 ' Longer timeout for bulk queries

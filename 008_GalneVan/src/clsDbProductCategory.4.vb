@@ -284,7 +284,7 @@ Partial Public NotInheritable Class clsDbProductCategory
             Try
                 Dim strSql As String
                 '   Build the SQL SELECT statement
-                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & strOrderBy
+                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocn As New SqlConnection(g_strConnectionString)
                     ocn.Open()
                     Using ocmd As New SqlCommand(strSql, ocn)
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 ' "[ProductCategorySortOrder]" with one filter gives "... WHERE
                 ' [fldProductCategoryActive] = @fldProductCategoryActive ORDER BY
                 ' [ProductCategorySortOrder]".
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocn As New SqlConnection(g_strConnectionString)
                     ocn.Open()
                     Using ocmd As New SqlCommand(strSql, ocn)
@@ -548,8 +548,8 @@ Partial Public NotInheritable Class clsDbProductCategory
                     strSql &= " WHERE " & Join(astrWhere.ToArray, " AND ")
                 End If
                 ' ORDER BY must follow the WHERE clause built above, so this append must stay
-                ' after it. An empty strOrderBy leaves a bare "ORDER BY" that SQL Server rejects.
-                strSql &= " ORDER BY " & strOrderBy
+                ' after it.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocn As New SqlConnection(g_strConnectionString)
                     ocn.Open()
                     Using ocmd As New SqlCommand(strSql, ocn)
@@ -635,7 +635,7 @@ Partial Public NotInheritable Class clsDbProductCategory
             Try
                 Dim strSql As String
                 '   Build the SQL SELECT statement
-                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & strOrderBy
+                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocn As New SqlConnection(g_strConnectionString)
                     ocn.Open()
                     Using ocmd As New SqlCommand(strSql, ocn)
@@ -720,7 +720,7 @@ Partial Public NotInheritable Class clsDbProductCategory
             Try
                 Dim strSql As String
                 '   Build the SQL SELECT statement
-                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & strOrderBy
+                strSql = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using ocn As New SqlConnection(g_strConnectionString)
                     ocn.Open()
                     Using ocmd As New SqlCommand(strSql, ocn)

@@ -112,9 +112,8 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' strOrderBy is appended as SQL text, not sent as a parameter. It must be a valid
                 ' ORDER BY list, for example "[ProductCategorySortOrder],
-                ' [fldProductCategoryDescription]". An empty string leaves a bare ORDER BY and the
-                ' query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' [fldProductCategoryDescription]".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open and query table
                 Using scDalvenix As New SqlConnection(g_strConnectionString)
@@ -237,7 +236,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 ' This goes after the WHERE clause because SQL Server requires ORDER BY to follow
                 ' it. strOrderBy is appended as SQL text here as well, so the same list rules
                 ' apply.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open and query table
                 Using scDalvenix As New SqlConnection(g_strConnectionString)
@@ -319,7 +318,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 Dim strSQL As String
 
                 ' Create Select statement
-                strSQL = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID" & " ORDER BY " & strOrderBy
+                strSQL = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open and query table with the constructed DataSet.
                 Using scDalvenix As New SqlConnection(g_strConnectionString)

@@ -149,9 +149,8 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' strOrderBy is appended as SQL text, not as a parameter. It must be a valid ORDER
                 ' BY list for the selected columns, such as "[ProductCategorySortOrder],
-                ' [fldProductCategoryDescription]". An empty string or Nothing leaves " ORDER BY "
-                ' with nothing after it. The server rejects that, and the error is wrapped below.
-                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & strOrderBy, scConnection)
+                ' [fldProductCategoryDescription]".
+                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 
                     cmCommand.CommandTimeout = 60
 
@@ -303,7 +302,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 ' The ORDER BY is appended after the optional WHERE clause because SQL requires
                 ' that order. strOrderBy is inserted as text, so it must be a valid sort list.
                 ' Empty or Nothing gives a syntax error that is wrapped below.
-                strsql &= " ORDER BY " & strOrderBy
+                strsql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strsql, scConnection)
 
@@ -463,7 +462,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 ' The ORDER BY must follow the WHERE clause. strOrderBy is inserted verbatim and
                 ' must be valid sort-list text, or the server raises an error that is wrapped
                 ' below.
-                strsql &= " ORDER BY " & strOrderBy
+                strsql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strsql, scConnection)
 
@@ -565,7 +564,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' The sort text is appended after the WHERE clause, so it must be a valid ORDER BY
                 ' list even though the filter is on a single ID.
-                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & strOrderBy, scConnection)
+                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 
                     cmCommand.CommandTimeout = 60
 
@@ -659,9 +658,8 @@ Partial Public NotInheritable Class clsDbProductCategory
                 Const strsql As String = "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] " & _
                 "FROM [ProductCategory]"
 
-                ' strOrderBy is appended as SQL text and must name valid columns. An empty or
-                ' Nothing value leaves a bare " ORDER BY ", which fails on the server.
-                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & strOrderBy, scConnection)
+                ' strOrderBy is appended as SQL text and must name valid columns.
+                Using cmCommand As New SqlCommand(strsql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection)
 
                     cmCommand.CommandTimeout = 60
 
@@ -803,7 +801,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' The ORDER BY comes after the WHERE clause. strOrderBy is inserted verbatim as
                 ' SQL and must be a valid sort list.
-                strsql &= " ORDER BY " & strOrderBy
+                strsql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strsql, scConnection)
 

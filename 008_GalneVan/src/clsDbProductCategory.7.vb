@@ -69,9 +69,8 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' strOrderBy is appended to the SQL text exactly as given. It must be a valid
                 ' ORDER BY list for this table, such as "[ProductCategorySortOrder],
-                ' [fldProductCategoryDescription]". An empty string leaves "ORDER BY" with nothing
-                ' after it, and the server rejects that.
-                strSql &= " ORDER BY " & strOrderBy
+                ' [fldProductCategoryDescription]".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     ' Sixty seconds, twice the ADO.NET default of 30.
@@ -160,7 +159,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 
     ''' <summary>
     ''' Same filter as GetDataSet by id, with strOrderBy appended to the SQL text as given. The same
-    ''' rule applies as for GetDataSetLikeSort: an empty or invalid order list fails at the server.
+    ''' rule applies as for GetDataSetLikeSort: an invalid order list fails at the server.
     ''' </summary>
     Friend Shared Function GetDataSetSort( _
             ByVal strOrderBy As String, _
@@ -181,7 +180,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                        & "[fldProductCategoryGroup] " _
                        & "FROM [ProductCategory] " _
                        & "WHERE [fldProductCategoryID] = @fldProductCategoryID " _
-                       & "ORDER BY " & strOrderBy
+                       & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection)
                     cmCommand.CommandTimeout = 60
@@ -743,7 +742,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                        & "[ProductID], [ProductCategoryActive], " _
                        & "[fldProductCategoryGroup] " _
                        & "FROM [ProductCategory] " _
-                       & "ORDER BY " & strOrderBy
+                       & "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     cmCommand.CommandTimeout = 60

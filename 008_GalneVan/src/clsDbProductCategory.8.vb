@@ -36,9 +36,8 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' The order text is appended as-is after any WHERE clause, so it must be valid
                 ' ORDER BY content such as "[ProductCategorySortOrder],
-                ' [fldProductCategoryDescription]". An empty string leaves a bare " ORDER BY " and
-                ' the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' [fldProductCategoryDescription]".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' When the connection has an open transaction, SqlCommand requires that same
                 ' transaction here. Nothing is accepted only when no transaction is open.
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 
                 ' Must come after the WHERE clause, since SQL Server rejects ORDER BY placed
                 ' before it.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -219,7 +218,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                                & "[fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] " _
                         & "FROM [ProductCategory] " _
                         & "WHERE [fldProductCategoryID] = @fldProductCategoryID" _
-                        & " ORDER BY " & strOrderBy
+                        & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -284,7 +283,7 @@ Partial Public NotInheritable Class clsDbProductCategory
                 Dim strSQL As String = "SELECT " _
                                & "[fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] " _
                         & "FROM [ProductCategory]" _
-                        & " ORDER BY " & strOrderBy
+                        & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -371,9 +370,9 @@ Partial Public NotInheritable Class clsDbProductCategory
                 If lstWheres.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstWheres.ToArray(), " AND ")
                 End If
-                ' Appended after the WHERE clause, so strOrderBy must be a valid, non-empty ORDER
+                ' Appended after the WHERE clause, so strOrderBy must be a valid ORDER
                 ' BY list.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -472,8 +471,8 @@ Partial Public NotInheritable Class clsDbProductCategory
                 If lstWheres.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstWheres.ToArray(), " AND ")
                 End If
-                ' Must follow the WHERE clause; empty text makes the query fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' Must follow the WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60

@@ -225,7 +225,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				End If
 
 				Dim strSelect As String =
-				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & strOrderBy
+				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				' Instantiate the SqlClient objects
@@ -353,7 +353,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 
 				' ORDER BY must follow the WHERE clause, so it is appended only after the
 				' conditions are in place.
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Instantiate the SqlClient objects
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -485,7 +485,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 					strSelect &= " WHERE " & Join(astrWhere.ToArray, " AND ")
 				End If
 
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Instantiate the SqlClient objects
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -577,7 +577,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				End If
 
 				Dim strSelect As String =
-				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & strOrderBy
+				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] WHERE [fldProductCategoryID] = @fldProductCategoryID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Instantiate the SqlClient objects
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -660,7 +660,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				End If
 
 				Dim strSelect As String =
-				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & strOrderBy
+				 "SELECT [fldProductCategoryID], [fldProductCategoryDescription], [fldProductCategoryActive], [ProductCategoryForeColor], [ProductCategoryBackColor], [ProductCategorySortOrder], [ProductCategoryDescription], [ProductID], [ProductCategoryActive], [fldProductCategoryGroup] FROM [ProductCategory] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Instantiate the SqlClient objects
 				Using cmdCommand As New SqlClient.SqlCommand(strSelect, scConnection)
@@ -772,7 +772,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 					strSelect &= " WHERE " & Join(astrWhere.ToArray, " AND ")
 				End If
 
-				strSelect &= " ORDER BY " & strOrderBy
+				strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Instantiate the SqlClient objects
 				Using cmdCommand As New SqlClient.SqlCommand(strSelect, scConnection)

@@ -479,9 +479,8 @@ Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProd
 			Dim dt As clsDtProductLocation
 			Try
 				' strOrderBy is inserted into the SQL verbatim and must be a valid ORDER BY list,
-				' for example "[fldProductLocationDescription] ASC". An empty string makes the
-				' statement invalid.
-				Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
+				' for example "[fldProductLocationDescription] ASC".
+				Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlClient.SqlCommand(strSQL, scConnection)
@@ -575,7 +574,7 @@ Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProd
 				End If
 				' ORDER BY has to follow the WHERE clause, so it is appended only after the
 				' filters are built.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlClient.SqlCommand(strSQL, scConnection)

@@ -107,9 +107,8 @@ Partial Public NotInheritable Class clsDbProductLocation
                 If aAndClause.Count > 0 Then strSQL &= " WHERE " & Join(aAndClause.ToArray(), " AND ")
                 ' The ORDER BY text must come after the WHERE clause. strOrderBy is appended
                 ' as SQL text, not as a parameter, so it must be a valid ORDER BY list such as
-                ' "[fldProductLocationDescription] DESC". An empty string leaves nothing after
-                ' ORDER BY and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' "[fldProductLocationDescription] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)
@@ -177,7 +176,7 @@ Partial Public NotInheritable Class clsDbProductLocation
         Using Trace As New TraceObject
             Dim dtProductLocation As clsDtProductLocation
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" & " ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)
@@ -243,7 +242,7 @@ Partial Public NotInheritable Class clsDbProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation]" & " ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation]" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)
@@ -328,9 +327,8 @@ Partial Public NotInheritable Class clsDbProductLocation
                     aAndClause.Add("[" & prmParameter.ParameterName.Trim("@"c) & "] = " & prmParameter.ParameterName)
                 Next
                 If aAndClause.Count > 0 Then strSQL &= " WHERE " & Join(aAndClause.ToArray(), " AND ")
-                ' This is appended after the WHERE clause because ORDER BY must follow it. An
-                ' empty strOrderBy makes the query fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' This is appended after the WHERE clause because ORDER BY must follow it.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)
@@ -422,7 +420,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 If aAndClause.Count > 0 Then strSQL &= " WHERE " & Join(aAndClause.ToArray(), " AND ")
                 ' strOrderBy must be a valid ORDER BY list, because it is placed into the
                 ' query text as given.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)
@@ -485,7 +483,7 @@ Partial Public NotInheritable Class clsDbProductLocation
         Using Trace As New TraceObject
             Dim dsProductLocation As clsDsProductLocation
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" & " ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cnnConnection As New SqlConnection(g_strConnectionString)
                     cnnConnection.Open()
                     Using cmdSelectCommand As New SqlCommand(strSQL, cnnConnection)

@@ -204,13 +204,12 @@ Partial Public NotInheritable Class clsDbProductLocation
 
     ''' <summary>
     ''' strOrderBy is put into the SQL exactly as written, so it must be a complete ORDER BY
-    ''' list such as "[fldProductLocationDescription] ASC". It cannot be empty, because "ORDER
-    ''' BY" with nothing after it fails on the server.
+    ''' list such as "[fldProductLocationDescription] ASC".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using clsEtx As New modPerformance.TraceObject
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -308,7 +307,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 End If
                 ' ORDER BY must come after the WHERE clause, so this append has to stay after
                 ' the filter block.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -417,7 +416,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 End If
                 ' This append stays after the WHERE clause for the same reason as in FillSort
                 ' with parameters.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -485,7 +484,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal lngfldProductLocationID As Long)
         Using clsEtx As New modPerformance.TraceObject
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -549,7 +548,7 @@ Partial Public NotInheritable Class clsDbProductLocation
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
         Using clsEtx As New modPerformance.TraceObject
             Try
-                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clsCommand As New SqlCommand(strSQL, scConnection)
                     clsCommand.CommandTimeout = 60
@@ -635,7 +634,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 End If
                 ' This append stays after the WHERE block, and strOrderBy follows the rule
                 ' given for the unfiltered FillSort.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using clsCommand As New SqlCommand(strSQL, scConnection)
                     clsCommand.CommandTimeout = 60

@@ -108,9 +108,8 @@ Partial Public NotInheritable Class clsDbProductLocation
 
             ' This must come after the WHERE clause, because SQL requires ORDER BY to follow it.
             ' strOrderBy is inserted as written and must be valid ORDER BY text, such as
-            ' "[fldProductLocationDescription] DESC". An empty string leaves a bare ORDER BY and
-            ' the fill fails.
-            strSQL &= " ORDER BY " & strOrderBy
+            ' "[fldProductLocationDescription] DESC".
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                scmCommand.CommandTimeout = 60
@@ -180,9 +179,8 @@ Partial Public NotInheritable Class clsDbProductLocation
          Try
             Dim strSQL As String
 
-            ' The ID filter comes before the sort text, which is inserted as written. An empty
-            ' strOrderBy leaves a bare ORDER BY and the fill fails.
-            strSQL = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID ORDER BY " & strOrderBy
+            ' The ID filter comes before the sort text, which is inserted as written.
+            strSQL = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                scmCommand.CommandTimeout = 60
@@ -252,7 +250,7 @@ Partial Public NotInheritable Class clsDbProductLocation
             Dim strSQL As String
 
             ' Loads every row, sorted by strOrderBy as written, inside the caller's transaction.
-            strSQL = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & strOrderBy
+            strSQL = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
@@ -349,7 +347,7 @@ Partial Public NotInheritable Class clsDbProductLocation
             Next
             If aryWHERE.Count > 0 Then strSQL &= " WHERE " & Join(aryWHERE.ToArray, " AND ")
 
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
@@ -451,7 +449,7 @@ Partial Public NotInheritable Class clsDbProductLocation
             Next
             If aryWHERE.Count > 0 Then strSQL &= " WHERE " & Join(aryWHERE.ToArray, " AND ")
 
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60

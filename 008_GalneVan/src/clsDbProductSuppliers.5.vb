@@ -52,9 +52,8 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 
                 ' strOrderBy is appended to the SQL text as given, after any WHERE clause, so it
                 ' must be a complete ORDER BY list such as "[ProductSuppliersOrder],
-                ' [fldSupplierCode] DESC". An empty or Nothing value leaves a bare ORDER BY, and
-                ' the query fails at Fill with the wrapped ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' [fldSupplierCode] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     ' Sixty seconds, double the SqlCommand default of 30, before the query is
@@ -150,7 +149,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                          "[ProductSuppliersIsActive] " & _
                          "FROM [ProductSuppliers] WHERE " & _
                          "[ProductSuppliersID] = @ProductSuppliersID " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     cmdTemp.CommandTimeout = 60
@@ -231,7 +230,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                          "[ProductSuppliersCode], " & _
                          "[ProductSuppliersIsActive] " & _
                          "FROM [ProductSuppliers] " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     cmdTemp.CommandTimeout = 60
@@ -339,7 +338,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                     strSQL &= " WHERE " & Join(aCriteria.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     cmdTemp.CommandTimeout = 60
@@ -453,7 +452,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                     strSQL &= " WHERE " & Join(aCriteria.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     cmdTemp.CommandTimeout = 60
@@ -533,7 +532,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                          "[ProductSuppliersIsActive] " & _
                          "FROM [ProductSuppliers] WHERE " & _
                          "[ProductSuppliersID] = @ProductSuppliersID " & _
-                         "ORDER BY " & strOrderBy
+                         "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdTemp As New SqlCommand(strSQL, scConnection)
                     cmdTemp.CommandTimeout = 60

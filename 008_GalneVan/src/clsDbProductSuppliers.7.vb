@@ -131,9 +131,8 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 				End If
 				' ORDER BY must follow WHERE, so it is appended last. strOrderBy goes into the SQL
 				' text as given and must be a valid ORDER BY list, for example
-				' "[ProductSuppliersOrder], [fldSupplierCode] DESC". An empty string leaves a bare
-				' ORDER BY and the query fails.
-				strCommand &= " ORDER BY " & strOrderBy
+				' "[ProductSuppliersOrder], [fldSupplierCode] DESC".
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
@@ -284,9 +283,9 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 				If aParamList.Count > 0 Then
 					strCommand &= " WHERE " & Join(aParamList.ToArray, " AND ")
 				End If
-				' strOrderBy is inserted verbatim after the WHERE clause, so an empty or malformed
+				' strOrderBy is inserted verbatim after the WHERE clause, so a malformed
 				' list makes the query fail.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create command
 				Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
@@ -635,7 +634,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 					& "[fldSupplierCode], " _
 					& "[ProductSuppliersOrder], " _
 					& "[ProductSuppliersCode], " _
-					& "[ProductSuppliersIsActive] FROM [ProductSuppliers] ORDER BY " & strOrderBy
+					& "[ProductSuppliersIsActive] FROM [ProductSuppliers] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create connection
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -775,7 +774,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 				End If
 				' The ORDER BY clause is added after the optional WHERE clause, so it stays valid
 				' whether or not parameters are given.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create connection
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)

@@ -303,9 +303,7 @@ Partial Public NotInheritable Class clsDbProductType
 
     ''' <summary>
     ''' strOrderBy is appended as raw SQL text after ORDER BY, for example "[fldProductTypeOrder],
-    ''' [fldProductTypeDescription]". It is not a parameter, so it must be a valid column list. An
-    ''' empty string leaves "ORDER BY " with nothing after it, and the query fails with a wrapped
-    ''' ApplicationException.
+    ''' [fldProductTypeDescription]". It is not a parameter, so it must be a valid column list.
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtProductType
         Using clsPerformance As New modPerformance.TraceObject
@@ -314,7 +312,7 @@ Partial Public NotInheritable Class clsDbProductType
 
             Try
                 ' Define the SQL statement to execute.
-                strSQL = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " & strOrderBy
+                strSQL = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open the connection and execute.
                 Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)
@@ -412,7 +410,7 @@ Partial Public NotInheritable Class clsDbProductType
                 If strParamList.Count > 0 Then strCommand = strCommand & " WHERE " & Join(strParamList.ToArray, " AND ")
                 ' Must come after the WHERE clause, because SQL rejects a WHERE that follows ORDER
                 ' BY. strOrderBy follows the same rules as in GetDataTableSort.
-                strCommand = strCommand & " ORDER BY " & strOrderBy
+                strCommand = strCommand & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open the connection and execute.
                 Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)
@@ -517,7 +515,7 @@ Partial Public NotInheritable Class clsDbProductType
                     End If
                 Next
                 If strParamList.Count > 0 Then strCommand = strCommand & " WHERE " & Join(strParamList.ToArray, " AND ")
-                strCommand = strCommand & " ORDER BY " & strOrderBy
+                strCommand = strCommand & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open the connection and execute.
                 Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)
@@ -591,7 +589,7 @@ Partial Public NotInheritable Class clsDbProductType
 
             Try
                 ' Define the SQL statement to execute.
-                strSQL = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & strOrderBy
+                strSQL = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Open the connection and execute.
                 Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)

@@ -15,9 +15,8 @@ Partial Public NotInheritable Class clsDbProductType
 			Dim objDsProductType As clsDsProductType
 			Try
 				' strOrderBy is appended verbatim and must be a complete ORDER BY list, such
-				' as "[fldProductTypeOrder], [fldProductTypeDescription]". An empty string
-				' leaves a bare ORDER BY, which SQL Server rejects.
-				Dim strSQL As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " & strOrderBy
+				' as "[fldProductTypeOrder], [fldProductTypeDescription]".
+				Dim strSQL As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConnection As New SqlConnection(modGlobals.g_strConnectionString)
 					' Because the connection is already open, Fill leaves it open. The Using
 					' block closes it even when Fill throws.
@@ -132,7 +131,7 @@ Partial Public NotInheritable Class clsDbProductType
 				End If
 				' ORDER BY must follow the WHERE clause, so it is appended only after the
 				' filter has been built.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConnection As New SqlConnection(modGlobals.g_strConnectionString)
 					sqlConnection.Open()
 					Using sqlCommand As New SqlCommand(strSQL, sqlConnection)
@@ -232,7 +231,7 @@ Partial Public NotInheritable Class clsDbProductType
 				If asQuery.Count > 0 Then
 					strSQL &= " WHERE " & Join(asQuery.ToArray(), " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConnection As New SqlConnection(modGlobals.g_strConnectionString)
 					sqlConnection.Open()
 					Using sqlCommand As New SqlCommand(strSQL, sqlConnection)
@@ -294,7 +293,7 @@ Partial Public NotInheritable Class clsDbProductType
 		Using objMethodBase As New modPerformance.TraceObject()
 			Dim objDsProductType As clsDsProductType
 			Try
-				Dim strSQL As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using sqlConnection As New SqlConnection(modGlobals.g_strConnectionString)
 					sqlConnection.Open()
 					Using sqlCommand As New SqlCommand(strSQL, sqlConnection)

@@ -38,11 +38,9 @@ Partial Public NotInheritable Class clsDbProductType
                 ' parameters there is no WHERE clause and every row is returned.
                 If clsParts.Count > 0 Then strSql &= " WHERE " & Join(clsParts.ToArray, " AND ")
 
-                ' strOrderBy is inserted as written and must hold at least one column, for example
-                ' "[fldProductTypeOrder], [fldProductTypeDescription]". An empty value leaves
-                ' "ORDER BY" with nothing after it, which the server rejects. That rejection
-                ' surfaces as the ApplicationException below.
-                strSql &= " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as written, for example
+                ' "[fldProductTypeOrder], [fldProductTypeDescription]".
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqCommand As New SqlCommand(strSql, scConnection)
                     ' The timeout is in seconds. A query still running after 60 seconds raises a
@@ -111,8 +109,7 @@ Partial Public NotInheritable Class clsDbProductType
     End Function
 
     ''' <summary>
-    ''' Uses the same id filter as GetDataSet, with strOrderBy appended as written. strOrderBy
-    ''' cannot be empty, because "ORDER BY" must be followed by at least one column.
+    ''' Uses the same id filter as GetDataSet, with strOrderBy appended as written.
     ''' </summary>
     Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, intfldProductTypeID As Integer) As clsDsProductType
         Using mtTrace As New modPerformance.TraceObject
@@ -121,7 +118,7 @@ Partial Public NotInheritable Class clsDbProductType
                 strSql = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], " _
                     & "[fldProductTypeIsSubOp], [ProductExoGroupID] " _
                     & "FROM [ProductType] " _
-                    & "WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & strOrderBy
+                    & "WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqCommand As New SqlCommand(strSql, scConnection)
                     sqCommand.CommandTimeout = 60
@@ -443,8 +440,7 @@ Partial Public NotInheritable Class clsDbProductType
     End Function
 
     ''' <summary>
-    ''' Reads all rows, ordered by strOrderBy as written. As with the other sorted reads, strOrderBy
-    ''' must name at least one column.
+    ''' Reads all rows, ordered by strOrderBy as written.
     ''' </summary>
     Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDtProductType
         Using mtTrace As New modPerformance.TraceObject
@@ -452,7 +448,7 @@ Partial Public NotInheritable Class clsDbProductType
                 Dim strSql As String
                 strSql = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], " _
                     & "[fldProductTypeIsSubOp], [ProductExoGroupID] " _
-                    & "FROM [ProductType] ORDER BY " & strOrderBy
+                    & "FROM [ProductType] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     sqCommand.CommandTimeout = 60
@@ -532,7 +528,7 @@ Partial Public NotInheritable Class clsDbProductType
 
                 ' This must run after the WHERE clause is added. Appending it earlier would place
                 ' ORDER BY before WHERE, which SQL Server rejects.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqCommand As New SqlCommand(strSql, scConnection, stTransaction)
                     sqCommand.CommandTimeout = 60

@@ -175,12 +175,11 @@ Partial Public NotInheritable Class clsDbProductType
           End If
         Next
         ' The ORDER BY is appended after the WHERE, and strOrderBy is copied in verbatim. It must
-        ' be a valid T-SQL sort list such as "[fldProductTypeOrder] ASC". An empty string leaves a
-        ' bare ORDER BY, which SQL Server rejects, and that error reaches the caller wrapped.
+        ' be a valid T-SQL sort list such as "[fldProductTypeOrder] ASC".
         If aslWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aslWhere.ToArray, " AND ")
 
         '  Check for order by
-        strSql = strSql & " ORDER BY " & strOrderBy
+        strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         '  Create command and add parameters
         Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -323,12 +322,12 @@ Partial Public NotInheritable Class clsDbProductType
                                  "[fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] " & _
                                "FROM [ProductType] " & _
                                "WHERE [fldProductTypeID] = @fldProductTypeID " & _
-                               "ORDER BY " & strOrderBy
+                               "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         '  Create command and add parameters
         Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
           ' strOrderBy is appended verbatim after the WHERE on the key, so it must be a valid sort
-          ' list; an empty string makes SQL Server reject the statement.
+          ' list.
           scmCommand.CommandTimeout = 60
           ' AddWithValue infers SqlDbType.Int from the Integer.
           scmCommand.Parameters.AddWithValue("@fldProductTypeID", intfldProductTypeID)
@@ -469,12 +468,12 @@ Partial Public NotInheritable Class clsDbProductType
         Dim strSql As String = "SELECT " & _
                                  "[fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] " & _
                                "FROM [ProductType] " & _
-                               "ORDER BY " & strOrderBy
+                               "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         '  Create command and add parameters
         Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
           ' strOrderBy was appended verbatim, so it must be a valid sort list such as
-          ' "[fldProductTypeOrder] ASC"; an empty string makes SQL Server reject the statement.
+          ' "[fldProductTypeOrder] ASC".
           scmCommand.CommandTimeout = 60
 
           '  Open data adapter
@@ -639,7 +638,7 @@ Partial Public NotInheritable Class clsDbProductType
         If aslWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aslWhere.ToArray, " AND ")
 
         '  Check for order by
-        strSql = strSql & " ORDER BY " & strOrderBy
+        strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         '  Create command and add parameters
         Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)
@@ -817,7 +816,7 @@ Partial Public NotInheritable Class clsDbProductType
         If aslWhere.Count > 0 Then strSql = strSql & " WHERE " & Join(aslWhere.ToArray, " AND ")
 
         '  Check for order by
-        strSql = strSql & " ORDER BY " & strOrderBy
+        strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         '  Create command and add parameters
         Using scmCommand As New SqlClient.SqlCommand(strSql, scConnection, stTransaction)

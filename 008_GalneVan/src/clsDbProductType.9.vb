@@ -28,7 +28,7 @@ Partial Public NotInheritable Class clsDbProductType
 			' 30 seconds.
 			Try
 				' Create the query as string
-				Dim strSQL1 As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " + strOrderBy
+				Dim strSQL1 As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] WHERE [fldProductTypeID] = @fldProductTypeID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Initialise the command object with the SQL string
 				Using scCommand As New SqlCommand(strSQL1, scConnection)
@@ -120,7 +120,7 @@ Partial Public NotInheritable Class clsDbProductType
 
 			Try
 				' Create the query as string
-				Dim strSQL1 As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " + strOrderBy
+				Dim strSQL1 As String = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp], [ProductExoGroupID] FROM [ProductType] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Initialise the command object with the SQL string
 				Using scCommand As New SqlCommand(strSQL1, scConnection, stTransaction)
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class clsDbProductType
 
 				' strOrderBy is appended as SQL text after the WHERE clause, not passed as a
 				' parameter, so it must itself be a valid ORDER BY list of ProductType columns.
-				strSQL += " ORDER BY " + strOrderBy
+				strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Initialise the command object with the SQL string
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
@@ -422,7 +422,7 @@ Partial Public NotInheritable Class clsDbProductType
 				' strOrderBy is appended as SQL text after the WHERE clause, not passed as a
 				' parameter, so it must itself be a valid ORDER BY list of ProductType columns,
 				' for example "[fldProductTypeOrder], [fldProductTypeDescription]".
-				strSQL += " ORDER BY " + strOrderBy
+				strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Initialise the command object with the SQL string
 				Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)

@@ -94,9 +94,8 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                 Next
                 If lstrQuery.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstrQuery.ToArray, " AND ")
                 ' strOrderBy is appended exactly as given, so it must be a complete SQL ordering
-                ' list such as "[Age] DESC, [SaleID]". An empty or Nothing value leaves "ORDER BY"
-                ' with nothing after it, and the query fails when run.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' list such as "[Age] DESC, [SaleID]".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)
@@ -208,7 +207,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                 If lstrQuery.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstrQuery.ToArray, " AND ")
                 ' Appended after the WHERE clause because SQL requires ORDER BY to come last. A
                 ' blank strOrderBy makes the query invalid.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)
@@ -285,7 +284,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                 Dim strSQL As String
                 ' Only the id is passed as a parameter; the ordering text becomes part of the SQL
                 ' itself.
-                strSQL = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & strOrderBy
+                strSQL = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)
@@ -357,13 +356,13 @@ Partial Public NotInheritable Class clsDbSaleDemographic
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String) As clsDsSaleDemographic
 
         ' Same as GetDataSet() but sorted by strOrderBy, which is placed straight into the SQL. It
-        ' must therefore be a valid ordering list and not empty.
+        ' must therefore be a valid ordering list.
         Using otiTrace As GalneVan.modPerformance.TraceObject = New GalneVan.modPerformance.TraceObject()
 
             Try
                 ' Get the command object
                 Dim strSQL As String
-                strSQL = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] ORDER BY " & strOrderBy
+                strSQL = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)
@@ -465,7 +464,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                     End If
                 Next
                 If lstrQuery.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstrQuery.ToArray, " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)
@@ -576,7 +575,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                     End If
                 Next
                 If lstrQuery.Count > 0 Then strSQL = strSQL & " WHERE " & Join(lstrQuery.ToArray, " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConn As New System.Data.SqlClient.SqlConnection(g_strConnectionString)
                     sqlConn.Open()
                     Using sqlcomm As New System.Data.SqlClient.SqlCommand(strSQL, sqlConn)

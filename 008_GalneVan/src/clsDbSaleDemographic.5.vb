@@ -85,7 +85,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                "[Gender], " & _
                "[Age] " & _
                "FROM [SaleDemographic] " & _
-               "WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & strOrderBy
+               "WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
@@ -178,7 +178,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                "[Gender], " & _
                "[Age] " & _
                "FROM [SaleDemographic] " & _
-               "ORDER BY " & strOrderBy
+               "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
             ' This check must run before the concatenation on the next line, which is the only
             ' point where unchecked text could enter the statement.
             CheckOrderByClause(strOrderBy)
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
@@ -451,7 +451,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
             ' The same rule as in GetDataSetSort applies: the list is checked before it is
             ' appended.
             CheckOrderByClause(strOrderBy)
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60
@@ -539,7 +539,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                "[Gender], " & _
                "[Age] " & _
                "FROM [SaleDemographic] " & _
-               "WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & strOrderBy
+               "WHERE [SaleDemographicID] = @SaleDemographicID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As New SqlCommand(strSQL, scConnection)
                scCommand.CommandTimeout = 60

@@ -263,11 +263,10 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                     Dim strSQL As String
 
                     ' strOrderBy is appended verbatim, so it must be a valid ORDER BY list such as
-                    ' "[Age] DESC". An empty string or Nothing leaves a bare "ORDER BY", and the
-                    ' command fails with an ApplicationException.
+                    ' "[Age] DESC".
                     strSQL = _
                         "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic]" & _
-                             " ORDER BY " & strOrderBy
+                             " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60
@@ -412,8 +411,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                     End If
 
                     ' ORDER BY must follow WHERE, so it is appended after the filter clauses.
-                    ' strOrderBy must be non-empty.
-                    strSQL &= " ORDER BY " & strOrderBy
+                    strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60
@@ -563,8 +561,8 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 
                     End If
 
-                    ' Appended after WHERE; an empty strOrderBy makes the statement invalid.
-                    strSQL &= " ORDER BY " & strOrderBy
+                    ' Appended after WHERE.
+                    strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60
@@ -674,12 +672,10 @@ Partial Public NotInheritable Class clsDbSaleDemographic
                 Try
                     Dim strSQL As String
 
-                    ' A bare "ORDER BY" caused by an empty strOrderBy fails even though the key
-                    ' filter is valid.
                     strSQL = _
                         "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic]" & _
                             " WHERE [SaleDemographicID] = @SaleDemographicID" & _
-                             " ORDER BY " & strOrderBy
+                             " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60
@@ -793,7 +789,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 
                     strSQL = _
                         "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic]" & _
-                             " ORDER BY " & strOrderBy
+                             " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60
@@ -936,9 +932,8 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 
                     End If
 
-                    ' Must come after the WHERE clause; an empty strOrderBy makes the command
-                    ' fail.
-                    strSQL &= " ORDER BY " & strOrderBy
+                    ' Must come after the WHERE clause.
+                    strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                     Using cmCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                         cmCommand.CommandTimeout = 60

@@ -12,14 +12,13 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 	Friend Shared Sub FillSort(dsDataSet As DataSet, strOrderBy As String, scConnection As SqlConnection)
 
 		' The strOrderBy text goes into the SQL exactly as given, so it must be a valid column
-		' list such as "[SaleID], [Age]". An empty string leaves a bare ORDER BY, which the server
-		' rejects; the caller then gets the wrapped ApplicationException below.
+		' list such as "[SaleID], [Age]".
 		Using objTrace As New modPerformance.TraceObject
 
 			Try
 				Dim strSql As String
 				strSql = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] " &
-						 "ORDER BY " & strOrderBy
+						 "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' No transaction is attached here. If scConnection has a pending local
 				' transaction, SqlClient refuses to run the command, so use the stTransaction
 				' overloads in that case.
@@ -143,7 +142,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 
 				' ORDER BY must follow WHERE in SQL, so it is appended only after the criteria are
 				' joined.
-				strSql = strSql & " ORDER BY " & strOrderBy
+				strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSql, scConnection)
 					cmCommand.CommandTimeout = 60
@@ -256,7 +255,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 					strSql = strSql & " WHERE " & Join(aValues.ToArray(), " AND ")
 				End If
 
-				strSql = strSql & " ORDER BY " & strOrderBy
+				strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSql, scConnection)
 					cmCommand.CommandTimeout = 60
@@ -331,7 +330,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 				Dim strSql As String
 				strSql = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] " & _
 							 "WHERE [SaleDemographicID] = @SaleDemographicID " & _
-							 "ORDER BY " & strOrderBy
+							 "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmCommand As New SqlCommand(strSql, scConnection)
 					cmCommand.CommandTimeout = 60
 					cmCommand.Parameters.AddWithValue("@SaleDemographicID", intSaleDemographicID)
@@ -400,7 +399,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 			Try
 				Dim strSql As String
 				strSql = "SELECT [SaleDemographicID], [SaleID], [IsGroup], [Gender], [Age] FROM [SaleDemographic] " & _
-							 "ORDER BY " & strOrderBy
+							 "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
 					Using daAdaptor As New SqlDataAdapter(cmCommand)
@@ -500,7 +499,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 					strSql = strSql & " WHERE " & Join(aValues.ToArray(), " AND ")
 				End If
 
-				strSql = strSql & " ORDER BY " & strOrderBy
+				strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60
@@ -608,7 +607,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
 					strSql = strSql & " WHERE " & Join(aValues.ToArray(), " AND ")
 				End If
 
-				strSql = strSql & " ORDER BY " & strOrderBy
+				strSql = strSql & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmCommand.CommandTimeout = 60

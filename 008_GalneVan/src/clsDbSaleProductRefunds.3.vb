@@ -37,9 +37,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
 
-                ' An empty strOrderBy leaves a bare ORDER BY, which the server rejects. That error
-                ' surfaces as the wrapped ApplicationException below.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -201,7 +199,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
                 ' ORDER BY must follow WHERE in the SQL text, so this append has to stay after the
                 ' filter step.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -308,7 +306,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
             Try
                 ' strOrderBy is concatenated into the SQL text, unlike the ID, which is sent as a
                 ' parameter.
-                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] WHERE [SaleProductRefundID] = @SaleProductRefundID ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] WHERE [SaleProductRefundID] = @SaleProductRefundID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -403,8 +401,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
     End Function
 
     ''' <summary>
-    ''' All rows, ordered by strOrderBy inserted verbatim. An empty value leaves a bare ORDER BY and
-    ''' fails on the server.
+    ''' All rows, ordered by strOrderBy inserted verbatim.
     ''' </summary>
     Friend Shared Function GetDataSetSort(strOrderBy As String) As clsDsSaleProductRefunds
         Using objTrace As New modPerformance.TraceObject
@@ -412,7 +409,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
             Dim oSaleProductRefunds As clsDsSaleProductRefunds
 
             Try
-                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -546,7 +543,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -686,7 +683,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
 
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -790,7 +787,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
             Dim oSaleProductRefunds As clsDsSaleProductRefunds
 
             Try
-                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] WHERE [SaleProductRefundID] = @SaleProductRefundID ORDER BY " & strOrderBy
+                Dim strSql As String = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds] WHERE [SaleProductRefundID] = @SaleProductRefundID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
 

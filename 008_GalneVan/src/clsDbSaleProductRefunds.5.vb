@@ -64,7 +64,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason]" & _
                     " FROM [SaleProductRefunds]" & _
                     " WHERE [SaleProductRefundID] = @SaleProductRefundID" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' This allows 60 seconds for the query.
                 Using scmCommand As New SqlCommand(strCommand, scConnection)
@@ -147,7 +147,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 Dim strCommand As String = _
                     "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason]" & _
                     " FROM [SaleProductRefunds]" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strCommand, scConnection)
                     scmCommand.CommandTimeout = 60
@@ -275,7 +275,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 ' The sort is appended last, after the optional WHERE clause. strOrderBy goes into
                 ' the command as literal SQL text, not as a parameter, so it must be a valid ORDER
                 ' BY list such as "[SaleID] DESC".
-                strCommand &= " ORDER BY " & strOrderBy
+                strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strCommand, scConnection)
                     scmCommand.CommandTimeout = 60
@@ -407,7 +407,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     strCommand &= " WHERE " & Join(lstParams.ToArray, " AND ")
                 End If
                 ' strOrderBy is added last, so it cannot be placed before WHERE.
-                strCommand &= " ORDER BY " & strOrderBy
+                strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strCommand, scConnection)
                     scmCommand.CommandTimeout = 60
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                     "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason]" & _
                     " FROM [SaleProductRefunds]" & _
                     " WHERE [SaleProductRefundID] = @SaleProductRefundID" & _
-                    " ORDER BY " & strOrderBy
+                    " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strCommand, scConnection)
                     scmCommand.CommandTimeout = 60

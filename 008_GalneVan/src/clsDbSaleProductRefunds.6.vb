@@ -301,12 +301,11 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 Dim strSQL As String
 
                 ' strOrderBy is placed in the SQL verbatim, e.g. "[SaleID] DESC,
-                ' [SaleProductRefundID]". An empty string leaves a bare ORDER BY, which the server
-                ' rejects, and that comes back as the wrapped error.
+                ' [SaleProductRefundID]".
                 strSQL = "" & _
                    "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] " & _
                    "FROM [SaleProductRefunds]" & _
-                   " ORDER BY " & strOrderBy
+                   " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -434,7 +433,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 ' ORDER BY must come after the WHERE clause in SQL, so it is appended only once
                 ' the filters are in place. With no parameters it follows the FROM clause
                 ' directly.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -567,9 +566,8 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
             If aslParamList.Count > 0 Then
                strSQL &= " WHERE " & Join(aslParamList.ToArray(), " AND ")
             End If
-            ' The sort text goes in verbatim and follows the WHERE clause. An empty value produces
-            ' an invalid statement.
-            strSQL &= " ORDER BY " & strOrderBy
+            ' The sort text goes in verbatim and follows the WHERE clause.
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
@@ -668,7 +666,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                    "WHERE [SaleProductRefundID] = @SaleProductRefundID"
                 ' ORDER BY is appended after the WHERE clause. The trailing space before it
                 ' matters, because the filter string ends without one.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -764,7 +762,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 strSQL = "" & _
                    "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] " & _
                    "FROM [SaleProductRefunds]" & _
-                   " ORDER BY " & strOrderBy
+                   " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60

@@ -102,9 +102,8 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
                 ' ORDER BY has to come after the WHERE clause. strOrderBy is inserted as SQL text,
                 ' not bound as a parameter, so it must be a valid ORDER BY list such as "[SaleID]
-                ' DESC". An empty string leaves a bare ORDER BY that SQL Server rejects, and that
-                ' reaches the caller as ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -216,7 +215,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
                 ' The sort text is appended after the WHERE clause and inserted as it stands, so
                 ' it must be valid ORDER BY text.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -448,9 +447,8 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
             Try
                 Dim strSQL As String
                 strSQL = "SELECT [SaleProductRefundID], [SaleID], [SaleProductID], [RefundReason] FROM [SaleProductRefunds]"
-                ' strOrderBy is inserted as SQL text, so it must be a valid ORDER BY list. An
-                ' empty string makes the statement fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as SQL text, so it must be a valid ORDER BY list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using scmCommand As New SqlCommand(strSQL, scConnection)
@@ -548,7 +546,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
                 End If
 
                 ' ORDER BY must follow the WHERE clause, and the text is inserted as it stands.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

@@ -46,7 +46,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 
 				' strOrderBy is inserted as SQL text, not as a parameter, so it must already be a
 				' valid ORDER BY list such as "[SaleID]".
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
 				' When stTransaction is given, it must belong to scConnection.

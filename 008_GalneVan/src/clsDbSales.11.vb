@@ -13,8 +13,7 @@ Partial Public NotInheritable Class clsDbSales
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, _
                                           ByVal scConnection As SqlClient.SqlConnection) As clsDsSales
         ' strOrderBy is appended to the SQL as text, not as a parameter. It must therefore be a
-        ' complete ORDER BY list such as "[fldSaleDateTime] DESC". An empty string leaves "ORDER
-        ' BY" with nothing after it, so the query fails.
+        ' complete ORDER BY list such as "[fldSaleDateTime] DESC".
         Using TraceObject As New modPerformance.TraceObject
 
             Try
@@ -29,7 +28,7 @@ Partial Public NotInheritable Class clsDbSales
                     "[fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], " & _
                     "[SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] " & _
                     "FROM [Sales] " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection)
                     ' The timeout is in seconds; the SqlCommand default is 30.
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class clsDbSales
                 End If
                 ' ORDER BY must follow WHERE, so it is appended only after the filter has been
                 ' added.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
@@ -272,7 +271,7 @@ Partial Public NotInheritable Class clsDbSales
                     strSql &= " WHERE " & Join(lstrWhere.ToArray, " AND ")
                 End If
                 ' ORDER BY is added last because it must follow the WHERE clause.
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
@@ -375,7 +374,7 @@ Partial Public NotInheritable Class clsDbSales
                     "[SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] " & _
                     "FROM [Sales] " & _
                     "WHERE [fldSaleID] = @fldSaleID " & _
-                    "ORDER BY " & strOrderBy
+                    "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As SqlClient.SqlCommand = New SqlClient.SqlCommand(strSql, scConnection)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@fldSaleID", lngfldSaleID)

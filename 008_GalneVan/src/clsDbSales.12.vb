@@ -248,8 +248,7 @@ Partial Public NotInheritable Class clsDbSales
     End Function
     ''' <summary>
     ''' Returns every sale sorted by strOrderBy, which is appended to the query as raw SQL text. It
-    ''' must therefore be a complete ORDER BY list such as "[fldSaleDateTime] DESC". An empty string
-    ''' leaves a bare ORDER BY, and the syntax error is reported as ApplicationException.
+    ''' must therefore be a complete ORDER BY list such as "[fldSaleDateTime] DESC".
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction) As clsDtSales
         Using ptTrace As New TraceObject
@@ -284,7 +283,7 @@ Partial Public NotInheritable Class clsDbSales
                                                 "[LastExportError], " & _
                                                 "[SmsOrderID] " & _
                                                 "FROM [Sales] " & _
-                                                "ORDER BY " & strOrderBy
+                                                "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 'Execute the query
                 Using command As New SqlCommand(strCommand, scConnection, stTransaction)
                     command.CommandTimeout = 60
@@ -432,7 +431,7 @@ Partial Public NotInheritable Class clsDbSales
                     strCommand &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
                 'Add the order by
-                strCommand &= " ORDER BY " & strOrderBy
+                strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 'Execute the query
                 Using command As New SqlCommand(strCommand, scConnection, stTransaction)
                     command.CommandTimeout = 60
@@ -584,13 +583,12 @@ Partial Public NotInheritable Class clsDbSales
                     End If
                 Next
                 ' The WHERE clause is joined before ORDER BY is appended, to keep the clause order
-                ' SQL Server requires. An empty strOrderBy leaves a bare "ORDER BY", and the
-                ' resulting syntax error comes back wrapped in ApplicationException.
+                ' SQL Server requires.
                 If lstWhere.Count > 0 Then
                     strCommand &= " WHERE " & Join(lstWhere.ToArray(), " AND ")
                 End If
                 'Add the order by
-                strCommand &= " ORDER BY " & strOrderBy
+                strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 'Execute the query
                 Using command As New SqlCommand(strCommand, scConnection, stTransaction)
                     command.CommandTimeout = 60
@@ -710,7 +708,7 @@ Partial Public NotInheritable Class clsDbSales
                                                 "[LastExportError], " & _
                                                 "[SmsOrderID] " & _
                                                 "FROM [Sales] WHERE [fldSaleID] = @fldSaleID " & _
-                                                "ORDER BY " & strOrderBy
+                                                "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 'Execute the query
                 Using command As New SqlCommand(strCommand, scConnection, stTransaction)
                     command.CommandTimeout = 60
@@ -830,7 +828,7 @@ Partial Public NotInheritable Class clsDbSales
                                                 "[LastExportError], " & _
                                                 "[SmsOrderID] " & _
                                                 "FROM [Sales] " & _
-                                                "ORDER BY " & strOrderBy
+                                                "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 'Execute the query
                 Using command As New SqlCommand(strCommand, scConnection, stTransaction)
                     command.CommandTimeout = 60

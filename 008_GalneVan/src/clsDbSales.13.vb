@@ -83,8 +83,8 @@ Partial Public NotInheritable Class clsDbSales
                     strSQL = strSQL & " WHERE " & Join(lststrWhere.ToArray, " AND ")
                 End If
                 ' strOrderBy goes into the SQL text as written, so it must be a valid column list
-                ' such as "[fldSaleDateTime] DESC". An empty string gives a syntax error.
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                ' such as "[fldSaleDateTime] DESC".
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -179,7 +179,7 @@ Partial Public NotInheritable Class clsDbSales
                 If lststrWhere.Count > 0 Then
                     strSQL = strSQL & " WHERE " & Join(lststrWhere.ToArray, " AND ")
                 End If
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmd As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmd.CommandTimeout = 60
@@ -386,7 +386,7 @@ Partial Public NotInheritable Class clsDbSales
                 Dim strSQL As String
 
                 ' strOrderBy is appended unchanged, with the same rules as in GetDataSetSort.
-                strSQL = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & strOrderBy
+                strSQL = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
                     Using cmd As New SqlClient.SqlCommand(strSQL, scConnection)

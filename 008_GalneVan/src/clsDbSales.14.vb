@@ -43,9 +43,8 @@ Partial Public NotInheritable Class clsDbSales
                 End If
 
                 ' strOrderBy is pasted into the SQL as it stands and must be a complete sort list,
-                ' such as "[fldSaleDateTime] DESC". An empty string leaves a bare ORDER BY, which
-                ' the server rejects.
-                tSQLQuery &= " ORDER BY " & strOrderBy
+                ' such as "[fldSaleDateTime] DESC".
+                tSQLQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' A new connection is opened from g_strConnectionString for each call and released
                 ' by the Using blocks.
@@ -177,7 +176,7 @@ Partial Public NotInheritable Class clsDbSales
 
                 ' The sort is appended after the WHERE clause, as SQL requires; strOrderBy must be
                 ' a complete sort list.
-                tSQLQuery &= " ORDER BY " & strOrderBy
+                tSQLQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using tSQLConnection As New SqlClient.SqlConnection(g_strConnectionString)
 
@@ -252,7 +251,7 @@ Partial Public NotInheritable Class clsDbSales
         Using tLog As New modPerformance.TraceObject()
             Try
                 Dim strQuery As String
-                strQuery = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] WHERE [fldSaleID] = @fldSaleID ORDER BY " & strOrderBy
+                strQuery = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] WHERE [fldSaleID] = @fldSaleID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConn As New SqlConnection(g_strConnectionString)
 
@@ -321,7 +320,7 @@ Partial Public NotInheritable Class clsDbSales
         Using tLog As New modPerformance.TraceObject()
             Try
                 Dim strQuery As String
-                strQuery = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & strOrderBy
+                strQuery = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode], [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID], [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber], [fldSaleMarkDown], [fldSaleComputerName], [fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], [fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], [fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSel As New SqlCommand(strQuery, scConnection)
                     cmdSel.CommandTimeout = 60
@@ -411,7 +410,7 @@ Partial Public NotInheritable Class clsDbSales
                     tSQLQuery &= " WHERE " & Join(tSQLWhere.ToArray(), " AND ")
                 End If
 
-                tSQLQuery &= " ORDER BY " & strOrderBy
+                tSQLQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSel As New SqlCommand(tSQLQuery, scConnection)
                     cmdSel.CommandTimeout = 60
@@ -500,7 +499,7 @@ Partial Public NotInheritable Class clsDbSales
                     tSQLQuery &= " WHERE " & Join(tSQLWhere.ToArray(), " AND ")
                 End If
 
-                tSQLQuery &= " ORDER BY " & strOrderBy
+                tSQLQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSel As New SqlCommand(tSQLQuery, scConnection)
                     cmdSel.CommandTimeout = 60

@@ -238,9 +238,7 @@ Partial Public NotInheritable Class clsDbSales
             Try
                 Dim strSQL As String
                 ' strOrderBy is added to the SQL text exactly as given, so it must be a valid
-                ' ORDER BY list, for example "[fldSaleDateTime] DESC, [fldSaleID]". An empty
-                ' string leaves "ORDER BY" with nothing after it, and the resulting SQL error is
-                ' wrapped below.
+                ' ORDER BY list, for example "[fldSaleDateTime] DESC, [fldSaleID]".
                 strSQL = "SELECT [fldSaleID], [fldSaleDateTime], [fldOperatorCode]" +
                     ", [fldCustomerID], [fldSaleMoneyReceived], [fldDiscountResonID]" +
                     ", [fldDiscountTypeID], [fldSaleDiscount], [fldSaleInvoiceNumber]" +
@@ -249,7 +247,7 @@ Partial Public NotInheritable Class clsDbSales
                     ", [fldSalePostcode], [fldSaleComplete], [fldSaleInTender]" +
                     ", [fldSaleTaxTotal], [fldSaleExported], [SaleNotes]" +
                     ", [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID]" +
-                    ", [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " + strOrderBy
+                    ", [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()
@@ -388,7 +386,7 @@ Partial Public NotInheritable Class clsDbSales
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' conditions have been added. strOrderBy is inserted as plain text and must be a
                 ' valid column list.
-                strSQL += " ORDER BY " + strOrderBy
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()
@@ -533,9 +531,8 @@ Partial Public NotInheritable Class clsDbSales
                     strSQL += " WHERE " + Join(lstWhere.ToArray, " AND ")
                 End If
 
-                ' The sort is appended after the WHERE clause. An empty or invalid strOrderBy
-                ' causes a SQL syntax error, which is wrapped by the handler below.
-                strSQL += " ORDER BY " + strOrderBy
+                ' The sort is appended after the WHERE clause.
+                strSQL += " ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()
@@ -640,7 +637,7 @@ Partial Public NotInheritable Class clsDbSales
                     ", [fldSalePostcode], [fldSaleComplete], [fldSaleInTender]" +
                     ", [fldSaleTaxTotal], [fldSaleExported], [SaleNotes]" +
                     ", [SaleInTenderTimestampUtc], [TableID], [LoyaltyCardID]" +
-                    ", [LastExportError], [SmsOrderID] FROM [Sales] WHERE [fldSaleID] = @fldSaleID ORDER BY " + strOrderBy
+                    ", [LastExportError], [SmsOrderID] FROM [Sales] WHERE [fldSaleID] = @fldSaleID ORDER BY " + If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()

@@ -29,7 +29,7 @@ Partial Public NotInheritable Class clsDbSales
                 "[fldSalesShiftID], [fldSaleGrandTotalEx], [fldSaleHoldComment], [fldSaledHold], " & _
                 "[fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], " & _
                 "[fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], " & _
-                "[LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & strOrderBy
+                "[LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' A new connection is made for each call from g_strConnectionString and disposed
                 ' on every path.
@@ -194,9 +194,8 @@ Partial Public NotInheritable Class clsDbSales
                 ' sort text is added.
                 If Filters.Count > 0 Then strSelect &= " WHERE " & Join(Filters.ToArray, " AND ")
                 ' The sort text is appended after the WHERE clause exactly as given, such as
-                ' "[fldSaleDateTime] DESC, [fldSaleID]". An empty string leaves a bare ORDER BY
-                ' and the query fails.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' "[fldSaleDateTime] DESC, [fldSaleID]".
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection _
                     (g_strConnectionString)
@@ -346,7 +345,7 @@ Partial Public NotInheritable Class clsDbSales
 
                 If Filters.Count > 0 Then strSelect &= " WHERE " & Join(Filters.ToArray, " AND ")
                 ' LIKE and "=" filters are complete before the sort text is appended.
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection _
                     (g_strConnectionString)
@@ -463,7 +462,7 @@ Partial Public NotInheritable Class clsDbSales
                 "[fldSalePostcode], [fldSaleComplete], [fldSaleInTender], [fldSaleTaxTotal], " & _
                 "[fldSaleExported], [SaleNotes], [SaleInTenderTimestampUtc], [TableID], " & _
                 "[LoyaltyCardID], [LastExportError], [SmsOrderID] FROM [Sales] WHERE [fldSaleID] = @fldSaleID ORDER BY " & _
-                strOrderBy
+                If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection _
                 (g_strConnectionString)

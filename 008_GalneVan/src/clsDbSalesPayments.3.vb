@@ -33,7 +33,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
                 ' ORDER BY has to follow the WHERE clause, so it is appended only after the filter
                 ' is complete.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -160,7 +160,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
 
                 ' Appended after the WHERE clause, which SQL requires.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -239,7 +239,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                 'Obtain records from database generating an ordered DataSet
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _
                     "FROM [SalesPayments] " & _
-                    "WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+                    "WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -623,7 +623,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                 'Obtain records from database generating a sorted DataTable
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _
                                         "FROM [SalesPayments] " & _
-                                        "ORDER BY " & strOrderBy
+                                        "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60

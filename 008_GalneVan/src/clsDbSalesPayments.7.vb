@@ -38,10 +38,8 @@ Partial Public NotInheritable Class clsDbSalesPayments
 					strSelectSQL &= " WHERE " & Join(strWhereClauses.ToArray, " AND ")
 				End If
 
-				' The sort text is appended exactly as given, for example "fldPaymentID DESC". An
-				' empty or Nothing value leaves a bare ORDER BY, which fails at Fill and is
-				' reported as a retrieval error.
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				' The sort text is appended exactly as given, for example "fldPaymentID DESC".
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -181,7 +179,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 					strSelectSQL &= " WHERE " & Join(strWhereClauses.ToArray, " AND ")
 				End If
 
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -268,7 +266,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
 				'Build SQL to fill the record set
 
-				Dim strSelectSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSelectSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -355,7 +353,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
 				'Build SQL to fill the record set
 
-				strSelectSQL = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] ORDER BY " & strOrderBy
+				strSelectSQL = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -466,7 +464,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 					strSelectSQL &= " WHERE " & Join(strWhereClauses.ToArray, " AND ")
 				End If
 
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -583,7 +581,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 					strSelectSQL &= " WHERE " & Join(strWhereClauses.ToArray, " AND ")
 				End If
 
-				strSelectSQL &= " ORDER BY " & strOrderBy
+				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -662,7 +660,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
 				'Build SQL to fill the record set
 
-				Dim strSelectSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+				Dim strSelectSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] WHERE [fldSaleID] = @fldSaleID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 
@@ -745,7 +743,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
 
 				'Build SQL to fill the record set
 
-				strSelectSQL = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] ORDER BY " & strOrderBy
+				strSelectSQL = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] FROM [SalesPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'Fill the record set
 

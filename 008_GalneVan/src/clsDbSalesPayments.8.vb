@@ -30,9 +30,8 @@ Partial Public NotInheritable Class clsDbSalesPayments
                 ' With no parameters strSQLWhere stays Nothing, which & treats as an empty string,
                 ' so the query returns every row.
                 If lstWhere.Count > 0 Then strSQLWhere = " WHERE " & Join(lstWhere.ToArray, " AND ")
-                ' strOrderBy is appended verbatim, so it must be a non-empty column list;
-                ' otherwise the statement ends in a bare ORDER BY and fails.
-                strSQL = strSQL & strSQLWhere & " ORDER BY " & strOrderBy
+                ' strOrderBy is appended verbatim, so it must be a column list.
+                strSQL = strSQL & strSQLWhere & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)
                     ' Sixty seconds, double the SqlCommand default of 30.
                     scmSelect.CommandTimeout = 60
@@ -128,7 +127,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                 Next
                 If lstWhere.Count > 0 Then strSQLWhere = " WHERE " & Join(lstWhere.ToArray, " AND ")
                 ' Same LIKE rules as FillLike, followed by the caller's ORDER BY list.
-                strSQL = strSQL & strSQLWhere & " ORDER BY " & strOrderBy
+                strSQL = strSQL & strSQLWhere & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scmSelect As New SqlCommand(strSQL, scConnection, stTransaction)
                     scmSelect.CommandTimeout = 60
                     scmSelect.Parameters.AddRange(aspParams)

@@ -82,9 +82,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
 
                 ' strOrderBy is placed into the SQL text as given, and it has to come after the
                 ' WHERE clause. It must be a column list without the ORDER BY keywords, for
-                ' example "[fldSaleID], [fldSaleProductID] DESC". An empty string or Nothing
-                ' leaves a bare ORDER BY, and the query fails.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' example "[fldSaleID], [fldSaleProductID] DESC".
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strQuery, scConnection)
                     ' Queries get 60 seconds instead of the SqlCommand default of 30.
@@ -218,7 +217,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
                                         "[IsPriceBreak] " & _
                                         "FROM [SalesProducts] " & _
                                         "WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID " & _
-                                        "ORDER BY " & strOrderBy
+                                        "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelectQuery, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -335,7 +334,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
                            "[GiftCardCode], " & _
                            "[IsPriceBreak] " & _
                            "FROM [SalesProducts]" & _
-                           " ORDER BY " & strOrderBy
+                           " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strQuery, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -490,9 +489,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
                     strQuery &= " WHERE " & String.Join(" AND ", aryQueryFilter.ToArray())
                 End If
 
-                ' The sort must come after the WHERE clause. An empty strOrderBy leaves a bare
-                ' ORDER BY and the query fails.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' The sort must come after the WHERE clause.
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strQuery, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -655,9 +653,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
                     strQuery &= " WHERE " & String.Join(" AND ", aryQueryFilter.ToArray())
                 End If
 
-                ' strOrderBy goes after the WHERE clause, as given. An empty value leaves a bare
-                ' ORDER BY and the query fails.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' strOrderBy goes after the WHERE clause, as given.
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strQuery, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -777,7 +774,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
                                         "[GiftCardCode], " & _
                                         "[IsPriceBreak] " & _
                                         "FROM [SalesProducts] " & _
-                                        "WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & strOrderBy
+                                        "WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelectQuery, scConnection)
                     cmdSelect.CommandTimeout = 60

@@ -105,9 +105,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
 
                 ' strOrderBy is written into the SQL text as given, because ORDER BY cannot take a
                 ' parameter. It must be a valid ORDER BY list for this table, e.g.
-                ' "[fldSaleProductID] DESC". An empty string leaves a bare ORDER BY, and the query
-                ' fails with a syntax error that comes back wrapped by the handler below.
-                strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & strOrderBy
+                ' "[fldSaleProductID] DESC".
+                strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -220,8 +219,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
                 Dim strSQL As String
 
                 ' strOrderBy is inserted as SQL text and follows the same rules as in
-                ' GetDataTableSort: a valid ORDER BY list, never empty.
-                strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & strOrderBy
+                ' GetDataTableSort: a valid ORDER BY list.
+                strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -351,9 +350,9 @@ Partial Public NotInheritable Class clsDbSalesProducts
                 ' Filters are placed before ORDER BY, which SQL requires. With no parameters only
                 ' the sort is applied.
                 If aBuffer.Count > 0 Then strSQL += " WHERE " & Join(aBuffer.ToArray(), " AND ")
-                ' strOrderBy is inserted as SQL text, so it must be a valid, non-empty ORDER BY
+                ' strOrderBy is inserted as SQL text, so it must be a valid ORDER BY
                 ' list.
-                strSQL += " ORDER BY " & strOrderBy
+                strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -581,9 +580,9 @@ Partial Public NotInheritable Class clsDbSalesProducts
                 Next
 
                 If aBuffer.Count > 0 Then strSQL += " WHERE " & Join(aBuffer.ToArray(), " AND ")
-                ' strOrderBy is inserted as SQL text after the filters, so it must be a valid,
-                ' non-empty ORDER BY list.
-                strSQL += " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as SQL text after the filters, so it must be a valid
+                ' ORDER BY list.
+                strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
 
@@ -654,9 +653,9 @@ Partial Public NotInheritable Class clsDbSalesProducts
                 Next
 
                 If aBuffer.Count > 0 Then strSQL += " WHERE " & Join(aBuffer.ToArray(), " AND ")
-                ' strOrderBy is inserted as SQL text after the filters, so it must be a valid,
-                ' non-empty ORDER BY list.
-                strSQL += " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as SQL text after the filters, so it must be a valid
+                ' ORDER BY list.
+                strSQL += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection, stTransaction)
 

@@ -57,7 +57,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
         End If
 
         ' Add the ORDER BY clause to the SQL statement
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         ' The adapter opens a closed connection for the fill and closes it again, and leaves an
         ' already open one open. If the connection has a pending transaction, stTransaction must
@@ -367,7 +367,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
         Dim strSQL As String
 
         ' Build the SQL statement with placeholders to receive parameters
-        strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & strOrderBy
+        strSQL = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         ' This is a separate connection with no transaction. It is closed even when the fill
         ' throws.
@@ -466,8 +466,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
   ''' <param name="strOrderBy">The fields to sort by (Used as a pre-prepared part of the SQL statement, so you can add "DESC" etc..</param>
   ''' -----------------------------------------------------------------------------
   Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
-    ' Equality criteria come first, then the sort text is appended. An empty strOrderBy fails the
-    ' query.
+    ' Equality criteria come first, then the sort text is appended.
     Using TraceObject As New modPerformance.TraceObject()   ' Profiling
       Try
         Dim strSQL As String
@@ -488,7 +487,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
           strSQL &= " WHERE " & Join(liCriteria.ToArray, " AND ")
         End If
         ' Add the ORDER BY clause to the SQL statement
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scConnection As New SqlConnection(g_strConnectionString)
           scConnection.Open()
@@ -620,7 +619,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
           strSQL &= " WHERE " & Join(liCriteria.ToArray, " AND ")
         End If
         ' Add the ORDER BY clause to the SQL statement
-        strSQL &= " ORDER BY " & strOrderBy
+        strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
         Using scConnection As New SqlConnection(g_strConnectionString)
           scConnection.Open()

@@ -64,9 +64,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
     End Sub
     ''' <summary>
     ''' strOrderBy is spliced after ORDER BY exactly as given, because column names cannot be sent
-    ''' as parameters. It must be a non-empty T-SQL sort list built in code, for example
-    ''' "[fldSaleProductID] DESC". An empty string gives a syntax error, which reaches the caller
-    ''' wrapped in an ApplicationException.
+    ''' as parameters. It must be a T-SQL sort list built in code, for example
+    ''' "[fldSaleProductID] DESC".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal  dsDataSet as Data.DataSet , ByVal  strOrderBy as String , ByVal lngfldSaleID as long, ByVal intfldSaleProductID as integer)
         Using poTrace as TraceObject = new TraceObject()
@@ -80,7 +79,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				" [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated]," & _
                 " [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts]" & _
 				" WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID" & _
-				" ORDER BY " & strOrderBy
+				" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scConnection as SqlConnection = new SqlConnection(g_strConnectionString)
 
@@ -156,7 +155,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				" [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit]," & _
 				" [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated]," & _
                 " [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts]" & _
-				" ORDER BY " & strOrderBy
+				" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As SqlCommand = New SqlCommand(cstrSql, scConnection)
 			scCommand.CommandTimeout = 60
@@ -250,7 +249,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
             If lstrWhere.Count > 0 Then strSql &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
             ' This step runs even when there are no parameters, so the whole table is loaded in
             ' sorted order.
-            strSql &= " ORDER BY " & strOrderBy
+            strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As SqlCommand= New SqlCommand(strSql, scConnection)
 			scCommand.CommandTimeout = 60
@@ -347,7 +346,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
             Next
 
             If lstrWhere.Count > 0 Then strSql &= " WHERE " & Join(lstrWhere.ToArray(), " AND ")
-            strSql &= " ORDER BY " & strOrderBy
+            strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As SqlCommand= New SqlCommand(strSql, scConnection)
 			scCommand.CommandTimeout = 60
@@ -417,7 +416,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				" [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated]," & _
                 " [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts]" & _
 				" WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID" & _
-				" ORDER BY " & strOrderBy
+				" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As SqlCommand= New SqlCommand(cstrSql, scConnection)
 			scCommand.CommandTimeout = 60
@@ -487,7 +486,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				" [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit]," & _
 				" [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated]," & _
                 " [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts]" & _
-				" ORDER BY " & strOrderBy
+				" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scCommand As SqlCommand= New SqlCommand(cstrSql, scConnection, stTransaction)
 			scCommand.CommandTimeout = 60

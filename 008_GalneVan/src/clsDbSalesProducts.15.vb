@@ -93,9 +93,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
 					aslWhere.Add("[" & aspParam.ParameterName.Trim("@"c) & "] = " & aspParam.ParameterName)
 				Next
 				If aslWhere.Count > 0 Then strSql &= " WHERE " & Join(aslWhere.ToArray(), " AND ")
-				' strOrderBy must be a non-empty ORDER BY list such as "[fldSaleProductID] DESC".
-				' An empty string leaves a bare ORDER BY and the query fails.
-				strSql &= " ORDER BY " & strOrderBy	' WARNING: Subject to SQL Injection if orderBy comes from user input!
+				' strOrderBy must be an ORDER BY list such as "[fldSaleProductID] DESC".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)	' WARNING: Subject to SQL Injection if orderBy comes from user input!
 
 				' Execute query
 				Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)
@@ -197,8 +196,8 @@ Partial Public NotInheritable Class clsDbSalesProducts
 					End If
 				Next
 				If aslWhere.Count > 0 Then strSql &= " WHERE " & Join(aslWhere.ToArray(), " AND ")
-				' As in FillSort, strOrderBy must be a non-empty ORDER BY list.
-				strSql &= " ORDER BY " & strOrderBy	' WARNING: Subject to SQL Injection if orderBy comes from user input!
+				' As in FillSort, strOrderBy must be an ORDER BY list.
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)	' WARNING: Subject to SQL Injection if orderBy comes from user input!
 
 				' Execute query
 				Using scmCommand As New SqlCommand(strSql, scConnection, stTransaction)

@@ -173,8 +173,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 
 	''' <summary>
 	''' strOrderBy is appended as SQL text, not as a parameter, so it must be a valid ORDER BY list
-	''' such as "[fldSaleID], [fldSaleProductID] DESC". An empty string leaves a bare ORDER BY,
-	''' which the server rejects.
+	''' such as "[fldSaleID], [fldSaleProductID] DESC".
 	''' </summary>
 	Friend Shared Function GetDataTableSort(strOrderBy As String) As clsDtSalesProducts
 		Using tiMe As New TraceObject
@@ -182,7 +181,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 			Dim dt As clsDtSalesProducts
 			Try
 
-				Dim strSQL As String = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' Create Command
 				Using scnConnection As New SqlConnection(g_strConnectionString)
 					scnConnection.Open()
@@ -281,7 +280,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				End If
 				' ORDER BY must follow the WHERE clause, so it is appended only after the
 				' conditions.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create Command
 				Using scnConnection As New SqlConnection(g_strConnectionString)
@@ -391,7 +390,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 				If lstWhere.Count > 0 Then
 					strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
 				End If
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create Command
 				Using scnConnection As New SqlConnection(g_strConnectionString)
@@ -471,7 +470,7 @@ Partial Public NotInheritable Class clsDbSalesProducts
 			Dim dt As clsDtSalesProducts
 			Try
 
-				Dim strSQL As String = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak] FROM [SalesProducts] WHERE [fldSaleID] = @fldSaleID AND [fldSaleProductID] = @fldSaleProductID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' Create Command
 				Using scnConnection As New SqlConnection(g_strConnectionString)
 					scnConnection.Open()

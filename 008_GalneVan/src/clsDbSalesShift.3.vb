@@ -377,9 +377,8 @@ Partial Public NotInheritable Class clsDbSalesShift
 			Dim dtReturn As clsDtSalesShift
 			Try
 				' strOrderBy is inserted as text, not as a parameter, so it must be a valid ORDER
-				' BY list such as "[fldSalesShiftOpenDate] DESC". An empty string leaves a
-				' dangling ORDER BY, and the statement fails.
-				Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & strOrderBy
+				' BY list such as "[fldSalesShiftOpenDate] DESC".
+				Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using cmdCommand As New SqlCommand(strSQL, scConnection)
@@ -469,7 +468,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Next
 				If asColumns.Count > 0 Then strSQL &= " WHERE " & Join(asColumns.ToArray, " AND ")
 				' ORDER BY must follow the WHERE clause, so it is appended last.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()

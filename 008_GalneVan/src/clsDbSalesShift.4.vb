@@ -394,8 +394,8 @@ Partial Public NotInheritable Class clsDbSalesShift
     ''' <returns>populated and typed datatable</returns>
     ''' <remarks></remarks>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtSalesShift
-        ' strOrderBy is inserted into the SQL text verbatim. It must be a valid, non-empty
-        ' ORDER BY list such as "[fldSalesShiftOpenDate] DESC". An empty or malformed value
+        ' strOrderBy is inserted into the SQL text verbatim. It must be a valid
+        ' ORDER BY list such as "[fldSalesShiftOpenDate] DESC". A malformed value
         ' causes a SQL syntax error, which reaches the caller as an ApplicationException.
         Using trcObject As New TraceObject()
 
@@ -404,7 +404,7 @@ Partial Public NotInheritable Class clsDbSalesShift
             Try
                 Dim strSelect As String
 
-                strSelect = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelect, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' optional filter. strOrderBy follows the same rules as in the unfiltered
                 ' GetDataTableSort.
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelect, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -652,9 +652,8 @@ Partial Public NotInheritable Class clsDbSalesShift
                 Next
 
                 If aList.Count > 0 Then strSelect &= " WHERE " & Join(aList.ToArray, " AND ")
-                ' strOrderBy is appended verbatim even when no filter was added. An empty
-                ' value leaves a bare ORDER BY, which SQL Server rejects.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' strOrderBy is appended verbatim even when no filter was added.
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelect, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -740,7 +739,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
             Try
                 Dim strSelect As String
-                strSelect = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSelect, scConnection)
                     cmdSelect.CommandTimeout = 60

@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbSalesShift
             Try
                 ' strOrderBy becomes part of the statement text as given, so it must be a valid
                 ' ORDER BY list for this table, e.g. "[fldSalesShiftOpenDate] DESC".
-                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     ' Sixty seconds, twice the ADO.NET default of thirty, before the query is
@@ -102,7 +102,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                 If lstColumns.Count > 0 Then strSQL &= " WHERE " & Join(lstColumns.ToArray(), " AND ")
                 ' ORDER BY must follow the WHERE clause, so it is appended only after all
                 ' conditions.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                     End If
                 Next spParam
                 If lstColumns.Count > 0 Then strSQL &= " WHERE " & Join(lstColumns.ToArray(), " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     cmdSelect.CommandTimeout = 60
@@ -239,7 +239,7 @@ Partial Public NotInheritable Class clsDbSalesShift
     Friend Shared Function GetDataSetSort(strOrderBy As String, scConnection As SqlConnection, lngfldSalesShiftID As Int64) As clsDsSalesShift
         Using trcTrace = New modPerformance.TraceObject
             Try
-                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldSalesShiftOpenDate], [fldSalesShiftCloseDate], [fldSalesShiftClosed], [fldSalesShiftComputerName], [fldSalesShiftNote], [fldSalesShiftExported] FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSelect As New SqlCommand(strSQL, scConnection)
                     cmdSelect.CommandTimeout = 60

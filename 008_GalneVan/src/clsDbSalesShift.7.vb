@@ -63,9 +63,8 @@ Partial Public NotInheritable Class clsDbSalesShift
                     strSqlString &= " WHERE " & Join(liParamPos.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended as SQL text, not as a parameter, so it must be a
-                ' non-empty column list such as "[fldSalesShiftOpenDate] DESC". An empty value
-                ' leaves a bare "ORDER BY " and the query fails.
-                strSqlString &= " ORDER BY " & strOrderBy
+                ' column list such as "[fldSalesShiftOpenDate] DESC".
+                strSqlString &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Fill the dataset
                 Using scmdData As New SqlClient.SqlCommand(strSqlString, scConnection, stTransaction)
@@ -433,7 +432,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
     End Sub
     ''' <summary>
-    ''' strOrderBy is inserted as SQL text and must be a non-empty column list, for example
+    ''' strOrderBy is inserted as SQL text and must be a column list, for example
     ''' "[fldSalesShiftOpenDate]".
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String)
@@ -450,7 +449,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                     "[fldSalesShiftComputerName], " & _
                     "[fldSalesShiftNote], " & _
                     "[fldSalesShiftExported] " & _
-                    "FROM [SalesShift] ORDER BY " & strOrderBy
+                    "FROM [SalesShift] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scnConnection As New SqlConnection(modGlobals.g_strConnectionString)
                     scnConnection.Open()
 
@@ -558,7 +557,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
     ''' <summary>
     ''' This is the "=" filter with an ORDER BY appended after the WHERE. strOrderBy must be
-    ''' non-empty SQL column text.
+    ''' SQL column text.
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter)
         Using ptoTrace As New modPerformance.TraceObject()
@@ -597,7 +596,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                 End If
 
                 ' ORDER BY must come after the WHERE clause, so it is appended last.
-                strSqlString &= " ORDER BY " & strOrderBy
+                strSqlString &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Open the connection and fill the dataset
                 Using scnConnection As New SqlConnection(modGlobals.g_strConnectionString)
@@ -707,8 +706,7 @@ Partial Public NotInheritable Class clsDbSalesShift
     End Sub
 
     ''' <summary>
-    ''' This is the LIKE filter with an ORDER BY appended after the WHERE. An empty strOrderBy makes
-    ''' the query invalid.
+    ''' This is the LIKE filter with an ORDER BY appended after the WHERE.
     ''' </summary>
     Friend Shared Sub FillLikeSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As System.Data.SqlClient.SqlParameter)
         Using ptoTrace As New modPerformance.TraceObject()
@@ -751,7 +749,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                 End If
 
                 ' Appended after the WHERE clause, as SQL requires.
-                strSqlString &= " ORDER BY " & strOrderBy
+                strSqlString &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Open the connection and fill the dataset
                 Using scnConnection As New SqlConnection(modGlobals.g_strConnectionString)
@@ -843,7 +841,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
     End Sub
     ''' <summary>
-    ''' strOrderBy is inserted as SQL text after the key filter, so it must be a non-empty column
+    ''' strOrderBy is inserted as SQL text after the key filter, so it must be a column
     ''' list.
     ''' </summary>
     Friend Shared Sub FillSort(ByVal dsDataSet As System.Data.DataSet, ByVal strOrderBy As String, ByVal lngfldSalesShiftID As Long)
@@ -861,7 +859,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                     "[fldSalesShiftComputerName], " & _
                     "[fldSalesShiftNote], " & _
                     "[fldSalesShiftExported] " & _
-                    "FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & strOrderBy
+                    "FROM [SalesShift] WHERE [fldSalesShiftID] = @fldSalesShiftID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scnConnection As New SqlConnection(modGlobals.g_strConnectionString)
                     scnConnection.Open()
 

@@ -8,9 +8,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 
    ''' <summary>
    ''' Loads every shift row, ordered by strOrderBy. That text is appended as SQL straight after
-   ''' ORDER BY, so it must be a valid column list such as "[fldSalesShiftOpenDate] DESC". An empty
-   ''' string leaves a bare ORDER BY, which fails and surfaces as the wrapped ApplicationException
-   ''' below.
+   ''' ORDER BY, so it must be a valid column list such as "[fldSalesShiftOpenDate] DESC".
    ''' </summary>
    Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, _
                               ByVal strOrderBy As String, _
@@ -28,7 +26,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                                    "[fldSalesShiftNote], " & _
                                    "[fldSalesShiftExported] " & _
                                    "FROM [SalesShift] " & _
-                                   "ORDER BY " & strOrderBy
+                                   "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                ' Sixty seconds doubles the ADO.NET default of thirty, so large shift tables have
@@ -158,7 +156,7 @@ Partial Public NotInheritable Class clsDbSalesShift
             Next
             If lst.Count > 0 Then strSQL &= " WHERE " & Join(lst.ToArray, " AND ")
             ' ORDER BY has to come after the WHERE clause, so this append must stay last.
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                scmCommand.CommandTimeout = 60
@@ -282,7 +280,7 @@ Partial Public NotInheritable Class clsDbSalesShift
             Next
             If lst.Count > 0 Then strSQL &= " WHERE " & Join(lst.ToArray, " AND ")
             ' Must follow the WHERE clause to give valid SQL.
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                scmCommand.CommandTimeout = 60
@@ -371,7 +369,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                                    "[fldSalesShiftExported] " & _
                                    "FROM [SalesShift] " & _
                                    "WHERE [fldSalesShiftID] = @fldSalesShiftID" & _
-                                   " ORDER BY " & strOrderBy
+                                   " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection)
                scmCommand.CommandTimeout = 60
@@ -459,7 +457,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                                    "[fldSalesShiftNote], " & _
                                    "[fldSalesShiftExported] " & _
                                    "FROM [SalesShift]" & _
-                                   " ORDER BY " & strOrderBy
+                                   " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
@@ -570,7 +568,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                lst.Add("[" & spParam.ParameterName.Trim("@"c) & "] = " & spParam.ParameterName)
             Next
             If lst.Count > 0 Then strSQL &= " WHERE " & Join(lst.ToArray, " AND ")
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60
@@ -689,7 +687,7 @@ Partial Public NotInheritable Class clsDbSalesShift
                End If
             Next
             If lst.Count > 0 Then strSQL &= " WHERE " & Join(lst.ToArray, " AND ")
-            strSQL &= " ORDER BY " & strOrderBy
+            strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             Using scmCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                scmCommand.CommandTimeout = 60

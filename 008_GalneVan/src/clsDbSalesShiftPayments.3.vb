@@ -17,8 +17,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
         Using traceObject = New modPerformance.TraceObject()
             Try
                 ' strOrderBy is appended verbatim and must be a valid ORDER BY list such as
-                ' "[fldSalesShiftID], [fldPaymentID]". An empty string makes the query fail.
-                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & strOrderBy
+                ' "[fldSalesShiftID], [fldPaymentID]".
+                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     ' The connection is opened here, so Fill leaves it open and the enclosing
@@ -150,9 +150,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                     strSQL &= " WHERE " & Join(liststrConditions.ToArray, " AND ")
                 End If
                 ' strOrderBy is appended verbatim after the WHERE clause, so it must be a valid
-                ' ORDER BY list such as "[fldPaymentID] DESC". An empty string leaves "ORDER BY "
-                ' with nothing after it, and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' ORDER BY list such as "[fldPaymentID] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()
@@ -268,9 +267,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 If liststrConditions.Count > 0 Then
                     strSQL &= " WHERE " & Join(liststrConditions.ToArray, " AND ")
                 End If
-                ' Appended verbatim after the WHERE clause. An empty strOrderBy makes the query
-                ' fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' Appended verbatim after the WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()
@@ -355,9 +353,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
         ' clause.
         Using traceObject = New modPerformance.TraceObject()
             Try
-                ' strOrderBy follows the key filter verbatim and must be a valid ORDER BY list. An
-                ' empty string makes the query fail.
-                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID" & " ORDER BY " & strOrderBy
+                ' strOrderBy follows the key filter verbatim and must be a valid ORDER BY list.
+                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()
@@ -442,9 +439,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
         ' Unfiltered, with rows sorted by strOrderBy.
         Using traceObject = New modPerformance.TraceObject()
             Try
-                ' strOrderBy is appended verbatim and must be a valid ORDER BY list. An empty
-                ' string makes the query fail.
-                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & strOrderBy
+                ' strOrderBy is appended verbatim and must be a valid ORDER BY list.
+                Dim strSQL As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()
@@ -550,9 +546,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 If liststrConditions.Count > 0 Then
                     strSQL &= " WHERE " & Join(liststrConditions.ToArray, " AND ")
                 End If
-                ' Appended verbatim after the WHERE clause. An empty strOrderBy makes the query
-                ' fail.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' Appended verbatim after the WHERE clause.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using SQLconn As New SqlConnection(g_strConnectionString)
                     SQLconn.Open()

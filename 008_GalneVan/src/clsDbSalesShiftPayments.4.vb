@@ -47,9 +47,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
             End If
 
             ' strOrderBy goes into the SQL text as given, so it must be a valid ORDER BY list
-            ' such as "[fldPaymentID] DESC". An empty string leaves a bare ORDER BY, which
-            ' fails on the server and comes back as the wrapped ApplicationException.
-            strSql &= " ORDER BY " & strOrderBy
+            ' such as "[fldPaymentID] DESC".
+            strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
             ' Each call opens and closes its own connection from
             ' modGlobals.g_strConnectionString. These data set methods never use a caller's
@@ -135,8 +134,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
          Dim dsData As clsDsSalesShiftPayments
          Try
             ' Only the sort list is spliced into the text, and the key values stay parameters.
-            ' An empty strOrderBy fails here just as it does in GetDataSetLikeSort.
-            Dim strSql As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+            Dim strSql As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using clsConnection As New Data.SqlClient.SqlConnection(modGlobals.g_strConnectionString)
                clsConnection.Open()
                Using clsCmd As New Data.SqlClient.SqlCommand(strSql, clsConnection)
@@ -494,9 +492,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
       Using objTrace As New modPerformance.TraceObject
          Dim dtData As clsDbSalesShiftPayments.clsDtSalesShiftPayments
          Try
-            ' strOrderBy is appended as given, so it must be a valid ORDER BY list. An empty
-            ' value fails on the server.
-            Dim strSql As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments]" & " ORDER BY " & strOrderBy
+            ' strOrderBy is appended as given, so it must be a valid ORDER BY list.
+            Dim strSql As String = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments]" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
             Using clsCmd As New Data.SqlClient.SqlCommand(strSql, scConnection)
                clsCmd.CommandTimeout = 60
                Using clsDataAdapter As New Data.SqlClient.SqlDataAdapter(clsCmd)

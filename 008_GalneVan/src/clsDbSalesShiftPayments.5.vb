@@ -40,10 +40,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 End If
 
                 ' strOrderBy is added to the SQL text as it stands, after the WHERE clause as SQL
-                ' requires. It must be a non-empty ORDER BY list such as "[fldPaymentID] DESC". An
-                ' empty string leaves a bare ORDER BY, and the query fails with a syntax error
-                ' that surfaces wrapped below.
-                strSelect = strSelect & " ORDER BY " & strOrderBy
+                ' requires. It must be an ORDER BY list such as "[fldPaymentID] DESC".
+                strSelect = strSelect & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataTable As New SqlClient.SqlCommand(strSelect, scConnection)
                     ' Sixty seconds per command, twice the SqlCommand default of 30. A timeout
@@ -163,7 +161,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                     strSelect = strSelect & strWhere
                 End If
 
-                strSelect = strSelect & " ORDER BY " & strOrderBy
+                strSelect = strSelect & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataTable As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataTable.CommandTimeout = 60
@@ -225,7 +223,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 
                 Dim strSelect As String
 
-                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataTable As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataTable.CommandTimeout = 60
@@ -279,7 +277,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
         End Using
     End Function
 	''' <summary>
-	''' Reads every row, sorted by strOrderBy. The same non-empty rule applies as in the filtered
+	''' Reads every row, sorted by strOrderBy. The same rule applies as in the filtered
 	''' overloads.
 	''' </summary>
 	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As Data.SqlClient.SqlConnection) As clsDsSalesShiftPayments
@@ -288,7 +286,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 
                 Dim strSelect As String
 
-                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataSet As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataSet.CommandTimeout = 60
@@ -382,7 +380,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 End If
 
                 ' Appended last because ORDER BY must follow any WHERE clause.
-                strSelect = strSelect & " ORDER BY " & strOrderBy
+                strSelect = strSelect & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataSet As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataSet.CommandTimeout = 60
@@ -484,7 +482,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                     strSelect = strSelect & strWhere
                 End If
 
-                strSelect = strSelect & " ORDER BY " & strOrderBy
+                strSelect = strSelect & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataSet As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataSet.CommandTimeout = 60
@@ -545,7 +543,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 
                 Dim strSelect As String
 
-                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdGetDataSet As New SqlClient.SqlCommand(strSelect, scConnection)
                     cmdGetDataSet.CommandTimeout = 60

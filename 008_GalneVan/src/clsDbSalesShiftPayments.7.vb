@@ -55,9 +55,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 ' parameters there is no WHERE and every row is returned.
                 If lsWhere.Count > 0 Then strSQL &= " WHERE " & Join(lsWhere.ToArray, " AND ")
                 ' strOrderBy is inserted as text, not as a parameter, so it must be a valid ORDER
-                ' BY list such as "[fldPaymentID] DESC". An empty string leaves a bare ORDER BY
-                ' and the query fails.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' BY list such as "[fldPaymentID] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' When the connection has a pending local transaction, SqlCommand will not run
                 ' unless that transaction is passed here. Nothing is accepted only when no
                 ' transaction is open.
@@ -171,7 +170,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
             Try
                 ' strOrderBy follows the fixed ORDER BY keyword verbatim. For a key lookup it only
                 ' has to be valid SQL; it cannot change which rows match.
-                Dim strSQL As String = <SQL>SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY </SQL>.Value & strOrderBy
+                Dim strSQL As String = <SQL>SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY </SQL>.Value & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddWithValue("@fldSalesShiftID", lngfldSalesShiftID)
@@ -258,9 +257,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
             Dim ds As clsDsSalesShiftPayments
 
             Try
-                ' The text is appended verbatim after ORDER BY, and an empty string makes the
-                ' query fail.
-                Dim strSQL As String = <SQL>SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY </SQL>.Value & strOrderBy
+                ' The text is appended verbatim after ORDER BY.
+                Dim strSQL As String = <SQL>SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] FROM [SalesShiftPayments] ORDER BY </SQL>.Value & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -372,7 +370,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 Next
                 If lsWhere.Count > 0 Then strSQL &= " WHERE " & Join(lsWhere.ToArray, " AND ")
                 ' ORDER BY is appended after WHERE, the order SQL requires.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -487,7 +485,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
                 If lsWhere.Count > 0 Then strSQL &= " WHERE " & Join(lsWhere.ToArray, " AND ")
                 ' Appended after the WHERE so the clause order is valid; strOrderBy must not be
                 ' empty.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)

@@ -91,13 +91,13 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 			Dim strSQLCommand As String
 
 			Try
-				' strOrderBy is appended as SQL text after ORDER BY, so it must be a non-empty
-				' column list such as "[fldPaymentID] DESC". An empty string leaves "ORDER BY"
-				' with nothing after it and the statement fails. The WHERE narrows the result to
+				' strOrderBy is appended as SQL text after ORDER BY, so it must be a
+				' column list such as "[fldPaymentID] DESC".
+				' The WHERE narrows the result to
 				' one key pair, so the ordering only matters among the rows of that pair.
 				strSQLCommand = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] " _
 					& "FROM [SalesShiftPayments] " _
-					& "WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & strOrderBy
+					& "WHERE [fldSalesShiftID] = @fldSalesShiftID AND [fldPaymentID] = @fldPaymentID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As New SqlCommand(strSQLCommand, scConnection)
 					scmdCommand.CommandTimeout = 60
@@ -197,9 +197,9 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 
 			Try
 				' strOrderBy follows ORDER BY directly, with no WHERE, so all rows come back in
-				' the order it names. It must not be empty.
+				' the order it names.
 				strSQLCommand = "SELECT [fldSalesShiftID], [fldPaymentID], [fldSalesShiftPaymentAmount], [fldSalesShiftPaymentDiffrence], [fldSalesShiftCountedAmount], [fldSalesShiftPaymentCollected] " _
-					& "FROM [SalesShiftPayments] ORDER BY " & strOrderBy
+					& "FROM [SalesShiftPayments] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As New SqlCommand(strSQLCommand, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60
@@ -354,7 +354,7 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 
 				' ORDER BY must come after the WHERE, so it is appended only once the filter
 				' conditions are in place.
-				strSQLCommand = strSQLCommand & " ORDER BY " & strOrderBy
+				strSQLCommand = strSQLCommand & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As New SqlCommand(strSQLCommand, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60
@@ -499,8 +499,8 @@ Partial Public NotInheritable Class clsDbSalesShiftPayments
 				End If
 
 				' Same ordering rule as FillSort: this is appended after the WHERE, and strOrderBy
-				' must not be empty.
-				strSQLCommand = strSQLCommand & " ORDER BY " & strOrderBy
+				' is used as given.
+				strSQLCommand = strSQLCommand & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scmdCommand As New SqlCommand(strSQLCommand, scConnection, stTransaction)
 					scmdCommand.CommandTimeout = 60

@@ -90,8 +90,8 @@ Partial Public NotInheritable Class clsDbSubOperation
 
     ''' <summary>
     ''' Same filtering rules as GetDataSetLike, plus sorting. strOrderBy is appended to the SQL text
-    ''' as written, so it must be a non-empty ORDER BY list of SubOperation columns, such as
-    ''' "[fldSubOperationDate] DESC". Empty text leaves a bare ORDER BY and the query fails.
+    ''' as written, so it must be an ORDER BY list of SubOperation columns, such as
+    ''' "[fldSubOperationDate] DESC".
     ''' </summary>
     Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
 
@@ -121,7 +121,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' Build the rest of the SQL string.
                 If lstrWhereElements.Count > 0 Then strSQL &= " WHERE " & Join(lstrWhereElements.ToArray, " AND ")
                 ' Add the ORDER BY clause.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' The ORDER BY is already part of strSQL at this point, so the WHERE text must
                 ' come before it, as it does above.
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
 
         ' Returns every row of SubOperation in strOrderBy order. strOrderBy follows the same rules
-        ' as in GetDataSetLikeSort and must not be empty.
+        ' as in GetDataSetLikeSort.
         Using oTrace As New modPerformance.TraceObject
             Try
 
@@ -433,7 +433,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 strSQL = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], " &
                                 "[fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], " &
                                 "[fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], " &
-                                "[SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
+                                "[SubOperationNotes] FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create Connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Exact-match filter with sorting. strOrderBy is appended after the WHERE text and must be
-        ' a non-empty list of SubOperation columns.
+        ' a list of SubOperation columns.
         Using oTrace As New modPerformance.TraceObject
             Try
 
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' Build the rest of the SQL string.
                 If lstrWhereElements.Count > 0 Then strSQL &= " WHERE " & Join(lstrWhereElements.ToArray, " AND ")
                 ' Add the ORDER BY clause.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create Connection
                 Using scConnection As New SqlConnection(g_strConnectionString)
@@ -685,7 +685,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     Friend Shared Sub FillLikeSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter)
 
         ' Pattern filter with sorting on a private connection. strOrderBy goes after the WHERE
-        ' text and must not be empty.
+        ' text.
         Using oTrace As New modPerformance.TraceObject
             Try
 
@@ -715,7 +715,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' Build the rest of the SQL string.
                 If lstrWhereElements.Count > 0 Then strSQL &= " WHERE " & Join(lstrWhereElements.ToArray, " AND ")
                 ' Add the ORDER BY clause.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Create Connection
                 Using scConnection As New SqlConnection(g_strConnectionString)

@@ -52,10 +52,8 @@ Partial Public NotInheritable Class clsDbSubOperation
         Using objTrace As New TraceObject
             Try
                 ' Checked before the connection is opened, so a rejected clause never opens one.
-                ' An empty or Nothing clause passes the check but leaves a bare "ORDER BY", which
-                ' SQL Server rejects when the command runs.
                 CheckSqlFragment(strOrderBy)
-                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -119,7 +117,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 CheckSqlFragment(strOrderBy)
                 ' The sort text goes straight into the statement after the check; any column it
                 ' names must exist in SubOperation or SQL Server rejects the statement.
-                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -215,7 +213,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' Checked after the filters are built but still before any command exists, so a
                 ' rejected clause aborts without touching the database.
                 CheckSqlFragment(strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -309,7 +307,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 End If
 
                 CheckSqlFragment(strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -361,7 +359,7 @@ Partial Public NotInheritable Class clsDbSubOperation
         Using objTrace As New TraceObject
             Try
                 CheckSqlFragment(strOrderBy)
-                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -415,7 +413,7 @@ Partial Public NotInheritable Class clsDbSubOperation
         Using objTrace As New TraceObject
             Try
                 CheckSqlFragment(strOrderBy)
-                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
+                Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
@@ -499,7 +497,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 End If
 
                 CheckSqlFragment(strOrderBy)
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60

@@ -112,9 +112,8 @@ Partial Public NotInheritable Class clsDbSubOperation
 					strSql &= " WHERE " & String.Join(" AND ", aclsWhereClause.ToArray())
 
 				' strOrderBy is added to the SQL text exactly as given, and always. It must be a
-				' valid column list such as "[fldSubOperationDate] DESC". An empty string leaves a
-				' bare ORDER BY and the query fails.
-				strSql &= " ORDER BY " & strOrderBy
+				' valid column list such as "[fldSubOperationDate] DESC".
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdCommand As New SqlCommand(strSql, scConnection, stTransaction)
 					cmdCommand.CommandTimeout = 60
 					cmdCommand.Parameters.AddRange(aspParams)

@@ -227,7 +227,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Try
                 ' this SQL statement retrieves all data columns from the given primary keys
                 ' or all rows.
-                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
+                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' instantiate a SqlCommand object for querying the data
                 ' instantiate a SqlDataAdapter object for retrieving the data
@@ -356,8 +356,8 @@ Partial Public NotInheritable Class clsDbSubOperation
                 Next
                 If asSearchStatement.Count > 0 Then strSelectCommand += " WHERE " & Join(asSearchStatement.ToArray, " AND ")
                 ' ORDER BY has to follow the WHERE clause, so it is appended last. strOrderBy goes
-                ' in verbatim, and an empty value makes the statement fail.
-                strSelectCommand += " ORDER BY " & strOrderBy
+                ' in verbatim.
+                strSelectCommand += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdSubOperation As New SqlCommand(strSelectCommand, scConnection)
                     scmdSubOperation.CommandTimeout = 60
@@ -489,8 +489,8 @@ Partial Public NotInheritable Class clsDbSubOperation
                 Next
                 If asSearchStatement.Count > 0 Then strSelectCommand += " WHERE " & Join(asSearchStatement.ToArray, " AND ")
                 ' ORDER BY must come after the WHERE clause, so it is appended last. strOrderBy is
-                ' used verbatim and must not be empty.
-                strSelectCommand += " ORDER BY " & strOrderBy
+                ' used verbatim.
+                strSelectCommand += " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmdSubOperation As New SqlCommand(strSelectCommand, scConnection)
                     scmdSubOperation.CommandTimeout = 60
@@ -583,7 +583,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Dim dtSubOperation As clsDtSubOperation
             Try
                 ' this SQL statement retrieves all data columns from the given primary keys
-                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & strOrderBy
+                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' instantiate a SqlCommand object for querying the data
                 ' instantiate a SqlDataAdapter object for retrieving the data
@@ -682,7 +682,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Try
                 ' this SQL statement retrieves all data columns from the given primary keys
                 ' or all rows.
-                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
+                Dim strSelectCommand As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' instantiate a SqlCommand object for querying the data
                 ' instantiate a SqlDataAdapter object for retrieving the data

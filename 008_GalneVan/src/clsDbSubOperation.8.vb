@@ -7,8 +7,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     ''' <summary>
     ''' Returns SubOperation rows that equal every parameter, sorted by strOrderBy. strOrderBy is
     ''' pasted into the SQL text as is, so it must be a valid ORDER BY list such as
-    ''' "[fldSubOperationDate] DESC". An empty string leaves ORDER BY with nothing after it, and the
-    ''' query fails.
+    ''' "[fldSubOperationDate] DESC".
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
         Using objPerf As New TraceObject()
@@ -51,7 +50,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 End If
 
                 'add the sorting
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'create the command object and fill the data set
                 Using cmdToExecute As New SqlCommand(strQuery, scConnection)
@@ -161,7 +160,7 @@ Partial Public NotInheritable Class clsDbSubOperation
 
     ''' <summary>
     ''' Combines the LIKE filtering of GetDataSetLike with the sorting of GetDataSetSort. strOrderBy
-    ''' goes into the SQL text verbatim and must not be empty.
+    ''' goes into the SQL text verbatim.
     ''' </summary>
     Friend Shared Function GetDataSetLikeSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal ParamArray aspParams() As SqlParameter) As clsDsSubOperation
         Using objPerf As New TraceObject()
@@ -197,7 +196,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 End If
 
                 'add the sorting
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'create the command object and fill the data set
                 Using cmdToExecute As New SqlCommand(strQuery, scConnection)
@@ -270,8 +269,7 @@ Partial Public NotInheritable Class clsDbSubOperation
     End Function
 
     ''' <summary>
-    ''' Same ID lookup as GetDataSet, with strOrderBy appended verbatim after ORDER BY. An empty
-    ''' strOrderBy makes the SQL invalid.
+    ''' Same ID lookup as GetDataSet, with strOrderBy appended verbatim after ORDER BY.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal lngfldSubOperationID As Long) As clsDsSubOperation
         Using objPerf As New TraceObject()
@@ -285,7 +283,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                     "[fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], " & _
                     "[fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], " & _
                     "[SubOperationMachineName], [SubOperationNotes] " & _
-                    "FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & strOrderBy
+                    "FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'create the command object and fill the data set
                 Using cmdToExecute As New SqlCommand(strQuery, scConnection)

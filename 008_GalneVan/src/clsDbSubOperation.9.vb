@@ -56,7 +56,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Dim dtResult As clsDbSubOperation.clsDtSubOperation
             Try
                 Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes]" & _
-                                " FROM [SubOperation] ORDER BY " & strOrderBy
+                                " FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60
                     Using daDbData As New SqlClient.SqlDataAdapter(cmDbCommand)
@@ -152,10 +152,9 @@ Partial Public NotInheritable Class clsDbSubOperation
 
                 If (alstPredicates.Count > 0) Then strSQL &= " WHERE " & Join(alstPredicates.ToArray, " AND ")
                 ' The ORDER BY goes after the WHERE clause, which is required SQL clause order.
-                ' strOrderBy is inserted as SQL text, so it must be a non-empty column list such
-                ' as "[fldSubOperationDate] DESC". An empty value leaves a dangling ORDER BY, and
-                ' the resulting failure comes back as the wrapped ApplicationException.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' strOrderBy is inserted as SQL text, so it must be a column list such
+                ' as "[fldSubOperationDate] DESC".
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60
@@ -257,8 +256,8 @@ Partial Public NotInheritable Class clsDbSubOperation
 
                 If (alstPredicates.Count > 0) Then strSQL &= " WHERE " & Join(alstPredicates.ToArray, " AND ")
                 ' The ORDER BY goes after the WHERE clause. strOrderBy is inserted as SQL text and
-                ' must be a non-empty, valid ORDER BY list over SubOperation columns.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' must be a valid ORDER BY list over SubOperation columns.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60
@@ -325,7 +324,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Try
                 Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes]" & _
                                 " FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID" & _
-                                " ORDER BY " & strOrderBy
+                                " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60
                     ' A Long value is sent as bigint. An unknown ID yields an empty table.
@@ -394,7 +393,7 @@ Partial Public NotInheritable Class clsDbSubOperation
             Dim dsResult As clsDsSubOperation
             Try
                 Dim strSQL As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes]" & _
-                                " FROM [SubOperation] ORDER BY " & strOrderBy
+                                " FROM [SubOperation] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60
                     Using daDbData As New SqlClient.SqlDataAdapter(cmDbCommand)
@@ -481,8 +480,8 @@ Partial Public NotInheritable Class clsDbSubOperation
 
                 If (alstPredicates.Count > 0) Then strSQL &= " WHERE " & Join(alstPredicates.ToArray, " AND ")
                 ' The ORDER BY goes after the WHERE clause. strOrderBy is inserted as SQL text and
-                ' must be a non-empty, valid ORDER BY list over SubOperation columns.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' must be a valid ORDER BY list over SubOperation columns.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmDbCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     cmDbCommand.CommandTimeout = 60

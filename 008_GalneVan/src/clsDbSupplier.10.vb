@@ -96,7 +96,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 ", [fldSupplierExcludeExport]" & _
                 " FROM [Supplier]" & _
                 " WHERE [fldSupplierCode] = @fldSupplierCode" & _
-                " ORDER BY " & strOrderBy
+                " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSourceCommand As New SqlCommand(strSQL, scConnection)
                     cmdSourceCommand.CommandTimeout = 60
@@ -190,7 +190,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 ", [fldSupplierTerms]" & _
                 ", [fldSupplierExcludeExport]" & _
                 " FROM [Supplier]" & _
-                " ORDER BY " & strOrderBy
+                " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSourceCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdSourceCommand.CommandTimeout = 60
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 If Not SupplierOrderByIsSafe(strOrderBy) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSourceCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdSourceCommand.CommandTimeout = 60
@@ -460,7 +460,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 If Not SupplierOrderByIsSafe(strOrderBy) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdSourceCommand As New SqlCommand(strSQL, scConnection, stTransaction)
                     cmdSourceCommand.CommandTimeout = 60

@@ -650,9 +650,7 @@ Partial Public NotInheritable Class clsDbSupplier
     ''' Returns every supplier ordered by strOrderBy, which is appended to the SQL as text. The
     ''' check below lets through only word characters, whitespace, square brackets, commas and
     ''' periods, so "[fldSupplierName] DESC, fldSupplierCode" passes, while any value containing a
-    ''' quote, semicolon, dash or parenthesis is rejected. Empty or Nothing also passes the check,
-    ''' since the pattern allows zero characters, but it then leaves a bare "ORDER BY" that SQL
-    ''' Server rejects.
+    ''' quote, semicolon, dash or parenthesis is rejected.
     ''' </summary>
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String) As clsDtSupplier
 
@@ -671,7 +669,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 '++ Create SQL command string.
                 Dim strSQL As String = "SELECT [fldSupplierCode], [fldSupplierName], [fldSupplierAddress], [fldSupplierCity], [fldSupplierPostCode], [fldSupplierTel], [fldSupplierFax], [fldSupplierEmail], [fldSupplierWeb], [fldSupplierABN], [fldSupplierContact1], [fldSupplierContact2], [fldSupplierActive], [fldSupplierState], [fldSupplierTerms], [fldSupplierExcludeExport]" _
                         & " FROM [Supplier]" _
-                        & " ORDER BY " & strOrderBy
+                        & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '++ Create database connection.
                 Using scConnection As New SqlConnection(g_strConnectionString)

@@ -50,14 +50,13 @@ Partial Public NotInheritable Class clsDbSupplier
                     ' Conditions are ANDed, so every parameter must match. With an empty array no
                     ' WHERE is added and every row is returned. strOrderBy is appended next
                     ' exactly as given, so it must be valid ORDER BY text such as
-                    ' "[fldSupplierName] DESC". An empty string leaves a bare ORDER BY and the
-                    ' command fails.
+                    ' "[fldSupplierName] DESC".
                     strSQL = strSQL & " WHERE " & Join(asWhere.ToArray, " AND ")
                 End If
 
 
                 'Add the ORDER BY
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()
@@ -231,7 +230,7 @@ Partial Public NotInheritable Class clsDbSupplier
 
 
                 'Add the ORDER BY
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()
@@ -342,7 +341,7 @@ Partial Public NotInheritable Class clsDbSupplier
                                "[fldSupplierExcludeExport] " & _
                            "FROM [Supplier] " & _
                                "WHERE [fldSupplierCode] = @fldSupplierCode" & _
-                           " ORDER BY " & strOrderBy
+                           " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()
@@ -456,7 +455,7 @@ Partial Public NotInheritable Class clsDbSupplier
                                "[fldSupplierTerms], " & _
                                "[fldSupplierExcludeExport] " & _
                            "FROM [Supplier]" & _
-                           " ORDER BY " & strOrderBy
+                           " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()
@@ -595,7 +594,7 @@ Partial Public NotInheritable Class clsDbSupplier
 
 
                 'Add the ORDER BY
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()
@@ -743,7 +742,7 @@ Partial Public NotInheritable Class clsDbSupplier
 
 
                 'Add the ORDER BY
-                strSQL = strSQL & " ORDER BY " & strOrderBy
+                strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using objDb As New SqlConnection(g_strConnectionString)
                     objDb.Open()

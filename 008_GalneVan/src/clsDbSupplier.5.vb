@@ -16,8 +16,7 @@ Partial Public NotInheritable Class clsDbSupplier
 		Using oTrace As New TraceObject
 			Dim dsSupplier As clsDsSupplier
 			' The sort check sits inside the Try, so a rejected sort order reaches the caller as
-			' an ApplicationException that wraps the "Invalid sort order" one. Nothing or an empty
-			' string passes the check but leaves ORDER BY with no column, so the query then fails.
+			' an ApplicationException that wraps the "Invalid sort order" one.
 			Try
 
 				' Only allow column names, directions and separators in the sort order
@@ -43,7 +42,7 @@ Partial Public NotInheritable Class clsDbSupplier
 				 & "[fldSupplierExcludeExport] " _
 				 & "FROM [Supplier]" _
 				 & " WHERE [fldSupplierCode] = @fldSupplierCode" _
-				 & " ORDER BY " & strOrderBy
+				 & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Open connection.
 				Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -707,8 +706,7 @@ Partial Public NotInheritable Class clsDbSupplier
 	''' </summary>
 	Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlClient.SqlConnection) As clsDtSupplier
 		' Runs on the caller's connection. The sort order goes through the same pattern check as
-		' GetDataSetSort and must name at least one column, since Nothing or an empty string
-		' leaves ORDER BY bare.
+		' GetDataSetSort.
 		Using oTrace As New TraceObject
 			Dim dtSupplier As clsDtSupplier
 			Try
@@ -735,7 +733,7 @@ Partial Public NotInheritable Class clsDbSupplier
 				 & "[fldSupplierTerms], " _
 				 & "[fldSupplierExcludeExport] " _
 				 & "FROM [Supplier]" _
-				 & " ORDER BY " & strOrderBy
+				 & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create Select command
 				Using scCommand As New SqlClient.SqlCommand(s_strSelectSql, scConnection)
@@ -879,7 +877,7 @@ Partial Public NotInheritable Class clsDbSupplier
 
 				' ORDER BY must follow the WHERE clause, so it is appended only after the
 				' conditions are joined.
-				s_strSelectSql &= " ORDER BY " & strOrderBy
+				s_strSelectSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create Select command
 				Using scCommand As New SqlClient.SqlCommand(s_strSelectSql, scConnection)

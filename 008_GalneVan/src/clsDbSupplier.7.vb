@@ -326,15 +326,14 @@ Partial Public NotInheritable Class clsDbSupplier
 
     ''' <summary>
     ''' strOrderBy is placed after ORDER BY exactly as written, so it must be a valid ordering list
-    ''' for this table, for example "[fldSupplierName] DESC". An empty string leaves "ORDER BY " and
-    ''' the query fails.
+    ''' for this table, for example "[fldSupplierName] DESC".
     ''' </summary>
     Friend Shared Function GetDataTableSort(strOrderBy As String, scConnection As SqlConnection, stTransaction As SqlTransaction) As clsDtSupplier
         Using tmrTrace As New TraceObject
             Try
                 Dim strQuery As String
 
-                strQuery = "SELECT [fldSupplierCode], [fldSupplierName], [fldSupplierAddress], [fldSupplierCity], [fldSupplierPostCode], [fldSupplierTel], [fldSupplierFax], [fldSupplierEmail], [fldSupplierWeb], [fldSupplierABN], [fldSupplierContact1], [fldSupplierContact2], [fldSupplierActive], [fldSupplierState], [fldSupplierTerms], [fldSupplierExcludeExport] FROM [Supplier] ORDER BY " & strOrderBy
+                strQuery = "SELECT [fldSupplierCode], [fldSupplierName], [fldSupplierAddress], [fldSupplierCity], [fldSupplierPostCode], [fldSupplierTel], [fldSupplierFax], [fldSupplierEmail], [fldSupplierWeb], [fldSupplierABN], [fldSupplierContact1], [fldSupplierContact2], [fldSupplierActive], [fldSupplierState], [fldSupplierTerms], [fldSupplierExcludeExport] FROM [Supplier] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scmCommand As New SqlCommand(strQuery, scConnection, stTransaction)
                     scmCommand.CommandTimeout = 60
@@ -414,7 +413,7 @@ Partial Public NotInheritable Class clsDbSupplier
                 Next
                 If asNames.Count > 0 Then strQuery = strQuery & " WHERE " & Join(asNames.ToArray, " AND ")
                 ' ORDER BY must follow the WHERE clause, so it is appended last.
-                strQuery = strQuery & " ORDER BY " & strOrderBy
+                strQuery = strQuery & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand = New SqlCommand(strQuery, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60
@@ -502,7 +501,7 @@ Partial Public NotInheritable Class clsDbSupplier
                     End If
                 Next
                 If asNames.Count > 0 Then strQuery = strQuery & " WHERE " & Join(asNames.ToArray, " AND ")
-                strQuery = strQuery & " ORDER BY " & strOrderBy
+                strQuery = strQuery & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdCommand = New SqlCommand(strQuery, scConnection, stTransaction)
                     cmdCommand.CommandTimeout = 60

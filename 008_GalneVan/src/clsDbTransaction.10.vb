@@ -23,13 +23,11 @@ Partial Public NotInheritable Class clsDbTransaction
         Using tm As New modPerformance.TraceObject
             Try
 
-                ' strOrderBy is appended verbatim after ORDER BY, so it must be a non-empty SQL
-                ' sort list such as "[fldTransactionDateTime] DESC, [fldTransactionID]". An empty
-                ' value leaves a bare ORDER BY, which SQL Server rejects, and that failure
-                ' surfaces as the ApplicationException below.
+                ' strOrderBy is appended verbatim after ORDER BY, so it must be a SQL
+                ' sort list such as "[fldTransactionDateTime] DESC, [fldTransactionID]".
                 Dim strSQL As String = _
                     "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)
@@ -173,9 +171,9 @@ Partial Public NotInheritable Class clsDbTransaction
                 End If
 
                 ' ORDER BY has to follow the WHERE clause in SQL, so it is appended only once the
-                ' criteria are in place. The same non-empty rule for strOrderBy applies as in the
+                ' criteria are in place. The same rule for strOrderBy applies as in the
                 ' unfiltered overload.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)
@@ -305,8 +303,8 @@ Partial Public NotInheritable Class clsDbTransaction
                 End If
 
                 ' ORDER BY is appended after the mixed LIKE and equality terms, and strOrderBy
-                ' must be a non-empty sort list.
-                strSQL &= " ORDER BY " & strOrderBy
+                ' must be a sort list.
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)
@@ -404,11 +402,10 @@ Partial Public NotInheritable Class clsDbTransaction
         Using tm As New modPerformance.TraceObject
             Try
 
-                ' ORDER BY follows the fixed WHERE on the ID, and strOrderBy must be non-empty or
-                ' the statement is rejected.
+                ' ORDER BY follows the fixed WHERE on the ID.
                 Dim strSQL As String = _
                         "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)
@@ -503,7 +500,7 @@ Partial Public NotInheritable Class clsDbTransaction
 
                 Dim strSQL As String = _
                     "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & _
-                        strOrderBy
+                        If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)
@@ -601,7 +598,7 @@ Partial Public NotInheritable Class clsDbTransaction
                                     ByVal ParamArray aspParams() As SqlClient.SqlParameter) _
                                         As clsDsTransaction
 
-        ' Equality terms come first, then the sort; both the '@' prefix rule and the non-empty
+        ' Equality terms come first, then the sort; both the '@' prefix rule and the
         ' strOrderBy rule apply.
         Using tm As New modPerformance.TraceObject
             Try
@@ -620,7 +617,7 @@ Partial Public NotInheritable Class clsDbTransaction
                     strSQL &= " WHERE " & Join(lstWhereClause.ToArray, " AND ")
                 End If
 
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cmdToExecute As SqlClient.SqlCommand = _
                                 New SqlClient.SqlCommand(strSQL, scConnection)

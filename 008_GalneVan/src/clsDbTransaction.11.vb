@@ -141,11 +141,8 @@ Partial Public NotInheritable Class clsDbTransaction
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 ' The pattern only limits which characters may appear. "fldTransactionDateTime
                 ' DESC, [fldBatchID]" passes, while a quote or a semicolon fails. The sort text
-                ' cannot be sent as a parameter, which is why it is concatenated. Nothing skips
-                ' the check and "" passes it, but either leaves " ORDER BY " with no column after
-                ' it, which the server rejects. Callers must therefore always name at least one
-                ' column.
-                strSql &= " ORDER BY " & strOrderBy
+                ' cannot be sent as a parameter, which is why it is concatenated.
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute command.
                 Using sqlCommand As New SqlCommand(strSql, scConnection)
@@ -252,7 +249,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 'Only column names, brackets, dots, commas and spaces are allowed in the sort order.
                 If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 'Build Select statement.
-                strSql = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & strOrderBy
+                strSql = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute command.
                 Using sqlCommand As New SqlCommand(strSql, scConnection)

@@ -46,9 +46,8 @@ Partial Public NotInheritable Class clsDbTransaction
 				If aryWhere.Count > 0 Then strSQL &= " WHERE " & Join(aryWhere.ToArray, " AND ")
 
 				' The order clause is appended as given, after any WHERE. It must be a complete
-				' expression such as "[fldTransactionDateTime] DESC". An empty string leaves a
-				' bare ORDER BY and the command fails.
-				strSQL &= " ORDER BY " & strOrderBy
+				' expression such as "[fldTransactionDateTime] DESC".
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create the Command and DataAdapter
 				Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
@@ -173,8 +172,8 @@ Partial Public NotInheritable Class clsDbTransaction
 				If aryWhere.Count > 0 Then strSQL &= " WHERE " & Join(aryWhere.ToArray, " AND ")
 
 				' Sorting must come after the WHERE clause, so this append has to stay below it.
-				' strOrderBy is used as given and must not be empty.
-				strSQL &= " ORDER BY " & strOrderBy
+				' strOrderBy is used as given.
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create the Command and DataAdapter
 				Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
@@ -450,7 +449,7 @@ Partial Public NotInheritable Class clsDbTransaction
 							"[fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], " & _
 							"[fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], " & _
 							"[fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] " & _
-							"ORDER BY " & strOrderBy
+							"ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create the Connection, Command and DataAdapter
 				Using conToSqlDatabase As SqlConnection = New SqlConnection(g_strConnectionString)
@@ -552,7 +551,7 @@ Partial Public NotInheritable Class clsDbTransaction
 				If aryWhere.Count > 0 Then strSQL &= " WHERE " & Join(aryWhere.ToArray, " AND ")
 
 				' The ORDER BY must follow the WHERE clause, so this append has to stay after it.
-				strSQL &= " ORDER BY " & strOrderBy
+				strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				' Create the Connection, Command and DataAdapter
 				Using conToSqlDatabase As SqlConnection = New SqlConnection(g_strConnectionString)

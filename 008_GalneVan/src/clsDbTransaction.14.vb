@@ -106,9 +106,8 @@ Partial Public NotInheritable Class clsDbTransaction
                 Next
                 If asParams.Count > 0 Then strSelect &= " WHERE " & Join(asParams.ToArray, " AND ")
                 ' strOrderBy is inserted as written and must be a valid ORDER BY list for this
-                ' SELECT. An empty or Nothing value leaves 'ORDER BY ' with nothing after it, and
-                ' the command fails with a SQL error that is wrapped below.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' SELECT.
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
@@ -188,7 +187,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 Dim strSelect As String
                 ' The ORDER BY list is still parsed by the server, so it must name valid columns
                 ' even though the filter is on a single ID.
-                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cn As New SqlConnection(g_strConnectionString)
                     cn.Open()
                     Using cm As New SqlCommand(strSelect, cn)
@@ -264,9 +263,8 @@ Partial Public NotInheritable Class clsDbTransaction
         Using e As New TraceObject
             Try
                 Dim strSelect As String
-                ' strOrderBy is appended as written, so an empty value ends the text with 'ORDER
-                ' BY ' and the command fails.
-                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & strOrderBy
+                ' strOrderBy is appended as written.
+                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cm As New SqlCommand(strSelect, scConnection)
                     cm.CommandTimeout = 60
                     Using da As New SqlDataAdapter(cm)
@@ -351,7 +349,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 If asParams.Count > 0 Then strSelect &= " WHERE " & Join(asParams.ToArray, " AND ")
                 ' ORDER BY must come after WHERE, so it is appended only once the filter is in
                 ' place.
-                strSelect &= " ORDER BY " & strOrderBy
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cm As New SqlCommand(strSelect, scConnection)
                     cm.CommandTimeout = 60
                     cm.Parameters.AddRange(aspParams)
@@ -441,9 +439,8 @@ Partial Public NotInheritable Class clsDbTransaction
                     End If
                 Next
                 If asParams.Count > 0 Then strSelect &= " WHERE " & Join(asParams.ToArray, " AND ")
-                ' This must follow the WHERE clause. An empty strOrderBy leaves 'ORDER BY ' and
-                ' the command fails.
-                strSelect &= " ORDER BY " & strOrderBy
+                ' This must follow the WHERE clause.
+                strSelect &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cm As New SqlCommand(strSelect, scConnection)
                     cm.CommandTimeout = 60
                     cm.Parameters.AddRange(aspParams)
@@ -510,7 +507,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 Dim strSelect As String
                 ' strOrderBy must still be a valid column list even though the filter selects by
                 ' ID.
-                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & strOrderBy
+                strSelect = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] WHERE [fldTransactionID] = @fldTransactionID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cm As New SqlCommand(strSelect, scConnection)
                     cm.CommandTimeout = 60
                     cm.Parameters.AddWithValue("@fldTransactionID", lngfldTransactionID)

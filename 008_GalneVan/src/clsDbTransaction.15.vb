@@ -47,7 +47,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 Dim strSQL As String
                 ' strOrderBy is inserted as given, not as a parameter, so it must be a complete
                 ' ORDER BY list, e.g. [fldTransactionDateTime] DESC.
-                strSQL = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & strOrderBy
+                strSQL = "SELECT [fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight] FROM [Transaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     Using daAdapter As New SqlClient.SqlDataAdapter(scCommand)
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 If asbConditions.Count > 0 Then strSQL &= " WHERE " & Join(asbConditions.ToArray, " AND ")
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' conditions.
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class clsDbTransaction
                     End If
                 Next
                 If asbConditions.Count > 0 Then strSQL &= " WHERE " & Join(asbConditions.ToArray, " AND ")
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
                     scCommand.CommandTimeout = 60
                     scCommand.Parameters.AddRange(aspParams)

@@ -693,7 +693,7 @@ Partial Public NotInheritable Class clsDbTransaction
 					"[fldExternalSerial], " &
 					"[fldIsProcessed], " &
 					"[fldTransactionActualWeight] " &
-					"FROM [Transaction] ORDER BY " & strOrderBy
+					"FROM [Transaction] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
 

@@ -66,12 +66,11 @@ Partial Public NotInheritable Class clsDbTransaction
 				Next
 				' With no parameters there is no WHERE clause and the whole table comes back. With
 				' several, they are joined by AND, so every one must match. strOrderBy is appended
-				' as written and must be a non-empty list such as "[fldTransactionDateTime] DESC".
-				' An empty string leaves a bare ORDER BY and the query fails.
+				' as written and must be a list such as "[fldTransactionDateTime] DESC".
 				If lststrAndFilterParts.Count > 0 Then strSql &= " WHERE " & Join(lststrAndFilterParts.ToArray, " AND ")
 
 				' Add order by list
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'
 				' Execute and fill table
@@ -224,8 +223,7 @@ Partial Public NotInheritable Class clsDbTransaction
 	End Function
 
 	''' <summary>
-	''' Combines the LIKE filtering of GetDataTableLike with a caller-supplied ORDER BY list, which
-	''' must not be empty.
+	''' Combines the LIKE filtering of GetDataTableLike with a caller-supplied ORDER BY list.
 	''' </summary>
 	Friend Shared Function GetDataTableLikeSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As clsDtTransaction
 		Using objTraceObject As New TraceObject
@@ -279,7 +277,7 @@ Partial Public NotInheritable Class clsDbTransaction
 				If lststrAndFilterParts.Count > 0 Then strSql &= " WHERE " & Join(lststrAndFilterParts.ToArray, " AND ")
 
 				' Add order by list
-				strSql &= " ORDER BY " & strOrderBy
+				strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'
 				' Execute and fill table
@@ -408,7 +406,7 @@ Partial Public NotInheritable Class clsDbTransaction
 	''' </summary>
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal lngfldTransactionID As Long) As clsDtTransaction
 		' Passing a Long binds to this primary key overload rather than the ParamArray one.
-		' strOrderBy must still be a valid, non-empty ORDER BY list, or the query fails.
+		' strOrderBy must still be a valid ORDER BY list, or the query fails.
 		Using objTraceObject As New TraceObject
 			Try
 
@@ -446,7 +444,7 @@ Partial Public NotInheritable Class clsDbTransaction
                         "[fldTransactionActualWeight] " & _
 					"FROM [Transaction]" & _
 					" WHERE [fldTransactionID] = @fldTransactionID" & _
-					" ORDER BY " & strOrderBy
+					" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				'
 				' Execute and fill table
@@ -618,7 +616,7 @@ Partial Public NotInheritable Class clsDbTransaction
                     "FROM [Transaction]"
 
                 ' Add order by list
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '
                 ' Execute and fill table
@@ -753,7 +751,7 @@ Partial Public NotInheritable Class clsDbTransaction
     End Function
 
     ''' <summary>
-    ''' Exact matches only, joined by AND, then sorted by strOrderBy, which must be a non-empty
+    ''' Exact matches only, joined by AND, then sorted by strOrderBy, which must be an
     ''' ORDER BY list.
     ''' </summary>
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal ParamArray aspParams() As SqlParameter) As clsDsTransaction
@@ -804,7 +802,7 @@ Partial Public NotInheritable Class clsDbTransaction
                 If lststrAndFilterParts.Count > 0 Then strSql &= " WHERE " & Join(lststrAndFilterParts.ToArray, " AND ")
 
                 ' Add order by list
-                strSql &= " ORDER BY " & strOrderBy
+                strSql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 '
                 ' Execute and fill table

@@ -528,9 +528,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 ' Only comma-separated column names, optionally bracketed or dotted and each
                 ' optionally followed by ASC or DESC, pass, so
                 ' "[fldTransactionStateDescription] DESC, fldTransactionStateID" is accepted and
-                ' anything containing a semicolon, quote or parenthesis is refused. An empty or
-                ' Nothing value passes this check but leaves ORDER BY with no column, which the
-                ' server rejects.
+                ' anything containing a semicolon, quote or parenthesis is refused.
                 If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
@@ -538,7 +536,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                     & "[fldTransactionStateID], " _
                     & "[fldTransactionStateDescription], " _
                     & "[fldTransactionStateActive] " _
-                & "FROM [TransactionState] ORDER BY " & strOrderBy
+                & "FROM [TransactionState] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -650,7 +648,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?(?:\s*,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?:ASC|DESC))?)*)?\s*$", RegexOptions.IgnoreCase) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

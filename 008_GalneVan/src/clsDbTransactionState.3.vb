@@ -120,9 +120,8 @@ Partial Public NotInheritable Class clsDbTransactionState
                 End If
                 ' ORDER BY must follow WHERE, so it is appended last. strOrderBy goes into the SQL
                 ' text as given and must be a valid sort list such as
-                ' "[fldTransactionStateDescription] DESC". An empty or Nothing value leaves a bare
-                ' ORDER BY, and the server error comes back wrapped.
-                strQuery = strQuery & " ORDER BY " & strOrderBy
+                ' "[fldTransactionStateDescription] DESC".
+                strQuery = strQuery & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the query
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -202,7 +201,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 
                 ' Same sort-text rule as in GetDataTableLikeSort. The WHERE clause is fixed here,
                 ' so ORDER BY can be appended directly to the literal.
-                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     'Prepare command and adapter objects
@@ -276,7 +275,7 @@ Partial Public NotInheritable Class clsDbTransactionState
             Try
                 ' Without a filter, every row is returned in the order strOrderBy gives. The sort
                 ' text follows the same rule as in GetDataTableLikeSort.
-                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     'Prepare command and adapter objects
@@ -377,7 +376,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If lstParams.Count > 0 Then
                     strQuery += " WHERE " & Join(lstParams.ToArray, " AND ")
                 End If
-                strQuery = strQuery & " ORDER BY " & strOrderBy
+                strQuery = strQuery & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the query
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -481,7 +480,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If lstParams.Count > 0 Then
                     strQuery += " WHERE " & Join(lstParams.ToArray, " AND ")
                 End If
-                strQuery = strQuery & " ORDER BY " & strOrderBy
+                strQuery = strQuery & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 'Execute the query
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -559,7 +558,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 
                 ' Same sort-text rule as in GetDataTableLikeSort, applied to the rows matching the
                 ' one id.
-                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY " & strOrderBy
+                Dim strQuery As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using sqlConnection As New SqlClient.SqlConnection(g_strConnectionString)
                     sqlConnection.Open()
                     'Prepare command and adapter objects

@@ -96,7 +96,7 @@ Partial Public NotInheritable Class clsDbTransactionState
         End If
         ' ORDER BY must follow the WHERE clause, so it is appended only after all conditions are
         ' built.
-        strSql &= (" ORDER BY " & strOrderBy)
+        strSql &= (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddRange(aspParams)
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class clsDbTransactionState
         If lstrClauses.Count > 0 Then
           strSql &= (" WHERE " & Join(lstrClauses.ToArray, " AND "))
         End If
-        strSql &= (" ORDER BY " & strOrderBy)
+        strSql &= (" ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy))
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddRange(aspParams)
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class clsDbTransactionState
         Dim strSql As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive]" & _
          " FROM [TransactionState]" & _
            " WHERE [fldTransactionStateID] = @fldTransactionStateID" & _
-           " ORDER BY " & strOrderBy
+           " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlCommand(strSql, scConnection)
           scCommand.CommandTimeout = 60
           scCommand.Parameters.AddWithValue("@fldTransactionStateID", lngfldTransactionStateID)

@@ -17,11 +17,9 @@ Partial Public NotInheritable Class clsDbTransactionState
 			Try
 				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] " _
 					 & "FROM [TransactionState] ORDER BY "
-				' strOrderBy is appended as raw SQL text, not as a parameter. It must be a valid,
-				' non-empty column list such as "[fldTransactionStateDescription]"; an empty
-				' string leaves a bare ORDER BY, which the server rejects and the catch below
-				' wraps.
-				strCommand = strCommand & strOrderBy
+				' strOrderBy is appended as raw SQL text, not as a parameter. It must be a valid
+				' column list such as "[fldTransactionStateDescription]".
+				strCommand = strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scCommand As New SqlCommand(strCommand, scConnection, stTransaction)
 					' Sixty seconds, twice the ADO.NET default of 30. After that the command fails
 					' with a timeout, which is wrapped below.
@@ -149,7 +147,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 				' ORDER BY must follow the WHERE clause, so it is added only after the filters.
 				' strOrderBy is raw SQL text, as in the unfiltered sort overload.
 				strCommand = strCommand & " ORDER BY "
-				strCommand = strCommand & strOrderBy
+				strCommand = strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scCommand As New SqlCommand(strCommand, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					' The same single-collection rule for the caller's parameters applies here.
@@ -264,7 +262,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 				End If
 
 				strCommand = strCommand & " ORDER BY "
-				strCommand = strCommand & strOrderBy
+				strCommand = strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scCommand As New SqlCommand(strCommand, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					' The same single-collection rule for the caller's parameters applies here.
@@ -339,7 +337,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 					 & "FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID ORDER BY "
 				' The order list is joined to the fixed text here because a Const cannot hold it.
 				' It is raw SQL, as in the other sort overloads.
-				Using scCommand As New SqlCommand(strCommand & strOrderBy, scConnection, stTransaction)
+				Using scCommand As New SqlCommand(strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					' The ID is sent as bigint, as in the unsorted overload.
 					scCommand.Parameters.AddWithValue("@fldTransactionStateID", lngfldTransactionStateID)
@@ -409,9 +407,9 @@ Partial Public NotInheritable Class clsDbTransactionState
 			Try
 				Const strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] " _
 					 & "FROM [TransactionState] ORDER BY "
-				' strOrderBy is appended as raw SQL text, so an empty or invalid list fails on the
+				' strOrderBy is appended as raw SQL text, so an invalid list fails on the
 				' server and is wrapped below.
-				Using scCommand As New SqlCommand(strCommand & strOrderBy, scConnection, stTransaction)
+				Using scCommand As New SqlCommand(strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy), scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 
 					Using sdaAdapter As New SqlDataAdapter(scCommand)
@@ -511,7 +509,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 
 				' ORDER BY is placed after the WHERE clause, as SQL requires.
 				strCommand = strCommand & " ORDER BY "
-				strCommand = strCommand & strOrderBy
+				strCommand = strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scCommand As New SqlCommand(strCommand, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					scCommand.Parameters.AddRange(aspParams)
@@ -624,7 +622,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 				End If
 
 				strCommand = strCommand & " ORDER BY "
-				strCommand = strCommand & strOrderBy
+				strCommand = strCommand & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scCommand As New SqlCommand(strCommand, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
 					' The caller's parameters are attached directly and cannot be reused in

@@ -154,13 +154,12 @@ Partial Public NotInheritable Class clsDbTransactionState
 
 	''' <summary>
 	''' strOrderBy is appended verbatim after ORDER BY and must be valid clause text, such as
-	''' "[fldTransactionStateDescription] DESC". An empty string makes the statement fail, which
-	''' surfaces as an ApplicationException.
+	''' "[fldTransactionStateDescription] DESC".
 	''' </summary>
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
 		Using trcTrace As New modPerformance.TraceObject()
 			Try
-				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & strOrderBy
+				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlCommand(strCommand, scConnection)
@@ -239,7 +238,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 				End If
 				' ORDER BY has to follow the WHERE clause, so it is added only after all filters
 				' are joined.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlCommand(strCommand, scConnection)
@@ -325,7 +324,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 					strCommand &= " WHERE " & Join(lstParams.ToArray(), " AND ")
 				End If
 				' Appended last so it lands after the WHERE clause.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlCommand(strCommand, scConnection)
@@ -381,7 +380,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 			Try
 				' The ORDER BY is placed after the fixed WHERE clause; strOrderBy is still taken
 				' verbatim.
-				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID" & " ORDER BY " & strOrderBy
+				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID" & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scConnection As New SqlConnection(g_strConnectionString)
 					scConnection.Open()
 					Using scmCommand As New SqlCommand(strCommand, scConnection)
@@ -435,7 +434,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 	Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String, ByVal scConnection As SqlConnection)
 		Using trcTrace As New modPerformance.TraceObject()
 			Try
-				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & strOrderBy
+				Dim strCommand As String = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strCommand, scConnection)
 					scmCommand.CommandTimeout = 60
 					Using sdaAdapter As New SqlDataAdapter(scmCommand)
@@ -506,7 +505,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 					strCommand &= " WHERE " & Join(lstParams.ToArray(), " AND ")
 				End If
 				' Added after the filters so the ORDER BY clause follows WHERE.
-				strCommand &= " ORDER BY " & strOrderBy
+				strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using scmCommand As New SqlCommand(strCommand, scConnection)
 					scmCommand.CommandTimeout = 60
 					scmCommand.Parameters.AddRange(aspParams)

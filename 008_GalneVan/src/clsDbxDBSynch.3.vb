@@ -127,10 +127,8 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 End If
 
                 ' strOrderBy goes into the query text as given, after any WHERE clause. It must be
-                ' a valid ORDER BY list such as "[DBSynchSiteName] DESC". An empty string or
-                ' Nothing leaves a bare "ORDER BY", and the query fails with a wrapped
-                ' SqlException.
-                lstrQuery &= " ORDER BY " & strOrderBy
+                ' a valid ORDER BY list such as "[DBSynchSiteName] DESC".
+                lstrQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)
@@ -267,9 +265,8 @@ Partial Public NotInheritable Class clsDbxDBSynch
                     lstrQuery &= " WHERE " & Join(lstrFilter.ToArray(), " AND ")
                 End If
 
-                ' The sort text is inserted as given, so it must be a valid ORDER BY list. An
-                ' empty value fails the query.
-                lstrQuery &= " ORDER BY " & strOrderBy
+                ' The sort text is inserted as given, so it must be a valid ORDER BY list.
+                lstrQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)
@@ -362,7 +359,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 & "[DBSynchPassword]" _
                 & " FROM [xDBSynch]" _
                 & " WHERE [DBSynchID] = @DBSynchID" _
-                & " ORDER BY " & strOrderBy
+                & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)
@@ -463,7 +460,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 & "[DBSynchIsActive], " _
                 & "[DBSynchPassword]" _
                 & " FROM [xDBSynch]" _
-                & " ORDER BY " & strOrderBy
+                & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)
@@ -594,9 +591,8 @@ Partial Public NotInheritable Class clsDbxDBSynch
                     strQuery &= " WHERE " & Join(lstrFilter.ToArray(), " AND ")
                 End If
 
-                ' The ORDER BY clause always comes after the optional WHERE clause. An empty
-                ' strOrderBy makes the query invalid.
-                strQuery &= " ORDER BY " & strOrderBy
+                ' The ORDER BY clause always comes after the optional WHERE clause.
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)
@@ -735,7 +731,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 
                 ' The sort text is inserted unparameterised, after the filters, and must be a
                 ' valid ORDER BY list.
-                strQuery &= " ORDER BY " & strOrderBy
+                strQuery &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Use the base table adapter to fill the data table
                 Using loConn As New SqlConnection(g_strConnectionString)

@@ -31,7 +31,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] " &
                                         "FROM [xDBSynch] " &
                                         "WHERE [DBSynchID] = @DBSynchID " &
-                                        "ORDER BY " & strOrderBy
+                                        "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' connection and command
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -516,7 +516,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 ' initialise variables
                 Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] " &
                                         "FROM [xDBSynch] " &
-                                        "ORDER BY " & strOrderBy
+                                        "ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60
@@ -621,7 +621,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "'") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
-                strSQL &= " ORDER BY " & strOrderBy
+                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 ' command
                 Using scCommand As New SqlCommand(strSQL, scConnection)
                     scCommand.CommandTimeout = 60

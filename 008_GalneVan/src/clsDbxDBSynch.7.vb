@@ -16,8 +16,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' Runs on the caller's connection and transaction. Each parameter becomes a condition
         ' of the form "[Column] = @Column", and the conditions are joined with AND. strOrderBy
-        ' is then appended verbatim. With no parameters every row comes back, sorted. An empty
-        ' strOrderBy leaves a bare ORDER BY, and the query fails with a syntax error.
+        ' is then appended verbatim. With no parameters every row comes back, sorted.
         Using objTrace As New TraceObject
             Try
                 Dim sql As String
@@ -53,7 +52,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 If lstrWhereClause.Count > 0 Then sql &= " WHERE " & Join(lstrWhereClause.ToArray, " AND ")
 
                 ' Put the order by cluase in
-                sql &= " ORDER BY " & strOrderBy
+                sql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' The command joins stTransaction. If the connection has a pending
                 ' transaction, this must be that transaction, or execution raises
@@ -186,8 +185,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
     (ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, _
     ByVal stTransaction As SqlClient.SqlTransaction, ByVal ParamArray aspParams As SqlClient.SqlParameter()) As clsDsxDBSynch
         ' Same matching rules as GetDataSetLike, with strOrderBy appended after the WHERE
-        ' clause. No parameters gives all rows in that order. An empty strOrderBy makes the
-        ' query fail.
+        ' clause. No parameters gives all rows in that order.
         Using objTrace As New TraceObject
             Try
                 Dim sql As String
@@ -219,7 +217,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 ' directly.
                 If lstrWhereClause.Count > 0 Then sql &= " WHERE " & Join(lstrWhereClause.ToArray, " AND ")
                 ' Put the order by cluase in
-                sql &= " ORDER BY " & strOrderBy
+                sql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using sqlComm As New SqlClient.SqlCommand(sql, scConnection, stTransaction)
                     sqlComm.CommandTimeout = 60
@@ -528,7 +526,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 Dim sql As String
                 sql = _
                 "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] " & _
-                "FROM [xDBSynch] ORDER BY " & strOrderBy
+                "FROM [xDBSynch] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 ' Separate connection, so the read runs outside any transaction the caller has
                 ' open.
@@ -667,7 +665,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 If lstrWhereClause.Count > 0 Then sql &= " WHERE " & Join(lstrWhereClause.ToArray, " AND ")
 
                 ' Put the order by cluase in
-                sql &= " ORDER BY " & strOrderBy
+                sql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using cn As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()
@@ -805,7 +803,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 ' Put the WHERE clause in
                 If lstrWhereClause.Count > 0 Then sql &= " WHERE " & Join(lstrWhereClause.ToArray, " AND ")
                 ' Put the order by cluase in
-                sql &= " ORDER BY " & strOrderBy
+                sql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using cn As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
                     cn.Open()
                     Using sqlComm As New SqlClient.SqlCommand(sql, cn)

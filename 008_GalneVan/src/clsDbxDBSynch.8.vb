@@ -14,9 +14,8 @@ Partial Public NotInheritable Class clsDbxDBSynch
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
 			Try
-				' strOrderBy is placed after the fixed WHERE as written and must name a sort,
-				' since an empty value leaves ORDER BY with nothing after it.
-				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] WHERE [DBSynchID] = @DBSynchID ORDER BY " & strOrderBy
+				' strOrderBy is placed after the fixed WHERE as written.
+				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] WHERE [DBSynchID] = @DBSynchID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				' Only this overload owns its connection: it opens one from g_strConnectionString,
 				' and the Using closes it even when Fill throws.
 				Using scConnection As SqlConnection = New SqlConnection(g_strConnectionString)
@@ -101,7 +100,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
 			Try
-				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection)
 					cmdTemp.CommandTimeout = 60
 
@@ -217,9 +216,8 @@ Partial Public NotInheritable Class clsDbxDBSynch
 					' Add the WHERE clause
 					strSQL = strSQL & " WHERE " & Join(lstrWhereItems.ToArray, " AND ")
 				End If
-				' ORDER BY has to follow WHERE. strOrderBy is inserted as written and must not be
-				' empty, because a bare ORDER BY makes the statement fail.
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				' ORDER BY has to follow WHERE. strOrderBy is inserted as written.
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection)
 					cmdTemp.CommandTimeout = 60
@@ -336,7 +334,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 					' Add the WHERE clause
 					strSQL = strSQL & " WHERE " & Join(lstrWhereItems.ToArray, " AND ")
 				End If
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection)
 					cmdTemp.CommandTimeout = 60
@@ -405,7 +403,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
 			Try
-				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] WHERE [DBSynchID] = @DBSynchID ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] WHERE [DBSynchID] = @DBSynchID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection)
 					cmdTemp.CommandTimeout = 60
 					cmdTemp.Parameters.AddWithValue("@DBSynchID", guidDBSynchID)
@@ -474,7 +472,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 		Using objTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 
 			Try
-				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] ORDER BY " & strOrderBy
+				Dim strSQL As String = "SELECT [DBSynchID], [DBSynchSiteName], [DBSynchURL], [DBSynchIsClient], [DBSynchIsActive], [DBSynchPassword] FROM [xDBSynch] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
 					cmdTemp.CommandTimeout = 60
 
@@ -577,7 +575,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 					' Add the WHERE clause
 					strSQL = strSQL & " WHERE " & Join(lstrWhereItems.ToArray, " AND ")
 				End If
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
 					cmdTemp.CommandTimeout = 60
@@ -688,7 +686,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
 					' Add the WHERE clause
 					strSQL = strSQL & " WHERE " & Join(lstrWhereItems.ToArray, " AND ")
 				End If
-				strSQL = strSQL & " ORDER BY " & strOrderBy
+				strSQL = strSQL & " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				Using cmdTemp As SqlCommand = New SqlCommand(strSQL, scConnection, stTransaction)
 					cmdTemp.CommandTimeout = 60

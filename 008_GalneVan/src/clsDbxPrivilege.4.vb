@@ -51,8 +51,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         End If
         ' ORDER BY has to come after the WHERE clause. strOrderBy is inserted as SQL text rather
         ' than as a parameter, so it must be a valid sort list such as "[AccessDescription] DESC".
-        ' An empty string makes the command fail.
-        strCommand &= " ORDER BY " & strOrderBy ' Add order by
+        strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) ' Add order by
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
           scConnection.Open()
           Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection)
@@ -147,7 +146,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
             "[AccessDelete], " & _
             "[AccessView], " & _
             "[AccessIsActive] " & _
-            "FROM [xPrivilege] WHERE [PrivilegeID] = @PrivilegeID ORDER BY " & strOrderBy
+            "FROM [xPrivilege] WHERE [PrivilegeID] = @PrivilegeID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scConnection As New SqlClient.SqlConnection(g_strConnectionString)
           scConnection.Open()
           Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection)
@@ -600,7 +599,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
             "[AccessDelete], " & _
             "[AccessView], " & _
             "[AccessIsActive] " & _
-          "FROM [xPrivilege] ORDER BY " & strOrderBy
+          "FROM [xPrivilege] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
         Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scCommand.CommandTimeout = 60
           Using sdaData As New SqlClient.SqlDataAdapter(scCommand)
@@ -705,7 +704,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         If aList.Count > 0 Then
           strCommand &= " WHERE " & Join(aList.ToArray, " AND ")
         End If
-        strCommand &= " ORDER BY " & strOrderBy ' Add sort
+        strCommand &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy) ' Add sort
         Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection)
           scCommand.CommandTimeout = 60 : scCommand.Parameters.AddRange(aspParams)
           Using sdaData As New SqlClient.SqlDataAdapter(scCommand)

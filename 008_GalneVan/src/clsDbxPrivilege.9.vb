@@ -34,10 +34,10 @@ Partial Public NotInheritable Class clsDbxPrivilege
 				        strSQL &= " WHERE " & Join(lstSQLFilter.ToArray(), " AND ")
 				    End If
 
-				    ' strOrderBy is inserted as text, not as a parameter. It must be a non-empty
+				    ' strOrderBy is inserted as text, not as a parameter. It must be a
 				    ' column list such as "[AccessID], [AccessDescription] DESC", or the statement
 				    ' fails to parse.
-				    strSQL &= " ORDER BY " & strOrderBy
+				    strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 				    ' If the connection has a pending local transaction, stTransaction must be
 				    ' that transaction or execution throws. Pass Nothing when there is none.
@@ -166,9 +166,8 @@ Partial Public NotInheritable Class clsDbxPrivilege
 	                    strSQL &= " WHERE " & Join(lstSQLFilter.ToArray(), " AND ")
 	                End If
 
-	                ' strOrderBy must be a non-empty column list; an empty string leaves a bare
-	                ' ORDER BY that fails to parse.
-	                strSQL &= " ORDER BY " & strOrderBy
+	                ' strOrderBy must be a column list.
+	                strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
 	                Using cmdSQL As New SqlCommand(strSQL, scConnection, stTransaction)
 	                    cmdSQL.CommandTimeout = 60
