@@ -36,7 +36,7 @@ Partial Public NotInheritable Class clsDbAccess
                 ' refused. An empty string also fails, since at least one character is required.
                 ' The ArgumentException is thrown inside the Try, so callers receive it wrapped in
                 ' an ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 strSQL &= " ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -115,7 +115,7 @@ Partial Public NotInheritable Class clsDbAccess
             Try
                 ' The sort text is checked before it is appended, because it is concatenated into
                 ' the statement rather than passed as a parameter.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] WHERE [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class clsDbAccess
             Try
                 ' Validation runs before the string is built, so a rejected expression never
                 ' reaches the server.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -266,7 +266,7 @@ Partial Public NotInheritable Class clsDbAccess
                 If lsConditions.Count > 0 Then strSQL &= " WHERE " & Join(lsConditions.ToArray(), " AND ")
                 ' Checked after the conditions are built but before anything is sent, so an
                 ' invalid sort fails without touching the database.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 strSQL &= " ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -354,7 +354,7 @@ Partial Public NotInheritable Class clsDbAccess
                     End If
                 Next
                 If lsConditions.Count > 0 Then strSQL &= " WHERE " & Join(lsConditions.ToArray(), " AND ")
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 ' ORDER BY must follow the WHERE clause, so it is appended only after the
                 ' conditions.
                 strSQL &= " ORDER BY " & strOrderBy
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbAccess
         Using oTrace As New TraceObject()
             Dim ds As clsDsAccess
             Try
-                If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [Access] WHERE [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()

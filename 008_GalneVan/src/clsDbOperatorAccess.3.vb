@@ -13,11 +13,11 @@ Partial Public NotInheritable Class clsDbOperatorAccess
         If String.IsNullOrEmpty(strOrderBy) Then
             Return "(SELECT NULL)"
         End If
-        ' In .NET, \w also covers digits, the underscore and Unicode letters, so ASC and DESC pass
-        ' as plain words. A clause with ';', quotes, '-', '(' or '=' throws here, before any
+        ' Only comma-separated column names, each optionally bracketed or dotted and followed by
+        ' ASC or DESC, pass. A clause with ';', quotes, '-', '(', '=' or other words throws here, before any
         ' connection opens. Text that passes can still be invalid SQL. The server then rejects it,
         ' and the error is wrapped like any other failure.
-        If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]*$") Then
+        If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' The clause is returned exactly as given, with nothing quoted or rewritten.

@@ -105,7 +105,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 End If
 
                 'Allow only column names, sort directions and separators in the ORDER BY clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' Reached when the clause holds anything besides word characters, square
                     ' brackets, whitespace, commas and dots. So "[AdvertLength] DESC,
                     ' AdvertFileName" passes, while quotes, semicolons, dashes or parentheses are
@@ -238,7 +238,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 End If
 
                 'Allow only column names, sort directions and separators in the ORDER BY clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
 
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
         Using trcObject As New modPerformance.TraceObject
             Try
                 'Allow only column names, sort directions and separators in the ORDER BY clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' The check runs before the SQL string is built, so a rejected clause never
                     ' reaches the command.
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
 		' pattern is its only check. Letters, digits, underscores, whitespace, square brackets,
 		' commas and dots pass, so "[ProductCode] DESC, PosKitItemQty" is accepted. Any quote,
 		' semicolon, parenthesis or hyphen makes it throw.
-		If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+		If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 		Return strOrderBy
 	End Function
 

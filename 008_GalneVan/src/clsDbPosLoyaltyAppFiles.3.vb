@@ -82,7 +82,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 ' [PosLoyaltyAppFileID]" is accepted, while a semicolon, quote, dash or
                 ' parenthesis throws. Empty text fails because at least one character is required,
                 ' and Nothing makes IsMatch throw. Both cases end up wrapped by the catch below.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
             Try
                 ' The sort is checked first, so a bad sort expression throws even when every
                 ' parameter is valid.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
             Try
                 ' The sort is checked before any filter is built, with the same character rule as
                 ' in GetDataSetSort.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
 
             Try
                 ' The sort is checked with the same character rule as in GetDataSetSort.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

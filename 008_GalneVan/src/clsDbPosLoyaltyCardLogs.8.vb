@@ -316,7 +316,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 				Try
 
 					' Only allow column names, brackets, commas and sort directions in the ORDER BY clause
-					If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+					If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 					' Initialise our fields
 					Dim strSQL As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & strOrderBy
@@ -446,7 +446,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 					If lstrWhereClauses.Count > 0 Then strSQL &= " WHERE " & Join(lstrWhereClauses.ToArray, " AND ")
 
 					' Add the ORDER BY clause
-					If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+					If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 					' strOrderBy has passed the check above. It may hold only word characters,
 					' brackets, whitespace, commas and dots, so "[CardLogTimestamp] DESC,
 					' [CardID]" is accepted and anything with a quote, semicolon or parenthesis is
@@ -586,7 +586,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 					If lstrWhereClauses.Count > 0 Then strSQL &= " WHERE " & Join(lstrWhereClauses.ToArray, " AND ")
 
 					' Add the ORDER BY clause
-					If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+					If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 					' The same ORDER BY check as FillSort applies, after the LIKE and '=' clauses
 					' have been built.
 					strSQL &= " ORDER BY " & strOrderBy
@@ -684,7 +684,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 				Try
 
 					' Only allow column names, brackets, commas and sort directions in the ORDER BY clause
-					If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+					If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 					' Initialise our fields
 					Dim strSQL As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] WHERE [CardLogID] = @CardLogID ORDER BY " & strOrderBy
@@ -778,7 +778,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
 				Try
 
 					' Only allow column names, brackets, commas and sort directions in the ORDER BY clause
-					If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+					If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 					' Initialise our fields
 					Dim strSQL As String = "SELECT [CardLogID], [CardID], [CardLogTimestamp], [SaleID], [CardLogDollarsEarned], [CardLogPointsEarned], [CardLogDollarsRedeemed], [CardLogPointsRedeemed] FROM [PosLoyaltyCardLogs] ORDER BY " & strOrderBy

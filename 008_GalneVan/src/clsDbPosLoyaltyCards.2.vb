@@ -553,7 +553,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 ' DESC, [CardID]" passes, while anything with a quote, semicolon, dash or
                 ' parenthesis is rejected, and so is an empty string. A Nothing argument makes
                 ' IsMatch throw, and that error is wrapped below like any other.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

@@ -138,7 +138,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				Dim strSql As String
 
 				' Only plain column lists may be used for sorting
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
 				' Build the sql
 				strSql = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded]" & _
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				If aWhere.Count > 0 Then strSql &= " WHERE " & Join(aWhere.ToArray, " AND ")
 				' The sort order is checked before any connection is opened, so a rejected sort
 				' never reaches the server.
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				strSql &= " ORDER BY " & strOrderBy
 
 				' Load the datatable
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 					" FROM [PosPaymentsTransaction]"
 
 				If aWhere.Count > 0 Then strSql &= " WHERE " & Join(aWhere.ToArray, " AND ")
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				strSql &= " ORDER BY " & strOrderBy
 
 				' Load the datatable
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				Dim strSql As String
 
 				' Only plain column lists may be used for sorting
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
 				' Build the sql
 				strSql = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded]" & _
@@ -550,7 +550,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				Dim strSql As String
 
 				' Only plain column lists may be used for sorting
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
 				' Build the sql
 				strSql = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded]" & _
@@ -653,7 +653,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 					" FROM [PosPaymentsTransaction]"
 
 				If aWhere.Count > 0 Then strSql &= " WHERE " & Join(aWhere.ToArray, " AND ")
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				strSql &= " ORDER BY " & strOrderBy
 
 				' Load the datatable

@@ -226,7 +226,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As clsDtPosPaymentsTransaction
 		Using tr As New TraceObject
 			Try
-				If strOrderBy Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				Dim strSQL As String = "SELECT [TransactionGuid], [TransactionSaleID], [TransactionPaymentID], [TransactionAmount], [TransactionAmount2], [TransactonReceipt], [TransactionRef], [TransactionAuthNo], [TransactionTimestamp], [TransactionReversed], [TransactionReversal], [TransactionReversalOf], [TransactionAmountRounded] FROM [PosPaymentsTransaction] ORDER BY " & strOrderBy
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60
@@ -291,7 +291,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
 				Next
 				If lsWhere.Count > 0 Then strSQL &= " WHERE " & Join(lsWhere.ToArray, " AND ")
 
-				If strOrderBy Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy Is Nothing OrElse Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSQL &= " ORDER BY " & strOrderBy
 				Using scCommand As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)
 					scCommand.CommandTimeout = 60

@@ -513,7 +513,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
         ' "Name'x" or "Name;x" throws. The clause is spliced into the SQL text as is, not passed
         ' as a parameter, so this pattern is all that stands between the caller's text and the
         ' query.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]+$") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
             Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         End If
         ' Returned unchanged, so column names are not checked against the table here. An unknown

@@ -57,7 +57,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                 ' are refused. An empty string fails the check, and Nothing makes IsMatch throw.
                 ' In both cases the caller receives an ApplicationException with the original
                 ' error inside, not the ArgumentException itself.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL = "SELECT [PosPrinterID], [Name], [ReceiptName], [Device], [PrinterType], [WidthChars], [FontSize], [CutDots], [Active] FROM [PosPrinter] ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection)
@@ -148,7 +148,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                 ' The sort check runs after the WHERE clause is built, so a parameter name without
                 ' @ is reported before a bad sort expression. ORDER BY is appended last because
                 ' SQL Server requires it after WHERE.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL &= " ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection)
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     End If
                 Next
                 If strWhere.Count > 0 Then sSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL &= " ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection)
@@ -297,7 +297,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 
                 sSQL = "SELECT [PosPrinterID], [Name], [ReceiptName], [Device], [PrinterType], [WidthChars], [FontSize], [CutDots], [Active] FROM [PosPrinter]"
                 sSQL &= " WHERE [PosPrinterID] = @PosPrinterID"
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL &= " ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection)
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
 
                 ' Checked before the SQL text is built, so a rejected sort never reaches the
                 ' command.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL = "SELECT [PosPrinterID], [Name], [ReceiptName], [Device], [PrinterType], [WidthChars], [FontSize], [CutDots], [Active] FROM [PosPrinter] ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection, stTransaction)
@@ -432,7 +432,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     strWhere.Add("["c + pParam.ParameterName.Trim("@"c) & "] = " & pParam.ParameterName)
                 Next
                 If strWhere.Count > 0 Then sSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL &= " ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection, stTransaction)
@@ -515,7 +515,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     End If
                 Next
                 If strWhere.Count > 0 Then sSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
                 sSQL &= " ORDER BY " & strOrderBy
 
                 Using cmdCommand As New SqlCommand(sSQL, scConnection, stTransaction)

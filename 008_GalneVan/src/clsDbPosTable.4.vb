@@ -156,7 +156,7 @@ Partial Public NotInheritable Class clsDbPosTable
 
             Try
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' This throw sits inside the Try, so the general handler below catches it.
                     ' Callers receive an ApplicationException whose message starts with the method
                     ' prefix and ends with "Invalid sort order: ...". If strOrderBy is Nothing,
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' The sort check runs after the filters are built but before the command is
                     ' created, so an invalid sort throws before any SQL is sent.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' Invalid or empty sort text is rejected here. The throw is wrapped by the
                     ' general Catch like every other failure.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
@@ -661,7 +661,7 @@ Partial Public NotInheritable Class clsDbPosTable
 
             Try
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
 
@@ -841,7 +841,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' The sort text is checked before it is appended to the statement, so a
                     ' rejected sort never reaches the server.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
@@ -1026,7 +1026,7 @@ Partial Public NotInheritable Class clsDbPosTable
                 End If
 
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' The sort check runs after the WHERE is built and before the command exists,
                     ' so a rejected sort sends nothing to the server.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
@@ -1158,7 +1158,7 @@ Partial Public NotInheritable Class clsDbPosTable
 
             Try
                 ' Only column names, brackets, commas and sort keywords are allowed.
-                If (Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$")) Then
+                If (Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")) Then
                     ' The sort text is checked before it is used in the statement below. A failed
                     ' check is wrapped by the general Catch.
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)

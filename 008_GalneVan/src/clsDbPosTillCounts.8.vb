@@ -20,7 +20,7 @@ Partial Public NotInheritable Class clsDbPosTillCounts
         ' at least one is required. So "[Count] DESC, [Value]" passes, while text with quotes,
         ' semicolons, parentheses or hyphens throws. Null or empty text also throws, so every
         ' sort overload needs a real ORDER BY.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+\z") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*\z") Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -331,7 +331,7 @@ Partial Public NotInheritable Class clsDbProduct
             Try
 
                 ' ALLOW ONLY COLUMN NAMES, BRACKETS, COMMAS AND SORT DIRECTIONS IN THE ORDER BY STATEMENT
-                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]+$") Then
+                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' Only word characters, whitespace, brackets, commas and dots pass.
                     ' "fldProductCode DESC" is accepted, while "LEN(fldProductCode)" or text with
                     ' ";" or "-" is refused.

@@ -162,7 +162,7 @@ Partial Public NotInheritable Class clsDbProduct
                 ' e.g. "[fldProductDescription], fldProductCode DESC". Quotes, semicolons, hyphens
                 ' and parentheses are rejected. Nothing or an empty string also fails, because at
                 ' least one character is required.
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 ' The check only limits characters, so a misspelled column passes it and then
                 ' fails at the server as the wrapped error below.
@@ -259,7 +259,7 @@ Partial Public NotInheritable Class clsDbProduct
 
                 ' The sort text is checked before it is appended. Only text that passed the same
                 ' character rule as the unfiltered FillSort ever reaches the statement.
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\[\]\.,\s]+$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 ' ORDER BY has to follow WHERE, so the filter clauses are built first. For
                 ' example, one parameter "@fldProductActive" gives "... WHERE [fldProductActive] =

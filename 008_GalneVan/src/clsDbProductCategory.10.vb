@@ -474,11 +474,11 @@ Partial Public NotInheritable Class clsDbProductCategory
 	''' <param name="strOrderBy">The order clause to check</param>
 	''' <remarks></remarks>
 	Private Shared Sub CheckOrderBy(ByVal strOrderBy As String)
-		' The pattern allows word characters, whitespace, square brackets, commas and dots. ASC
-		' and DESC are plain words and pass, so "[ProductCategorySortOrder] DESC,
+		' The pattern allows comma-separated column names, each optionally bracketed or dotted and
+		' followed by ASC or DESC, so "[ProductCategorySortOrder] DESC,
 		' [fldProductCategoryID]" is accepted, while quotes, semicolons, hyphens and parentheses
 		' cause a throw.
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
 			Throw New ArgumentException("Invalid characters in sort order: " & strOrderBy, "strOrderBy")
 		End If
 	End Sub

@@ -19,7 +19,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim sSqlParam As SqlParameter
 				Dim dtSalesShift As clsDtSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -121,7 +121,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim strSql As String
 				Dim dtSalesShift As clsDtSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim strSql As String
 				Dim dsSalesShift As clsDsSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -299,7 +299,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim sSqlParam As SqlParameter
 				Dim dsSalesShift As clsDsSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -415,7 +415,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim sSqlParam As SqlParameter
 				Dim dsSalesShift As clsDsSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -516,7 +516,7 @@ Partial Public NotInheritable Class clsDbSalesShift
 				Dim strSql As String
 				Dim dsSalesShift As clsDsSalesShift
 
-				If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+				If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 					Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 				End If
 

@@ -256,7 +256,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' fldSubOperationID" passes, while anything with parentheses, quotes, semicolons
                 ' or hyphens is rejected. An empty string fails because the pattern needs at least
                 ' one character.
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s,\[\]\.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
                 End If
                 Dim strSql As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] ORDER BY " & strOrderBy
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 ' This is validated after the WHERE clause is built, so a parameter without "@" is
                 ' reported before a bad sort clause. The pattern and rules are the same as in the
                 ' other sort methods.
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s,\[\]\.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
                 End If
                 strSql &= " ORDER BY " & strOrderBy
@@ -480,7 +480,7 @@ Partial Public NotInheritable Class clsDbSubOperation
                 If aslWhere.Count > 0 Then
                     strSql &= " WHERE " & String.Join(" AND ", aslWhere.ToArray())
                 End If
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s,\[\]\.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
                 End If
                 strSql &= " ORDER BY " & strOrderBy
@@ -555,7 +555,7 @@ Partial Public NotInheritable Class clsDbSubOperation
         Using objTimer As New TraceObject()
             Dim dt As clsDtSubOperation
             Try
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s,\[\]\.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
                 End If
                 Dim strSql As String = "SELECT [fldSubOperationID], [fldSubOperationDate], [fldSubOperationWeight], [fldOperatorCode], [fldProductTypeID], [fldSubOperationTransactionID], [fldSubOperationKillNumber], [fldSubOperationProductEAN], [fldSubOperationProcessed], [fldSubOperationCount], [fldSubOperationExported], [fldSubOperationProductCode], [SubOperationMachineName], [SubOperationNotes] FROM [SubOperation] WHERE [fldSubOperationID] = @fldSubOperationID ORDER BY " & strOrderBy

@@ -268,7 +268,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
             ' expression never reaches the server.
             Try
                 'Only allow column names, separators and sort directions in the sort expression
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' Thrown inside the Try, so the general catch rewraps it and callers see this
                     ' message as the InnerException.
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
@@ -392,7 +392,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 End If
 
                 'Only allow column names, separators and sort directions in the sort expression
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -525,7 +525,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 End If
 
                 'Only allow column names, separators and sort directions in the sort expression
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -605,7 +605,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
             ' ID lookup with the checked sort expression appended after the fixed WHERE clause.
             Try
                 'Only allow column names, separators and sort directions in the sort expression
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -685,7 +685,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
             ' Returns the whole table inside a data set, ordered by the checked expression.
             Try
                 'Only allow column names, separators and sort directions in the sort expression
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]+$") Then
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
