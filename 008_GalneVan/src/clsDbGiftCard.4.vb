@@ -720,9 +720,9 @@ Partial Public NotInheritable Class clsDbGiftCard
     ''' Rejects an OrderBy clause that could end or extend the Sql statement.
     ''' </summary>
     Private Shared Sub CheckOrderByClause(ByVal strOrderBy As String)
-        ' InStr returns 0 when the text is absent and also for a Nothing clause, so only a clause
-        ' containing one of these four sequences is rejected.
-        If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 OrElse InStr(strOrderBy, "'") > 0 Then
+        ' A Nothing clause passes. Any other clause must be comma-separated column names, each
+        ' optionally bracketed or dotted and followed by ASC or DESC.
+        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
             Throw New ApplicationException("Invalid OrderBy clause: " & strOrderBy)
         End If
     End Sub

@@ -9,11 +9,10 @@ Partial Public NotInheritable Class clsDbPosKitItem
         ' Nothing is let through without any check, so callers get no exception here for a missing
         ' sort clause.
         If strOrderBy Is Nothing Then Return
-        ' Contains is an ordinal, case-sensitive scan of the whole text, so these sequences are
-        ' rejected even inside bracketed names. Anything else passes through unchanged, including
-        ' column lists and ASC or DESC. For example "[ProductCode] DESC, [PosKitItemQty]" passes
+        ' Only comma-separated column names, each optionally bracketed or dotted and followed by ASC
+        ' or DESC, pass unchanged. For example "[ProductCode] DESC, [PosKitItemQty]" passes
         ' and "[ProductCode] --" is rejected.
-        If strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*") Then
+        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
             ' The ArgumentException is raised inside the callers' Try blocks, so callers receive
             ' it wrapped in an ApplicationException, with this exception as InnerException.
             Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

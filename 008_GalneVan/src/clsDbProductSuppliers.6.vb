@@ -945,13 +945,14 @@ Partial Public NotInheritable Class clsDbProductSuppliers
     ''' <summary>Rejects sort clauses that could end the statement or smuggle in further SQL</summary>
     Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
         ' Nothing or an empty string gives (SELECT NULL), a sort in no set order, instead of being
-        ' rejected, so this check throws only when one of the four markers below is present.
+        ' rejected.
         If String.IsNullOrEmpty(strOrderBy) Then
             Return "(SELECT NULL)"
         End If
-        ' Rejects statement separators, quote marks and both comment styles. For example,
+        ' Only comma-separated column names, each optionally bracketed or dotted and followed by
+        ' ASC or DESC, pass. For example,
         ' "fldSupplierCode DESC, ProductSuppliersOrder" passes, while "fldSupplierCode;" throws.
-        If strOrderBy.Contains(";") OrElse strOrderBy.Contains("'") OrElse strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*") Then
+        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
             ' Every caller builds its SQL inside its Try, so this ArgumentException reaches
             ' callers wrapped in that method's ApplicationException.
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

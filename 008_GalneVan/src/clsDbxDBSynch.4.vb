@@ -21,10 +21,10 @@ Partial Public NotInheritable Class clsDbxDBSynch
             Dim dsReturn As clsDsxDBSynch
             Try
                 ' The sort text is spliced into the SQL rather than passed as a parameter, so any
-                ' text with a statement separator, a quote or a comment marker is rejected before
-                ' a connection is opened. Anything else goes verbatim after ORDER BY and must be a
-                ' valid column list for xDBSynch, e.g. "[DBSynchSiteName] DESC".
-                If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "'") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                ' text other than comma-separated column names, each with an optional ASC or DESC,
+                ' is rejected before a connection is opened. What passes goes verbatim after
+                ' ORDER BY and must be a valid column list for xDBSynch, e.g. "[DBSynchSiteName] DESC".
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' initialise variables
@@ -507,10 +507,10 @@ Partial Public NotInheritable Class clsDbxDBSynch
             ' initialise variables
             Dim dtReturn As clsDtxDBSynch
             Try
-                ' The sort text is joined into the SQL as written, so a separator, quote or
-                ' comment marker is rejected here, before the command is built. This exception is
+                ' The sort text is joined into the SQL as written, so anything but a column list
+                ' is rejected here, before the command is built. This exception is
                 ' caught below and rethrown wrapped in an ApplicationException.
-                If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "'") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' initialise variables
@@ -618,7 +618,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 End If
                 ' This check runs after the WHERE clause is built but before any command exists,
                 ' so a rejected sort text never reaches the connection.
-                If InStr(strOrderBy, ";") > 0 OrElse InStr(strOrderBy, "'") > 0 OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
