@@ -670,15 +670,13 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 		' left bare.
 		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 
-		For Each c As Char In strOrderBy
-			' The ORDER BY text is joined into the SQL as text rather than passed as a parameter,
-			' so only letters, digits, whitespace and "[]_,." are let through. "[SaleID] DESC,
-			' RefundReason" passes. A quote, semicolon, dash or parenthesis throws.
-			' Char.IsLetterOrDigit also accepts non-ASCII letters.
-			If Not (Char.IsLetterOrDigit(c) OrElse Char.IsWhiteSpace(c) OrElse "[]_,.".IndexOf(c) >= 0) Then
-				Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-			End If
-		Next
+		' The ORDER BY text is joined into the SQL as text rather than passed as a parameter,
+		' so only comma-separated column names, each optionally bracketed or dotted and followed
+		' by ASC or DESC, are let through. "[SaleID] DESC, RefundReason" passes. A quote,
+		' semicolon, dash, parenthesis or other word throws.
+		If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+		End If
 
 		Return strOrderBy
 	End Function
