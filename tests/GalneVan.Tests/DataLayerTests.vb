@@ -147,6 +147,21 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub ASortThatAppendsAStatementIsRefusedWhileAColumnListSorts()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            For Each strCode In {"P1", "P2"}
+                Call New DbPcsProduct() With {.fldProductCode = strCode, .fldProductEANBarcode = If(strCode = "P1", 111, 222), .fldProductDescription = "Beef", .fldProductGeneralStatement = "", .fldProductActive = True}.Save(scConnection)
+            Next
+        End Using
+        Assert.Equal({"P2", "P1"}, clsDbProduct.GetDataTableSort("[fldProductCode] DESC, fldProductDescription").Select(Function(dr) dr.fldProductCode).ToArray())
+        Dim exAppended = Assert.Throws(Of ApplicationException)(Function() clsDbProduct.GetDataTableSort("fldProductCode DELETE FROM [Product]"))
+        Assert.Contains("Invalid ORDER BY", exAppended.InnerException.Message)
+        Assert.Equal(2, clsDbProduct.GetDataTable().Count)
+    End Sub
+
+    <Fact>
     Public Sub LikeParametersMatchAnEscapedWildcardLiterally()
         TillDatabase.Create()
         InsertCustomer("C1", "50% Club")
