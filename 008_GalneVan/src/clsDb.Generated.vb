@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
     ''' </summary>
     Private Shared Function CheckedOrderByPriceBreakQuantity(strOrderBy As String) As String
         Dim strValue As String = If(strOrderBy, "")
-        If strValue.Trim().Length = 0 OrElse Not Regex.IsMatch(strValue, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strValue.Trim().Length = 0 OrElse Not Regex.IsMatch(strValue, g_strOrderByListPattern) Then
             ' This is thrown inside the callers' Try blocks, so callers receive it wrapped again
             ' in the general ApplicationException, with this message as the InnerException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strValue)

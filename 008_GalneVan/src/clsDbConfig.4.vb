@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbConfig
     Private Shared Function CheckOrderBy(strOrderBy As String) As String
         ' Nothing and an empty string give (SELECT NULL), a sort in no set order.
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy, "strOrderBy")
         End If
         Return strOrderBy

@@ -55,7 +55,7 @@ Partial Public NotInheritable Class clsDbConfig
                 ' whitespace, square brackets, commas and dots are allowed. For example
                 ' "[fldConfigKey] DESC, [fldConfigValue]" passes, while any text with a quote,
                 ' semicolon or dash is rejected.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

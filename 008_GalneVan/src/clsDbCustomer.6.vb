@@ -422,7 +422,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 ' brackets, dots and commas. "[fldCustomerName] DESC, fldCustomerCode" passes,
                 ' while quotes, semicolons, dashes and parentheses are refused. Nothing and ""
                 ' also pass, but they leave "ORDER BY " with no column, which the server rejects.
-                If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim sql As String = "SELECT [fldCustomerID], [fldCustomerCode], [fldCustomerName], [fldCustomerAddress], [fldCustomerCity], [fldCustomerState], [fldCustomerPostcode], [fldCustomerTel], [fldCustomerFax], [fldCustomerEmail], [fldCustomerWeb], [fldCustomerABN], [fldCustomerContact1], [fldCustomerContact2], [fldCustomerActive], [fldCustomerPoints], [IsPosCustomer], [PosDiscountTypeID], [PosDiscountReasonID] FROM [Customer] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
                 Using scConnection As New SqlConnection(g_strConnectionString)
                     scConnection.Open()
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class clsDbCustomer
                 End If
                 ' This is checked before the connection opens, so a refused clause never reaches
                 ' the server. Nothing and "" pass here as in the single-argument version.
-                If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 sql &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
 
                 Using scConnection As New SqlConnection(g_strConnectionString)

@@ -722,7 +722,7 @@ Partial Public NotInheritable Class clsDbGiftCard
     Private Shared Sub CheckOrderByClause(ByVal strOrderBy As String)
         ' A Nothing clause passes. Any other clause must be comma-separated column names, each
         ' optionally bracketed or dotted and followed by ASC or DESC.
-        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid OrderBy clause: " & strOrderBy)
         End If
     End Sub

@@ -90,7 +90,7 @@ Partial Public NotInheritable Class clsDbGiftCardLog
                 ' Only letters, digits, underscore, whitespace, brackets, dots and commas pass.
                 ' "[TimestampUTC] DESC, [GiftCardLogID]" passes; a ';', quote or parenthesis
                 ' fails.
-                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 ' SQL parameters carry values, not column names, so the sort clause is inserted as

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbOperator
     ' Only comma-separated column names, each optionally bracketed or dotted and followed by ASC or
     ' DESC, pass. A column name that does not exist is appended after ORDER BY unchanged and fails
     ' only when the server runs the query.
-    If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+    If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
       ' This throw runs inside the caller's Try, so it reaches the caller wrapped a second time,
       ' with its text after the "clsDbOperator.Fill: Error retrieving data" prefix.
       Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)

@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
         ' ASC or DESC, pass. A clause with ';', quotes, '-', '(', '=' or other words throws here, before any
         ' connection opens. Text that passes can still be invalid SQL. The server then rejects it,
         ' and the error is wrapped like any other failure.
-        If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' The clause is returned exactly as given, with nothing quoted or rewritten.

@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' The pattern is anchored at both ends, so every character must be allowed; one other
         ' character anywhere rejects the whole string.
-        If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' Each caller runs this inside its Try, so the exception reaches the caller wrapped in
             ' that caller's ApplicationException, with this one as InnerException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)

@@ -110,7 +110,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 				' strOrderBy is pasted into the SQL text, so only word characters, square
 				' brackets, whitespace, commas and dots are accepted. Quotes, semicolons, dashes
 				' and parentheses make it throw. "[fldOperatorCode] DESC, fldAccessID" passes.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 				' The check above is skipped for Nothing, so callers must always pass a column
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
 				' The sort text is validated before the statement is built, so a rejected value
 				' never reaches the server.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] WHERE [fldOperatorCode] = @fldOperatorCode AND [fldAccessID] = @fldAccessID ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 			Try
 				Dim strSelectSQL As String
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 				strSelectSQL = "SELECT [fldOperatorCode], [fldAccessID], [fldOperatorAccessGranted] FROM [OperatorAccess] ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
@@ -375,7 +375,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 
 				' Validation comes after the WHERE clause is built but before the command exists,
 				' so a bad sort fails without a round trip to the server.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class clsDbOperatorAccess
 					strSelectSQL &= " WHERE " & Join(astrCriteria.ToArray, " AND ")
 				End If
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 				strSelectSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)

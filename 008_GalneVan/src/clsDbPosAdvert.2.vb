@@ -426,7 +426,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 ' The pattern allows only word characters, whitespace, brackets, commas and dots,
                 ' so "[AdvertLength] DESC, AdvertFileName" passes. A quote, semicolon, hyphen or
                 ' parenthesis throws.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -551,7 +551,7 @@ Partial Public NotInheritable Class clsDbPosAdvert
                 ' The sort check runs inside the Try, so its ApplicationException comes back
                 ' wrapped in a second one. WHERE must be appended before ORDER BY for the
                 ' statement to be valid.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

@@ -1,7 +1,7 @@
 Partial Public NotInheritable Class clsDbPosAdvert
   Private Shared Sub CheckOrderBy4(strOrderBy As String)
     If String.IsNullOrEmpty(strOrderBy) Then Exit Sub
-    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
       Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
     End If
   End Sub

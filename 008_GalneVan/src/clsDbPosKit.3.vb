@@ -577,7 +577,7 @@ Partial Public NotInheritable Class clsDbPosKit
                 ' through. For example "[PosKitSortOrder], PosKitDescription DESC" passes, while
                 ' anything with quotes, parentheses, semicolons or dashes is rejected. Nothing and
                 ' "" also pass.
-                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
 

@@ -746,7 +746,7 @@ Partial Public NotInheritable Class clsDbPosKit
 		' "[PosKitSortOrder] DESC, [ProductCode]" but rejects quotes, semicolons, hyphens and
 		' parentheses. This matters because the clause is concatenated into the SQL and is not
 		' sent as a parameter.
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy, "strOrderBy")
 		End If
 

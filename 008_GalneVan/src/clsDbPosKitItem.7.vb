@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbPosKitItem
         ' Only comma-separated column names, each optionally bracketed or dotted and followed by ASC
         ' or DESC, pass unchanged. For example "[ProductCode] DESC, [PosKitItemQty]" passes
         ' and "[ProductCode] --" is rejected.
-        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' The ArgumentException is raised inside the callers' Try blocks, so callers receive
             ' it wrapped in an ApplicationException, with this exception as InnerException.
             Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

@@ -398,7 +398,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
         ' "[ProductCode] DESC, PosKitItemExcludeCreated" is accepted, but anything containing a
         ' quote, semicolon, parenthesis or hyphen is rejected before the query runs. The clause is
         ' concatenated straight into the SQL text, so this pattern is all that limits its content.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' Build SQL
@@ -514,7 +514,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
           strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
         End If
         ' Add order by clause
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' ORDER BY is appended after the WHERE clause, as SQL requires. It is checked only after
@@ -633,7 +633,7 @@ Partial Public NotInheritable Class clsDbPosKitItemExclude
           strSQL &= " WHERE " & Join(lstWhere.ToArray, " AND ")
         End If
         ' Add order by clause
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' As in GetDataTableSort, the clause follows the WHERE clause and has passed the same

@@ -40,7 +40,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 ' characters, brackets, whitespace, commas and dots are accepted. "[FileName]
                 ' DESC, [PosLoyaltyAppFileID]" passes, while "FileName;" fails on the
                 ' semicolon.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 If Trim(strOrderBy) <> "" Then stSql &= " ORDER BY " & strOrderBy
@@ -151,7 +151,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
                 End If
                 ' Same rule as in GetDataSetSort: the text is appended unbound, so only word
                 ' characters, brackets, whitespace, commas and dots pass.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 If Trim(strOrderBy) <> "" Then stSql &= " ORDER BY " & strOrderBy
@@ -211,7 +211,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
             Try
                 ' The sort check runs before the SQL is built, so a rejected sort order never
                 ' reaches the server.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 Dim stSql As String

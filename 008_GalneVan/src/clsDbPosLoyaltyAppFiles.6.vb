@@ -826,7 +826,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyAppFiles
         ' [PosLoyaltyAppFileID]" passes, while text holding a quote, semicolon, dash or
         ' parenthesis throws before any command is built.
         If strOrderBy IsNot Nothing AndAlso _
-                Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' Every caller runs this inside its Try block, so this ArgumentException reaches
             ' callers wrapped in an ApplicationException whose inner exception is this one.
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

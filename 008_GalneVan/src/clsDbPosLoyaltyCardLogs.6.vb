@@ -163,7 +163,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
                 ' "[CardLogTimestamp] DESC, [CardID]" passes, while text with a quote,
                 ' semicolon, parenthesis or hyphen is rejected. A Nothing value makes
                 ' Regex.IsMatch throw, and that exception is wrapped like any other failure.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 ' The sort columns must be columns of this query. \w also accepts Unicode
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
             Try
                 ' Checked before the SQL text is built, using the same character rule as
                 ' GetDataSetLikeSort.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 'Return the requested row
@@ -699,7 +699,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCardLogs
             Try
                 ' Validated before the SQL text is built, using the same character rule as the
                 ' other sort methods.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 'Return all rows sorted

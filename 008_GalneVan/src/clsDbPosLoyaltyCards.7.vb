@@ -95,7 +95,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 ' and dots, so "[CardIssuedDate] DESC, CardNumber" passes. Quotes, semicolons,
                 ' parentheses and dashes are rejected, so functions and expressions cannot be
                 ' sorted on.
-                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 ' Column names cannot be passed as SQL parameters, so the sort text goes into the
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If lstrConditions.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstrConditions.ToArray, " AND ")
                 End If
-                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 If Not String.IsNullOrEmpty(strOrderBy) Then
@@ -397,7 +397,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
     Friend Shared Sub FillSort(ByVal dsDataSet As DataSet, ByVal strOrderBy As String)
         Using otTrace As New TraceObject
             Try
-                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 Dim strSQL As String = "SELECT [CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes] FROM [PosLoyaltyCards]"
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class clsDbPosLoyaltyCards
                 If lstrConditions.Count > 0 Then
                     strSQL &= " WHERE " & Join(lstrConditions.ToArray, " AND ")
                 End If
-                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 If Not String.IsNullOrEmpty(strOrderBy) Then

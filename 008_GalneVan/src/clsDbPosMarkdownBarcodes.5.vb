@@ -31,7 +31,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 ' Nothing
                 ' makes Regex.IsMatch throw. In each case the caller gets the
                 ' ApplicationException built by the general catch below.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' This is thrown inside the Try, so the general catch wraps it again.
                     ' Callers see "Error retrieving data..." followed by this message, with
                     ' this exception as InnerException.
@@ -140,7 +140,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 Dim strSelect As String
                 ' Same character rule as GetDataTableSort; a Nothing sort string
                 ' ends in the wrapped ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New System.ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSelect = "SELECT [ID], [Barcode], [Amount], [Enabled] " _
@@ -269,7 +269,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 If lstWhere.Count > 0 Then
                     strSelect &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New System.ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' ORDER BY is appended only after the WHERE clause, because SQL requires that
@@ -409,7 +409,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 If lstWhere.Count > 0 Then
                     strSelect &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New System.ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' Same ordering rule as GetDataSetSort: WHERE first, then the checked ORDER BY
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class clsDbPosMarkdownBarcodes
                 ' Checked before the query text is built. An empty string fails on the server,
                 ' and Nothing fails in Regex.IsMatch; both surface as the wrapped
                 ' ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New System.ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSelect = "SELECT [ID], [Barcode], [Amount], [Enabled] " _

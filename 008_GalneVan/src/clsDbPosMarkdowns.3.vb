@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosMarkdowns
         ' Only word characters, whitespace, square brackets, commas and dots are allowed, so
         ' "[POSMarkdownName] DESC, POSMarkdownID" passes but anything with a semicolon, quote,
         ' dash or parenthesis is rejected. An empty string matches the pattern too.
-        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' This is thrown inside each caller's Try block, so callers see it wrapped again in
             ' their own ApplicationException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)

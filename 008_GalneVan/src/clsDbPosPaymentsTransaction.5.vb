@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbPosPaymentsTransaction
         ' Nothing skips the check entirely. Only word characters, brackets, whitespace, commas and
         ' dots pass, and an empty string also passes. For example, "[TransactionTimestamp] DESC,
         ' TransactionRef" is accepted, while "TransactionRef;" throws because of the semicolon.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         End If
     End Sub

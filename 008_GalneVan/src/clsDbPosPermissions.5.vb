@@ -75,7 +75,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				' pass. "[PermissionName] DESC, PrivilegeID" passes; quotes, semicolons, hyphens
 				' and parentheses are rejected. An empty string matches, and Nothing skips the
 				' check entirely.
-				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then _
+				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then _
 				 Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				' The sort text can only be concatenated here, which is why it is checked just
@@ -524,7 +524,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 			Try
 				' Same check as GetDataSetSort. Only word characters, whitespace, brackets, commas
 				' and dots may reach the concatenated ORDER BY.
-				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then _
+				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then _
 				 Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				' The sort text is concatenated directly and depends on the check just above.
@@ -632,7 +632,7 @@ Partial Public NotInheritable Class clsDbPosPermissions
 				If astrWhere.Count > 0 Then strSQL &= " WHERE " & Join(astrWhere.ToArray, " AND ")
 				' The sort text is checked after the WHERE clause is built, but still before any
 				' command exists. A rejected sort therefore never reaches the database.
-				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then _
+				If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then _
 				 Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 				' ORDER BY must come after WHERE, so it is appended last.
 				If Not String.IsNullOrWhiteSpace(strOrderBy) Then strSQL &= " ORDER BY " & strOrderBy

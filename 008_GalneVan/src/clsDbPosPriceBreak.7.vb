@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
         ' Only word characters, whitespace, square brackets, commas and dots pass. So "[Name]
         ' DESC, [StartDate]" is accepted, while text containing a quote, semicolon, dash or
         ' parenthesis throws before any SQL is built.
-        If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -199,7 +199,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Check sort columns
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Sort text may contain only letters, digits, underscores, square brackets,
                     ' dots, commas and whitespace. For example, "[Name], StartDate DESC" passes,
                     ' while a quote, semicolon or parenthesis is rejected before the text is
@@ -324,7 +324,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 Dim strSQL As String
 
                 'Check sort columns
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Runs before the sort text is concatenated into the statement, so rejected
                     ' text never reaches the server. The allowed characters are the same as in
                     ' FillLikeSort.
@@ -449,7 +449,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 Dim strSQL As String
 
                 'Check sort columns
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Same character rule as the other sort overloads, checked before the text is
                     ' built.
                     Throw New ApplicationException(String.Concat("Invalid sort order: ", strOrderBy))
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Check sort columns
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Sort text is limited to letters, digits, underscores, brackets, dots, commas
                     ' and whitespace.
                     Throw New ApplicationException(String.Concat("Invalid sort order: ", strOrderBy))
@@ -857,7 +857,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreak
                 End If
 
                 'Check sort columns
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Same sort-text character rule as the other sorted overloads. An empty string
                     ' passes, and Nothing skips the check.
                     Throw New ApplicationException(String.Concat("Invalid sort order: ", strOrderBy))

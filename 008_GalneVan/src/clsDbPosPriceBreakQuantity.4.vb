@@ -549,7 +549,7 @@ Partial Public NotInheritable Class clsDbPosPriceBreakQuantity
 		' passes, while "Active = 1" fails on '='. Nothing or an empty string gives (SELECT NULL), a
 		' sort in no set order.
 		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 		' The text is returned as given rather than rebuilt, so whatever matched the pattern goes

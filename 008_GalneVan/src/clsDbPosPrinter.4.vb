@@ -659,7 +659,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                 Dim strSql As String
 
                 ' Sort Expression May Only Hold Column Names
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' The pattern admits only word characters, brackets, whitespace, commas and
                     ' dots. "[Name] DESC, [Device]" passes, while any semicolon, quote,
                     ' parenthesis or minus sign is rejected. A Nothing value skips the check.
@@ -839,7 +839,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     strSql += strWhere
                 End If
                 ' Sort Expression May Only Hold Column Names
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Checked after the WHERE is built but before ORDER BY is appended. Only word
                     ' characters, brackets, whitespace, commas and dots are admitted.
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
@@ -1010,7 +1010,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
                     strSql += strWhere
                 End If
                 ' Sort Expression May Only Hold Column Names
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' The same pattern as GetDataTableSort. The check sits before ORDER BY is
                     ' appended.
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class clsDbPosPrinter
         ' No sort text still needs a valid expression after ORDER BY; this one keeps no set order
         If String.IsNullOrEmpty(strOrderBy) OrElse strOrderBy.Trim().Length = 0 Then Return "(SELECT NULL)"
         ' Only column names, brackets, commas, dots and ASC/DESC keywords are allowed
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' Every caller runs this inside its own Try, so the caller receives this exception
             ' wrapped in an ApplicationException, with this one as the inner exception.
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

@@ -69,7 +69,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 				' whitespace, square brackets, commas and dots get through, so "[ProductMenuPage],
 				' [ProductMenuYPos] DESC" is accepted while quotes, semicolons, dashes and
 				' parentheses are rejected.
-				If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 					' This is thrown inside the Try, so the caller receives it wrapped in an
 					' ApplicationException, with this exception as InnerException.
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
@@ -162,7 +162,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 		Using clsPerformance As New modPerformance.TraceObject
 			Dim ds As clsDsPosProductMenu
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 
 				' The sort is checked after the WHERE clause is built, so a bad parameter name is
 				' reported before a bad sort expression.
-				If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 				End If
 
 				' The same sort check as GetDataSetSort is used here.
-				If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 
@@ -505,7 +505,7 @@ Partial Public NotInheritable Class clsDbPosProductMenu
 		Using clsPerformance As New modPerformance.TraceObject
 			Dim ds As clsDsPosProductMenu
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 					Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
 				End If
 

@@ -34,7 +34,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 				' The sort text is pasted into the SQL, so it may hold only word characters,
 				' brackets, dots, whitespace and commas. "[ReceiptSortOrder] DESC, [ReceiptName]"
 				' passes; parentheses, quotes, semicolons and dashes are rejected.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -151,7 +151,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 					strSql &= " WHERE " & Join(asWhere.ToArray, " AND ")
 				End If
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy
 
 				Using scConnection As New SqlConnection(g_strConnectionString)
@@ -224,7 +224,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal strReceiptName As String) As clsDsPosReceipts
 		Using powerTraceObject As New TraceObject
 			Try
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				Dim strSql As String = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] " & _
 				"FROM [PosReceipts] " & _
 				"WHERE [ReceiptName] = @ReceiptName"
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class clsDbPosReceipts
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection) As clsDtPosReceipts
 		Using powerTraceObject As New TraceObject
 			Try
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause.")
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause.")
 				Dim strSql As String = "SELECT [ReceiptName], [ReceiptSortOrder], [ReceiptXslt] " & _
 				"FROM [PosReceipts]"
 				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSql &= " ORDER BY " & strOrderBy

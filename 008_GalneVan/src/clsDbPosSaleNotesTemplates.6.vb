@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbPosSaleNotesTemplates
         ' Only word characters, whitespace, square brackets, commas and dots may appear.
         ' "[SaleNotesTemplateText] DESC, SaleNotesTemplateID" passes, while text holding a quote,
         ' semicolon, hyphen or parenthesis throws. A value of Nothing is not tested.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' This is thrown inside the caller's Try before any SQL is built, so callers receive
             ' it wrapped in that method's ApplicationException, with "Invalid sort order" inside
             ' the message.

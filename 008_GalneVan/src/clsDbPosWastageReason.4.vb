@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
         ' DESC, [WastageReasonID]" is accepted, while any text with a quote, semicolon, hyphen or
         ' parenthesis throws. Nothing or an empty string gives (SELECT NULL), a sort in no set order.
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
     ''' so this check must run before the concatenation.
     ''' </summary>
     Private Shared Function IsSafeOrderBy(strOrderBy As String) As Boolean
-        Return strOrderBy Is Nothing OrElse Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$")
+        Return strOrderBy Is Nothing OrElse Regex.IsMatch(strOrderBy, g_strOrderByListPattern)
     End Function
 
     ''' <summary>

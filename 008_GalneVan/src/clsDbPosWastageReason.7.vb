@@ -781,7 +781,7 @@ Partial Public NotInheritable Class clsDbPosWastageReason
 		' why the text is checked and then joined into the SQL as is. A null or empty sort order
 		' gives (SELECT NULL), a sort in no set order.
 		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 		End If
 		' Returns the input unchanged. The check can only throw; it never trims or quotes the

@@ -107,7 +107,7 @@ Partial Public NotInheritable Class clsDbProduct
             Try
 
                 'Only allow column names, brackets, commas and sort keywords in the ORDER BY clause
-                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 Using scConnection As New SqlClient.SqlConnection(modGlobals.g_strConnectionString)
 

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbProduct
     Using ttTrace As New TraceObject()
       Try
         ' The sort clause cannot be passed as a parameter, so only column lists are accepted.
-        If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
           ' This throw is inside the Try, so the caller receives it wrapped by the general Catch
           ' below, with this exception as InnerException. Only word characters, brackets,
           ' whitespace, commas and dots pass the check. For example, "[fldProductDescription]

@@ -221,7 +221,7 @@ Partial Public NotInheritable Class clsDbProduct
                 Dim strSelect As String
 
                 ' Only column names, brackets, commas and sort keywords are allowed in the sort order
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' Like every throw inside the Try, this ArgumentException reaches the caller
                     ' as the InnerException of an ApplicationException, not as an
                     ' ArgumentException.
@@ -352,7 +352,7 @@ Partial Public NotInheritable Class clsDbProduct
                 If col.Count > 0 Then strSelect &= " WHERE " & Join(col.ToArray, " AND ")
 
                 ' Only column names, brackets, commas and sort keywords are allowed in the sort order
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)
                 End If
 

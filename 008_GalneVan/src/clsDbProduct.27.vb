@@ -219,7 +219,7 @@ Partial Public NotInheritable Class clsDbProduct
 					strSQL &= " WHERE " & Join(alstrWhere.ToArray, " AND ")
 				End If
 				' Only column names, brackets, commas and sort directions are allowed
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 				' strOrderBy is inserted as raw SQL text. The pattern above admits only word
 				' characters, brackets, dots, commas and whitespace, so "fldProductCode DESC,
 				' [fldProductDescription]" passes, while quotes, semicolons, dashes and
@@ -370,7 +370,7 @@ Partial Public NotInheritable Class clsDbProduct
 				Dim strSQL As String
 
 				' Only column names, brackets, commas and sort directions are allowed
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 				' The ORDER BY rules are the same as in FillLikeSort. Here the check runs before
 				' the SQL is built.
 				strSQL = "SELECT [fldProductCode], [fldProductEANBarcode], [fldProductGeneralStatement], " _
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class clsDbProduct
 			Try
 				Dim strSQL As String
 				' Only column names, brackets, commas and sort directions are allowed
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 				strSQL = "SELECT [fldProductCode], [fldProductEANBarcode], [fldProductGeneralStatement], " _
 						& "[fldProductDescription], [fldProductFixWeight], [fldProductMinWeight], " _
 						& "[fldProductMaxWeight], [fldProductMSAGrade], [fldProductHungStyle], [fldMSAGrillGradeID], " _

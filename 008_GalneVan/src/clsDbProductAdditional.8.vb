@@ -653,7 +653,7 @@ Partial Public NotInheritable Class clsDbProductAdditional
         ' letters, digits and underscores. For example, "[ProductCode] DESC, [FreightCost]"
         ' passes, while any text containing a quote, semicolon, parenthesis or hyphen is refused
         ' with an ApplicationException.
-        If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
         End If
         Return strOrderBy

@@ -8,7 +8,7 @@ Partial Public NotInheritable Class clsDbProductBarcodes
 		' semicolons, dashes or parentheses throws before any SQL runs. Nothing or an empty string
 		' gives (SELECT NULL), a sort in no set order.
 		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-		If (strOrderBy IsNot Nothing AndAlso System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") = False) Then
+		If (strOrderBy IsNot Nothing AndAlso System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) = False) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 

@@ -478,7 +478,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' followed by ASC or DESC, so "[ProductCategorySortOrder] DESC,
 		' [fldProductCategoryID]" is accepted, while quotes, semicolons, hyphens and parentheses
 		' cause a throw.
-		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ArgumentException("Invalid characters in sort order: " & strOrderBy, "strOrderBy")
 		End If
 	End Sub

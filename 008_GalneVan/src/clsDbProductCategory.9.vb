@@ -220,7 +220,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 				' "[ProductCategorySortOrder] DESC, fldProductCategoryID" is accepted, while any
 				' value with quotes, semicolons, dashes or parentheses throws. Nothing is checked
 				' as an empty string.
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' built, so a rejected order never reaches the server.
 		Using objTraceObject As New modPerformance.TraceObject
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -459,7 +459,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' Combines FillLike filtering with the checked strOrderBy sort.
 		Using objTraceObject As New modPerformance.TraceObject
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -572,7 +572,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' ID filter plus checked sort; the ORDER BY follows the fixed WHERE clause.
 		Using objTraceObject As New modPerformance.TraceObject
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -655,7 +655,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' applies as for Fill with a connection.
 		Using objTraceObject As New modPerformance.TraceObject
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 
@@ -750,7 +750,7 @@ Partial Public NotInheritable Class clsDbProductCategory
 		' rejected sort throws before the command runs.
 		Using objTraceObject As New modPerformance.TraceObject
 			Try
-				If Not Regex.IsMatch(If(strOrderBy, String.Empty), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+				If Not Regex.IsMatch(If(strOrderBy, String.Empty), g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 				End If
 

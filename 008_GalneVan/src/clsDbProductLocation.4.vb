@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbProductLocation
         ' holding a semicolon, quote, dash or parenthesis throws. Nothing or an empty string gives
         ' (SELECT NULL), a sort in no set order, as the result is appended straight after ORDER BY.
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-        If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+        If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         ' The clause is returned exactly as passed, not trimmed or rewritten, so what the caller
         ' gives is what reaches SQL Server.
         Return strOrderBy

@@ -89,7 +89,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 ' "[fldProductLocationDescription] DESC, [fldProductLocationID]" passes, while
                 ' quotes, parentheses, semicolons and dashes raise the error below. An empty
                 ' string also matches the pattern.
-                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$")) Then
+                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern)) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 If (Not String.IsNullOrWhiteSpace(strOrderBy)) Then strSQL &= " ORDER BY " & strOrderBy
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class clsDbProductLocation
                 End If
                 ' Same ORDER BY rule as GetDataSetSort: only word characters, whitespace,
                 ' brackets, commas and periods are accepted before the text is appended.
-                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$")) Then
+                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern)) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 If (Not String.IsNullOrWhiteSpace(strOrderBy)) Then strSQL &= " ORDER BY " & strOrderBy
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class clsDbProductLocation
 
                 ' The ORDER BY text is checked before it is joined into the query, because a
                 ' column list cannot be sent as a SqlParameter.
-                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$")) Then
+                If (strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern)) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
                 Dim strSQL As String = "SELECT [fldProductLocationID], [fldProductLocationDescription], [fldProductLocationActive] FROM [ProductLocation] WHERE [fldProductLocationID] = @fldProductLocationID" &

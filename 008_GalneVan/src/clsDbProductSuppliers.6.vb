@@ -952,7 +952,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
         ' Only comma-separated column names, each optionally bracketed or dotted and followed by
         ' ASC or DESC, pass. For example,
         ' "fldSupplierCode DESC, ProductSuppliersOrder" passes, while "fldSupplierCode;" throws.
-        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' Every caller builds its SQL inside its Try, so this ArgumentException reaches
             ' callers wrapped in that method's ApplicationException.
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)

@@ -8,7 +8,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
 
 		If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
 		' Rejects sort expressions that could end or extend the statement
-		If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			' The offending text is included in the message, which the caller then sees inside
 			' the wrapped message.
 			Throw New ApplicationException("Invalid sort expression: " & strOrderBy)

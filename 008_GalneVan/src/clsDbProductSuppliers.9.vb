@@ -99,7 +99,7 @@ Partial Public NotInheritable Class clsDbProductSuppliers
                         End If
 
                         ' Only column names, brackets, commas and sort directions are allowed
-                        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                         End If
 

@@ -18,7 +18,7 @@ Partial Public NotInheritable Class clsDbProductType
 		' bound as a parameter. "[fldProductTypeOrder] DESC, fldProductTypeDescription" passes.
 		' Anything containing a semicolon, quote, hyphen or parenthesis throws, so sort
 		' expressions and function calls cannot be used.
-		If Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy, "strOrderBy")
 		End If
 		Return strOrderBy

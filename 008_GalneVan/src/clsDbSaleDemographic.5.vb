@@ -875,7 +875,7 @@ Partial Public NotInheritable Class clsDbSaleDemographic
       ' whitespace and commas are allowed. That admits lists like "[Age] DESC, SaleID" and rejects
       ' "Age-1" or any function call with parentheses. Nothing skips the check, and an empty
       ' string passes it.
-      If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+      If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
          Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
       End If
    End Sub

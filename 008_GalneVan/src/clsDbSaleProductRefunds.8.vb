@@ -674,7 +674,7 @@ Partial Public NotInheritable Class clsDbSaleProductRefunds
 		' so only comma-separated column names, each optionally bracketed or dotted and followed
 		' by ASC or DESC, are let through. "[SaleID] DESC, RefundReason" passes. A quote,
 		' semicolon, dash, parenthesis or other word throws.
-		If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+		If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 

@@ -10,7 +10,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
                 ' fldPaymentID" passes, while a quote, semicolon, hyphen or parenthesis throws
                 ' before any SQL is built. Because this throw is inside the Try, the caller
                 ' receives it wrapped in the outer ApplicationException.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 'Obtain records from database generating an ordered DataSet
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
             Try
                 ' The same character check as the other sort methods, run before any SQL is
                 ' concatenated.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 'Obtain records from database generating a DataSet
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _
@@ -234,7 +234,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
     Friend Shared Function GetDataSetSort(strOrderBy As String, lngfldSaleID As Int64, lngfldPaymentID As Int64) As clsDsSalesPayments
         Using objTracer As New modPerformance.TraceObject()
             Try
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 'Obtain records from database generating an ordered DataSet
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _
@@ -618,7 +618,7 @@ Partial Public NotInheritable Class clsDbSalesPayments
             Try
                 ' The same character check as the other sort methods, since strOrderBy is
                 ' concatenated straight into the SQL.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 'Obtain records from database generating a sorted DataTable
                 Dim strSQL As String = "SELECT [fldSaleID], [fldPaymentID], [fldPaymentAmount] " & _

@@ -659,7 +659,7 @@ Partial Public NotInheritable Class clsDbSupplier
             Try
 
                 '++ Only allow column names, brackets, commas and sort directions in the ORDER BY clause.
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
                     ' This is thrown inside the Try, so the general Catch below wraps it once
                     ' more, and callers see the GetDataTable error prefix in front of this
                     ' message.

@@ -113,7 +113,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 ' brackets, commas and dots: "[fldTransactionStateDescription] DESC,
                 ' fldTransactionStateID" passes, while quotes, semicolons, hyphens and parentheses
                 ' are rejected.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' ORDER BY is appended after any WHERE clause, which is the order SQL requires.
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class clsDbTransactionState
 
                 ' This check runs before the SQL text is built, because the sort string is
                 ' concatenated into the statement.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strStoredProcedureName = "SELECT [fldTransactionStateID], [fldTransactionStateDescription], [fldTransactionStateActive] FROM [TransactionState] WHERE [fldTransactionStateID] = @fldTransactionStateID"
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class clsDbTransactionState
             Try
                 Dim strStoredProcedureName As String
 
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' Without a WHERE clause, every row is returned in the requested order.
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 End If
                 ' The sort text is validated after the filter is built but before it is
                 ' concatenated into the statement.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then
@@ -476,7 +476,7 @@ Partial Public NotInheritable Class clsDbTransactionState
                 If asColumns.Count > 0 Then
                     strStoredProcedureName &= " WHERE " & Join(asColumns.ToArray, " AND ")
                 End If
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then

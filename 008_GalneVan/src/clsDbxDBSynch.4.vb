@@ -24,7 +24,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 ' text other than comma-separated column names, each with an optional ASC or DESC,
                 ' is rejected before a connection is opened. What passes goes verbatim after
                 ' ORDER BY and must be a valid column list for xDBSynch, e.g. "[DBSynchSiteName] DESC".
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' initialise variables
@@ -510,7 +510,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 ' The sort text is joined into the SQL as written, so anything but a column list
                 ' is rejected here, before the command is built. This exception is
                 ' caught below and rethrown wrapped in an ApplicationException.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 ' initialise variables
@@ -618,7 +618,7 @@ Partial Public NotInheritable Class clsDbxDBSynch
                 End If
                 ' This check runs after the WHERE clause is built but before any command exists,
                 ' so a rejected sort text never reaches the connection.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 strSQL &= " ORDER BY " & If(String.IsNullOrEmpty(strOrderBy), "(SELECT NULL)", strOrderBy)

@@ -69,7 +69,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' dots. "[AccessID] DESC, [PrivilegeID]" passes. Text containing a quote,
                 ' semicolon, hyphen, parenthesis or "=" is rejected before any connection is
                 ' opened.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege]"
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
@@ -177,7 +177,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' round trip. Example: strOrderBy "[AccessID]" with one parameter
                 ' "@AccessIsActive" gives "... FROM [xPrivilege] WHERE [AccessIsActive] =
                 ' @AccessIsActive ORDER BY [AccessID]".
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
@@ -282,7 +282,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                 ' [AccessIsActive] = @AccessIsActive". The ORDER BY text below is then appended
                 ' after it.
                 If strParams.Count > 0 Then strSQL &= " WHERE " & Join(strParams.ToArray, " AND ")
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
                 Using sqlConn As New SqlConnection(g_strConnectionString)
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         Using tMon As New TraceObject
             Dim ret As clsDtxPrivilege
             Try
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 ' With the filter on the primary key, at most one row comes back, so the sort
                 ' order cannot change the result.
                 Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege] WHERE [PrivilegeID] = @PrivilegeID"
@@ -440,7 +440,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
             Dim ret As clsDsxPrivilege
             Try
                 ' Same ORDER BY check as GetDataTableSort, applied before the connection opens.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [PrivilegeID], [AccessID], [AccessDescription], [AccessInsert], [AccessUpdate], [AccessDelete], [AccessView], [AccessIsActive] FROM [xPrivilege]"
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy
 
@@ -530,7 +530,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
                     strParams.Add("[" & Param.ParameterName.Trim("@"c) & "] = " & Param.ParameterName)
                 Next
                 If strParams.Count > 0 Then strSQL &= " WHERE " & Join(strParams.ToArray, " AND ")
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 ' The sort is appended after the WHERE clause, so it orders only the rows that
                 ' matched every parameter.
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSQL &= " ORDER BY " & strOrderBy

@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' Parentheses, quotes, semicolons, operators and "@" fail the match, so expressions and
         ' function calls cannot be sorted on, while "[AccessID] DESC, AccessDescription" passes.
-        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' Every caller reaches this inside its own Try block, so this exception leaves the
             ' caller wrapped in an ApplicationException with this text in the inner exception.
             Throw New ArgumentException("Invalid ORDER BY clause.")

@@ -654,7 +654,7 @@ Partial Public NotInheritable Class clsDbxPrivilege
         If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
         ' In .NET regular expressions \w also matches non-ASCII letters and digits, so accented
         ' names pass the screen.
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$") Then
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -12,6 +12,10 @@ Module modGlobals
     Public g_strConnectionString As String			    'Connection String for database
     Public g_strSmsConnectionString As String           'Connection string for external sms database
 
+    ' A sort clause that the data classes accept: a comma-separated list of column names, each plain or
+    ' in square brackets, optionally dotted, each optionally followed by ASC or DESC; an empty text matches.
+    Public Const g_strOrderByListPattern As String = "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$"
+
 	' User permissions for the current operator
 	Public g_psOperatorPermissions As New PermissionSet				'Current operator permissions
 	Public g_intOperatorCode As Integer									'Code for operator currently logged in.  0 = no one logged in
