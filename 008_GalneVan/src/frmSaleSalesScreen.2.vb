@@ -52,7 +52,7 @@ Partial Public Class frmSaleSalesScreen
                                     ' case.
                                     For Each drExistingSaleLine As dsSaleEntry.dtSaleLinesRow In m_smSaleManager.DsSale.dtSaleLines.Rows
                                         If drExistingSaleLine.ProductCode.Equals("GIFTCARD", StringComparison.OrdinalIgnoreCase) Then
-                                            If Not drExistingSaleLine.IsMetaGiftCardCodeNull AndAlso drExistingSaleLine.MetaGiftCardCode.Equals(frmGiftCard.GiftCard.Code, StringComparison.OrdinalIgnoreCase) Then
+                                            If frmGiftCard.GiftCard IsNot Nothing AndAlso Not drExistingSaleLine.IsMetaGiftCardCodeNull AndAlso drExistingSaleLine.MetaGiftCardCode.Equals(frmGiftCard.GiftCard.Code, StringComparison.OrdinalIgnoreCase) Then
                                                 AppSound.EmitProductNotFound()
                                                 Using mp As New frmPopupMessage
                                                     mp.IsError = True
@@ -283,6 +283,9 @@ Partial Public Class frmSaleSalesScreen
 
                                     ' Save sale to db
                                     m_smSaleManager.SaveSale(True)
+
+                                    ' Clear inputs
+                                    ClearInputs()
 
                                     ' Now update the form state
                                     UpdateFormState()
