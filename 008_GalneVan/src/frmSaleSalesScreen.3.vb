@@ -277,7 +277,6 @@ Partial Public Class frmSaleSalesScreen
 									' instead.
 									If Not Decimal.TryParse(rxMatch.Groups(2).Value, decInvoiceAmount) Then
 										strInvoiceNumber = Nothing
-										prod = Nothing
 									Else
 										' Converts cents to currency units.
 										decInvoiceAmount = decInvoiceAmount / 100
