@@ -449,6 +449,7 @@ Partial Public Class frmSaleSalesScreen
 
 													tr.Commit()
 												Catch ex As Exception
+													Log.LogError("Error awarding loyalty card points. SaleID=" & m_smSaleManager.Sale.fldSaleID, ex)
 													tr.Rollback()
 												End Try
 											End Using
