@@ -373,7 +373,7 @@ Partial Public Class frmSaleSalesScreen
         If Not Config.ProductMenuAcceptZeroDollar Then
 
             'so now if our price is zero or less then we don't want to process this entry
-            If (If(decPriceIncTax, pProduct.PricePerUnitExTax)) <= 0.01D Then
+            If decPrice <= 0.01D Then
 
                 Return False
 
@@ -511,7 +511,7 @@ Partial Public Class frmSaleSalesScreen
 
                                 Else
 
-                                    m_smSaleManager.AddProduct(product, Nothing, Nothing, Nothing, 1, product.FixWeight, product.PricePerUnitExTax, True, False, True, False, False, False, Nothing, False, product.PricePerUnitIncTax)
+                                    m_smSaleManager.AddProduct(product, Nothing, Nothing, Nothing, 1, product.FixWeight, product.PricePerUnitIncTax * product.FixWeight, True, product.Taxable, True, False, False, False, Nothing, False, product.PricePerUnitIncTax)
 
                                 End If
 
@@ -819,7 +819,9 @@ Partial Public Class frmSaleSalesScreen
                             If frm.ShowDialog(g_objDisplayManager.PrimaryForm) = DialogResult.OK Then
 
                                 'resume sale - unless the user just got out of the dialog by pressing the back button
-                                If frm.SaleID >= 0 AndAlso PosSync.RequestSaleLoad(frm.SaleID) Then
+                                If frm.SaleID < 0 Then
+                                    'back button pressed, nothing to resume
+                                ElseIf PosSync.RequestSaleLoad(frm.SaleID) Then
 
                                     Log.LogInfo("Resuming sale. SaleID=" & frm.SaleID)
                                     LoadSale(frm.SaleID)
@@ -849,7 +851,7 @@ Partial Public Class frmSaleSalesScreen
                             For Each LineRow In From LinesRows As dsSaleEntry.dtSaleLinesRow In m_smSaleManager.DsSale.dtSaleLines.Rows
                                                 Where LinesRows.RowState <> DataRowState.Deleted
                                                 Select LinesRows
-                                If Not LineRow.Printed Then
+                                If LineRow.IsPrintedNull OrElse Not LineRow.Printed Then
                                     strHasNotPrintedLines = True
                                     Exit For
                                 End If
