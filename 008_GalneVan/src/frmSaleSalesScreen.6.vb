@@ -464,6 +464,7 @@ Partial Public Class frmSaleSalesScreen
                         Dim decNewPrice As Decimal
                         Dim newPriceIncTax As Decimal?
                         If modGlobals.Config.MarkdownAdvanced Then
+                            decNewPrice = dr.GrandTotal
                             ' Multi-mode returns a whole-line inc-tax price directly. The other
                             ' advanced popup may return a per-unit price, which is converted back
                             ' to a line price below.
