@@ -498,6 +498,8 @@ Public Class frmSaleSalesScreenMenu
                                     ' * and the insertion index is not changed afterwards.
                                     intInsertIndex = GetInsertIndex()
                                     AddProduct(pProduct, intInsertIndex, bcScanned.OriginalBarcode, 1, 0D, frmPopup.GiftCard.InitialValue, False, pProduct.Taxable, False, False, False, False, frmPopup.GiftCard)
+                                Else
+                                    AddProduct(pProduct, Nothing, bcScanned.OriginalBarcode, 1, 0D, frmPopup.Amount, False, pProduct.Taxable, False, False, False, False, frmPopup.GiftCard)
                                 End If
                             End If
                         End Using
@@ -507,6 +509,7 @@ Public Class frmSaleSalesScreenMenu
                             frmPopup.Mode = frmPopupGiftCard.GiftCardMode.ToppingUpCard
                             If frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm) = Windows.Forms.DialogResult.OK Then
                                 m_gcGiftCard = frmPopup.GiftCard
+                                AddProduct(pProduct, Nothing, bcScanned.OriginalBarcode, 1, 0D, frmPopup.Amount, False, pProduct.Taxable, False, False, False, False, frmPopup.GiftCard)
                             End If
                         End Using
                     Else
@@ -539,7 +542,7 @@ Public Class frmSaleSalesScreenMenu
                                 ' item: 12.00 for 3 gives 4.00 each.
                                 AddProduct(pProduct, intInsertIndex, bcScanned.OriginalBarcode, bcScanned.Quantity.Value, 0D, bcScanned.Price.Value / bcScanned.Quantity.Value, False, pProduct.Taxable, False, False, False, False, Nothing)
                             Else
-                                AddProduct(pProduct, intInsertIndex, bcScanned.OriginalBarcode, bcScanned.Quantity.Value, 0D, pProduct.PricePerUnitExTax / bcScanned.Quantity.Value, False, False, False, False, False, False, Nothing)
+                                AddProduct(pProduct, intInsertIndex, bcScanned.OriginalBarcode, bcScanned.Quantity.Value, 0D, pProduct.PricePerUnitExTax, False, False, False, False, False, False, Nothing)
                             End If
 
                         Else
@@ -983,7 +986,7 @@ Public Class frmSaleSalesScreenMenu
                         Dim decBasePrice As Decimal = drSaleRowSelected.PricePerItem
 
                         If blnTaxable Then
-                            decBasePrice += decAmount / 1.1
+                            decBasePrice += decAmount / (1 + Config.TaxRate)
                         Else
                             decBasePrice += decAmount
                         End If
@@ -1013,7 +1016,7 @@ Public Class frmSaleSalesScreenMenu
 
                     Dim dbSaleLine As DbPcsSaleProduct = DbPcsSaleProduct.LoadByID(drSaleRowSelected.SaleID, drSaleRowSelected.Index, objDBCon)
                     If dbSaleLine IsNot Nothing Then
-                        dbSaleLine.fldSaleProductPrice = drSaleRowSelected.PricePerItem
+                        dbSaleLine.fldSaleProductPrice = drSaleRowSelected.PriceTotal
                         dbSaleLine.fldSaleProductTax = drSaleRowSelected.TaxTotal
                         dbSaleLine.Save(objDBCon)
                     End If
@@ -2842,9 +2845,9 @@ Public Class frmSaleSalesScreenMenu
             ' under this row after the move.
             If Not drSaleRow2.IsParentIndexNull AndAlso drSaleRow2.ParentIndex = intPreviousIndex Then
                 drSaleRow2.ParentIndex = intNewIndex
-                DbPcsSaleProduct.SetProductLineIndex(drSaleRow.SaleID, intPreviousIndex, drSaleRow.Index)
+                DbPcsSaleProduct.SetSaleLineParentIndex(drSaleRow2.SaleID, drSaleRow2.Index, intNewIndex)
 
-                ApplicationMessager.OnSaleItemUpdated(drSaleRow.SaleID, intPreviousIndex, drSaleRow.Index, drSaleRow.Barcode, drSaleRow.Description, drSaleRow.WeightBased, drSaleRow.Taxable, drSaleRow.Quantity, drSaleRow.Weight, drSaleRow.PricePerUnitIncTax, drSaleRow.TaxPerItem, drSaleRow.PriceTotal, drSaleRow.TaxTotal, drSaleRow.GrandTotal, drSaleRow.ManualWeight, drSaleRow.ManualPrice, drSaleRow.IsWeightCalculated, If(drSaleRow.IsNotesNull, String.Empty, drSaleRow.Notes), False, If(drSaleRow.IsParentIndexNull, CType(Nothing, Integer?), drSaleRow.ParentIndex), False)
+                ApplicationMessager.OnSaleItemUpdated(drSaleRow2.SaleID, drSaleRow2.Index, drSaleRow2.Index, drSaleRow2.Barcode, drSaleRow2.Description, drSaleRow2.WeightBased, drSaleRow2.Taxable, drSaleRow2.Quantity, drSaleRow2.Weight, drSaleRow2.PricePerUnitIncTax, drSaleRow2.TaxPerItem, drSaleRow2.PriceTotal, drSaleRow2.TaxTotal, drSaleRow2.GrandTotal, drSaleRow2.ManualWeight, drSaleRow2.ManualPrice, drSaleRow2.IsWeightCalculated, If(drSaleRow2.IsNotesNull, String.Empty, drSaleRow2.Notes), False, If(drSaleRow2.IsParentIndexNull, CType(Nothing, Integer?), drSaleRow2.ParentIndex), False)
             End If
         Next
 
@@ -3153,7 +3156,7 @@ Public Class frmSaleSalesScreenMenu
                 decPriceDirrence = 0
             End If
 
-            Dim pgPricing As New Pricing(drSaleLine.Quantity, pProductPosKitLine.fldProductFixWeight.Value, pProductPosKitLine.fldProductWeightBase.Value, pProductPosKitLine.fldProductTax)
+            Dim pgPricing As New Pricing(drSaleLine.Quantity, pProductPosKitLine.fldProductFixWeight.Value, pProductPosKitLine.fldProductWeightBase.Value, pProduct.fldProductTax)
             pgPricing.PricePerUnitExTax = decPriceDirrence
 
             drSaleLine.Barcode = pProduct.fldProductEANBarcode
