@@ -148,13 +148,20 @@ Public Class frmSaleSalesScreenMenuBegin
 
     Private Sub butPostcode_Click(sender As Object, e As EventArgs) Handles butPostcode.Click
         ' popup a numpad
-        Using frmPostcode As New frmPopupPostcode()
-            ' Cancelling the popup keeps the previous postcode and button text.
-            If frmPostcode.ShowDialog(Me) = DialogResult.OK Then
-                m_strPostcode = frmPostcode.Postcode
-                butPostcode.Text = "POSTCODE: " + m_strPostcode
-            End If
-        End Using
+        m_dtLastActivityUTC = Date.UtcNow
+        m_blnTimeoutDisabled = True
+        Try
+            Using frmPostcode As New frmPopupPostcode()
+                ' Cancelling the popup keeps the previous postcode and button text.
+                If frmPostcode.ShowDialog(Me) = DialogResult.OK Then
+                    m_strPostcode = frmPostcode.Postcode
+                    butPostcode.Text = "POSTCODE: " + m_strPostcode
+                End If
+            End Using
+        Finally
+            m_dtLastActivityUTC = Date.UtcNow
+            m_blnTimeoutDisabled = False
+        End Try
     End Sub
 
     Private Sub butReprintReceipt_Click(sender As Object, e As EventArgs) Handles butReprintReceipt.Click
