@@ -72,6 +72,7 @@ Public Class frmSaleShiftEnd
 
                 'Trigger ShiftEnd
                 ApplicationMessager.OnShiftEnd(g_lngShiftID)
+                g_lngShiftID = -1
                 'shift successfully ended, return back to idle screen
                 g_objDisplayManager.ShowPrimaryForm(New frmSaleTerminalIdle)
             Else
