@@ -172,6 +172,7 @@ Public Class frmSaleShiftEndCount
                     End Using
 
                     ApplicationMessager.OnShiftEnd(g_lngShiftID)
+                    g_lngShiftID = -1
                     Dim frm As New frmSaleTerminalIdle
                     g_objDisplayManager.ShowPrimaryForm(frm)
                 Else
