@@ -29,7 +29,11 @@ Public Class frmSaleShiftStart
 
             If blnIsOpeningShift Then
                 ApplicationMessager.OnShiftOpen(g_lngShiftID)
-                g_objDisplayManager.ShowPrimaryForm(New frmSaleSalesScreen)
+                If Config.SaleMode = SaleModeEnum.Boutique Then
+                    g_objDisplayManager.ShowPrimaryForm(New frmSaleSalesScreenMenuBegin)
+                Else
+                    g_objDisplayManager.ShowPrimaryForm(New frmSaleSalesScreen)
+                End If
             Else
                 LoadDefaultFloat()
             End If
