@@ -56,6 +56,7 @@ Public Class frmSearchScreenSettingsEditor
             'Disable menu item
             oMenuItem.Enabled = False
         End If
+        UpdateFormState()
     End Sub
 
     Private Sub tsbDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbDelete.Click
