@@ -18,7 +18,8 @@ Public Class frmSecondary
     Private m_intLastDisplayMethod As Integer = -1
 
     ''' <summary>
-    ''' These are created together by StartAdverts and disposed and cleared together by StopAdverts.
+    ''' These are created together by StartAdverts and disposed and cleared together by StopAdverts
+    ''' once the advert thread has finished.
     ''' A Nothing thread means adverts are stopped.
     ''' </summary>
     Private m_tAdvertThread As Thread
@@ -219,22 +220,24 @@ Public Class frmSecondary
             m_mreAdvertThreadExit.Set()
 
             ' The waits are bounded because the advert thread may be blocked in Invoke, waiting
-            ' for this UI thread. The handles are disposed whether or not the thread has finished.
-            If Not m_mreAdvertThreadExited.WaitOne(1000) Then
-                m_tAdvertThread.Join(100)
+            ' for this UI thread. The handles are disposed only if the thread has finished;
+            ' otherwise the thread keeps its own references and exits when it is free.
+            Dim blnExited As Boolean = m_mreAdvertThreadExited.WaitOne(1000)
+            If Not blnExited Then
+                blnExited = m_tAdvertThread.Join(100)
             End If
 
-            If m_mreAdvertThreadExit IsNot Nothing Then
+            If blnExited AndAlso m_mreAdvertThreadExit IsNot Nothing Then
                 m_mreAdvertThreadExit.Dispose()
                 m_mreAdvertThreadExit = Nothing
             End If
 
-            If m_mreAdvertThreadExited IsNot Nothing Then
+            If blnExited AndAlso m_mreAdvertThreadExited IsNot Nothing Then
                 m_mreAdvertThreadExited.Dispose()
                 m_mreAdvertThreadExited = Nothing
             End If
 
-            If m_areAdvertSignal IsNot Nothing Then
+            If blnExited AndAlso m_areAdvertSignal IsNot Nothing Then
                 m_areAdvertSignal.Dispose()
                 m_areAdvertSignal = Nothing
             End If
@@ -252,6 +255,9 @@ Public Class frmSecondary
     End Sub
 
     Private Sub AdvertThreadProc()
+        Dim areSignal As AutoResetEvent = m_areAdvertSignal
+        Dim mreExit As ManualResetEvent = m_mreAdvertThreadExit
+        Dim mreExited As ManualResetEvent = m_mreAdvertThreadExited
         Try
             'display the first advert
             NextAdvert()
@@ -262,7 +268,7 @@ Public Class frmSecondary
                     ' Index 0 is the tick signal and index 1 is the exit request. When both are
                     ' set, WaitAny returns the lowest index, so a pending tick is handled before
                     ' exiting.
-                    Dim i = WaitHandle.WaitAny(New WaitHandle() {m_areAdvertSignal, m_mreAdvertThreadExit})
+                    Dim i = WaitHandle.WaitAny(New WaitHandle() {areSignal, mreExit})
 
                     If i = 0 Then
                         'display next advert
@@ -281,7 +287,7 @@ Public Class frmSecondary
         Finally
             ' Set on every exit path so StopAdverts can stop waiting early instead of running out
             ' its timeout.
-            m_mreAdvertThreadExited.Set()
+            mreExited.Set()
         End Try
     End Sub
 
@@ -398,6 +404,7 @@ Public Class frmSecondary
                                                       ElseIf m_intLastDisplayMethod = 3 Then
                                                           vcVideo.Close()
                                                       End If
+                                                      m_intLastDisplayMethod = 1
 
                                                       ' The next advert is picked when this interval
                                                       ' elapses, because the tick sets the signal the
@@ -409,9 +416,6 @@ Public Class frmSecondary
                                                   ' invalid file. Ignore
                                               End Try
                                           End Sub))
-                        ' Written on the advert thread only after Invoke returns. Invoke runs
-                        ' synchronously, so the lambda above has already read the previous value.
-                        m_intLastDisplayMethod = 1
 
                     Case "htm", "html", "swf", "svg"
                         Invoke(New Action(Sub()
@@ -454,11 +458,11 @@ Public Class frmSecondary
                                                   ElseIf m_intLastDisplayMethod = 2 Then
                                                       wbAdvertBrowser.Navigate("about:blank")
                                                   End If
+                                                  m_intLastDisplayMethod = 3
                                                   timAdvertTimer.Interval = strAdvertInterval
                                                   timAdvertTimer.Enabled = True
                                               End If
                                           End Sub))
-                        m_intLastDisplayMethod = 3
 
 
                     Case Else
@@ -625,21 +629,21 @@ Public Class frmSecondary
             Dim btiImages = GenerateBorderImages(pbBorderLeft.Width, pbBorderTop.Height, Config.CustomerDisplayBorderColor, Config.CustomerDisplayBackColor)
 
             pbBorderTopLeft.Visible = True
-            pbBorderTopLeft.BackgroundImage = btiImages.TopLeft
+            SetBorderImage(pbBorderTopLeft, btiImages.TopLeft)
             pbBorderTop.Visible = True
-            pbBorderTop.BackgroundImage = btiImages.Top
+            SetBorderImage(pbBorderTop, btiImages.Top)
             pbBorderTopRight.Visible = True
-            pbBorderTopRight.BackgroundImage = btiImages.TopRight
+            SetBorderImage(pbBorderTopRight, btiImages.TopRight)
             pbBorderRight.Visible = True
-            pbBorderRight.BackgroundImage = btiImages.Right
+            SetBorderImage(pbBorderRight, btiImages.Right)
             pbBorderBottomRight.Visible = True
-            pbBorderBottomRight.BackgroundImage = btiImages.BottomRight
+            SetBorderImage(pbBorderBottomRight, btiImages.BottomRight)
             pbBorderBottom.Visible = True
-            pbBorderBottom.BackgroundImage = btiImages.Bottom
+            SetBorderImage(pbBorderBottom, btiImages.Bottom)
             pbBorderBottomLeft.Visible = True
-            pbBorderBottomLeft.BackgroundImage = btiImages.BottomLeft
+            SetBorderImage(pbBorderBottomLeft, btiImages.BottomLeft)
             pbBorderLeft.Visible = True
-            pbBorderLeft.BackgroundImage = btiImages.Left
+            SetBorderImage(pbBorderLeft, btiImages.Left)
 
             tlpBorder.RowStyles(0).Height = 20
             tlpBorder.RowStyles(2).Height = 20
@@ -662,6 +666,12 @@ Public Class frmSecondary
         End If
 
         pnlFormContainer.BackColor = Config.CustomerDisplayBackColor
+    End Sub
+
+    Private Sub SetBorderImage(ctlBox As Control, bmpImage As Bitmap)
+        Dim imgOld As Image = ctlBox.BackgroundImage
+        ctlBox.BackgroundImage = bmpImage
+        If imgOld IsNot Nothing Then imgOld.Dispose()
     End Sub
 
 
