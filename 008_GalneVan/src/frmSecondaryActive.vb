@@ -67,7 +67,7 @@ Public Class frmSecondaryActive
 
                     ' The line total passed on comes from cPricing after the measures and the
                     ' chosen unit price are set. It is not a stored total.
-                    AddItem(item.fldSaleProductID, item.fldSaleProductQuantity, item.fldSaleProductDescription, item.fldSaleProductWeight, cPricing.PricePerLineIncTax, cPricing.PricePerUnitIncTax, item.fldProductTax, item.fldSaleProductWeightBased.Value, item.fldSaleProductManualWeight.Value, item.fldSaleProductManualPrice, item.IsWeightCalculated.GetValueOrDefault(), item.ParentSaleProductID, item.IsSpecial.GetValueOrDefault())
+                    AddItem(item.fldSaleProductID, item.fldSaleProductQuantity, item.fldSaleProductDescription, item.fldSaleProductWeight, cPricing.PricePerLineIncTax, cPricing.PricePerUnitIncTax, item.fldProductTax, item.fldSaleProductWeightBased.GetValueOrDefault(), item.fldSaleProductManualWeight.GetValueOrDefault(), item.fldSaleProductManualPrice, item.IsWeightCalculated.GetValueOrDefault(), item.ParentSaleProductID, item.IsSpecial.GetValueOrDefault())
                 Next
             End If
 
