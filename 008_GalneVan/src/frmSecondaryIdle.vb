@@ -36,7 +36,9 @@ Public Class frmSecondaryIdle
                     ssidImage.Visible = False
 
                 Case SecondaryScreenModeEnum.StaticImage
+                    Dim imgOld As Image = ssidImage.Image
                     ssidImage.Image = LoadImage(Settings.SecondaryScreenImagePath)
+                    If imgOld IsNot Nothing Then imgOld.Dispose()
                     ssidImage.SizeMode = Settings.SecondaryScreenImageSizing
 
                     lblText.Visible = False
@@ -61,7 +63,10 @@ Public Class frmSecondaryIdle
             If String.IsNullOrEmpty(strPath) OrElse Not IO.File.Exists(strPath) Then Return Nothing
 
             Using fs As New IO.FileStream(strPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                Return Image.FromStream(fs)
+                Dim ms As New IO.MemoryStream()
+                fs.CopyTo(ms)
+                ms.Position = 0
+                Return Image.FromStream(ms)
             End Using
         Catch
             Return Nothing
