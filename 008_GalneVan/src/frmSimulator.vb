@@ -160,7 +160,9 @@ Public Class frmSimulator
         ' Six code digits allow a price up to 999.99 and seven allow up to 99.99. TryParse also
         ' stores the price in m_decScannerEAN13Price, and the scan click reads that stored value
         ' rather than parsing the text again.
-        If Me.txtScannerEan13VarCode.Text.Length = 6 Then
+        If Me.txtScannerEan13VarCode.Text Like "*[!0-9]*" Then
+            Me.butScannerEan13VarScan.Enabled = False
+        ElseIf Me.txtScannerEan13VarCode.Text.Length = 6 Then
             Me.butScannerEan13VarScan.Enabled = Decimal.TryParse(Me.txtScannerEan13VarPrice.Text, m_decScannerEAN13Price) AndAlso m_decScannerEAN13Price >= 0 AndAlso m_decScannerEAN13Price <= 999.99D
         ElseIf Me.txtScannerEan13VarCode.Text.Length = 7 Then
             Me.butScannerEan13VarScan.Enabled = Decimal.TryParse(Me.txtScannerEan13VarPrice.Text, m_decScannerEAN13Price) AndAlso m_decScannerEAN13Price >= 0 AndAlso m_decScannerEAN13Price <= 99.99D
@@ -179,9 +181,8 @@ Public Class frmSimulator
     ''' not parse also clears the field and disables Scan until it is corrected.
     ''' </summary>
     Private Sub Ean128_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScannerEan128Serial.TextChanged, txtScannerEan128Code.TextChanged, txtScannerEan128Weight.TextChanged, txtScannerEan128Price.TextChanged, txtScannerEan128PricePerUnit.TextChanged, txtScannerEan128Quantity.TextChanged
-        ' Only the length of the code is checked here. Letters pass this test and fail later in
-        ' CalculateEANCheckDigit.
-        Dim blnEnabled As Boolean = Me.txtScannerEan128Code.Text.Length >= 12 AndAlso Me.txtScannerEan128Code.Text.Length <= 14
+        ' The code must be 12 to 14 characters long and contain only the digits 0 to 9.
+        Dim blnEnabled As Boolean = Me.txtScannerEan128Code.Text.Length >= 12 AndAlso Me.txtScannerEan128Code.Text.Length <= 14 AndAlso Not (Me.txtScannerEan128Code.Text Like "*[!0-9]*")
 
         Dim decValue As Decimal
         If Not String.IsNullOrEmpty(Me.txtScannerEan128Weight.Text) Then
@@ -448,6 +449,7 @@ Public Class frmSimulator
     End Sub
 
     Private Sub timCashDrawerTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timCashDrawerTimer.Tick
+        Me.timCashDrawerTimer.Enabled = False
         Me.lblCashDrawerPopState.Text = "Idle"
         Me.lblCashDrawerPopState.ForeColor = Color.Red
     End Sub
