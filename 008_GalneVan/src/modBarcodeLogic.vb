@@ -130,9 +130,10 @@ NonGS1:
         ElseIf bcsSymbology = BarCodeSymbology.EanJan13 Then
             Select Case strScannerData.Substring(0, 2)
                 Case "02", "03", "20", "21", "23", "25", "26", "27"
-                    DecodeVariableMeasure(strScannerData, bdOutput)
-                    bdOutput.OriginalBarcode = strBarcodeData
-                    Return (bdOutput)
+                    If DecodeVariableMeasure(strScannerData, bdOutput) Then
+                        bdOutput.OriginalBarcode = strBarcodeData
+                        Return (bdOutput)
+                    End If
                 Case "22", "24", "28", "29"
                     'Price Variable Measure
                     bdOutput.Barcode = strScannerData.Substring(0, 7)
