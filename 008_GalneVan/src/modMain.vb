@@ -193,6 +193,14 @@ Module modMain
                         If String.IsNullOrEmpty(Settings.ConnectionString) OrElse String.IsNullOrEmpty(Settings.TerminalName) Then
                             Using objForm As New frmConfig()
                                 If Not objForm.ShowDialog() = DialogResult.OK Then
+                                    RemoveHandler ApplicationMessager.AppConfigChanged, AddressOf EventHandlerAppConfigChanged
+
+                                    PosSync.Close()
+
+                                    m_objSplash.Close()
+                                    m_objSplash.Dispose()
+                                    m_objSplash = Nothing
+
                                     Exit Sub
                                 End If
 
