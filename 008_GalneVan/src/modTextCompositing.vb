@@ -339,6 +339,7 @@ Friend Module modTextCompositing
                         intWordStartIndex -= 1
                         intWordsRendered += 1
                     Next
+                    If intWordsRendered = 0 Then intWordStartIndex -= 1
             End Select
             ' Counting at least one word keeps the callers' loops moving. RenderString cuts any
             ' text longer than the row at the width.
