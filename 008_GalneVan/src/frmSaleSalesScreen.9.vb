@@ -307,7 +307,7 @@ Partial Public Class frmSaleSalesScreen
         If m_smSaleManager.Sale Is Nothing Then Exit Sub
         m_smSaleManager.SaveSale(True)
         Dim scSale As Sale = Sale.Load(m_smSaleManager.Sale.fldSaleID)
-        Dim lstUnprinted As List(Of dtSaleLinesRow) = (From dr In m_smSaleManager.DsSale.dtSaleLines Where dr.RowState <> DataRowState.Deleted AndAlso Not dr.Printed).ToList
+        Dim lstUnprinted As List(Of dtSaleLinesRow) = (From dr In m_smSaleManager.DsSale.dtSaleLines Where dr.RowState <> DataRowState.Deleted AndAlso (dr.IsPrintedNull OrElse Not dr.Printed)).ToList
         Dim lstLines As List(Of SaleLine) = scSale.SaleLines.Where(Function(l) lstUnprinted.Any(Function(dr) dr.Index = l.Index)).ToList
         If lstLines.Count = 0 Then Exit Sub
         PrintToProductPrinters(lstLines, scSale)
