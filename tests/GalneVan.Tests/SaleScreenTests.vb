@@ -155,6 +155,41 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub ProductSearchPricesAFixedWeightProductForItsWeightWithTax()
+        SaleWithTwoLines() ' for its till database
+        ' W: weighed, 20.00 a kg ex tax, taxable, sold without a scale at its fixed 0.500 kg.
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Call New DbPcsProduct With {.fldProductCode = "W", .fldProductEANBarcode = 9300000000087, .fldProductDescription = "W", .fldProductPrice = 20D, .fldProductTax = True,
+                .fldProductWeightBase = True, .fldProductFixWeight = 0.5D, .fldProductActive = True, .fldProductValue = 0D, .fldProductGeneralStatement = ""}.Save(scConnection)
+        End Using
+        Cache.Refresh()
+        Config.ProductMenuUseFixWeight = True
+        Config.ProductMenuUseProductPrice = True
+        Try
+            Using frmSale As New frmSaleSalesScreen, tmPick As New Timer With {.Interval = 50}
+                Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
+                TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
+                ' The operator picks W in the search and accepts it.
+                AddHandler tmPick.Tick, Sub()
+                                            Dim frmSearch = Application.OpenForms.OfType(Of frmPopupProductSearch).SingleOrDefault(Function(f) f.Visible)
+                                            If frmSearch Is Nothing Then Exit Sub
+                                            tmPick.Stop()
+                                            GetType(frmPopupProductSearch).GetField("m_pProduct", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frmSearch, Cache.GetProductByCode("W"))
+                                            frmSearch.DialogResult = DialogResult.OK
+                                        End Sub
+                tmPick.Start()
+                GetType(frmSaleSalesScreen).GetMethod("ActionProductSearch", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale, Nothing)
+                ' 0.500 kg at 22.00 a kg with tax.
+                Assert.Equal(11D, smSale.DsSale.dtSaleLines.Single().GrandTotal)
+            End Using
+        Finally
+            Config.ProductMenuUseFixWeight = False
+            Config.ProductMenuUseProductPrice = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SummaryIsEmptiedWhenTheSaleIsUnloaded()
         Dim smSale = SaleWithTwoLines(True)
         Dim pbpButtons = DirectCast(GetType(SaleManager).GetField("m_pbpButtons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(smSale), PosButtonsPanel)
