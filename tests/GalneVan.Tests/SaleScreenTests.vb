@@ -190,6 +190,44 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub RestaurantSuspendHoldsASaleWhoseRepricedLineHasNoPrintedFlag()
+        SaleWithTwoLines() ' for its till database and products
+        Config.EnableRestarauntMode = True
+        Try
+            Using frmSale As New frmSaleSalesScreen, tmOperator As New Timer With {.Interval = 50}
+                Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
+                TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
+                smSale.CreateSale()
+                Dim pProduct = Cache.GetProductByCode("A")
+                ' A price change rewrites the line without a printed flag.
+                smSale.AddProduct(pProduct, Nothing, Nothing, Nothing, 1, 0D, pProduct.PricePerUnitExTax, False).SetPrintedNull()
+                smSale.SaveSale(True)
+                Dim lngSaleID = smSale.Sale.fldSaleID
+                ' The operator declines to print the dockets and accepts the suspend popup; an error popup is closed.
+                AddHandler tmOperator.Tick, Sub()
+                                                For Each frmOpen In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
+                                                    If TypeOf frmOpen Is frmPopupSuspendSale Then
+                                                        frmOpen.DialogResult = DialogResult.OK
+                                                    ElseIf frmOpen.Text = "Print" Then
+                                                        frmOpen.DialogResult = DialogResult.No
+                                                    ElseIf TypeOf frmOpen Is frmRecoverableError Then
+                                                        frmOpen.Close()
+                                                    End If
+                                                Next
+                                            End Sub
+                tmOperator.Start()
+                GetType(frmSaleSalesScreen).GetMethod("ActionSuspendResume", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale, Nothing)
+                Using scConnection As New SqlConnection(g_strConnectionString)
+                    scConnection.Open()
+                    Assert.True(DbPcsSale.LoadByID(lngSaleID, scConnection).fldSaledHold)
+                End Using
+            End Using
+        Finally
+            Config.EnableRestarauntMode = False
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SummaryIsEmptiedWhenTheSaleIsUnloaded()
         Dim smSale = SaleWithTwoLines(True)
         Dim pbpButtons = DirectCast(GetType(SaleManager).GetField("m_pbpButtons", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(smSale), PosButtonsPanel)
