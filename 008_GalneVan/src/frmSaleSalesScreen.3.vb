@@ -699,15 +699,15 @@ Partial Public Class frmSaleSalesScreen
 									' then it is a Fixed Weight Product
 									MakeSureSaleExists()
 
-									' The unit price is the total divided by the quantity, e.g.
-									' 12.00 for 3 gives 4.00. The total comes from the barcode
-									' price, then the special's inc-tax price, then the product's
-									' ex-tax price. Tax is applied per the product only when the
+									' A barcode price is the total, divided by the quantity, e.g.
+									' 12.00 for 3 gives 4.00. Without one, the special's inc-tax
+									' price, then the product's ex-tax price, is the unit price.
+									' Tax is applied per the product only when the
 									' barcode gave a price; otherwise it is applied only for a
 									' special. Convert.ToInt32 rounds a fractional quantity to the
 									' nearest even integer at .5.
 									m_smSaleManager.AddProduct(prod, Nothing, Nothing, Nothing, Convert.ToInt32(bcData.Quantity.Value), 0.0D,
-																	   If(bcData.Price, If(spec?.PriceIncTax, prod.PricePerUnitExTax)) / bcData.Quantity.Value, False,
+																	   If(bcData.Price / bcData.Quantity.Value, If(spec?.PriceIncTax, prod.PricePerUnitExTax)), False,
 																	   If(bcData.Price IsNot Nothing, prod.Taxable, spec IsNot Nothing), False, False, False, False, pricePerUnitIncTax:=bcData.PricePerUnitIncTax)
 
 									MaybeHandleProductOptionSelection(prod)
