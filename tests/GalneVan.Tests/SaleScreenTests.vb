@@ -279,6 +279,21 @@ Public Class SaleScreenTests
         Assert.Empty(cmLoaded.CategoryDisplayList)
     End Sub
 
+    <Fact>
+    Public Sub BoutiqueQuantityScanWithoutPriceChargesEachItemAtItsPrice()
+        Dim lngSaleID = SaleWithTwoLines().Sale.fldSaleID
+        Using frmSale As New frmSaleSalesScreenMenu With {.SaleID = lngSaleID}
+            frmSale.Show()
+            ' A GS1-128 label for A (10.00 ex tax) with a count of 3 and no price, as the scanner sends it.
+            GetType(frmSaleSalesScreenMenu).GetMethod("frmSaleSalesScreen_ScannerData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale,
+                {frmSale, New ScannerEventArgs("0109300000000065303", Microsoft.PointOfService.BarCodeSymbology.Unknown)})
+        End Using
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Assert.Equal(30D, DbPcsSaleProduct.LoadBySaleID(lngSaleID, scConnection).Single(Function(l) l.fldSaleProductQuantity = 3).fldSaleProductPrice)
+        End Using
+    End Sub
+
     ''' <summary>Presses Cashier on the screen and picks the operator in the list; returns the sale total the list shows for them.</summary>
     Private Shared Function PickCashier(frmSale As frmSaleSalesScreen, intOperatorCode As Integer) As Decimal?
         Dim decShown As Decimal?
