@@ -294,6 +294,26 @@ Public Class SaleScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BoutiqueLineInsertedAboveALineWithAnAddonKeepsTheAddonUnderItsLine()
+        Dim smSale = SaleWithTwoLines()
+        Dim lngSaleID = smSale.Sale.fldSaleID
+        ' B (index 2) as an add-on of A (index 1).
+        smSale.DsSale.dtSaleLines(1).ParentIndex = smSale.DsSale.dtSaleLines(0).Index
+        smSale.SaveSale(True)
+        Using frmSale As New frmSaleSalesScreenMenu With {.SaleID = lngSaleID}
+            frmSale.Show()
+            ' Another A inserted at the top: A moves to 2 and its add-on to 3.
+            Dim pProduct = Cache.GetProductByCode("A")
+            GetType(frmSaleSalesScreenMenu).GetMethod("AddProduct", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale,
+                {pProduct, CType(1, Integer?), Nothing, 1, 0D, pProduct.PricePerUnitExTax, False, False, False, False, False, False, Nothing})
+        End Using
+        Using scConnection As New SqlConnection(g_strConnectionString)
+            scConnection.Open()
+            Assert.Equal(2, DbPcsSaleProduct.LoadByID(lngSaleID, 3, scConnection).ParentSaleProductID)
+        End Using
+    End Sub
+
     ''' <summary>Presses Cashier on the screen and picks the operator in the list; returns the sale total the list shows for them.</summary>
     Private Shared Function PickCashier(frmSale As frmSaleSalesScreen, intOperatorCode As Integer) As Decimal?
         Dim decShown As Decimal?
