@@ -295,6 +295,20 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub QuantityScanWithoutPriceChargesEachItemAtItsPrice()
+        SaleWithTwoLines()
+        g_strOperatorUserName = "ann"
+        Using frmSale As New frmSaleSalesScreen
+            Dim smSale As New SaleManager(frmSale.pbpButtons, frmSale.sdoSaleLines)
+            TillDatabase.ScreenSaleManager.SetValue(frmSale, smSale)
+            ' A GS1-128 label for A (10.00 ex tax) with a count of 3 and no price, as the scanner sends it.
+            GetType(frmSaleSalesScreen).GetMethod("frmSaleSalesScreen_ScannerData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frmSale,
+                {frmSale, New ScannerEventArgs("0109300000000065303", Microsoft.PointOfService.BarCodeSymbology.Unknown)})
+            Assert.Equal(33D, smSale.DsSale.dtSaleLines.Single().GrandTotal)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BoutiqueLineInsertedAboveALineWithAnAddonKeepsTheAddonUnderItsLine()
         Dim smSale = SaleWithTwoLines()
         Dim lngSaleID = smSale.Sale.fldSaleID
