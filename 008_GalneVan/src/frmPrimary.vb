@@ -637,6 +637,7 @@ Public Class frmPrimary
 
                     'Change message to shift end
                     ApplicationMessager.OnShiftEnd(g_lngShiftID)
+                    g_lngShiftID = -1
 
                     'Show the next screen
                     g_objDisplayManager.ShowPrimaryForm(New frmSaleTerminalIdle)
