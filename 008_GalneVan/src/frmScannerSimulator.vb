@@ -17,7 +17,9 @@ Public Class frmScannerSimulator
   Private Sub Ean13Var_TextChanged(sender As Object, e As EventArgs) Handles txtEan13VarPrice.TextChanged, txtEan13VarCode.TextChanged
     ' A 6-digit code allows prices up to 999.99 and a 7-digit code up to 99.99. Any other code
     ' length disables Scan.
-    If txtEan13VarCode.Text.Length = 6 Then
+    If txtEan13VarCode.Text Like "*[!0-9]*" Then
+      butEan13VarScan.Enabled = False
+    ElseIf txtEan13VarCode.Text.Length = 6 Then
       butEan13VarScan.Enabled = Decimal.TryParse(txtEan13VarPrice.Text, m_decEAN13Price) AndAlso m_decEAN13Price >= 0 AndAlso m_decEAN13Price <= 999.99D
     ElseIf txtEan13VarCode.Text.Length = 7 Then
       butEan13VarScan.Enabled = Decimal.TryParse(txtEan13VarPrice.Text, m_decEAN13Price) AndAlso m_decEAN13Price >= 0 AndAlso m_decEAN13Price <= 99.99D
@@ -29,7 +31,7 @@ Public Class frmScannerSimulator
   Private Sub Ean128_TextChanged(sender As Object, e As EventArgs) Handles txtEan128Code.TextChanged, txtEan128Weight.TextChanged, txtEan128Price.TextChanged, txtEan128Serial.TextChanged, cbEan128Weight.CheckedChanged, cbEan128Serial.CheckedChanged, cbEan128Price.CheckedChanged
     ' TryParse here also fills the weight and price fields that the click handler sends, so Scan
     ' is enabled only while they match the text. Their range is not checked.
-    butEan128Scan.Enabled = txtEan128Code.Text.Length >= 12 AndAlso txtEan128Code.Text.Length <= 14 AndAlso (Not cbEan128Weight.Checked OrElse Decimal.TryParse(txtEan128Weight.Text, m_decEan128Weight)) AndAlso (Not cbEan128Price.Checked OrElse Decimal.TryParse(txtEan128Price.Text, m_decEan128Price)) AndAlso (Not cbEan128Serial.Checked OrElse txtEan128Serial.Text.Length > 0)
+    butEan128Scan.Enabled = txtEan128Code.Text.Length >= 12 AndAlso txtEan128Code.Text.Length <= 14 AndAlso Not (txtEan128Code.Text Like "*[!0-9]*") AndAlso (Not cbEan128Weight.Checked OrElse Decimal.TryParse(txtEan128Weight.Text, m_decEan128Weight)) AndAlso (Not cbEan128Price.Checked OrElse Decimal.TryParse(txtEan128Price.Text, m_decEan128Price)) AndAlso (Not cbEan128Serial.Checked OrElse txtEan128Serial.Text.Length > 0)
   End Sub
 
 
