@@ -416,4 +416,16 @@ Public Class SaleScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SimulatorOffersTheGs1ScanForADigitCodeOnly()
+        Using frmSim As New frmSimulator With {.ScannerOpen = True}
+            frmSim.Show()
+            frmSim.txtScannerEan128Code.Text = "930000000001"
+            Assert.True(frmSim.butScannerEan128Scan.Enabled)
+            ' A letter in the code would make the check digit throw on Scan.
+            frmSim.txtScannerEan128Code.Text = "93000000000A"
+            Assert.False(frmSim.butScannerEan128Scan.Enabled)
+        End Using
+    End Sub
+
 End Class
