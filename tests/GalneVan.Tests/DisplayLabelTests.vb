@@ -38,6 +38,35 @@ Public Class DisplayLabelTests
     End Sub
 
     <Fact>
+    Public Sub AdvertThreadEndsWhenAdvertsAreTurnedOffWhileItWaitsOnTheDisplay()
+        Dim strConnection = TillDatabase.Create()
+        Config.LoadConfig(strConnection)
+        Dim strFolder = Path.Combine(Path.GetTempPath(), "galnevan-adverts-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strFolder)
+        Using bmpAdvert As New Drawing.Bitmap(40, 20)
+            bmpAdvert.Save(Path.Combine(strFolder, "advert.png"), Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Call New DbPcsPosAdvert With {.AdvertGuid = Guid.NewGuid(), .AdvertLength = New Date(1900, 1, 1, 0, 0, 3), .AdvertFrequency = 1,
+                .AdvertFileName = "advert.png", .AdvertEnabled = True}.Save(scConnection)
+        End Using
+        Settings = New clsSettings With {.TerminalName = "TILL1", .DisplaySecondaryMode = clsSettings.ScreenEnableMode.Enabled,
+            .EnableSecondaryScreenAdverts = True, .AdvertBasePath = strFolder}
+
+        Using dmDisplays As New DisplayManager()
+            dmDisplays.Initialize()
+            Dim tAdvert = DirectCast(GetType(frmSecondary).GetField("m_tAdvertThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dmDisplays.SecondaryForm), Threading.Thread)
+            ' No messages are pumped yet, so the advert thread waits in Invoke to show its first advert
+            ' and the stop runs out its timeout.
+            Threading.Thread.Sleep(1500)
+            Settings.EnableSecondaryScreenAdverts = False
+            ApplicationMessager.OnAppConfigChanged()
+            Assert.True(TillDatabase.WaitFor(Function() Not tAdvert.IsAlive))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CustomerDisplayAddsTheLineWhenTheLineDisplaySimulatorIsOpen()
         TillDatabase.Create()
         Settings = New clsSettings With {.TerminalName = "TILL1", .DeviceLineDisplay = "Simulator"}
