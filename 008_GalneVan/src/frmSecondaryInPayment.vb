@@ -85,7 +85,7 @@ Public Class frmSecondaryInPayment
                     pricing.UpdateProductDetails(objSaleItem.fldSaleProductQuantity, objSaleItem.fldSaleProductWeight, objSaleItem.fldSaleProductWeightBased.GetValueOrDefault(), objSaleItem.fldProductTax)
                     pricing.PricePerUnitIncTax = objSaleItem.fldSaleProductPricePerUnit
 
-                    AddItem(objSaleItem.fldSaleProductID, objSaleItem.fldSaleProductQuantity, objSaleItem.fldSaleProductDescription, objSaleItem.fldSaleProductWeight, pricing.PricePerLineIncTax, pricing.PricePerUnitIncTax, objSaleItem.fldProductTax, objSaleItem.fldSaleProductWeightBased.GetValueOrDefault(), objSaleItem.fldSaleProductManualWeight, objSaleItem.fldSaleProductManualPrice, objSaleItem.IsWeightCalculated.GetValueOrDefault(), objSaleItem.ParentSaleProductID)
+                    AddItem(objSaleItem.fldSaleProductID, objSaleItem.fldSaleProductQuantity, objSaleItem.fldSaleProductDescription, objSaleItem.fldSaleProductWeight, pricing.PricePerLineIncTax, pricing.PricePerUnitIncTax, objSaleItem.fldProductTax, objSaleItem.fldSaleProductWeightBased.GetValueOrDefault(), objSaleItem.fldSaleProductManualWeight.GetValueOrDefault(), objSaleItem.fldSaleProductManualPrice, objSaleItem.IsWeightCalculated.GetValueOrDefault(), objSaleItem.ParentSaleProductID)
                 Next
             End If
 
