@@ -82,4 +82,22 @@ Public Class ConfigScreenTests
             Assert.Equal("COM1", GalneVan.modGlobals.Settings.ScaleComPort)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub SearchFieldsEditedFromAnEmptyListComeBackWithTheAddedField()
+        Dim pdProperty As PropertyDescriptor = TypeDescriptor.GetProperties(GetType(GalneVan.ConfigManager))("ProductQueryFields")
+        Dim uteEditor = DirectCast(pdProperty.GetEditor(GetType(UITypeEditor)), UITypeEditor)
+        Using tmClick As New Timer With {.Interval = 50}
+            ' The operator adds the first field from the Add menu, then presses OK if it is offered.
+            AddHandler tmClick.Tick, Sub()
+                                         tmClick.Stop()
+                                         Dim frmEditor = Application.OpenForms.OfType(Of GalneVan.frmSearchScreenSettingsEditor)().Single()
+                                         frmEditor.tsbAdd.DropDownItems(0).PerformClick()
+                                         If frmEditor.butOk.Enabled Then frmEditor.butOk.PerformClick() Else frmEditor.Close()
+                                     End Sub
+            tmClick.Start()
+            Dim lstFields = DirectCast(uteEditor.EditValue(Nothing, Nothing, New List(Of String)), List(Of String))
+            Assert.Equal({"ProductCode"}, lstFields.Select(Function(strLine) strLine.Split("|"c)(0)))
+        End Using
+    End Sub
 End Class
