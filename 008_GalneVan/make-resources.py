@@ -60,10 +60,13 @@ HEAD = '''<?xml version="1.0" encoding="utf-8"?>
 
 def resx(path, entries):
     rel = os.path.relpath(RES, os.path.dirname(path)).replace('/', '\\')
-    body = ''.join('  <data name="%s" mimetype="application/x-microsoft.net.object.binary.base64">\n    <value>%s</value>\n  </data>\n'
-                   % (name, base64.b64encode(image_stream(kind)).decode()) if isinstance(kind, int) else
-                   '  <data name="%s" type="System.Resources.ResXFileRef, System.Windows.Forms">\n    <value>%s\\%s;%s</value>\n  </data>\n'
-                   % (name, rel, 'blank.ico' if kind == ICON else 'blank.png', kind) for name, kind in entries)
+    def data(name, kind):
+        if isinstance(kind, int):  # an ImageList's ImageStream: the number of its images
+            return ('  <data name="%s" mimetype="application/x-microsoft.net.object.binary.base64">\n    <value>%s</value>\n  </data>\n'
+                    % (name, base64.b64encode(image_stream(kind)).decode()))
+        return ('  <data name="%s" type="System.Resources.ResXFileRef, System.Windows.Forms">\n    <value>%s\\%s;%s</value>\n  </data>\n'
+                % (name, rel, 'blank.ico' if kind == ICON else 'blank.png', kind))
+    body = ''.join(data(name, kind) for name, kind in entries)
     with open(path, 'w', newline='\r\n') as f:
         f.write(HEAD + body + '</root>\n')
 
@@ -88,7 +91,7 @@ for f in glob.glob(os.path.join(SRC, '*.[vV][bB]')):
         keys = forms.setdefault(form, {})
         for key, typ in re.findall(r'resources\.GetObject\("([^"]+)"\), *(?:System\.(?:Drawing|Windows\.Forms)\.)?(\w+)\)', part):
             if key.endswith('.ImageStream'):
-                keys[key] = len(re.findall(r'\b%s\.Images\.SetKeyName\(' % re.escape(key[:-12]), part))
+                keys[key] = len(re.findall(r'\b%s\.Images\.SetKeyName\(' % re.escape(key[:-len('.ImageStream')]), part))
                 continue
             keys[key] = ICON if typ == 'Icon' else BITMAP
 for typ, keys in sorted(forms.items()):
