@@ -76,20 +76,9 @@ Public Class ApplicationMessager
     ''' </summary>
     Public Shared Sub OnApplicationStartup()
         Try
-            ' Handlers run one at a time on the caller's thread, in the order they were added. If
-            ' one throws, it is passed to OnApplicationError and the handlers after it still run.
             ' Most On methods below instead stop at the first handler that throws, and the Catch
             ' hides that from the caller.
-            Dim dlgList As ApplicationStartupEventHandler = ApplicationStartupEvent
-            If dlgList IsNot Nothing Then
-                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
-                    Try
-                        DirectCast(dlgHandler, ApplicationStartupEventHandler).Invoke()
-                    Catch exListener As Exception
-                        OnApplicationError(exListener)
-                    End Try
-                Next
-            End If
+            InvokeEachHandler(ApplicationStartupEvent, Sub(dlgHandler) DirectCast(dlgHandler, ApplicationStartupEventHandler).Invoke())
         Catch ex As Exception
         End Try
     End Sub
@@ -99,6 +88,21 @@ Public Class ApplicationMessager
             RaiseEvent ApplicationShutdown()
         Catch ex As Exception
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the handlers one at a time on the caller's thread, in the order they were added. If
+    ''' one throws, it is passed to OnApplicationError and the handlers after it still run.
+    ''' </summary>
+    Private Shared Sub InvokeEachHandler(dlgList As [Delegate], actInvoke As Action(Of [Delegate]))
+        If dlgList Is Nothing Then Exit Sub
+        For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
+            Try
+                actInvoke(dlgHandler)
+            Catch exListener As Exception
+                OnApplicationError(exListener)
+            End Try
+        Next
     End Sub
 
     Public Shared Sub OnApplicationError(ex As Exception)
@@ -215,16 +219,7 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnSaleComplete(lngSaleID As Long, decTotal As Decimal, decPaid As Decimal, decCashOut As Decimal, decChange As Decimal)
         Try
-            Dim dlgList As SaleCompleteEventHandler = SaleCompleteEvent
-            If dlgList IsNot Nothing Then
-                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
-                    Try
-                        DirectCast(dlgHandler, SaleCompleteEventHandler).Invoke(lngSaleID, decTotal, decPaid, decCashOut, decChange)
-                    Catch exListener As Exception
-                        OnApplicationError(exListener)
-                    End Try
-                Next
-            End If
+            InvokeEachHandler(SaleCompleteEvent, Sub(dlgHandler) DirectCast(dlgHandler, SaleCompleteEventHandler).Invoke(lngSaleID, decTotal, decPaid, decCashOut, decChange))
         Catch ex As Exception
         End Try
     End Sub
@@ -310,16 +305,7 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnEftposSuccess(decSale As Decimal, decCash As Decimal)
         Try
-            Dim dlgList As EftposSuccessEventHandler = EftposSuccessEvent
-            If dlgList IsNot Nothing Then
-                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
-                    Try
-                        DirectCast(dlgHandler, EftposSuccessEventHandler).Invoke(decSale, decCash)
-                    Catch exListener As Exception
-                        OnApplicationError(exListener)
-                    End Try
-                Next
-            End If
+            InvokeEachHandler(EftposSuccessEvent, Sub(dlgHandler) DirectCast(dlgHandler, EftposSuccessEventHandler).Invoke(decSale, decCash))
         Catch ex As Exception
         End Try
     End Sub
@@ -363,16 +349,7 @@ Public Class ApplicationMessager
 
     Public Shared Sub OnSafeDrop(lngShiftID As Long, decAmount As Decimal)
         Try
-            Dim dlgList As SafeDropEventHandler = SafeDropEvent
-            If dlgList IsNot Nothing Then
-                For Each dlgHandler As [Delegate] In dlgList.GetInvocationList()
-                    Try
-                        DirectCast(dlgHandler, SafeDropEventHandler).Invoke(lngShiftID, decAmount)
-                    Catch exListener As Exception
-                        OnApplicationError(exListener)
-                    End Try
-                Next
-            End If
+            InvokeEachHandler(SafeDropEvent, Sub(dlgHandler) DirectCast(dlgHandler, SafeDropEventHandler).Invoke(lngShiftID, decAmount))
         Catch ex As Exception
         End Try
     End Sub
