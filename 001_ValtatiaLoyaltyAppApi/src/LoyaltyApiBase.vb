@@ -586,9 +586,8 @@ Public MustInherit Class LoyaltyApiBase
         objRequest.pin_code = strPinCode
 
         ' Execute request.
-        Dim objResultX As WebRequestor.WebServiceResult
-        objResultX = Await WebRequestor.ProcessPostNoCheckAsync(Me.BaseUri, "user/profile/verify_pin_code", objRequest, Nothing, Me.TimeoutMS)
-        Dim objResult As WebRequestor.WebServiceResult = objResultX
+        Dim objResult As WebRequestor.WebServiceResult
+        objResult = Await WebRequestor.ProcessPostNoCheckAsync(Me.BaseUri, "user/profile/verify_pin_code", objRequest, Nothing, Me.TimeoutMS)
 
         ' Read response.
         Select Case (objResult.StatusCode)
