@@ -121,7 +121,7 @@ Public Class ForeignKey
 
         Using scCommand As New SqlClient.SqlCommand(strQuery, scConnection, stTransaction)
             ' Timeout is in seconds.
-            scCommand.CommandTimeout = 15
+            scCommand.CommandTimeout = BUILD_COMMAND_TIMEOUT
 
             Using srReader As SqlClient.SqlDataReader = scCommand.ExecuteReader
                 Try

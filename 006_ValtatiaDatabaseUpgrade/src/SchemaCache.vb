@@ -43,7 +43,7 @@ Friend Class SchemaCache
 					& "ORDER BY tc.[TABLE_NAME], ccu.[ORDINAL_POSITION]"
 			Dim obj As PKConstraint = Nothing
 			Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
-				scCommand.CommandTimeout = 15
+				scCommand.CommandTimeout = BUILD_COMMAND_TIMEOUT
 				Using drReader As SqlDataReader = scCommand.ExecuteReader()
 					Do While drReader.Read()
 						' A new constraint starts whenever the table name differs from the
@@ -102,7 +102,7 @@ Friend Class SchemaCache
 		' sysobjects with xtype 'U' lists user tables of every schema, not only dbo.
 		Dim strSQL As String = "SELECT [name] FROM [sysobjects] WHERE [xtype]='U' ORDER BY [name]"
 		Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
-			scCommand.CommandTimeout = 15
+			scCommand.CommandTimeout = BUILD_COMMAND_TIMEOUT
 			Using drReader As SqlDataReader = scCommand.ExecuteReader()
 				Do While drReader.Read()
 					objList.Add(drReader(0))
@@ -132,7 +132,7 @@ Friend Class SchemaCache
 		' column row belonged to.
 		Dim objIndexDesc As modDatabase.IndexDesc = Nothing
 		Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
-			scCommand.CommandTimeout = 15
+			scCommand.CommandTimeout = BUILD_COMMAND_TIMEOUT
 			Using drReader As SqlDataReader = scCommand.ExecuteReader()
 				Do While drReader.Read()
 					objList.Add(New modDatabase.IndexDesc() With {
@@ -154,7 +154,7 @@ Friend Class SchemaCache
 			vbNewLine & "WHERE ic.[is_included_column] = 0" & _
 			vbNewLine & "ORDER BY c.[object_id], ic.[key_ordinal]"
 		Using scCommand As New SqlCommand(strSQL, scConnection, stTransaction)
-			scCommand.CommandTimeout = 15
+			scCommand.CommandTimeout = BUILD_COMMAND_TIMEOUT
 			Using drReader As SqlDataReader = scCommand.ExecuteReader()
 				Do While drReader.Read()
 					' The last match is reused while rows stay on the same table and index.
