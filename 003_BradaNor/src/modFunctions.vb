@@ -16,15 +16,15 @@ Friend Module modFunctions
 
         Dim abytIP As Byte() = Nothing
         Dim abytTime As Byte()
-        Dim intAddress As System.Net.IPAddress
+        Dim iaAddress As System.Net.IPAddress
 
         'Get current time value
         abytTime = BitConverter.GetBytes(CUInt((DateTime.UtcNow - New DateTime(1970, 1, 1, 0, 0, 0)).TotalSeconds))
 
         'Get machine Ip4 address
-        For Each intAddress In System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName()).AddressList
-            If (intAddress.AddressFamily = Net.Sockets.AddressFamily.InterNetwork And Not System.Net.IPAddress.IsLoopback(intAddress)) Then
-                abytIP = intAddress.GetAddressBytes()
+        For Each iaAddress In System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName()).AddressList
+            If (iaAddress.AddressFamily = Net.Sockets.AddressFamily.InterNetwork And Not System.Net.IPAddress.IsLoopback(iaAddress)) Then
+                abytIP = iaAddress.GetAddressBytes()
                 Exit For
             End If
         Next
