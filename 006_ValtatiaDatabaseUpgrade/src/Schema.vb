@@ -458,8 +458,7 @@ Public MustInherit Class Schema
 
         'Make sure the table exists - if it has no fields, it probably doesn't
         If scCache.ColumnsByTableLower(strTableName.ToLower()).Count() = 0 Then
-            BuildTable = Nothing
-            Return BuildTable
+            Return Nothing
         End If
 
         tTable = New Table()

@@ -160,9 +160,7 @@ Public MustInherit Class Sql
     End Function
 
     Public Shared Function GenerateDropColumn(ByVal tTable As Table, ByVal cColumn As Column) As String
-        Dim strSql As String
-        strSql = "ALTER TABLE [" & EscapeTableName(tTable.TableName) & "] DROP COLUMN [" & cColumn.FieldName & "];"
-        Return strSql
+        Return "ALTER TABLE [" & EscapeTableName(tTable.TableName) & "] DROP COLUMN [" & cColumn.FieldName & "];"
     End Function
 
     ''' <summary>
