@@ -56,19 +56,19 @@ Public Class TableDef
     Public Function SqliteDdl(asName As String) As String
         Dim parts As New List(Of String)
         For Each c In Cols
-            Dim s = Q(c.Name) & " " & c.Type.ToString().Replace("(MAX)", "(-1)")
+            Dim s = QuoteName(c.Name) & " " & c.Type.ToString().Replace("(MAX)", "(-1)")
             If c.NotNull Then s &= " NOT NULL"
             If c.DefaultSql IsNot Nothing Then s &= " DEFAULT (" & TSql.Join(TSql.Rewrite(TSql.Tokenize(c.DefaultSql), Function(v) "NULL", New String() {})) & ")"
             If c.IsText Then s &= " COLLATE NOCASE"
             parts.Add(s)
         Next
         For Each k In Cons.Where(Function(x) x.Kind = "PK" OrElse x.Kind = "UQ")
-            parts.Add(If(k.Kind = "PK", "PRIMARY KEY (", "UNIQUE (") & String.Join(", ", k.Cols.Select(AddressOf Q)) & ")")
+            parts.Add(If(k.Kind = "PK", "PRIMARY KEY (", "UNIQUE (") & String.Join(", ", k.Cols.Select(AddressOf QuoteName)) & ")")
         Next
-        Return "CREATE " & If(IsTemp, "TEMP ", "") & "TABLE " & Q(asName) & " (" & String.Join(", ", parts) & ")"
+        Return "CREATE " & If(IsTemp, "TEMP ", "") & "TABLE " & QuoteName(asName) & " (" & String.Join(", ", parts) & ")"
     End Function
 
-    Public Shared Function Q(name As String) As String
+    Public Shared Function QuoteName(name As String) As String
         Return """" & name.Replace("""", """""") & """"
     End Function
 
@@ -281,10 +281,10 @@ Public Module CatalogViews
             dbid += 1 : rows("sysdatabases").Add({IO.Path.GetFileNameWithoutExtension(f), dbid})
         Next
         For Each v In Views
-            TableDef.Exec(conn, "DROP TABLE IF EXISTS temp." & TableDef.Q(v.Key))
+            TableDef.Exec(conn, "DROP TABLE IF EXISTS temp." & TableDef.QuoteName(v.Key))
             Dim cols = v.Value.Split(","c).Select(Function(s) s.Trim().Split(" "c)(0)).ToList()
-            TableDef.Exec(conn, "CREATE TEMP TABLE " & TableDef.Q(v.Key) & " (" & String.Join(", ", v.Value.Replace("(MAX)", "(-1)").Split(","c).Select(Function(s) s.Trim() & If(s.Contains("CHAR"), " COLLATE NOCASE", ""))) & ")")
-            Dim insert = "INSERT INTO temp." & TableDef.Q(v.Key) & " VALUES (" & String.Join(", ", cols.Select(Function(c, i) "@" & ChrW(AscW("a"c) + i))) & ")"
+            TableDef.Exec(conn, "CREATE TEMP TABLE " & TableDef.QuoteName(v.Key) & " (" & String.Join(", ", v.Value.Replace("(MAX)", "(-1)").Split(","c).Select(Function(s) s.Trim() & If(s.Contains("CHAR"), " COLLATE NOCASE", ""))) & ")")
+            Dim insert = "INSERT INTO temp." & TableDef.QuoteName(v.Key) & " VALUES (" & String.Join(", ", cols.Select(Function(c, i) "@" & ChrW(AscW("a"c) + i))) & ")"
             For Each row In rows(v.Key)
                 TableDef.Exec(conn, insert, row.Select(Function(x) If(x, DBNull.Value)).ToArray())
             Next

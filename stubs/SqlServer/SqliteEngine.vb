@@ -166,7 +166,7 @@ Public Class Engine
         End Select
     End Function
 
-    Private Function Rw(t As List(Of Tok)) As List(Of Tok)
+    Private Function Rewrite(t As List(Of Tok)) As List(Of Tok)
         Return TSql.Rewrite(t, AddressOf Vars, m_tableVars)
     End Function
 
@@ -175,14 +175,14 @@ Public Class Engine
         Dim kw2 = If(t.Count > 1, t(1).Text.ToUpperInvariant(), "")
         Select Case kw
             Case "SELECT", "WITH" : Return {RunSelect(t)}
-            Case "INSERT" : Return {RunInsert(Rw(t))}
-            Case "UPDATE" : Return {RunUpdate(Rw(t))}
-            Case "DELETE" : Return {RunDelete(Rw(t))}
-            Case "MERGE" : Return {RunMerge(Rw(t))}
+            Case "INSERT" : Return {RunInsert(Rewrite(t))}
+            Case "UPDATE" : Return {RunUpdate(Rewrite(t))}
+            Case "DELETE" : Return {RunDelete(Rewrite(t))}
+            Case "MERGE" : Return {RunMerge(Rewrite(t))}
             Case "TRUNCATE"
                 Dim i = 2
                 Dim name = TSql.ReadObjectName(t, i)
-                Raw("DELETE FROM " & TableDef.Q(name))
+                Raw("DELETE FROM " & TableDef.QuoteName(name))
                 SyncLock Counters : Counters.Remove(CounterKey(name)) : End SyncLock
             Case "CREATE"
                 If kw2 = "TABLE" Then
@@ -205,7 +205,7 @@ Public Class Engine
                     Else
                         tbl = t(2).Text
                     End If
-                    Raw("DROP INDEX " & TableDef.Q(tbl & "$" & idx))
+                    Raw("DROP INDEX " & TableDef.QuoteName(tbl & "$" & idx))
                 Else
                     Dim ifExists = t(i).Is("IF")
                     If ifExists Then i += 2
@@ -330,7 +330,7 @@ Public Class Engine
             rs.Rows.Add({m_identity})
             Return New StmtResult With {.Rows = rs}
         End If
-        Dim t = Rw(src)
+        Dim t = Rewrite(src)
         If t.Any(Function(x) x.Kind = TokKind.Name AndAlso CatalogViews.IsView(x.Text)) Then CatalogViews.Build(m_conn, Database, m_dataDir)
         Dim result = Query(TSql.Join(t))
         ' SQLite declares no type for an expression column: it gets the one SQL Server gives it,
@@ -359,7 +359,7 @@ Public Class Engine
         SyncLock Counters
             Dim last As Long
             If Not Counters.TryGetValue(key, last) Then
-                Dim max = Scalar("SELECT " & If(c.Step > 0, "MAX(", "MIN(") & TableDef.Q(c.Name) & ") FROM " & TableDef.Q(td.Name))
+                Dim max = Scalar("SELECT " & If(c.Step > 0, "MAX(", "MIN(") & TableDef.QuoteName(c.Name) & ") FROM " & TableDef.QuoteName(td.Name))
                 last = If(max Is Nothing OrElse TypeOf max Is DBNull, c.Seed.Value - c.Step, CLng(max))
             End If
             Counters(key) = last + c.Step * n
@@ -408,13 +408,13 @@ Public Class Engine
             extraCols.Add(ident.Name) : extra.Add(first & " + " & ident.Step & " * (ROW_NUMBER() OVER () - 1)")
         End If
         If addRv Then extraCols.Add(rv.Name) : extra.Add(NextRowVersion())
-        Dim sql = "INSERT INTO " & TableDef.Q(table)
+        Dim sql = "INSERT INTO " & TableDef.QuoteName(table)
         If source(0).Is("DEFAULT") Then
-            sql &= If(extra.Count = 0, " DEFAULT VALUES", " (" & String.Join(", ", extraCols.Select(AddressOf TableDef.Q)) & ") VALUES (" & String.Join(", ", extra.Select(Function(x) x.Replace(" * (ROW_NUMBER() OVER () - 1)", ""))) & ")")
+            sql &= If(extra.Count = 0, " DEFAULT VALUES", " (" & String.Join(", ", extraCols.Select(AddressOf TableDef.QuoteName)) & ") VALUES (" & String.Join(", ", extra.Select(Function(x) x.Replace(" * (ROW_NUMBER() OVER () - 1)", ""))) & ")")
         ElseIf extra.Count = 0 Then
-            sql &= " (" & String.Join(", ", cols.Select(AddressOf TableDef.Q)) & ") " & TSql.Join(source)
+            sql &= " (" & String.Join(", ", cols.Select(AddressOf TableDef.QuoteName)) & ") " & TSql.Join(source)
         Else
-            sql &= " (" & String.Join(", ", cols.Concat(extraCols).Select(AddressOf TableDef.Q)) & ") SELECT *, " & String.Join(", ", extra) & " FROM (" & TSql.Join(source) & ")"
+            sql &= " (" & String.Join(", ", cols.Concat(extraCols).Select(AddressOf TableDef.QuoteName)) & ") SELECT *, " & String.Join(", ", extra) & " FROM (" & TSql.Join(source) & ")"
         End If
         Dim res = WithOutput(sql, output, "INSERT")
         If addIdent AndAlso res.Count > 0 Then m_identity = first + ident.Step * (res.Count - 1)
@@ -445,7 +445,7 @@ Public Class Engine
         Dim cols = ""
         If j < output.Count AndAlso output(j).Is("(") Then cols = " " & TSql.Join(output.GetRange(j, TSql.CloseOf(output, j) - j + 1))
         For Each row In rs.Rows
-            Using cmd As New SqliteCommand("INSERT INTO " & TableDef.Q(target) & cols & " VALUES (" & String.Join(", ", row.Select(Function(x, k) "@p" & k)) & ")", m_conn)
+            Using cmd As New SqliteCommand("INSERT INTO " & TableDef.QuoteName(target) & cols & " VALUES (" & String.Join(", ", row.Select(Function(x, k) "@p" & k)) & ")", m_conn)
                 For k = 0 To row.Length - 1 : cmd.Parameters.AddWithValue("@p" & k, ToSqlite(row(k))) : Next
                 cmd.ExecuteNonQuery()
             End Using
@@ -494,8 +494,8 @@ Public Class Engine
         Next
         Dim td = Def(table)
         Dim rv = If(td Is Nothing, Nothing, td.RowVersion)
-        Dim sql = "UPDATE " & TableDef.Q(table) & " SET " & String.Join(", ", assigns.Select(AddressOf TSql.Join))
-        If rv IsNot Nothing Then sql &= ", " & TableDef.Q(rv.Name) & " = " & NextRowVersion()
+        Dim sql = "UPDATE " & TableDef.QuoteName(table) & " SET " & String.Join(", ", assigns.Select(AddressOf TSql.Join))
+        If rv IsNot Nothing Then sql &= ", " & TableDef.QuoteName(rv.Name) & " = " & NextRowVersion()
         sql &= " " & TSql.Join(t.Skip(setEnd))
         Return WithOutput(sql, output, "UPDATE")
     End Function
@@ -513,11 +513,11 @@ Public Class Engine
         If t(i).Is("FROM") Then
             i += 1
             Dim tbl = TSql.ReadObjectName(t, i)
-            Return WithOutput("DELETE FROM " & TableDef.Q(tbl) & " " & TSql.Join(t.Skip(i)), output, "DELETE")
+            Return WithOutput("DELETE FROM " & TableDef.QuoteName(tbl) & " " & TSql.Join(t.Skip(i)), output, "DELETE")
         End If
         Dim target = TSql.ReadObjectName(t, i)
         If i >= t.Count OrElse Not t(i).Is("FROM") Then
-            Return WithOutput("DELETE FROM " & TableDef.Q(target) & " " & TSql.Join(t.Skip(i)), output, "DELETE")
+            Return WithOutput("DELETE FROM " & TableDef.QuoteName(target) & " " & TSql.Join(t.Skip(i)), output, "DELETE")
         End If
         ' DELETE alias FROM T alias JOIN ...: delete the rows of T that the join finds.
         Dim from = t.Skip(i).ToList()
@@ -528,7 +528,7 @@ Public Class Engine
                 table = from(k - 1).Text : Exit For
             End If
         Next
-        Return WithOutput("DELETE FROM " & TableDef.Q(table) & " WHERE rowid IN (SELECT " & TableDef.Q(target) & ".rowid " & TSql.Join(from) & ")", output, "DELETE")
+        Return WithOutput("DELETE FROM " & TableDef.QuoteName(table) & " WHERE rowid IN (SELECT " & TableDef.QuoteName(target) & ".rowid " & TSql.Join(from) & ")", output, "DELETE")
     End Function
 
     ' ---- MERGE ----
@@ -565,7 +565,7 @@ Public Class Engine
             clauses.Add(New WhenClause With {.Kind = kind, .Cond = cond, .Action = c(thenAt + 1).Text.ToUpperInvariant(), .Body = c.Skip(thenAt + 2).ToList()})
             w = If(nextW >= endAll, -1, nextW)
         End While
-        Dim qT = TableDef.Q(target), qS = TableDef.Q(source), qTa = TableDef.Q(ta), qSa = TableDef.Q(sa)
+        Dim qT = TableDef.QuoteName(target), qS = TableDef.QuoteName(source), qTa = TableDef.QuoteName(ta), qSa = TableDef.QuoteName(sa)
         ' Every row's fate is settled before anything changes, as in one MERGE statement.
         Dim work As New List(Of Tuple(Of WhenClause, Object, Object))
         Dim taken As New HashSet(Of String)
@@ -603,7 +603,7 @@ Public Class Engine
                     If a.Count > 2 AndAlso a(1).Is(".") Then a.RemoveRange(0, 2)
                 Next
                 Dim sets = String.Join(", ", assigns.Select(AddressOf TSql.Join))
-                If rv IsNot Nothing Then sets &= ", " & TableDef.Q(rv.Name) & " = " & NextRowVersion()
+                If rv IsNot Nothing Then sets &= ", " & TableDef.QuoteName(rv.Name) & " = " & NextRowVersion()
                 NonQuery("UPDATE " & qT & " AS " & qTa & " SET " & sets & " FROM " & qS & " AS " & qSa & " WHERE " & qTa & ".rowid = @__d AND " & qSa & ".rowid = @__s")
                 CollectOutput(outRows, outItems, "UPDATE", qT, qS, qTa, qSa)
             Else
@@ -657,7 +657,7 @@ Public Class Engine
                     Dim td = Def(tbl)
                     td.Col(col).Name = args(1)
                     For Each k In td.Cons : k.Cols = k.Cols.Select(Function(x) If(String.Equals(x, col, StringComparison.OrdinalIgnoreCase), args(1), x)).ToList() : Next
-                    Raw("ALTER TABLE " & TableDef.Q(tbl) & " RENAME COLUMN " & TableDef.Q(col) & " TO " & TableDef.Q(args(1)))
+                    Raw("ALTER TABLE " & TableDef.QuoteName(tbl) & " RENAME COLUMN " & TableDef.QuoteName(col) & " TO " & TableDef.QuoteName(args(1)))
                     td.Save(m_conn)
                 Else
                     RenameTable(Unquote(args(0)), Unquote(args(1)))
@@ -741,7 +741,7 @@ Public Class Engine
                 If x.Is("PRIMARY") Then c.NotNull = True
                 consName = Nothing : i += 1
             ElseIf x.Is("REFERENCES") Then
-                Dim k = ParseConstraint(td, TSql.Tokenize("FOREIGN KEY (" & TableDef.Q(c.Name) & ")").Concat(p.Skip(i)).ToList())
+                Dim k = ParseConstraint(td, TSql.Tokenize("FOREIGN KEY (" & TableDef.QuoteName(c.Name) & ")").Concat(p.Skip(i)).ToList())
                 k.Name = If(consName, k.Name)
                 td.Cons.Add(k) : i = p.Count
             Else
@@ -820,7 +820,7 @@ Public Class Engine
 
     Private Sub DropTable(name As String)
         If Not Exists(name) Then Throw New SqlFault(3701, "Cannot drop the table '" & name & "', because it does not exist or you do not have permission.")
-        Raw("DROP TABLE " & TableDef.Q(name))
+        Raw("DROP TABLE " & TableDef.QuoteName(name))
         TableDef.Forget(m_conn, If(name.StartsWith("#") OrElse name.StartsWith("@"), "temp", "main"), name)
         SyncLock Counters : Counters.Remove(CounterKey(name)) : End SyncLock
     End Sub
@@ -832,8 +832,8 @@ Public Class Engine
         i += 2
         Dim table = TSql.ReadObjectName(t, i)
         Dim close = TSql.CloseOf(t, i)
-        Dim cols = TSql.SplitCommas(t.GetRange(i + 1, close - i - 1)).Select(Function(c) TableDef.Q(c(0).Text) & If(c.Count > 1 AndAlso c(1).Is("DESC"), " DESC", "")).ToList()
-        Raw("CREATE " & If(unique, "UNIQUE ", "") & "INDEX " & TableDef.Q(table & "$" & name) & " ON " & TableDef.Q(table) & " (" & String.Join(", ", cols) & ")")
+        Dim cols = TSql.SplitCommas(t.GetRange(i + 1, close - i - 1)).Select(Function(c) TableDef.QuoteName(c(0).Text) & If(c.Count > 1 AndAlso c(1).Is("DESC"), " DESC", "")).ToList()
+        Raw("CREATE " & If(unique, "UNIQUE ", "") & "INDEX " & TableDef.QuoteName(table & "$" & name) & " ON " & TableDef.QuoteName(table) & " (" & String.Join(", ", cols) & ")")
     End Sub
 
     Private Sub AlterTable(t As List(Of Tok))
@@ -889,7 +889,7 @@ Public Class Engine
 
     ''' <summary>SQLite alters little, so the table is made again from its record and the rows copied.</summary>
     Private Sub Rebuild(td As TableDef)
-        Dim old = TableDef.Q(td.Name), tmp = If(td.IsTemp, "#", "") & "__rebuild"
+        Dim old = TableDef.QuoteName(td.Name), tmp = If(td.IsTemp, "#", "") & "__rebuild"
         Dim have As New List(Of String)
         Using cmd As New SqliteCommand("SELECT name FROM pragma_table_info(@t)", m_conn)
             cmd.Parameters.AddWithValue("@t", td.Name)
@@ -905,10 +905,10 @@ Public Class Engine
             End Using
         End Using
         Raw(td.SqliteDdl(tmp))
-        Dim common = td.Cols.Where(Function(c) have.Contains(c.Name, StringComparer.OrdinalIgnoreCase)).Select(Function(c) TableDef.Q(c.Name)).ToList()
-        If common.Count > 0 Then Raw("INSERT INTO " & TableDef.Q(tmp) & " (" & String.Join(", ", common) & ") SELECT " & String.Join(", ", common) & " FROM " & old)
+        Dim common = td.Cols.Where(Function(c) have.Contains(c.Name, StringComparer.OrdinalIgnoreCase)).Select(Function(c) TableDef.QuoteName(c.Name)).ToList()
+        If common.Count > 0 Then Raw("INSERT INTO " & TableDef.QuoteName(tmp) & " (" & String.Join(", ", common) & ") SELECT " & String.Join(", ", common) & " FROM " & old)
         Raw("DROP TABLE " & old)
-        Raw("ALTER TABLE " & TableDef.Q(tmp) & " RENAME TO " & old)
+        Raw("ALTER TABLE " & TableDef.QuoteName(tmp) & " RENAME TO " & old)
         For Each ix In indexes
             Try
                 Raw(ix)
@@ -930,12 +930,12 @@ Public Class Engine
             End Using
         End Using
         TableDef.Forget(m_conn, td.Schema, td.Name)
-        Raw("ALTER TABLE " & TableDef.Q(td.Name) & " RENAME TO " & TableDef.Q(newName))
+        Raw("ALTER TABLE " & TableDef.QuoteName(td.Name) & " RENAME TO " & TableDef.QuoteName(newName))
         For Each ix In indexes
-            Raw("DROP INDEX " & TableDef.Q(ix(0)))
+            Raw("DROP INDEX " & TableDef.QuoteName(ix(0)))
             Dim idx = ix(0).Substring(ix(0).IndexOf("$"c) + 1)
             Dim cols = ix(1).Substring(ix(1).IndexOf("("c))
-            Raw("CREATE " & If(ix(1).StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase), "UNIQUE ", "") & "INDEX " & TableDef.Q(newName & "$" & idx) & " ON " & TableDef.Q(newName) & " " & cols)
+            Raw("CREATE " & If(ix(1).StartsWith("CREATE UNIQUE", StringComparison.OrdinalIgnoreCase), "UNIQUE ", "") & "INDEX " & TableDef.QuoteName(newName & "$" & idx) & " ON " & TableDef.QuoteName(newName) & " " & cols)
         Next
         td.Name = newName
         td.Save(m_conn)
@@ -948,11 +948,11 @@ Public Class Engine
         Dim name = TSql.Tokenize(table).Last().Text
         Dim td = Def(name)
         Dim ident = If(td Is Nothing, Nothing, td.Identity)
-        Dim cols = names.Select(AddressOf TableDef.Q).ToList()
+        Dim cols = names.Select(AddressOf TableDef.QuoteName).ToList()
         Dim addIdent = ident IsNot Nothing AndAlso Not names.Contains(ident.Name, StringComparer.OrdinalIgnoreCase)
-        If addIdent Then cols.Add(TableDef.Q(ident.Name))
+        If addIdent Then cols.Add(TableDef.QuoteName(ident.Name))
         Dim first = If(addIdent, NextIdentity(td, rows.Count), 0L)
-        Using cmd As New SqliteCommand("INSERT INTO " & TableDef.Q(name) & " (" & String.Join(", ", cols) & ") VALUES (" & String.Join(", ", cols.Select(Function(c, k) "@p" & k)) & ")", m_conn)
+        Using cmd As New SqliteCommand("INSERT INTO " & TableDef.QuoteName(name) & " (" & String.Join(", ", cols) & ") VALUES (" & String.Join(", ", cols.Select(Function(c, k) "@p" & k)) & ")", m_conn)
             For r = 0 To rows.Count - 1
                 cmd.Parameters.Clear()
                 For k = 0 To names.Count - 1 : cmd.Parameters.AddWithValue("@p" & k, ToSqlite(rows(r)(k))) : Next

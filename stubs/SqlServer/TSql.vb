@@ -561,12 +561,12 @@ End Module
 Public Class SqlFunctions
     Private Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
 
-    Private Shared Function D(v As Object) As DateTime
+    Private Shared Function ToDate(v As Object) As DateTime
         If TypeOf v Is DateTime Then Return CDate(v)
         Return DateTime.Parse(Convert.ToString(v, Inv), Inv)
     End Function
 
-    Private Shared Function S(v As DateTime) As String
+    Private Shared Function FormatDate(v As DateTime) As String
         Return v.ToString(Engine.DateFormat, Inv)
     End Function
 
@@ -606,14 +606,14 @@ Public Class SqlFunctions
     <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
     Public Class GetDate : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object
-            Return S(DateTime.Now)
+            Return FormatDate(DateTime.Now)
         End Function
     End Class
 
     <Mono.Data.Sqlite.SqliteFunction(Name:="tsql_getutcdate", Arguments:=0, FuncType:=Mono.Data.Sqlite.FunctionType.Scalar)>
     Public Class GetUtcDate : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object
-            Return S(DateTime.UtcNow)
+            Return FormatDate(DateTime.UtcNow)
         End Function
     End Class
 
@@ -628,16 +628,16 @@ Public Class SqlFunctions
     Public Class DateAdd : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object
             If Null(args) Then Return DBNull.Value
-            Dim n = Convert.ToDouble(args(1), Inv), d0 = D(args(2))
+            Dim n = Convert.ToDouble(args(1), Inv), d0 = ToDate(args(2))
             Select Case CStr(args(0))
-                Case "year", "yy", "yyyy" : Return S(d0.AddYears(CInt(n)))
-                Case "month", "mm", "m" : Return S(d0.AddMonths(CInt(n)))
-                Case "week", "wk", "ww" : Return S(d0.AddDays(7 * n))
-                Case "day", "dd", "d", "dayofyear", "dy", "y", "weekday", "dw" : Return S(d0.AddDays(n))
-                Case "hour", "hh" : Return S(d0.AddHours(n))
-                Case "minute", "mi", "n" : Return S(d0.AddMinutes(n))
-                Case "second", "ss", "s" : Return S(d0.AddSeconds(n))
-                Case Else : Return S(d0.AddMilliseconds(n))
+                Case "year", "yy", "yyyy" : Return FormatDate(d0.AddYears(CInt(n)))
+                Case "month", "mm", "m" : Return FormatDate(d0.AddMonths(CInt(n)))
+                Case "week", "wk", "ww" : Return FormatDate(d0.AddDays(7 * n))
+                Case "day", "dd", "d", "dayofyear", "dy", "y", "weekday", "dw" : Return FormatDate(d0.AddDays(n))
+                Case "hour", "hh" : Return FormatDate(d0.AddHours(n))
+                Case "minute", "mi", "n" : Return FormatDate(d0.AddMinutes(n))
+                Case "second", "ss", "s" : Return FormatDate(d0.AddSeconds(n))
+                Case Else : Return FormatDate(d0.AddMilliseconds(n))
             End Select
         End Function
     End Class
@@ -646,7 +646,7 @@ Public Class SqlFunctions
     Public Class DateDiff : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object
             If Null(args) Then Return DBNull.Value
-            Dim a = D(args(1)), b = D(args(2))
+            Dim a = ToDate(args(1)), b = ToDate(args(2))
             Select Case CStr(args(0))
                 Case "year", "yy", "yyyy" : Return CLng(b.Year - a.Year)
                 Case "month", "mm", "m" : Return CLng((b.Year - a.Year) * 12 + b.Month - a.Month)
@@ -663,7 +663,7 @@ Public Class SqlFunctions
     Public Class DatePart : Inherits Mono.Data.Sqlite.SqliteFunction
         Public Overrides Function Invoke(args As Object()) As Object
             If Null(args) Then Return DBNull.Value
-            Dim d0 = D(args(1))
+            Dim d0 = ToDate(args(1))
             Select Case CStr(args(0))
                 Case "year", "yy", "yyyy" : Return CLng(d0.Year)
                 Case "month", "mm", "m" : Return CLng(d0.Month)
@@ -724,8 +724,8 @@ Public Class SqlFunctions
             Dim v = args(0)
             Dim t = TypeName.Parse(CStr(args(1)))
             Select Case t.Base
-                Case "date" : Return S(D(v).Date)
-                Case "datetime", "datetime2", "smalldatetime" : Return S(D(v))
+                Case "date" : Return FormatDate(ToDate(v).Date)
+                Case "datetime", "datetime2", "smalldatetime" : Return FormatDate(ToDate(v))
                 Case "int", "bigint", "smallint", "tinyint" : Return CLng(Math.Truncate(Convert.ToDouble(v, Inv)))
                 Case "bit" : Return If(Convert.ToDouble(v, Inv) <> 0, 1L, 0L)
                 Case "decimal", "numeric", "money", "smallmoney" : Return CDbl(Math.Round(Convert.ToDecimal(v, Inv), If(t.Base.EndsWith("money"), 4, t.P2)))
