@@ -11,7 +11,7 @@ Partial Public Class frmSaleSalesScreen
     ''' The second phase of start-up, posted by Load: resumes the sale this operator left
     ''' incomplete, if another till does not hold it.
     ''' </summary>
-    Private Sub brz()
+    Private Sub SecondPhaseStartup()
         Try
             Dim lngSaleID As Long = BusinessLogic.GetOperatorIncompleteSale(CShort(g_intOperatorCode))
             If lngSaleID >= 0 AndAlso m_smSaleManager.Sale Is Nothing AndAlso PosSync.RequestSaleLoad(lngSaleID) Then LoadSale(lngSaleID)

@@ -151,9 +151,9 @@ Partial Public Class frmSaleSalesScreen
 
                     UpdateSafeDropStatus()
 
-                    ' Post queues brz on the UI thread to run after Load returns. An early exit or
-                    ' an exception skips it.
-                    SynchronizationContext.Current.Post(Sub() brz(), Nothing)
+                    ' Post queues SecondPhaseStartup on the UI thread to run after Load returns. An early
+                    ' exit or an exception skips it.
+                    SynchronizationContext.Current.Post(Sub() SecondPhaseStartup(), Nothing)
                     Log.LogDebug("Screens", "Sales screen 2nd phase startup scheduled")
                 Catch ex As Exception
                     pt.Exception(ex)
