@@ -30,7 +30,7 @@ Partial Public Class frmSaleSalesScreen
 
 		Using tp = New modPerformance.TraceObject()
 
-			Using trau = tmTimeout.AcquireDisableHandle()
+			Using timeout = tmTimeout.AcquireDisableHandle()
 
 				Try
 					' Restored in the Finally block, so the scanner comes back on every exit path:

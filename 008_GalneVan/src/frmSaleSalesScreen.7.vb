@@ -182,9 +182,9 @@ Partial Public Class frmSaleSalesScreen
                     ' marks at most one table. If the popup returns no table ID, the sale is
                     ' detached from every table.
                     If m_smSaleManager.Sale.TableID IsNot Nothing Then
-                        For Each rtat As RestaurantTable In rtiTables.Tables
-                            If (rtat.ID = m_smSaleManager.Sale.TableID) Then
-                                rtat.HasSale = False
+                        For Each rtTable As RestaurantTable In rtiTables.Tables
+                            If (rtTable.ID = m_smSaleManager.Sale.TableID) Then
+                                rtTable.HasSale = False
                                 rtiTables.SelectedTable = Nothing
 
                                 Exit For
@@ -195,10 +195,10 @@ Partial Public Class frmSaleSalesScreen
                     m_smSaleManager.Sale.TableID = frmPopup.PosTableID
 
                     If m_smSaleManager.Sale.TableID IsNot Nothing Then
-                        For Each rtat As RestaurantTable In rtiTables.Tables
-                            If (rtat.ID = m_smSaleManager.Sale.TableID) Then
-                                rtat.HasSale = True
-                                rtiTables.SelectedTable = rtat
+                        For Each rtTable As RestaurantTable In rtiTables.Tables
+                            If (rtTable.ID = m_smSaleManager.Sale.TableID) Then
+                                rtTable.HasSale = True
+                                rtiTables.SelectedTable = rtTable
 
                                 Exit For
                             End If
