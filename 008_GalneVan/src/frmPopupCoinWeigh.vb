@@ -105,7 +105,7 @@ Partial Public Class frmPopupCoinWeigh
         ' Math.Round on Decimal rounds halves to even, so 12.5 becomes 12. Example: 0.101 kg /
         ' 0.004 kg = 25.25, giving 25 coins, deviation 0.25 and, at 0.25 each, a total of 6.25.
         m_intCoinCount = CInt(Math.Round(decRawCount))
-        m_decDeviation = decRawCount - CInt(m_intCoinCount)
+        m_decDeviation = decRawCount - m_intCoinCount
         m_decDollarTotal = m_intCoinCount * m_decCoinValue
     End Sub
     Private Sub UpdateDisplay()

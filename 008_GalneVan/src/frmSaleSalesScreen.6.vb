@@ -420,7 +420,7 @@ Partial Public Class frmSaleSalesScreen
                         ' example, quantity 3 becomes -3, and -3 becomes 3. Weight is negated only
                         ' for weight-based lines or when weight on quantity items is allowed,
                         ' otherwise it is sent as 0.
-                        m_smSaleManager.SaleDisplayUpdateLine(dr.Index, dr.ProductCode, dr.Barcode, dr.Description, dr.WeightBased, dr.Taxable, -dr.Quantity, IIf(dr.WeightBased Or Config.AllowWeightOnQuantityItems, -dr.Weight, 0D), dr.PricePerItem, dr.TaxPerItem, dr.OrigPricePerItem, dr.OrigTaxPerItem, dr.PricePerUnitIncTax, dr.ManualWeight, dr.ManualPrice, dr.IsWeightCalculated, If(dr.IsMetaGiftCardIDNull, CType(Nothing, Integer?), dr.MetaGiftCardID), If(dr.IsMetaGiftCardCodeNull, CType(Nothing, String), dr.MetaGiftCardCode), dr.PriceBreakPricePerUnitIncTax, dr.PriceBreakTaxPerItem, If(dr.IsPrintedNull, CType(Nothing, Boolean?), dr.Printed), dr.IsPriceBreak)
+                        m_smSaleManager.SaleDisplayUpdateLine(dr.Index, dr.ProductCode, dr.Barcode, dr.Description, dr.WeightBased, dr.Taxable, -dr.Quantity, IIf(dr.WeightBased Or Config.AllowWeightOnQuantityItems, -dr.Weight, 0D), dr.PricePerItem, dr.TaxPerItem, dr.OrigPricePerItem, dr.OrigTaxPerItem, dr.PricePerUnitIncTax, dr.ManualWeight, dr.ManualPrice, dr.IsWeightCalculated, If(dr.IsMetaGiftCardIDNull, CType(Nothing, Integer?), dr.MetaGiftCardID), If(dr.IsMetaGiftCardCodeNull, Nothing, dr.MetaGiftCardCode), dr.PriceBreakPricePerUnitIncTax, dr.PriceBreakTaxPerItem, If(dr.IsPrintedNull, CType(Nothing, Boolean?), dr.Printed), dr.IsPriceBreak)
                         m_smSaleManager.UpdatePriceBreaks()
                         m_smSaleManager.UpdateSaleRowTotals()
                         m_smSaleManager.UpdateSaleTotal()
@@ -546,7 +546,7 @@ Partial Public Class frmSaleSalesScreen
                             ' Every price-break argument gets the new per-item price and
                             ' IsPriceBreak is passed as False, so the manual price replaces any
                             ' price-break pricing on the line.
-                            m_smSaleManager.SaleDisplayUpdateLine(dr.Index, dr.ProductCode, dr.Barcode, dr.Description, dr.WeightBased, dr.Taxable, newPricing.Quantity, newPricing.Weight, newPricing.PricePerItemExTax, newPricing.TaxPerItem, dr.OrigPricePerItem, dr.OrigTaxPerItem, newPricing.PricePerUnitIncTax, dr.ManualWeight, dr.ManualPrice, dr.IsWeightCalculated, If(dr.IsMetaGiftCardIDNull, CType(Nothing, Integer?), dr.MetaGiftCardID), If(dr.IsMetaGiftCardCodeNull, CType(Nothing, String), dr.MetaGiftCardCode), newPricing.PricePerItemIncTax, newPricing.TaxPerItem, Nothing, False)
+                            m_smSaleManager.SaleDisplayUpdateLine(dr.Index, dr.ProductCode, dr.Barcode, dr.Description, dr.WeightBased, dr.Taxable, newPricing.Quantity, newPricing.Weight, newPricing.PricePerItemExTax, newPricing.TaxPerItem, dr.OrigPricePerItem, dr.OrigTaxPerItem, newPricing.PricePerUnitIncTax, dr.ManualWeight, dr.ManualPrice, dr.IsWeightCalculated, If(dr.IsMetaGiftCardIDNull, CType(Nothing, Integer?), dr.MetaGiftCardID), If(dr.IsMetaGiftCardCodeNull, Nothing, dr.MetaGiftCardCode), newPricing.PricePerItemIncTax, newPricing.TaxPerItem, Nothing, False)
                             m_smSaleManager.UpdatePriceBreaks()
                             m_smSaleManager.UpdateSaleRowTotals()
                             m_smSaleManager.UpdateSaleTotal()

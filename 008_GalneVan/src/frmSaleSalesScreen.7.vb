@@ -175,7 +175,7 @@ Partial Public Class frmSaleSalesScreen
         ' handle is disposed.
         Using tmTimeout.AcquireDisableHandle
             Using frmPopup As New frmPopupSelectTable
-                If frmPopup.ShowDialog(TryCast(g_objDisplayManager.PrimaryForm, IWin32Window)) = DialogResult.OK Then
+                If frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm) = DialogResult.OK Then
                     MakeSureSaleExists()
 
                     ' The old table is marked free before the new ID is assigned, so the sale
