@@ -41,10 +41,10 @@ Public Class frmPopupHotCashier
         InitializeComponent()
 
         'Size the form to the number of buttons
-        Dim intWidth = (Config.HotCashierNumButtonsHorizontal * (128 + (2 * BUTTON_MARGIN)))
+        Dim intWidth = (Config.HotCashierNumButtonsHorizontal * (BUTTON_WIDTH + (2 * BUTTON_MARGIN)))
         ' Each button takes its width plus a margin on both sides. For example, 5 across gives 5 *
         ' (128 + 6) = 670, and the scroll bar width is added below.
-        Dim intHeight = (Config.HotCashierNumButtonsVertical * (128 + (2 * BUTTON_MARGIN))) + flpOperators.Top
+        Dim intHeight = (Config.HotCashierNumButtonsVertical * (BUTTON_HEIGHT + (2 * BUTTON_MARGIN))) + flpOperators.Top
 
         Dim intScrollbarWidth As Integer = SystemInformation.VerticalScrollBarWidth
 
