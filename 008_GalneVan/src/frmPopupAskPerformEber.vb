@@ -71,8 +71,7 @@ Public Class frmPopupAskPerformEber
     End Sub
 
     Private Sub pnlAmount_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pnlAmount.Paint
-        Dim rec As Rectangle = pnlAmount.ClientRectangle
-        ControlPaint.DrawBorder3D(e.Graphics, rec, Border3DStyle.Etched)
+        ControlPaint.DrawBorder3D(e.Graphics, pnlAmount.ClientRectangle, Border3DStyle.Etched)
     End Sub
 
 End Class

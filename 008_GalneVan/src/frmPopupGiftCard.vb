@@ -144,8 +144,7 @@ Public Class frmPopupGiftCard
 #Region "BW Query events"
 
     Private Sub m_bwQuery_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles m_bwQuery.DoWork
-        Dim gcLoaded = GiftCard.LoadCode(CStr(e.Argument))
-        e.Result = gcLoaded
+        e.Result = GiftCard.LoadCode(CStr(e.Argument))
     End Sub
 
     Private Sub m_bwQuery_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles m_bwQuery.RunWorkerCompleted

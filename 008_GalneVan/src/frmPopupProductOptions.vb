@@ -107,8 +107,7 @@ Public Class frmPopupProductOptions
         Next
 
         For Each ppaAddon In Cache.ProductAddonByCode(ParentSaleLine.ProductCode).OrderBy(Function(ppa) ppa.PosProductAddonOrder)
-            Dim newBut As Button = CreateAddonButton(ppaAddon)
-            flpAddons.Controls.Add(newBut)
+            flpAddons.Controls.Add(CreateAddonButton(ppaAddon))
         Next
 
         If ApplyDefaults Then

@@ -379,10 +379,8 @@ Partial Public Class frmSaleSalesScreen
                 Dim decCashAmount As Decimal
 
                 Using frmPopup As New frmPopupCashAdjustment
-                    Dim drResult As DialogResult = frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm)
-
                     ' Cancelling the dialog saves no adjustment.
-                    If drResult = DialogResult.OK Then
+                    If frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm) = DialogResult.OK Then
                         decCashAmount = frmPopup.Value
                     Else
                         Exit Sub
@@ -428,9 +426,7 @@ Partial Public Class frmSaleSalesScreen
                 Dim lngSaleID As Long
 
                 Using frmPopup As New frmPopupSelectSale
-                    Dim drResult As DialogResult = frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm)
-
-                    If drResult = DialogResult.OK Then
+                    If frmPopup.ShowDialog(g_objDisplayManager.PrimaryForm) = DialogResult.OK Then
                         lngSaleID = frmPopup.SaleID
                     Else
                         Exit Sub
