@@ -39,8 +39,8 @@ Public Class frmProductQueryTypeFilterEditor
         TypeFilter.Clear()
         ' Items are ProductType objects because of the DataSource binding. Only checked rows
         ' survive, so inactive IDs are dropped on OK.
-        For Each lstType As ProductType In clbTypes.CheckedItems
-            TypeFilter.Add(lstType.ID)
+        For Each ptType As ProductType In clbTypes.CheckedItems
+            TypeFilter.Add(ptType.ID)
         Next
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

@@ -306,32 +306,32 @@ Public Class frmSecondary
 
                 If listAdverts.Count > 0 Then
 
-                    Dim intTotalFrequency As Single
+                    Dim sngTotalFrequency As Single
                     For Each posBasket In listAdverts
                         ' Adverts with a zero length are left out of both the sum and the pick.
                         ' Their length becomes the timer interval, and a Windows Forms timer
                         ' interval below 1 throws.
                         If posBasket.AdvertLength.TimeOfDay.TotalMilliseconds > 0 Then
-                            intTotalFrequency += posBasket.AdvertFrequency
+                            sngTotalFrequency += posBasket.AdvertFrequency
                         End If
                     Next
 
                     ' When every playable advert has frequency 0, nothing changes. The current
                     ' advert stays up and the timer keeps its last interval.
-                    If intTotalFrequency > 0 Then
+                    If sngTotalFrequency > 0 Then
                         ' Rnd returns a value in [0,1), so the pick falls in [0, total). It walks
                         ' the running sum and takes the first advert whose sum passes the pick.
                         ' Example: frequencies 1 and 3 give a total of 4; a pick of 2.5 passes 1,
                         ' then 4, so the second advert shows, with odds of 3 in 4.
-                        Dim sngRandomAdvert As Single = Rnd() * intTotalFrequency
-                        intTotalFrequency = 0
+                        Dim sngRandomAdvert As Single = Rnd() * sngTotalFrequency
+                        sngTotalFrequency = 0
                         Dim bDisplayed As Boolean = False
 
                         For Each posAdvert In listAdverts
                             If posAdvert.AdvertLength.TimeOfDay.TotalMilliseconds > 0 Then
-                                intTotalFrequency += posAdvert.AdvertFrequency
+                                sngTotalFrequency += posAdvert.AdvertFrequency
 
-                                If intTotalFrequency > sngRandomAdvert Then
+                                If sngTotalFrequency > sngRandomAdvert Then
                                     DisplayAdvert(posAdvert)
                                     bDisplayed = True
                                     Exit For
@@ -381,7 +381,7 @@ Public Class frmSecondary
 
             ' The time of day of AdvertLength is the display duration. For example, 00:00:15 gives
             ' 15000 ms, which becomes the timer interval.
-            Dim strAdvertInterval As Integer = paPosAdvert.AdvertLength.TimeOfDay.TotalMilliseconds
+            Dim intAdvertInterval As Integer = paPosAdvert.AdvertLength.TimeOfDay.TotalMilliseconds
 
             Try
 
@@ -409,7 +409,7 @@ Public Class frmSecondary
                                                       ' The next advert is picked when this interval
                                                       ' elapses, because the tick sets the signal the
                                                       ' advert thread waits on.
-                                                      timAdvertTimer.Interval = strAdvertInterval
+                                                      timAdvertTimer.Interval = intAdvertInterval
                                                       timAdvertTimer.Enabled = True
                                                   End If
                                               Catch ex As Exception
@@ -430,7 +430,7 @@ Public Class frmSecondary
                                                   ElseIf m_intLastDisplayMethod = 3 Then
                                                       vcVideo.Close()
                                                   End If
-                                                  timAdvertTimer.Interval = strAdvertInterval
+                                                  timAdvertTimer.Interval = intAdvertInterval
                                                   timAdvertTimer.Enabled = True
                                               Catch ex As Exception
                                                   ' invalid file. Ignore
@@ -459,7 +459,7 @@ Public Class frmSecondary
                                                       wbAdvertBrowser.Navigate("about:blank")
                                                   End If
                                                   m_intLastDisplayMethod = 3
-                                                  timAdvertTimer.Interval = strAdvertInterval
+                                                  timAdvertTimer.Interval = intAdvertInterval
                                                   timAdvertTimer.Enabled = True
                                               End If
                                           End Sub))
