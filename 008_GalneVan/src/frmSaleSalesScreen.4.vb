@@ -72,7 +72,7 @@ Partial Public Class frmSaleSalesScreen
 
 					Log.LogInfo($"Performing tender. SaleID={m_smSaleManager.Sale.fldSaleID}, Total={decSaleTotal}")
 
-					Dim btn As frmPopupTender.Surcharge()
+					Dim arySurcharges As frmPopupTender.Surcharge()
 
 					Dim objSurchargeProduct As Product = Nothing
 					Dim blnRemindGiftCard As Boolean
@@ -102,16 +102,16 @@ Partial Public Class frmSaleSalesScreen
 									If dr.IsPriceBreak AndAlso Not dr.IsPriceBreakPricePerUnitIncTaxNull Then
 										dr.PricePerUnitIncTax = dr.PriceBreakPricePerUnitIncTax
 										dr.TaxPerItem = dr.PriceBreakTaxPerItem
-										Dim ui As Decimal
+										Dim decPriceIncTax As Decimal
 										If dr.WeightBased Then
-											ui = dr.PricePerUnitIncTax * dr.Weight
+											decPriceIncTax = dr.PricePerUnitIncTax * dr.Weight
 										Else
-											ui = dr.PricePerUnitIncTax
+											decPriceIncTax = dr.PricePerUnitIncTax
 										End If
 										If dr.Taxable Then
-											dr.PricePerItem = ui / (1 + Config.TaxRate)
+											dr.PricePerItem = decPriceIncTax / (1 + Config.TaxRate)
 										Else
-											dr.PricePerItem = ui
+											dr.PricePerItem = decPriceIncTax
 										End If
 									End If
 								Next
@@ -309,15 +309,15 @@ Partial Public Class frmSaleSalesScreen
 								Log.LogInfo("Tender successful. SaleID=" & m_smSaleManager.Sale.fldSaleID)
 
 								objPayments = frm.GetPaymentList()
-								btn = frm.GetSurcharges()
+								arySurcharges = frm.GetSurcharges()
 
 								' Surcharges become sale rows only when the surcharge PLU is set
 								' and found in the product cache. Otherwise they are not added.
-								If btn IsNot Nothing AndAlso btn.Length > 0 AndAlso
+								If arySurcharges IsNot Nothing AndAlso arySurcharges.Length > 0 AndAlso
 									Not String.IsNullOrEmpty(Config.SurchargeProductPLU) AndAlso
 									Cache.ProductsByCode.ContainsKey(Config.SurchargeProductPLU) Then
 									objSurchargeProduct = Cache.ProductsByCode(Config.SurchargeProductPLU)
-									For Each i In btn
+									For Each i In arySurcharges
 										m_smSaleManager.AddSurchargeRow(objSurchargeProduct, Nothing, i.Description, i.Amount)
 									Next
 									m_smSaleManager.UpdateSaleRowTotals()
@@ -327,24 +327,24 @@ Partial Public Class frmSaleSalesScreen
 								' Same price-break step as the zero-total path. It also resets the
 								' Orig fields. Example: 11.00 inc tax at 0.10 gives Orig 10.00 and
 								' 1.00 tax.
-								For Each kvp In (From i As dtSaleLinesRow In m_smSaleManager.DsSale.dtSaleLines
+								For Each dr In (From i As dtSaleLinesRow In m_smSaleManager.DsSale.dtSaleLines
 												Where i.RowState <> DataRowState.Deleted)
-									If kvp.IsPriceBreak AndAlso Not kvp.IsPriceBreakPricePerUnitIncTaxNull Then
-										kvp.PricePerUnitIncTax = kvp.PriceBreakPricePerUnitIncTax
-										kvp.TaxPerItem = kvp.PriceBreakTaxPerItem
-										Dim ui As Decimal
-										If kvp.WeightBased Then
-											ui = kvp.PricePerUnitIncTax * kvp.Weight
+									If dr.IsPriceBreak AndAlso Not dr.IsPriceBreakPricePerUnitIncTaxNull Then
+										dr.PricePerUnitIncTax = dr.PriceBreakPricePerUnitIncTax
+										dr.TaxPerItem = dr.PriceBreakTaxPerItem
+										Dim decPriceIncTax As Decimal
+										If dr.WeightBased Then
+											decPriceIncTax = dr.PricePerUnitIncTax * dr.Weight
 										Else
-											ui = kvp.PricePerUnitIncTax
+											decPriceIncTax = dr.PricePerUnitIncTax
 										End If
-										If kvp.Taxable Then
-											kvp.PricePerItem = ui / (1 + Config.TaxRate)
+										If dr.Taxable Then
+											dr.PricePerItem = decPriceIncTax / (1 + Config.TaxRate)
 										Else
-											kvp.PricePerItem = ui
+											dr.PricePerItem = decPriceIncTax
 										End If
-										kvp.OrigPricePerItem = kvp.PricePerItem
-										kvp.OrigTaxPerItem = ui - kvp.PricePerItem
+										dr.OrigPricePerItem = dr.PricePerItem
+										dr.OrigTaxPerItem = decPriceIncTax - dr.PricePerItem
 									End If
 								Next
 
