@@ -844,7 +844,7 @@ Partial Public Class frmSaleSalesScreen
 
                             'folowing part is made to ask the operator to print the product dockets if any of the
                             'saled lines is not printed
-                            Dim strHasNotPrintedLines = False
+                            Dim blnHasNotPrintedLines = False
 
                             ' Deleted rows are excluded because reading a field of a deleted
                             ' DataRow throws. The loop stops at the first unprinted line.
@@ -852,13 +852,13 @@ Partial Public Class frmSaleSalesScreen
                                                 Where LinesRows.RowState <> DataRowState.Deleted
                                                 Select LinesRows
                                 If LineRow.IsPrintedNull OrElse Not LineRow.Printed Then
-                                    strHasNotPrintedLines = True
+                                    blnHasNotPrintedLines = True
                                     Exit For
                                 End If
                             Next
 
                             'if the user whant to access and the print
-                            If strHasNotPrintedLines Then
+                            If blnHasNotPrintedLines Then
 
                                 If MsgBox("There are sale lines that have not been printed. Print them now?",
                                             Title:="Print",

@@ -307,12 +307,12 @@ Public Class frmSecondary
                 If listAdverts.Count > 0 Then
 
                     Dim sngTotalFrequency As Single
-                    For Each posBasket In listAdverts
+                    For Each posAdvert In listAdverts
                         ' Adverts with a zero length are left out of both the sum and the pick.
                         ' Their length becomes the timer interval, and a Windows Forms timer
                         ' interval below 1 throws.
-                        If posBasket.AdvertLength.TimeOfDay.TotalMilliseconds > 0 Then
-                            sngTotalFrequency += posBasket.AdvertFrequency
+                        If posAdvert.AdvertLength.TimeOfDay.TotalMilliseconds > 0 Then
+                            sngTotalFrequency += posAdvert.AdvertFrequency
                         End If
                     Next
 
