@@ -33,14 +33,14 @@ Partial Public Class frmSaleSalesScreen
                     End If
 
                     ' Set GS1 barcode override settings
-                    Using cnt As New SqlConnection(g_strConnectionString)
-                        cnt.Open()
+                    Using cnn As New SqlConnection(g_strConnectionString)
+                        cnn.Open()
 
                         ' Clear earlier overrides first, so that rows disabled or removed since
                         ' the last login fall back to the defaults instead of lingering.
                         GS1ApplicationIdentifier.ResetAICodes()
 
-                        For Each dbAICodeOverride As DbPcsPosGs1Override In DbPcsPosGs1Override.LoadAll(cnt, Nothing)
+                        For Each dbAICodeOverride As DbPcsPosGs1Override In DbPcsPosGs1Override.LoadAll(cnn, Nothing)
                             If dbAICodeOverride.PosGs1OverrideEnabled Then
                                 ' With no maximum length stored, only the minimum length is
                                 ' overridden.
@@ -52,7 +52,7 @@ Partial Public Class frmSaleSalesScreen
                             End If
                         Next
 
-                        cnt.Close()
+                        cnn.Close()
                     End Using
 
                     ' This must exist before the bindings and the customer assignment below.
