@@ -259,8 +259,8 @@ Partial Public Class DbPcsTransaction
         End Using
     End Function
 
-    '#654 2015.07.31 Based on StockQty to itentify list of new serials even after change of product weight1
-    '#2002 2015.11.11
+    '2015.07.31 Based on StockQty to itentify list of new serials even after change of product weight1
+    '2015.11.11
     Public Shared Function GetOldestSerials(
         ByVal strProductCode As String,
         ByVal lngPalletLocationID As Long,

@@ -11,7 +11,7 @@ Public Class SaleDisplayItem
     Public Property ItemIndex As Integer
     Public Property ParentItemIndex As Integer
     Public Property Children As List(Of SaleDisplayItem)
-#Region "Issue #11: Keep Custom Price/Weight on Quantity Update"
+#Region "Keep Custom Price/Weight on Quantity Update"
     Public Property ManualWeight As Boolean
     Public Property ManualPrice As Boolean
     Public Property WeightCalculated As Boolean
