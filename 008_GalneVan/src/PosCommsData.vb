@@ -332,7 +332,7 @@ Friend Class PosCommsData
         Dim abytData(3) As Byte
         If CBool(m_msStream.ReadByte) Then
             m_msStream.Read(abytData, 0, 4)
-            Return CType(BitConverter.ToUInt32(abytData, 0), UInteger)
+            Return BitConverter.ToUInt32(abytData, 0)
         End If
         Return Nothing
     End Function

@@ -438,7 +438,7 @@ Public Class PosShopifyOrderPick
             Using drReader As SqlDataReader = scCommand.ExecuteReader
                 Try
                     Do While drReader.Read
-                        sRecord = New PosShopifyOrderPick(DirectCast(drReader, SqlDataReader))
+                        sRecord = New PosShopifyOrderPick(drReader)
                         lstReturn.Add(sRecord)
                     Loop
                 Finally
@@ -472,7 +472,7 @@ Public Class PosShopifyOrderPick
                 Try
                     ' Only the first row is read. When no row matches, Nothing is returned.
                     If drReader.Read Then
-                        sRecord = New PosShopifyOrderPick(DirectCast(drReader, SqlDataReader))
+                        sRecord = New PosShopifyOrderPick(drReader)
                     End If
                 Finally
                     drReader.Close()
@@ -1007,7 +1007,7 @@ Public Class PosShopifyOrderPick
             Using drReader As SqlDataReader = Await scCommand.ExecuteReaderAsync
                 Try
                     Do While Await drReader.ReadAsync
-                        sRecord = New PosShopifyOrderPick(DirectCast(drReader, SqlDataReader))
+                        sRecord = New PosShopifyOrderPick(drReader)
                         lstReturn.Add(sRecord)
                     Loop
                 Finally
@@ -1041,7 +1041,7 @@ Public Class PosShopifyOrderPick
                 Try
                     ' Only the first row is read, and Nothing is returned when no row matches.
                     If Await drReader.ReadAsync Then
-                        sRecord = New PosShopifyOrderPick(DirectCast(drReader, SqlDataReader))
+                        sRecord = New PosShopifyOrderPick(drReader)
                     End If
                 Finally
                     drReader.Close()

@@ -481,7 +481,7 @@ Public Class SaleDisplayConfigurableNew
                         ' Comparing as Integer? makes a missing ParentIndex compare as Nothing,
                         ' which "= True" turns into False. The Index check stops a line that names
                         ' itself as parent from being chosen again.
-                        If ((CType(slLine.Index, Integer?) = CType(slReturn.ParentIndex, Integer?)) = True) AndAlso slReturn.Index <> slLine.Index Then
+                        If ((CType(slLine.Index, Integer?) = slReturn.ParentIndex) = True) AndAlso slReturn.Index <> slLine.Index Then
                             slReturn = slLine
                             blnFound = True
                             Exit For
@@ -1006,7 +1006,7 @@ Public Class SaleDisplayConfigurableNew
 
         ' With Integer? comparison, a line without ParentIndex compares as Nothing and is filtered
         ' out. Children are sorted by Index.
-        For Each slLine As SaleLine In From sl In m_sSale.SaleLines Where CType(sl.ParentIndex, Integer?) = CType(slParent.Index, Integer?) Order By sl.Index Select sl
+        For Each slLine As SaleLine In From sl In m_sSale.SaleLines Where sl.ParentIndex = CType(slParent.Index, Integer?) Order By sl.Index Select sl
             If Not lstProcessedIndexes.Contains(slLine.Index) Then
                 diAdd = New DisplayItem(slLine, m_sdccColumns, m_intPropRowHeight, m_intPropRowSeparatorHeight)
                 lstProcessedIndexes.Add(diAdd.ItemIndex)

@@ -40,7 +40,7 @@ Public Class StockQueryListBox
     Private Sub m_ppqcQueries_ContainedItemChanged(sender As Object, e As ContainedItemChangedEventArgs) Handles m_ppqcQueries.ContainedItemChanged
         Dim intIndex As Integer = m_ppqcQueries.IndexOf(DirectCast(e.Item, PcsProductQuery))
         ' Only the changed row's area is invalidated, not the whole control.
-        Dim rItem As Rectangle = DirectCast(GetItemRectangle(intIndex), Rectangle)
+        Dim rItem As Rectangle = GetItemRectangle(intIndex)
         rItem.Offset(0, AutoScrollPosition.Y)
         Invalidate(rItem)
     End Sub
@@ -155,11 +155,11 @@ Public Class StockQueryListBox
     Protected Overrides ReadOnly Property CreateParams() As CreateParams
         Get
             Dim cpToReturn As CreateParams = MyBase.CreateParams
-            cpToReturn.ExStyle = CInt(cpToReturn.ExStyle Or WS_EX_CONTROLPARENT)
+            cpToReturn.ExStyle = cpToReturn.ExStyle Or WS_EX_CONTROLPARENT
             ' &HFFFFFDFF has every bit set except &H200, so this clears WS_EX_CLIENTEDGE and
             ' drops the sunken edge in favour of the thin WS_BORDER added next.
-            cpToReturn.ExStyle = CInt(cpToReturn.ExStyle And &HFFFFFDFF)
-            cpToReturn.Style = CInt(cpToReturn.Style Or WS_BORDER)
+            cpToReturn.ExStyle = cpToReturn.ExStyle And &HFFFFFDFF
+            cpToReturn.Style = cpToReturn.Style Or WS_BORDER
             Return cpToReturn
         End Get
     End Property
