@@ -65,7 +65,7 @@ Public Class LabelPrinterExLabelSDKRM5800
                                               Using msImage As New MemoryStream(abytBytes)
                                                   Using bImage As Bitmap = Image.FromStream(msImage)
                                                       ' Print the label
-                                                      rm5800.SetPagedMode(864, CUShort(bImage.Height))
+                                                      rm5800.SetPagedMode(PRINTER_HEAD_WIDTH_PIXELS, CUShort(bImage.Height))
                                                       rm5800.PrintBitmap(bImage, True)
                                                       rm5800.PagedModePrint()
                                                   End Using
