@@ -916,8 +916,7 @@ Public Class clsPosHardware
                     ' Pop.
                     If Settings.DeviceCashDrawerAutoClose Then m_cdCashDrawer.Open()
                     Try
-                        Dim blnPop = m_cdCashDrawer.Pop()
-                        Return blnPop
+                        Return m_cdCashDrawer.Pop()
                     Finally
                         If Settings.DeviceCashDrawerAutoClose Then m_cdCashDrawer.Close()
                     End Try
