@@ -224,11 +224,11 @@ Public Class ConfigOld
                                              strName As String, decDefault As Decimal) As Decimal
         Try
             If dicConfig.ContainsKey(strName.ToUpper()) Then
-                Dim intResult As Decimal
+                Dim decResult As Decimal
                 ' TryParse and decDefault.ToString() both use the current culture. With a "."
                 ' decimal separator, the default 0.1 is written as "0.1" and reads back as 0.1.
-                If Decimal.TryParse(dicConfig(strName.ToUpper()), intResult) Then
-                    Return intResult
+                If Decimal.TryParse(dicConfig(strName.ToUpper()), decResult) Then
+                    Return decResult
                 End If
             End If
             ' As in GetConfigInteger, both a missing key and an unparseable value reach this line

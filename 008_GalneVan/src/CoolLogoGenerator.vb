@@ -311,16 +311,16 @@ Public Class CoolLogoGenerator
     ''' runs clockwise from the top-left corner, and each side line joins the end points of its
     ''' neighbouring arcs.
     ''' </summary>
-    Private Shared Function CreateRoundedRect(rRect As RectangleF, sngRadius As Integer) As GraphicsPath
+    Private Shared Function CreateRoundedRect(rRect As RectangleF, intRadius As Integer) As GraphicsPath
         Dim pthRoundedRect As New GraphicsPath(FillMode.Winding)
-        pthRoundedRect.AddArc(rRect.Left, rRect.Top, sngRadius * 2, sngRadius * 2, 180, 90)
-        pthRoundedRect.AddLine(rRect.Left + sngRadius, rRect.Top, rRect.Right - sngRadius, rRect.Top)
-        pthRoundedRect.AddArc(rRect.Right - sngRadius * 2, rRect.Top, sngRadius * 2, sngRadius * 2, -90, 90)
-        pthRoundedRect.AddLine(rRect.Right, rRect.Top + sngRadius, rRect.Right, rRect.Bottom - sngRadius)
-        pthRoundedRect.AddArc(rRect.Right - sngRadius * 2, rRect.Bottom - sngRadius * 2, sngRadius * 2, sngRadius * 2, 0, 90)
-        pthRoundedRect.AddLine(rRect.Right - sngRadius, rRect.Bottom, rRect.Left + sngRadius, rRect.Bottom)
-        pthRoundedRect.AddArc(rRect.Left, rRect.Bottom - sngRadius * 2, sngRadius * 2, sngRadius * 2, 90, 90)
-        pthRoundedRect.AddLine(rRect.Left, rRect.Bottom - sngRadius, rRect.Left, rRect.Top + sngRadius)
+        pthRoundedRect.AddArc(rRect.Left, rRect.Top, intRadius * 2, intRadius * 2, 180, 90)
+        pthRoundedRect.AddLine(rRect.Left + intRadius, rRect.Top, rRect.Right - intRadius, rRect.Top)
+        pthRoundedRect.AddArc(rRect.Right - intRadius * 2, rRect.Top, intRadius * 2, intRadius * 2, -90, 90)
+        pthRoundedRect.AddLine(rRect.Right, rRect.Top + intRadius, rRect.Right, rRect.Bottom - intRadius)
+        pthRoundedRect.AddArc(rRect.Right - intRadius * 2, rRect.Bottom - intRadius * 2, intRadius * 2, intRadius * 2, 0, 90)
+        pthRoundedRect.AddLine(rRect.Right - intRadius, rRect.Bottom, rRect.Left + intRadius, rRect.Bottom)
+        pthRoundedRect.AddArc(rRect.Left, rRect.Bottom - intRadius * 2, intRadius * 2, intRadius * 2, 90, 90)
+        pthRoundedRect.AddLine(rRect.Left, rRect.Bottom - intRadius, rRect.Left, rRect.Top + intRadius)
         pthRoundedRect.CloseFigure()
         Return pthRoundedRect
     End Function

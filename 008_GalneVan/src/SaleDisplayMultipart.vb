@@ -621,7 +621,7 @@ Public Class SaleDisplayMultipart
         Dim intAllHeight As Integer
         Dim gCanvas As Graphics
         Dim intHeaderHeight As Integer
-        Dim intGcState As GraphicsContainer
+        Dim gcState As GraphicsContainer
         Dim intWidth As Integer = ClientWidth
         Dim intYPos As Integer = 0
         ' intYPos is the content position used with the translated canvas. intStartY is the
@@ -637,7 +637,7 @@ Public Class SaleDisplayMultipart
                 ' The container scopes the clip and scroll transform to the item drawing.
                 ' EndContainer restores them so the filler and header are drawn in client
                 ' coordinates.
-                intGcState = gCanvas.BeginContainer()
+                gcState = gCanvas.BeginContainer()
                 If (m_blnShowHeaders) Then
                     intYPos += HeaderHeight
                     intStartY += HeaderHeight
@@ -686,7 +686,7 @@ Public Class SaleDisplayMultipart
                     Next
                 End Using
 
-                gCanvas.EndContainer(intGcState)
+                gCanvas.EndContainer(gcState)
 
                 If (intStartY < Me.ClientSize.Height) Then       'If there is empty space after the last item
                     ' After scrolling past the end, intStartY may be negative. Clamping keeps

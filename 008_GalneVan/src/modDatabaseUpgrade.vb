@@ -110,8 +110,8 @@ Module modDatabaseUpgrade
 
         ' Check if database update is required
         If boolPcsUpgradeNeeded Or boolSmsUpgradeNeeded Then
-            Dim strPcsChangeLog As List(Of String)
-            Dim strSmsChangeLog As List(Of String)
+            Dim lstPcsChangeLog As List(Of String)
+            Dim lstSmsChangeLog As List(Of String)
             Using frmDatabaseUpgrade As New frmDatabaseUpgrade
                 frmDatabaseUpgrade.PCSConnectionString = If(boolPcsUpgradeNeeded, strPcsConnectionString, Nothing)
                 frmDatabaseUpgrade.SMSConnectionString = If(boolSmsUpgradeNeeded, strSmsConnectionString, Nothing)
@@ -122,8 +122,8 @@ Module modDatabaseUpgrade
                     Return False
                 End If
 
-                strPcsChangeLog = frmDatabaseUpgrade.PCSChangeLog
-                strSmsChangeLog = frmDatabaseUpgrade.SMSChangeLog
+                lstPcsChangeLog = frmDatabaseUpgrade.PCSChangeLog
+                lstSmsChangeLog = frmDatabaseUpgrade.SMSChangeLog
             End Using
 
             If boolPcsUpgradeNeeded Then
@@ -132,7 +132,7 @@ Module modDatabaseUpgrade
 
                     ' Data is migrated before the new version is stamped. If a migration throws,
                     ' the old version remains and the upgrade is attempted again next start.
-                    PcsPerformDataUpgrade(strPcsConnectionString, strPcsChangeLog, vPcsOldVersion, vNewVersion)
+                    PcsPerformDataUpgrade(strPcsConnectionString, lstPcsChangeLog, vPcsOldVersion, vNewVersion)
                     SetPcsCurrentDatabaseVersion(vNewVersion, scPcsConnection)
 
                     scPcsConnection.Close()
@@ -142,7 +142,7 @@ Module modDatabaseUpgrade
                 Using scSmsConnection As New SqlClient.SqlConnection(strSmsConnectionString)
                     scSmsConnection.Open()
 
-                    SmsPerformDataUpgrade(strSmsConnectionString, strSmsChangeLog, vSmsOldVersion, vNewVersion)
+                    SmsPerformDataUpgrade(strSmsConnectionString, lstSmsChangeLog, vSmsOldVersion, vNewVersion)
                     SetSmsCurrentDatabaseVersion(vNewVersion, scSmsConnection)
 
                     scSmsConnection.Close()

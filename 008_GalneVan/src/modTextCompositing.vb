@@ -94,15 +94,15 @@ Friend Module modTextCompositing
             Dim x As Integer
             Dim y As Integer
             Dim strLine As String
-            Dim strLines As New List(Of String)
+            Dim lstLines As New List(Of String)
             For y = 0 To m_intHeight - 1
                 strLine = ""
                 For x = 0 To m_intWidth - 1
                     strLine &= m_achrBuffer(x, y)
                 Next
-                strLines.Add(strLine)
+                lstLines.Add(strLine)
             Next
-            Return strLines
+            Return lstLines
         End Function
 
 #Region "Composit from String"
