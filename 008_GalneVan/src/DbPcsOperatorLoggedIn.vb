@@ -649,8 +649,8 @@ Public Class DbPcsOperatorLoggedIn
         Public Sub New(ByVal drReader As SqlClient.SqlDataReader, Optional ByVal strFieldPrefix As String = Nothing)
             Dim lstFieldNames As List(Of String) = New List(Of String)
 
-            For intCcord As Integer = 0 To (drReader.FieldCount - 1)
-                lstFieldNames.Add(drReader.GetName(intCcord).ToLower())
+            For intField As Integer = 0 To (drReader.FieldCount - 1)
+                lstFieldNames.Add(drReader.GetName(intField).ToLower())
             Next
 
             FieldOperatorCode = lstFieldNames.IndexOf((If(strFieldPrefix, String.Empty) & "OperatorCode").ToLower())

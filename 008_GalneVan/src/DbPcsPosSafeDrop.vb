@@ -706,8 +706,8 @@ Public Class DbPcsPosSafeDrop
         Public Sub New(drReader As SqlDataReader, Optional strFieldPrefix As String = Nothing)
             Dim lstReaderFields As New List(Of String)
 
-            For ixRecord As Integer = 0 To (drReader.FieldCount - 1)
-                lstReaderFields.Add(drReader.GetName(ixRecord).ToLower())
+            For intField As Integer = 0 To (drReader.FieldCount - 1)
+                lstReaderFields.Add(drReader.GetName(intField).ToLower())
             Next
 
             FieldSafeDropGuid = lstReaderFields.IndexOf((If(strFieldPrefix, String.Empty) & "SafeDropGuid").ToLower())
