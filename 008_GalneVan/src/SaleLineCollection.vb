@@ -460,103 +460,103 @@ Public Class SaleLineCollection
         ClearDeletedCascade()
         'Save all dirty and new items
         Try
-        For Each sdd As SaleLine In GetLinesToSave
+        For Each sl As SaleLine In GetLinesToSave
             ' IsNew is tested first, so a new line that is also dirty is inserted, not updated.
-            If sdd.IsNew Then
+            If sl.IsNew Then
                 ' Commands are created only when a line needs them and are then reused for every
                 ' line. Every parameter is therefore reassigned for each row.
                 If cmdInsert Is Nothing Then
                     cmdInsert = CreateSaleItemInsert(scConnection, stTransaction)
                 End If
                 cmdInsert.Parameters("@fldSaleID").Value = lngSaleID
-                cmdInsert.Parameters("@fldSaleProductID").Value = sdd.Index
-                cmdInsert.Parameters("@fldSaleProductCode").Value = sdd.Barcode
-                cmdInsert.Parameters("@fldSaleProductWeight").Value = sdd.Weight
-                cmdInsert.Parameters("@fldSaleProductPrice").Value = sdd.LineTotalExTax
-                cmdInsert.Parameters("@fldSaleProductQuantity").Value = sdd.Quantity
-                cmdInsert.Parameters("@fldSaleProductDescription").Value = sdd.Description
-                cmdInsert.Parameters("@fldSaleProductTax").Value = sdd.LineTotalTax
-                cmdInsert.Parameters("@fldSaleProductPriceOrg").Value = sdd.OrigPricePerItemExTax
-                cmdInsert.Parameters("@fldSaleProductPricePerUnit").Value = sdd.PricePerUnitIncTax
-                cmdInsert.Parameters("@fldSaleProductManualWeight").Value = sdd.ManualWeight
-                cmdInsert.Parameters("@fldSaleProductManualPrice").Value = sdd.ManualPrice
-                cmdInsert.Parameters("@fldSaleProductWeightBased").Value = sdd.WeightBased
-                cmdInsert.Parameters("@fldSaleProductCostPrice").Value = sdd.CostPrice
+                cmdInsert.Parameters("@fldSaleProductID").Value = sl.Index
+                cmdInsert.Parameters("@fldSaleProductCode").Value = sl.Barcode
+                cmdInsert.Parameters("@fldSaleProductWeight").Value = sl.Weight
+                cmdInsert.Parameters("@fldSaleProductPrice").Value = sl.LineTotalExTax
+                cmdInsert.Parameters("@fldSaleProductQuantity").Value = sl.Quantity
+                cmdInsert.Parameters("@fldSaleProductDescription").Value = sl.Description
+                cmdInsert.Parameters("@fldSaleProductTax").Value = sl.LineTotalTax
+                cmdInsert.Parameters("@fldSaleProductPriceOrg").Value = sl.OrigPricePerItemExTax
+                cmdInsert.Parameters("@fldSaleProductPricePerUnit").Value = sl.PricePerUnitIncTax
+                cmdInsert.Parameters("@fldSaleProductManualWeight").Value = sl.ManualWeight
+                cmdInsert.Parameters("@fldSaleProductManualPrice").Value = sl.ManualPrice
+                cmdInsert.Parameters("@fldSaleProductWeightBased").Value = sl.WeightBased
+                cmdInsert.Parameters("@fldSaleProductCostPrice").Value = sl.CostPrice
                 ' Nothing is stored as NULL. ScannedBarcode and Notes are stored as an empty
                 ' string instead.
-                cmdInsert.Parameters("@GiftCardID").Value = If(sdd.GiftCardID IsNot Nothing, sdd.GiftCardID, DBNull.Value)
-                cmdInsert.Parameters("@ScannedBarcode").Value = If(sdd.ScannedBarcode, String.Empty)
+                cmdInsert.Parameters("@GiftCardID").Value = If(sl.GiftCardID IsNot Nothing, sl.GiftCardID, DBNull.Value)
+                cmdInsert.Parameters("@ScannedBarcode").Value = If(sl.ScannedBarcode, String.Empty)
                 '///Changes for Scale Integration
-                cmdInsert.Parameters("@IsWeightCalculated").Value = sdd.IsWeightCalculated
+                cmdInsert.Parameters("@IsWeightCalculated").Value = sl.IsWeightCalculated
 
                 '///Changes for Component Items, Setting Parent Information
-                cmdInsert.Parameters("@ParentSaleProductID").Value = If(sdd.ParentIndex IsNot Nothing AndAlso sdd.ParentIndex > 0, sdd.ParentIndex, DBNull.Value)
+                cmdInsert.Parameters("@ParentSaleProductID").Value = If(sl.ParentIndex IsNot Nothing AndAlso sl.ParentIndex > 0, sl.ParentIndex, DBNull.Value)
 
-                cmdInsert.Parameters("@PosKitItemID").Value = If(sdd.PosKitItemID IsNot Nothing, sdd.PosKitItemID, DBNull.Value)
-                cmdInsert.Parameters("@PosKitID").Value = If(sdd.PosKitID IsNot Nothing, sdd.PosKitID, DBNull.Value)
+                cmdInsert.Parameters("@PosKitItemID").Value = If(sl.PosKitItemID IsNot Nothing, sl.PosKitItemID, DBNull.Value)
+                cmdInsert.Parameters("@PosKitID").Value = If(sl.PosKitID IsNot Nothing, sl.PosKitID, DBNull.Value)
 
-                cmdInsert.Parameters("@Notes").Value = If(sdd.Notes, String.Empty)
-                cmdInsert.Parameters("@IsSpecial").Value = sdd.IsSpecial
-                cmdInsert.Parameters("@PriceBreakPricePerUnitIncTax").Value = If(sdd.BreakPricePerUnitIncTax IsNot Nothing, sdd.BreakPricePerUnitIncTax, DBNull.Value)
-                cmdInsert.Parameters("@PriceBreakTaxPerItem").Value = If(sdd.BreakPricePerItemTax IsNot Nothing, sdd.BreakPricePerItemTax, DBNull.Value)
-                cmdInsert.Parameters("@Taxable").Value = sdd.Taxable
+                cmdInsert.Parameters("@Notes").Value = If(sl.Notes, String.Empty)
+                cmdInsert.Parameters("@IsSpecial").Value = sl.IsSpecial
+                cmdInsert.Parameters("@PriceBreakPricePerUnitIncTax").Value = If(sl.BreakPricePerUnitIncTax IsNot Nothing, sl.BreakPricePerUnitIncTax, DBNull.Value)
+                cmdInsert.Parameters("@PriceBreakTaxPerItem").Value = If(sl.BreakPricePerItemTax IsNot Nothing, sl.BreakPricePerItemTax, DBNull.Value)
+                cmdInsert.Parameters("@Taxable").Value = sl.Taxable
 
-                cmdInsert.Parameters("@ProductPLU").Value = sdd.ProductCode
+                cmdInsert.Parameters("@ProductPLU").Value = sl.ProductCode
 
-                cmdInsert.Parameters("@Printed").Value = sdd.Printed
+                cmdInsert.Parameters("@Printed").Value = sl.Printed
 
-                cmdInsert.Parameters("@IsPriceBreak").Value = sdd.IsPriceBreak
-                cmdInsert.Parameters("@IsSurchargeRow").Value = sdd.IsSurchargeRow
+                cmdInsert.Parameters("@IsPriceBreak").Value = sl.IsPriceBreak
+                cmdInsert.Parameters("@IsSurchargeRow").Value = sl.IsSurchargeRow
 
                 cmdInsert.ExecuteNonQuery()
                 ' Each line is marked clean right after its own statement. If a later statement
                 ' throws, the earlier lines already count as saved even if the transaction is
                 ' rolled back.
-                sdd.AcceptChanges()
-            ElseIf sdd.IsDirty Then
+                sl.AcceptChanges()
+            ElseIf sl.IsDirty Then
                 If cmdUpdate Is Nothing Then
                     cmdUpdate = CreateSaleItemUpdate(scConnection, stTransaction)
                 End If
                 cmdUpdate.Parameters("@fldSaleID").Value = lngSaleID
-                cmdUpdate.Parameters("@fldSaleProductID").Value = sdd.Index
-                cmdUpdate.Parameters("@fldSaleProductCode").Value = sdd.Barcode
-                cmdUpdate.Parameters("@fldSaleProductWeight").Value = sdd.Weight
-                cmdUpdate.Parameters("@fldSaleProductPrice").Value = sdd.LineTotalExTax
-                cmdUpdate.Parameters("@fldSaleProductQuantity").Value = sdd.Quantity
-                cmdUpdate.Parameters("@fldSaleProductDescription").Value = sdd.Description
-                cmdUpdate.Parameters("@fldSaleProductTax").Value = sdd.LineTotalTax
-                cmdUpdate.Parameters("@fldSaleProductPriceOrg").Value = sdd.OrigPricePerItemExTax
-                cmdUpdate.Parameters("@fldSaleProductPricePerUnit").Value = sdd.PricePerUnitIncTax
-                cmdUpdate.Parameters("@fldSaleProductManualWeight").Value = sdd.ManualWeight
-                cmdUpdate.Parameters("@fldSaleProductManualPrice").Value = sdd.ManualPrice
-                cmdUpdate.Parameters("@fldSaleProductWeightBased").Value = sdd.WeightBased
-                cmdUpdate.Parameters("@fldSaleProductCostPrice").Value = sdd.CostPrice
-                cmdUpdate.Parameters("@GiftCardID").Value = If(sdd.GiftCardID IsNot Nothing, sdd.GiftCardID, DBNull.Value)
-                cmdUpdate.Parameters("@ScannedBarcode").Value = If(sdd.ScannedBarcode, String.Empty)
+                cmdUpdate.Parameters("@fldSaleProductID").Value = sl.Index
+                cmdUpdate.Parameters("@fldSaleProductCode").Value = sl.Barcode
+                cmdUpdate.Parameters("@fldSaleProductWeight").Value = sl.Weight
+                cmdUpdate.Parameters("@fldSaleProductPrice").Value = sl.LineTotalExTax
+                cmdUpdate.Parameters("@fldSaleProductQuantity").Value = sl.Quantity
+                cmdUpdate.Parameters("@fldSaleProductDescription").Value = sl.Description
+                cmdUpdate.Parameters("@fldSaleProductTax").Value = sl.LineTotalTax
+                cmdUpdate.Parameters("@fldSaleProductPriceOrg").Value = sl.OrigPricePerItemExTax
+                cmdUpdate.Parameters("@fldSaleProductPricePerUnit").Value = sl.PricePerUnitIncTax
+                cmdUpdate.Parameters("@fldSaleProductManualWeight").Value = sl.ManualWeight
+                cmdUpdate.Parameters("@fldSaleProductManualPrice").Value = sl.ManualPrice
+                cmdUpdate.Parameters("@fldSaleProductWeightBased").Value = sl.WeightBased
+                cmdUpdate.Parameters("@fldSaleProductCostPrice").Value = sl.CostPrice
+                cmdUpdate.Parameters("@GiftCardID").Value = If(sl.GiftCardID IsNot Nothing, sl.GiftCardID, DBNull.Value)
+                cmdUpdate.Parameters("@ScannedBarcode").Value = If(sl.ScannedBarcode, String.Empty)
                 '///Changes for Scale Integration
-                cmdUpdate.Parameters("@IsWeightCalculated").Value = sdd.IsWeightCalculated
+                cmdUpdate.Parameters("@IsWeightCalculated").Value = sl.IsWeightCalculated
 
                 '///Changes for Component Items, Setting Parent Information
-                cmdUpdate.Parameters("@ParentSaleProductID").Value = If(sdd.ParentIndex IsNot Nothing AndAlso sdd.ParentIndex > 0, sdd.ParentIndex, DBNull.Value)
+                cmdUpdate.Parameters("@ParentSaleProductID").Value = If(sl.ParentIndex IsNot Nothing AndAlso sl.ParentIndex > 0, sl.ParentIndex, DBNull.Value)
 
-                cmdUpdate.Parameters("@PosKitItemID").Value = If(sdd.PosKitItemID IsNot Nothing, sdd.PosKitItemID, DBNull.Value)
-                cmdUpdate.Parameters("@PosKitID").Value = If(sdd.PosKitID IsNot Nothing, sdd.PosKitID, DBNull.Value)
+                cmdUpdate.Parameters("@PosKitItemID").Value = If(sl.PosKitItemID IsNot Nothing, sl.PosKitItemID, DBNull.Value)
+                cmdUpdate.Parameters("@PosKitID").Value = If(sl.PosKitID IsNot Nothing, sl.PosKitID, DBNull.Value)
 
-                cmdUpdate.Parameters("@Notes").Value = If(sdd.Notes, String.Empty)
-                cmdUpdate.Parameters("@IsSpecial").Value = sdd.IsSpecial
-                cmdUpdate.Parameters("@PriceBreakPricePerUnitIncTax").Value = If(sdd.BreakPricePerUnitIncTax IsNot Nothing, sdd.BreakPricePerUnitIncTax, DBNull.Value)
-                cmdUpdate.Parameters("@PriceBreakTaxPerItem").Value = If(sdd.BreakPricePerItemTax IsNot Nothing, sdd.BreakPricePerItemTax, DBNull.Value)
-                cmdUpdate.Parameters("@Taxable").Value = sdd.Taxable
+                cmdUpdate.Parameters("@Notes").Value = If(sl.Notes, String.Empty)
+                cmdUpdate.Parameters("@IsSpecial").Value = sl.IsSpecial
+                cmdUpdate.Parameters("@PriceBreakPricePerUnitIncTax").Value = If(sl.BreakPricePerUnitIncTax IsNot Nothing, sl.BreakPricePerUnitIncTax, DBNull.Value)
+                cmdUpdate.Parameters("@PriceBreakTaxPerItem").Value = If(sl.BreakPricePerItemTax IsNot Nothing, sl.BreakPricePerItemTax, DBNull.Value)
+                cmdUpdate.Parameters("@Taxable").Value = sl.Taxable
 
-                cmdUpdate.Parameters("@ProductPLU").Value = sdd.ProductCode
+                cmdUpdate.Parameters("@ProductPLU").Value = sl.ProductCode
 
-                cmdUpdate.Parameters("@Printed").Value = sdd.Printed
+                cmdUpdate.Parameters("@Printed").Value = sl.Printed
 
-                cmdUpdate.Parameters("@IsPriceBreak").Value = sdd.IsPriceBreak
-                cmdUpdate.Parameters("@IsSurchargeRow").Value = sdd.IsSurchargeRow
+                cmdUpdate.Parameters("@IsPriceBreak").Value = sl.IsPriceBreak
+                cmdUpdate.Parameters("@IsSurchargeRow").Value = sl.IsSurchargeRow
 
                 cmdUpdate.ExecuteNonQuery()
-                sdd.AcceptChanges()
+                sl.AcceptChanges()
             End If
         Next
         Finally
@@ -603,12 +603,12 @@ Public Class SaleLineCollection
     End Function
 
     Private Sub ClearDeletedCascade()
-        For Each sdd As SaleLine In m_lstDeletedItems
-            sdd.SubItems.ClearDeletedCascade()
+        For Each sl As SaleLine In m_lstDeletedItems
+            sl.SubItems.ClearDeletedCascade()
         Next
 
-        For Each sdd As SaleLine In m_lstItems
-            sdd.SubItems.ClearDeletedCascade()
+        For Each sl As SaleLine In m_lstItems
+            sl.SubItems.ClearDeletedCascade()
         Next
 
         m_lstDeletedItems.Clear()
