@@ -5,7 +5,7 @@ Imports System.Windows.Forms.Design
 
 Namespace PropertyGridEditors
     ''' <summary>
-    ''' Edits a SQL Server connection string in a property grid through 004's connection editor dialog,
+    ''' Edits a SQL Server connection string in a property grid through the connection editor dialog of Valtatia.Controls,
     ''' which hands back the edited string on OK and the one it was given otherwise.
     ''' </summary>
     Public Class ConnectionStringEditor

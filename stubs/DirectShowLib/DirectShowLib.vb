@@ -1,7 +1,7 @@
 ' Stand-in for DirectShowLib, the .NET wrapper of DirectShow (Windows media playback through COM),
 ' which can't be had here. A FilterGraph accepts a file that exists and runs through the states that
 ' the caller asks for, but decodes nothing: it shows no video (it answers as an audio-only clip) and
-' raises no graph events. Only the members that 008's VideoControl calls are here.
+' raises no graph events. Only the members that GalneVan's VideoControl calls are here.
 Imports System.Runtime.InteropServices
 
 Namespace DirectShowLib

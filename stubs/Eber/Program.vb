@@ -1,5 +1,5 @@
 ' Stand-in for the Eber loyalty web service (its v3 public integration API), for running
-' 005_ValtatiaEberApi and 008's Eber screens on this machine. Start: mono EberStub.exe <port> [data.json]
+' Valtatia.EberApi and GalneVan's Eber screens on this machine. Start: mono EberStub.exe <port> [data.json]
 ' It answers on http://127.0.0.1:<port>/ the calls that EberIntegration makes: user/show, issue_point,
 ' redeem_reward, issued_reward/use, user/{id}/available_reward, point_transaction and
 ' point_transaction/void. Members and the reward list come from the data file (eber-data.json beside

@@ -1,4 +1,4 @@
-' Stand-in for the loyalty app web service that 001_ValtatiaLoyaltyAppApi calls (the real one can't be had here).
+' Stand-in for the loyalty app web service that Valtatia.LoyaltyAppApi calls (the real one can't be had here).
 ' An HttpListener on 127.0.0.1 that keeps one merchant's sessions, store balance and orders in memory and answers
 ' merchant/sessions (POST, DELETE), user/profile/verify_pin_code, merchant/me, merchant/orders (POST, GET with paging
 ' and filters) and merchant/orders/{id} (DELETE), with 4xx bodies {error_code, errors} and 5xx bodies {status, error}.

@@ -1,11 +1,11 @@
-' Stand-in for the head office's PCS web service (SOAP 1.1 over HTTP, as 008's PCSWebService client sends it through
+' Stand-in for the head office's PCS web service (SOAP 1.1 over HTTP, as GalneVan's PCSWebService client sends it through
 ' WCF's BasicHttpBinding), which can't be had here. An HttpListener on 127.0.0.1 answering:
 '   About, GetDateTime; QueryProduct (from a tab-separated products file: code, description, weight based, price ex
 '   tax, price inc tax, cost, taxable, quantity, weight); and the gift-card calls QueryGiftCardByID/ByCode,
 '   CreateGiftCard(WithExpiry), ActivateGiftCard(WithValue), DeductValueFromGiftCard, AddValueToGiftCard and
 '   SetGiftCardExpiry, keeping the cards in memory, starting from the head office's stock of inactive cards in an
 '   optional tab-separated file (code, value; no value: a variable card). Gift-card calls need an auth key made from
-'   the site password (checked with 008's Security.Validate); refusals come back as SOAP faults "Server error: <reason>".
+'   the site password (checked with GalneVan's Security.Validate); refusals come back as SOAP faults "Server error: <reason>".
 ' Usage: mono PcsWebService.exe <port> <password> [products.tsv|"" [giftcards.tsv]]
 Imports System.Net
 Imports System.Text

@@ -5,7 +5,7 @@ Imports System.Xml.Linq
 Imports Valtatia.DatabaseUpgrade
 
 ''' <summary>
-''' 008's schema files upgrading a database on the SQL Server stand-in, the way frmDatabaseUpgrade does it:
+''' GalneVan's schema files upgrading a database on the SQL Server stand-in, the way frmDatabaseUpgrade does it:
 ''' the live schema read inside one transaction, the scripts generated to the file's schema with the form's
 ''' options, each script run on that transaction, then committed.
 ''' </summary>
@@ -93,7 +93,7 @@ Public Class LiveUpgradeTests
         End If
     End Sub
 
-    ' 008 is not in the build yet, so its data layer's statements are copied here as they stand.
+    ' This project does not reference GalneVan, so its data layer's statements are copied here as they stand.
     ' DbPcsPosTare.CreateMergeSourceTempTable and CreateBulkMerge (insert, update, no delete):
     Private Const PosTareSource As String = "CREATE TABLE [#Source] ([PosTareID] UNIQUEIDENTIFIER, [PosTareName] NVARCHAR(MAX), [PosTareValue] DECIMAL(29, 9), [PosTareActive] BIT, [PosTareSortOrder] INT, [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
     Private Const PosTareMerge As String = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf &

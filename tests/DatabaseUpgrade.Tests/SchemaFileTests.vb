@@ -2,7 +2,7 @@ Imports System.IO
 Imports Valtatia.DatabaseUpgrade
 
 ''' <summary>
-''' 008's own schema files, as frmDatabaseUpgrade loads them, build a fresh database.
+''' GalneVan's own schema files, as frmDatabaseUpgrade loads them, build a fresh database.
 ''' </summary>
 Public Class SchemaFileTests
     <Theory>

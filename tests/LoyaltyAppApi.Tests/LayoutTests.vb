@@ -3,7 +3,7 @@ Imports System.Text
 Imports Valtatia.LoyaltyAppApi
 
 ''' <summary>
-''' A voucher rendered from a template and a transaction, with the data that 008's LoyaltyAppVoucher adds.
+''' A voucher rendered from a template and a transaction, with the data that GalneVan's LoyaltyAppVoucher adds.
 ''' </summary>
 Public Class LayoutTests
     Implements IClassFixture(Of StandIn)

@@ -1,7 +1,7 @@
 Imports Valtatia.LoyaltyAppApi
 
 ''' <summary>
-''' Each job of the loyalty app client, run through LoyaltyApiProduction (as 008 makes it) against stubs/LoyaltyApp.
+''' Each job of the loyalty app client, run through LoyaltyApiProduction (as GalneVan makes it) against stubs/LoyaltyApp.
 ''' </summary>
 Public Class LoyaltyApiTests
     Implements IClassFixture(Of StandIn)

@@ -4,7 +4,7 @@ Imports System.ServiceModel
 Imports GalneVan.PCSWebService
 
 ''' <summary>
-''' Drives 008's PCSWebService client, bound as GiftCard and clsPcsProductQuery bind it, against stubs/PcsWebService.
+''' Drives GalneVan's PCSWebService client, bound as GiftCard and clsPcsProductQuery bind it, against stubs/PcsWebService.
 ''' </summary>
 Public Class PcsWebServiceTests
     Implements IDisposable

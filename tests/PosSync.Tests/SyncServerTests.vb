@@ -6,7 +6,7 @@ Imports Valtatia.PosSync.Server
 
 ''' <summary>
 ''' The sync server host on a free local port with two tills, T1 and T2, talking to it through
-''' PosSyncClient as 008 does.
+''' PosSyncClient as GalneVan does.
 ''' </summary>
 Public Class SyncServerTests
     Implements IDisposable

@@ -33,7 +33,7 @@ Public Class MultiPaneTests
 
     <Fact>
     Public Sub SwitcherAndTitleFollowTheSelectedPage()
-        ' Built as 008's config screen builds it: pages first, then the selection, then the
+        ' Built as GalneVan's config screen builds it: pages first, then the selection, then the
         ' title and switcher linked to the container.
         Using frm As New Form() With {.ClientSize = New Size(400, 300)}
             Dim mpc As New MultiPaneControl() With {.BackColor = Color.Transparent, .Dock = DockStyle.Fill}

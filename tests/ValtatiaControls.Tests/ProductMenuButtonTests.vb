@@ -33,7 +33,7 @@ Public Class ProductMenuButtonTests
                 Using g As Graphics = Graphics.FromImage(bmpProduct)
                     g.Clear(Color.Lime)
                 End Using
-                ' The 10-argument form that 008's product menu calls, which keeps the size.
+                ' The 10-argument form that GalneVan's product menu calls, which keeps the size.
                 pmb.UpdateProperties(bmpProduct, True, "Flat White", Color.Red, New Font(FontFamily.GenericSansSerif, 14),
                                      ContentAlignment.BottomCenter, Color.Black, Color.White, 1.5D, Color.White)
                 Assert.Equal("Flat White", pmb.Text)
