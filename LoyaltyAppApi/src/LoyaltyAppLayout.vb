@@ -879,19 +879,18 @@ Public Class LoyaltyAppLayout
             Dim lpNewParams As LayoutParams = Me.BeginElement(lpParams)
 
             Dim lstWidths As List(Of Single) = Me.GetCellWidths(lpNewParams)
-            ' This is an Integer despite its prefix, so each cell's left edge snaps to a whole
-            ' pixel.
-            Dim sngStartX As Integer = CInt(lpNewParams.AreaStartX)
+            ' This is an Integer, so each cell's left edge snaps to a whole pixel.
+            Dim intStartX As Integer = CInt(lpNewParams.AreaStartX)
             Dim sngStartY As Single = lpNewParams.AreaStartY
             For intLoop As Integer = 0 To Me.m_lstCells.Count - 1
                 Dim lgcTemp As LayoutGridCell = Me.m_lstCells(intLoop)
                 Dim sngNewWidth As Single = lstWidths(intLoop)
                 ' Each cell's left edge is recorded so that DrawBorders can place the cell
                 ' borders after the row height is known.
-                lstLeftMargins.Add(sngStartX)
-                Dim lpCellsParams As New LayoutParams(sngStartX, lpNewParams.AreaStartY, sngNewWidth, sngStartX, lpNewParams.AreaStartY, sngNewWidth, lpNewParams)
+                lstLeftMargins.Add(intStartX)
+                Dim lpCellsParams As New LayoutParams(intStartX, lpNewParams.AreaStartY, sngNewWidth, intStartX, lpNewParams.AreaStartY, sngNewWidth, lpNewParams)
                 lgcTemp.Draw(gGraphics, lpCellsParams, dicSource)
-                sngStartX = CInt(sngStartX + sngNewWidth)
+                intStartX = CInt(intStartX + sngNewWidth)
                 If lpCellsParams.AreaStartY > sngStartY Then sngStartY = lpCellsParams.AreaStartY
             Next
 

@@ -338,7 +338,7 @@ Public Class ProductMenuButton
       ByVal caAlignment As ContentAlignment, _
       ByVal cTextColor As Color, _
       ByVal cTextOutlineColor As Color, _
-      ByVal sngOutlineWidth As Decimal, _
+      ByVal decOutlineWidth As Decimal, _
       ByVal cBackColor As Color)
 
         ' Update the dependent properties    
@@ -353,7 +353,7 @@ Public Class ProductMenuButton
         m_cPropForeColor = cTextColor
         m_cPropForeColorOutline = cTextOutlineColor
         ' The outline width arrives as a Decimal and is narrowed to Single.
-        m_sngPropForeOutlineWidth = Convert.ToSingle(sngOutlineWidth)
+        m_sngPropForeOutlineWidth = Convert.ToSingle(decOutlineWidth)
         m_cPropBackColor = cBackColor
 
         ' Force redraw
@@ -366,9 +366,9 @@ Public Class ProductMenuButton
     ''' </summary>
     Public Sub UpdateProperties(ByVal imgTargetImage As Image, ByVal blnTargetVisiblity As Boolean, ByVal strTargetText As String, _
       ByVal cTargetBorderColor As Color, ByVal fFont As Font, ByVal caAlignment As ContentAlignment, _
-      ByVal cTextColor As Color, ByVal cTextOutlineColor As Color, ByVal sngOutlineWidth As Decimal, ByVal cBackColor As Color)
+      ByVal cTextColor As Color, ByVal cTextOutlineColor As Color, ByVal decOutlineWidth As Decimal, ByVal cBackColor As Color)
         UpdateProperties(imgTargetImage, blnTargetVisiblity, strTargetText, Size, cTargetBorderColor, fFont, caAlignment, _
-                         cTextColor, cTextOutlineColor, sngOutlineWidth, cBackColor)
+                         cTextColor, cTextOutlineColor, decOutlineWidth, cBackColor)
     End Sub
 
     ''' <summary>

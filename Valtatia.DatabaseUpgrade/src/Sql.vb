@@ -16,7 +16,7 @@ Public MustInherit Class Sql
     ''' upgrade does. A duplicate field name in either table makes Dictionary.Add throw. Source-only columns are not copied.
     ''' </summary>
     Public Shared Function GenerateTableDataCopy(ByVal tSource As Table, ByVal tDest As Table, ByVal blnUseTableLock As Boolean, Optional strSourceTableOverride As String = Nothing, Optional strDestTableOverride As String = Nothing) As String
-        Dim sbSql As String
+        Dim strSql As String
         Dim dictSource As Dictionary(Of String, Column)
         Dim dictDest As Dictionary(Of String, Column)
         dictSource = New Dictionary(Of String, Column)(StringComparer.OrdinalIgnoreCase)
@@ -30,8 +30,8 @@ Public MustInherit Class Sql
         Next
 
 
-        Dim strFieldsToMigrate As New List(Of String)
-        Dim strFieldsDestination As New List(Of String)
+        Dim lstFieldsToMigrate As New List(Of String)
+        Dim lstFieldsDestination As New List(Of String)
 
         'We need to insert default values or NULL in any columns that exist in the destination but do not
         'exist in the source.  This ensures that NOT NULL columns without default values still migrate correctly.
@@ -41,16 +41,16 @@ Public MustInherit Class Sql
             ' nullable) give INSERT INTO [T] ([Id], [Name], [Notes]) SELECT [Id], [Name], NULL
             ' FROM [S].
             If dictSource.ContainsKey(cColumn.FieldName) Then
-                strFieldsToMigrate.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
-                strFieldsDestination.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
+                lstFieldsToMigrate.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
+                lstFieldsDestination.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
             Else
 
                 ' A destination column with a default is left out of both lists, so SQL Server
                 ' fills it from the default.
                 If String.IsNullOrEmpty(cColumn.DefaultValue) Then
                     If cColumn.IsNullable Then
-                        strFieldsToMigrate.Add("NULL")
-                        strFieldsDestination.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
+                        lstFieldsToMigrate.Add("NULL")
+                        lstFieldsDestination.Add("[" & EscapeTableName(cColumn.FieldName) & "]")
                     Else
                         Throw New Exception("Failed to generate database table copy: Destination column " & cColumn.FieldName & " has no source, is not nullable and has no default value.")
                     End If
@@ -63,25 +63,25 @@ Public MustInherit Class Sql
 
         ' The overrides let the copy run between names other than those in the schema, for example
         ' into a table built with GenerateAddTable's name override.
-        sbSql = "INSERT INTO [" & EscapeTableName(If(strDestTableOverride, tDest.TableName)) & "] ("
+        strSql = "INSERT INTO [" & EscapeTableName(If(strDestTableOverride, tDest.TableName)) & "] ("
 
-        sbSql &= String.Join(", ", strFieldsDestination)
+        strSql &= String.Join(", ", lstFieldsDestination)
 
-        sbSql &= ")" & vbNewLine & "SELECT "
+        strSql &= ")" & vbNewLine & "SELECT "
 
-        sbSql &= String.Join(", ", strFieldsToMigrate)
+        strSql &= String.Join(", ", lstFieldsToMigrate)
 
-        sbSql &= " FROM [" & EscapeTableName(If(strSourceTableOverride, tSource.TableName)) & "]"
+        strSql &= " FROM [" & EscapeTableName(If(strSourceTableOverride, tSource.TableName)) & "]"
 
         If blnUseTableLock Then
             ' The hint attaches to the source table. An exclusive table lock is taken and held
             ' until the surrounding transaction ends.
-            sbSql &= vbNewLine & "WITH (HOLDLOCK TABLOCKX)"
+            strSql &= vbNewLine & "WITH (HOLDLOCK TABLOCKX)"
         End If
 
-        sbSql &= ";"
+        strSql &= ";"
 
-        Return sbSql
+        Return strSql
 
     End Function
 
@@ -169,16 +169,16 @@ Public MustInherit Class Sql
     ''' </summary>
     Public Shared Function GenerateAddIndex(ByVal tTable As Table, ByVal iIndex As Index) As String
         Dim strSql As String
-        Dim strColumns As New List(Of String)
+        Dim lstColumns As New List(Of String)
 
         For Each strColumnName As String In iIndex.Columns
-            strColumns.Add("[" & strColumnName & "] ASC")
+            lstColumns.Add("[" & strColumnName & "] ASC")
         Next
 
         If iIndex.IsUnique Then
-            strSql = "CREATE UNIQUE INDEX [" & iIndex.IndexName & "] ON [" & EscapeTableName(tTable.TableName) & "] (" & String.Join(", ", strColumns.ToArray()) & ") ON [PRIMARY];"
+            strSql = "CREATE UNIQUE INDEX [" & iIndex.IndexName & "] ON [" & EscapeTableName(tTable.TableName) & "] (" & String.Join(", ", lstColumns.ToArray()) & ") ON [PRIMARY];"
         Else
-            strSql = "CREATE NONCLUSTERED INDEX [" & iIndex.IndexName & "] ON [" & EscapeTableName(tTable.TableName) & "] (" & String.Join(", ", strColumns.ToArray()) & ") ON [PRIMARY];"
+            strSql = "CREATE NONCLUSTERED INDEX [" & iIndex.IndexName & "] ON [" & EscapeTableName(tTable.TableName) & "] (" & String.Join(", ", lstColumns.ToArray()) & ") ON [PRIMARY];"
         End If
 
         Return strSql
