@@ -534,11 +534,9 @@ Public MustInherit Class LoyaltyApiBase
         objRequest.staff.password = strPassword
 
         ' Execute request.
-        Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantSessionsResponse)
         ' The awaited value is the requestor's result wrapper; its Result property holds the
         ' deserialized response.
-        objResponseX = Await WebRequestor.ProcessPostAsync(Of MerchantSessionsResponse)(Me.BaseUri, "merchant/sessions", objRequest, Nothing, Me.TimeoutMS)
-        Dim objResponse As MerchantSessionsResponse = objResponseX.Result
+        Dim objResponse As MerchantSessionsResponse = (Await WebRequestor.ProcessPostAsync(Of MerchantSessionsResponse)(Me.BaseUri, "merchant/sessions", objRequest, Nothing, Me.TimeoutMS)).Result
 
         ' Return session variables.
         Me.m_strAuthenticationToken = objResponse.resource.authentication_token
@@ -630,9 +628,7 @@ Public MustInherit Class LoyaltyApiBase
         colParameters.Add("authentication_token", Me.m_strAuthenticationToken)
 
         ' Execute request.
-        Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantMeResponse)
-        objResponseX = Await WebRequestor.ProcessGetAsync(Of MerchantMeResponse)(Me.BaseUri, "merchant/me", colParameters, Me.TimeoutMS)
-        Dim objResponse As MerchantMeResponse = objResponseX.Result
+        Dim objResponse As MerchantMeResponse = (Await WebRequestor.ProcessGetAsync(Of MerchantMeResponse)(Me.BaseUri, "merchant/me", colParameters, Me.TimeoutMS)).Result
         Me.m_decStoreBalance = objResponse.staff.store_balance
     End Function
 
@@ -656,9 +652,7 @@ Public MustInherit Class LoyaltyApiBase
         objRequest.order.order_type = "counter"
 
         ' Submit request to server.
-        Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantOrdersResponse)
-        objResponseX = Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)
-        Dim objResponse As MerchantOrdersResponse = objResponseX.Result
+        Dim objResponse As MerchantOrdersResponse = (Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)).Result
 
         Return New Transaction(objResponse.order)
     End Function
@@ -683,9 +677,7 @@ Public MustInherit Class LoyaltyApiBase
         objRequest.order.order_type = "loyalty"
 
         ' Submit request to server.
-        Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantOrdersResponse)
-        objResponseX = Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)
-        Dim objResponse As MerchantOrdersResponse = objResponseX.Result
+        Dim objResponse As MerchantOrdersResponse = (Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)).Result
 
         Return New Transaction(objResponse.order)
     End Function
@@ -715,9 +707,7 @@ Public MustInherit Class LoyaltyApiBase
         objRequest.order.refund_id = intTransactionID
 
         ' Submit request to server.
-        Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantOrdersResponse)
-        objResponseX = Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)
-        Dim objResponse As MerchantOrdersResponse = objResponseX.Result
+        Dim objResponse As MerchantOrdersResponse = (Await WebRequestor.ProcessPostAsync(Of MerchantOrdersResponse)(Me.BaseUri, "merchant/orders", objRequest, Nothing, Me.TimeoutMS)).Result
 
         Return New Transaction(objResponse.order)
     End Function
@@ -766,9 +756,7 @@ Public MustInherit Class LoyaltyApiBase
                 colParameters("page") = intPage.ToString()
 
                 ' Execute request.
-                Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantGetOrdersResponse)
-                objResponseX = Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)
-                objResponse = objResponseX.Result
+                objResponse = (Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)).Result
 
                 ' Process records.
                 For Each objOrder As MerchantGetOrdersOrdersResponse In objResponse.orders
@@ -832,9 +820,7 @@ Public MustInherit Class LoyaltyApiBase
                 colParameters("page") = intPage.ToString()
 
                 ' Execute request.
-                Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantGetOrdersResponse)
-                objResponseX = Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)
-                objResponse = objResponseX.Result
+                objResponse = (Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)).Result
 
                 ' Process records.
                 For Each objOrder As MerchantGetOrdersOrdersResponse In objResponse.orders
@@ -887,9 +873,7 @@ Public MustInherit Class LoyaltyApiBase
                 colParameters("page") = intPage.ToString()
 
                 ' Execute request.
-                Dim objResponseX As WebRequestor.WebServiceResult(Of MerchantGetOrdersResponse)
-                objResponseX = Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)
-                objResponse = objResponseX.Result
+                objResponse = (Await WebRequestor.ProcessGetAsync(Of MerchantGetOrdersResponse)(Me.BaseUri, "merchant/orders", colParameters, Me.TimeoutMS)).Result
 
                 ' Process records.
                 For Each objOrder As MerchantGetOrdersOrdersResponse In objResponse.orders
