@@ -175,8 +175,8 @@ Public Class Database
         Dim xeRoot As Xml.XmlElement = xdDocument.CreateElement("Database")
 
         Dim xeTables = xdDocument.CreateElement("Tables")
-        For Each toTable In Me.Tables
-            xeTables.AppendChild(toTable.Save(xdDocument))
+        For Each tTable In Me.Tables
+            xeTables.AppendChild(tTable.Save(xdDocument))
         Next
         xeRoot.AppendChild(xeTables)
 
