@@ -46,7 +46,7 @@ Friend Class WebRequestor
     ''' instead of returning.
     ''' </summary>
     Public Shared Function ProcessGet(Of Tresponse)(strBaseUri As String, strEndpoint As String, Optional dicParameters As Dictionary(Of String, String) = Nothing, Optional intTimeout? As Integer = Nothing) As WebServiceResult(Of Tresponse)
-        Dim lstStringBuilder As New List(Of String), wrqRequest As HttpWebRequest = HttpWebRequest.CreateHttp(GetUri(strBaseUri, strEndpoint, dicParameters)), bytResponse As Byte(), intResponseCode As Integer
+        Dim wrqRequest As HttpWebRequest = HttpWebRequest.CreateHttp(GetUri(strBaseUri, strEndpoint, dicParameters)), bytResponse As Byte(), intResponseCode As Integer
 
         wrqRequest.Method = "GET"
         wrqRequest.UserAgent = "Loyalty app API/" & My.Application.Info.Version.ToString(2)
@@ -346,7 +346,7 @@ Friend Class WebRequestor
     ''' Async counterpart of ProcessGet with the same error rules.
     ''' </summary>
     Public Shared Async Function ProcessGetAsync(Of Tresponse)(strBaseUri As String, strEndpoint As String, Optional dicParameters As Dictionary(Of String, String) = Nothing, Optional intTimeout? As Integer = Nothing) As Task(Of WebServiceResult(Of Tresponse))
-        Dim lstStringBuilder As New List(Of String), wrqRequest As HttpWebRequest = HttpWebRequest.CreateHttp(GetUri(strBaseUri, strEndpoint, dicParameters)), bytResponse As Byte(), intResponseCode As Integer
+        Dim wrqRequest As HttpWebRequest = HttpWebRequest.CreateHttp(GetUri(strBaseUri, strEndpoint, dicParameters)), bytResponse As Byte(), intResponseCode As Integer
 
         wrqRequest.Method = "GET"
         wrqRequest.UserAgent = "Loyalty app API/" & My.Application.Info.Version.ToString(2)
