@@ -129,10 +129,10 @@ Partial Public Class DbPcsLogSaleProduct
                                           ByVal aspParams() As SqlParameter,
                                           ByVal scConnection As SqlConnection,
                                           ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
         ' COUNT(*) comes back as an Int32 when read through ExecuteScalar.
-        struSql = "SELECT COUNT(*)" & vbCrLf &
+        strSql = "SELECT COUNT(*)" & vbCrLf &
                   "FROM [LogSalesProducts]"
 
         If Not astrWhere Is Nothing AndAlso
@@ -140,11 +140,11 @@ Partial Public Class DbPcsLogSaleProduct
             ' Each fragment is raw SQL wrapped in its own parentheses, so an OR inside one cannot
             ' loosen the others. Example: {"[fldSaleID] = @id", "[Printed] = 0 OR [Taxable] = 1"}
             ' gives WHERE ([fldSaleID] = @id) AND ([Printed] = 0 OR [Taxable] = 1).
-            struSql &= vbCrLf &
+            strSql &= vbCrLf &
                        "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
         End If
 
-        CreateCount = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateCount = New SqlCommand(strSql, scConnection, stTransaction)
         CreateCount.CommandTimeout = SQLTIMEOUT
 
         If Not aspParams Is Nothing AndAlso
@@ -171,22 +171,22 @@ Partial Public Class DbPcsLogSaleProduct
                                            ByVal intLimit As Integer,
                                            ByVal scConnection As SqlConnection,
                                            ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
         If intLimit < 0 Then
-            struSql = "SELECT "
+            strSql = "SELECT "
         Else
             ' Any value of zero or more becomes TOP (n). TOP (0) returns no rows; only a negative
             ' limit means no limit.
-            struSql = "SELECT TOP (" & intLimit & ") "
+            strSql = "SELECT TOP (" & intLimit & ") "
         End If
 
-        struSql &= "[LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable]" & vbCrLf &
+        strSql &= "[LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable]" & vbCrLf &
                   "FROM [LogSalesProducts]"
 
         If Not astrWhere Is Nothing AndAlso
            astrWhere.Length > 0 Then
-            struSql &= vbCrLf &
+            strSql &= vbCrLf &
                        "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
         End If
 
@@ -194,11 +194,11 @@ Partial Public Class DbPcsLogSaleProduct
            astrSort.Length > 0 Then
             ' Sort fragments are inserted as raw SQL, for example "[LogSalesProductsTimestamp]
             ' DESC". Without them, row order is not defined.
-            struSql &= vbCrLf &
+            strSql &= vbCrLf &
                        "ORDER BY " & String.Join(", ", astrSort)
         End If
 
-        CreateSelect = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateSelect = New SqlCommand(strSql, scConnection, stTransaction)
         CreateSelect.CommandTimeout = SQLTIMEOUT
 
         If Not aspParams Is Nothing AndAlso
@@ -210,12 +210,12 @@ Partial Public Class DbPcsLogSaleProduct
     Protected Shared Function CreateInsert(
                 ByVal scConnection As SqlConnection,
                 ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
-        struSql = "INSERT INTO [LogSalesProducts] ([LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable])" & vbCrLf &
+        strSql = "INSERT INTO [LogSalesProducts] ([LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable])" & vbCrLf &
                   "VALUES (@LogSalesProductsID, @LogSalesID, @LogSalesProductsTimestamp, @LogSalesProductsStatus, @fldSaleID, @fldSaleProductID, @fldSaleProductCode, @fldSaleProductWeight, @fldSaleProductPrice, @fldSaleProductQuantity, @fldSaleProductDescription, @fldSaleProductTax, @fldSaleProductPriceOrg, @fldSaleProductPricePerUnit, @fldSaleProductManualWeight, @fldSaleProductManualPrice, @fldSaleProductWeightBased, @fldSaleProductCostPrice, @GiftCardID, @ScannedBarcode, @IsWeightCalculated, @ParentSaleProductID, @PosKitItemID, @PosKitID, @Notes, @IsSpecial, @PriceBreakPricePerUnitIncTax, @PriceBreakTaxPerItem, @Taxable, @ProductPLU, @Printed, @GiftCardCode, @IsPriceBreak, @PosProductOptionID, @IsSurchargeRow, @IsDiscountable)"
 
-        CreateInsert = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateInsert = New SqlCommand(strSql, scConnection, stTransaction)
         CreateInsert.CommandTimeout = SQLTIMEOUT
         ' Parameters are created without values. Every one must get a Value, or DBNull.Value for
         ' NULL, before each execution, or SQL Server reports the missing parameter. The command
@@ -265,13 +265,13 @@ Partial Public Class DbPcsLogSaleProduct
     Protected Shared Function CreateUpdate(
                 ByVal scConnection As SqlConnection,
                 ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
-        struSql = "UPDATE [LogSalesProducts]" & vbCrLf &
+        strSql = "UPDATE [LogSalesProducts]" & vbCrLf &
                   "SET [LogSalesID] = @LogSalesID, [LogSalesProductsTimestamp] = @LogSalesProductsTimestamp, [LogSalesProductsStatus] = @LogSalesProductsStatus, [fldSaleID] = @fldSaleID, [fldSaleProductID] = @fldSaleProductID, [fldSaleProductCode] = @fldSaleProductCode, [fldSaleProductWeight] = @fldSaleProductWeight, [fldSaleProductPrice] = @fldSaleProductPrice, [fldSaleProductQuantity] = @fldSaleProductQuantity, [fldSaleProductDescription] = @fldSaleProductDescription, [fldSaleProductTax] = @fldSaleProductTax, [fldSaleProductPriceOrg] = @fldSaleProductPriceOrg, [fldSaleProductPricePerUnit] = @fldSaleProductPricePerUnit, [fldSaleProductManualWeight] = @fldSaleProductManualWeight, [fldSaleProductManualPrice] = @fldSaleProductManualPrice, [fldSaleProductWeightBased] = @fldSaleProductWeightBased, [fldSaleProductCostPrice] = @fldSaleProductCostPrice, [GiftCardID] = @GiftCardID, [ScannedBarcode] = @ScannedBarcode, [IsWeightCalculated] = @IsWeightCalculated, [ParentSaleProductID] = @ParentSaleProductID, [PosKitItemID] = @PosKitItemID, [PosKitID] = @PosKitID, [Notes] = @Notes, [IsSpecial] = @IsSpecial, [PriceBreakPricePerUnitIncTax] = @PriceBreakPricePerUnitIncTax, [PriceBreakTaxPerItem] = @PriceBreakTaxPerItem, [Taxable] = @Taxable, [ProductPLU] = @ProductPLU, [Printed] = @Printed, [GiftCardCode] = @GiftCardCode, [IsPriceBreak] = @IsPriceBreak, [PosProductOptionID] = @PosProductOptionID, [IsSurchargeRow] = @IsSurchargeRow, [IsDiscountable] = @IsDiscountable" & vbCrLf &
                   "WHERE ([LogSalesProductsID] = @LogSalesProductsID)"
 
-        CreateUpdate = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateUpdate = New SqlCommand(strSql, scConnection, stTransaction)
         CreateUpdate.CommandTimeout = SQLTIMEOUT
         ' The key is only used in WHERE and is never changed. If no row has that ID, nothing is
         ' updated and no error is raised.
@@ -316,13 +316,13 @@ Partial Public Class DbPcsLogSaleProduct
     Protected Shared Function CreateDelete(
                 ByVal scConnection As SqlConnection,
                 ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
-        struSql = "DELETE FROM [LogSalesProducts]" & vbCrLf &
+        strSql = "DELETE FROM [LogSalesProducts]" & vbCrLf &
                   "WHERE [LogSalesProductsID] = @LogSalesProductsID"
 
         ' Removes at most the one row with the given ID. An unknown ID affects zero rows.
-        CreateDelete = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateDelete = New SqlCommand(strSql, scConnection, stTransaction)
         CreateDelete.CommandTimeout = SQLTIMEOUT
         CreateDelete.Parameters.Add("@LogSalesProductsID", SqlDbType.UniqueIdentifier)
     End Function
@@ -333,7 +333,7 @@ Partial Public Class DbPcsLogSaleProduct
                                               ByVal astrPartitionFields() As String,
                                               ByVal scConnection As SqlConnection,
                                               ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
         ' One batch: the MERGE writes each affected row into @Output, and the closing SELECT
         ' returns those rows as action text plus source record index. [#Source] must already exist
@@ -341,7 +341,7 @@ Partial Public Class DbPcsLogSaleProduct
         ' [__RecordIndex__] and the modified-flag column. A local temporary table created on
         ' another connection is not visible here. The ON test also pairs a NULL key with a NULL
         ' key, so source rows without an ID match target rows without an ID.
-        struSql = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf &
+        strSql = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf &
                   "MERGE INTO [LogSalesProducts] AS d" & vbCrLf &
                   "USING [#Source] AS s" & vbCrLf &
                   "ON (((d.[LogSalesProductsID] IS NOT NULL AND s.[LogSalesProductsID] IS NOT NULL AND d.[LogSalesProductsID] = s.[LogSalesProductsID]) OR (d.[LogSalesProductsID] IS NULL AND s.[LogSalesProductsID] IS NULL)))" & vbCrLf
@@ -351,15 +351,15 @@ Partial Public Class DbPcsLogSaleProduct
             ' Partition fields narrow the match as well. A source row matches a table row only
             ' when the key and every listed field agree. Names are bracket-escaped, so any column
             ' name may be passed.
-            struSql &= "AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField) ("d." & EscapeSqlName(strField) & " = s." & EscapeSqlName(strField))).ToArray()) & ")" & vbCrLf
+            strSql &= "AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField) ("d." & EscapeSqlName(strField) & " = s." & EscapeSqlName(strField))).ToArray()) & ")" & vbCrLf
         End If
 
         ' At least one of blnInsert, blnUpdate and blnDelete must be True. MERGE needs at least
         ' one WHEN clause, and without one SQL Server rejects the statement.
         If blnInsert Then
-            struSql &= "WHEN NOT MATCHED BY TARGET" & vbCrLf
-            struSql &= "    THEN INSERT ([LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable])" & vbCrLf
-            struSql &= "    VALUES (s.[LogSalesProductsID], s.[LogSalesID], s.[LogSalesProductsTimestamp], s.[LogSalesProductsStatus], s.[fldSaleID], s.[fldSaleProductID], s.[fldSaleProductCode], s.[fldSaleProductWeight], s.[fldSaleProductPrice], s.[fldSaleProductQuantity], s.[fldSaleProductDescription], s.[fldSaleProductTax], s.[fldSaleProductPriceOrg], s.[fldSaleProductPricePerUnit], s.[fldSaleProductManualWeight], s.[fldSaleProductManualPrice], s.[fldSaleProductWeightBased], s.[fldSaleProductCostPrice], s.[GiftCardID], s.[ScannedBarcode], s.[IsWeightCalculated], s.[ParentSaleProductID], s.[PosKitItemID], s.[PosKitID], s.[Notes], s.[IsSpecial], s.[PriceBreakPricePerUnitIncTax], s.[PriceBreakTaxPerItem], s.[Taxable], s.[ProductPLU], s.[Printed], s.[GiftCardCode], s.[IsPriceBreak], s.[PosProductOptionID], s.[IsSurchargeRow], s.[IsDiscountable])" & vbCrLf
+            strSql &= "WHEN NOT MATCHED BY TARGET" & vbCrLf
+            strSql &= "    THEN INSERT ([LogSalesProductsID], [LogSalesID], [LogSalesProductsTimestamp], [LogSalesProductsStatus], [fldSaleID], [fldSaleProductID], [fldSaleProductCode], [fldSaleProductWeight], [fldSaleProductPrice], [fldSaleProductQuantity], [fldSaleProductDescription], [fldSaleProductTax], [fldSaleProductPriceOrg], [fldSaleProductPricePerUnit], [fldSaleProductManualWeight], [fldSaleProductManualPrice], [fldSaleProductWeightBased], [fldSaleProductCostPrice], [GiftCardID], [ScannedBarcode], [IsWeightCalculated], [ParentSaleProductID], [PosKitItemID], [PosKitID], [Notes], [IsSpecial], [PriceBreakPricePerUnitIncTax], [PriceBreakTaxPerItem], [Taxable], [ProductPLU], [Printed], [GiftCardCode], [IsPriceBreak], [PosProductOptionID], [IsSurchargeRow], [IsDiscountable])" & vbCrLf
+            strSql &= "    VALUES (s.[LogSalesProductsID], s.[LogSalesID], s.[LogSalesProductsTimestamp], s.[LogSalesProductsStatus], s.[fldSaleID], s.[fldSaleProductID], s.[fldSaleProductCode], s.[fldSaleProductWeight], s.[fldSaleProductPrice], s.[fldSaleProductQuantity], s.[fldSaleProductDescription], s.[fldSaleProductTax], s.[fldSaleProductPriceOrg], s.[fldSaleProductPricePerUnit], s.[fldSaleProductManualWeight], s.[fldSaleProductManualPrice], s.[fldSaleProductWeightBased], s.[fldSaleProductCostPrice], s.[GiftCardID], s.[ScannedBarcode], s.[IsWeightCalculated], s.[ParentSaleProductID], s.[PosKitItemID], s.[PosKitID], s.[Notes], s.[IsSpecial], s.[PriceBreakPricePerUnitIncTax], s.[PriceBreakTaxPerItem], s.[Taxable], s.[ProductPLU], s.[Printed], s.[GiftCardCode], s.[IsPriceBreak], s.[PosProductOptionID], s.[IsSurchargeRow], s.[IsDiscountable])" & vbCrLf
         End If
 
         If blnDelete Then
@@ -370,40 +370,40 @@ Partial Public Class DbPcsLogSaleProduct
                 ' deleted. Each field is compared with a parameter named "@" plus the unescaped
                 ' field name, so the caller must add one parameter per field with exactly that
                 ' name. The field name must also be valid as a parameter name.
-                struSql &= "WHEN NOT MATCHED BY SOURCE AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField) ("d." & EscapeSqlName(strField) & " = @" & strField)).ToArray()) & ")" & vbCrLf
+                strSql &= "WHEN NOT MATCHED BY SOURCE AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField) ("d." & EscapeSqlName(strField) & " = @" & strField)).ToArray()) & ")" & vbCrLf
             Else
-                struSql &= "WHEN NOT MATCHED BY SOURCE" & vbCrLf
+                strSql &= "WHEN NOT MATCHED BY SOURCE" & vbCrLf
             End If
-            struSql &= "    THEN DELETE" & vbCrLf
+            strSql &= "    THEN DELETE" & vbCrLf
         End If
 
         If blnUpdate Then
             ' Matched rows update only when the modified flag is 1. Rows with 0 or NULL are left
             ' as they are and produce no output row, so unchanged rows cost no write.
-            struSql &= "WHEN MATCHED AND " & EscapeSqlName(BULK_MERGE_MODIFIED_FLAG_FIELD) & " = 1" & vbCrLf
-            struSql &= "    THEN UPDATE SET d.[LogSalesID] = s.[LogSalesID], d.[LogSalesProductsTimestamp] = s.[LogSalesProductsTimestamp], d.[LogSalesProductsStatus] = s.[LogSalesProductsStatus], d.[fldSaleID] = s.[fldSaleID], d.[fldSaleProductID] = s.[fldSaleProductID], d.[fldSaleProductCode] = s.[fldSaleProductCode], d.[fldSaleProductWeight] = s.[fldSaleProductWeight], d.[fldSaleProductPrice] = s.[fldSaleProductPrice], d.[fldSaleProductQuantity] = s.[fldSaleProductQuantity], d.[fldSaleProductDescription] = s.[fldSaleProductDescription], d.[fldSaleProductTax] = s.[fldSaleProductTax], d.[fldSaleProductPriceOrg] = s.[fldSaleProductPriceOrg], d.[fldSaleProductPricePerUnit] = s.[fldSaleProductPricePerUnit], d.[fldSaleProductManualWeight] = s.[fldSaleProductManualWeight], d.[fldSaleProductManualPrice] = s.[fldSaleProductManualPrice], d.[fldSaleProductWeightBased] = s.[fldSaleProductWeightBased], d.[fldSaleProductCostPrice] = s.[fldSaleProductCostPrice], d.[GiftCardID] = s.[GiftCardID], d.[ScannedBarcode] = s.[ScannedBarcode], d.[IsWeightCalculated] = s.[IsWeightCalculated], d.[ParentSaleProductID] = s.[ParentSaleProductID], d.[PosKitItemID] = s.[PosKitItemID], d.[PosKitID] = s.[PosKitID], d.[Notes] = s.[Notes], d.[IsSpecial] = s.[IsSpecial], d.[PriceBreakPricePerUnitIncTax] = s.[PriceBreakPricePerUnitIncTax], d.[PriceBreakTaxPerItem] = s.[PriceBreakTaxPerItem], d.[Taxable] = s.[Taxable], d.[ProductPLU] = s.[ProductPLU], d.[Printed] = s.[Printed], d.[GiftCardCode] = s.[GiftCardCode], d.[IsPriceBreak] = s.[IsPriceBreak], d.[PosProductOptionID] = s.[PosProductOptionID], d.[IsSurchargeRow] = s.[IsSurchargeRow], d.[IsDiscountable] = s.[IsDiscountable]" & vbCrLf
+            strSql &= "WHEN MATCHED AND " & EscapeSqlName(BULK_MERGE_MODIFIED_FLAG_FIELD) & " = 1" & vbCrLf
+            strSql &= "    THEN UPDATE SET d.[LogSalesID] = s.[LogSalesID], d.[LogSalesProductsTimestamp] = s.[LogSalesProductsTimestamp], d.[LogSalesProductsStatus] = s.[LogSalesProductsStatus], d.[fldSaleID] = s.[fldSaleID], d.[fldSaleProductID] = s.[fldSaleProductID], d.[fldSaleProductCode] = s.[fldSaleProductCode], d.[fldSaleProductWeight] = s.[fldSaleProductWeight], d.[fldSaleProductPrice] = s.[fldSaleProductPrice], d.[fldSaleProductQuantity] = s.[fldSaleProductQuantity], d.[fldSaleProductDescription] = s.[fldSaleProductDescription], d.[fldSaleProductTax] = s.[fldSaleProductTax], d.[fldSaleProductPriceOrg] = s.[fldSaleProductPriceOrg], d.[fldSaleProductPricePerUnit] = s.[fldSaleProductPricePerUnit], d.[fldSaleProductManualWeight] = s.[fldSaleProductManualWeight], d.[fldSaleProductManualPrice] = s.[fldSaleProductManualPrice], d.[fldSaleProductWeightBased] = s.[fldSaleProductWeightBased], d.[fldSaleProductCostPrice] = s.[fldSaleProductCostPrice], d.[GiftCardID] = s.[GiftCardID], d.[ScannedBarcode] = s.[ScannedBarcode], d.[IsWeightCalculated] = s.[IsWeightCalculated], d.[ParentSaleProductID] = s.[ParentSaleProductID], d.[PosKitItemID] = s.[PosKitItemID], d.[PosKitID] = s.[PosKitID], d.[Notes] = s.[Notes], d.[IsSpecial] = s.[IsSpecial], d.[PriceBreakPricePerUnitIncTax] = s.[PriceBreakPricePerUnitIncTax], d.[PriceBreakTaxPerItem] = s.[PriceBreakTaxPerItem], d.[Taxable] = s.[Taxable], d.[ProductPLU] = s.[ProductPLU], d.[Printed] = s.[Printed], d.[GiftCardCode] = s.[GiftCardCode], d.[IsPriceBreak] = s.[IsPriceBreak], d.[PosProductOptionID] = s.[PosProductOptionID], d.[IsSurchargeRow] = s.[IsSurchargeRow], d.[IsDiscountable] = s.[IsDiscountable]" & vbCrLf
         End If
 
         ' For DELETE actions there is no source row, so [__RecordIndex__] comes back NULL. Only
         ' INSERT and UPDATE rows can be mapped back to the caller's records.
-        struSql &= "OUTPUT $action, s.[__RecordIndex__] INTO @Output;" & vbCrLf
-        struSql &= "SELECT * FROM @Output"
+        strSql &= "OUTPUT $action, s.[__RecordIndex__] INTO @Output;" & vbCrLf
+        strSql &= "SELECT * FROM @Output"
 
-        CreateBulkMerge = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateBulkMerge = New SqlCommand(strSql, scConnection, stTransaction)
         CreateBulkMerge.CommandTimeout = SQLTIMEOUT
     End Function
 
     Protected Shared Function CreateBulkDelete(ByVal scConnection As SqlConnection,
                                                ByVal stTransaction As SqlTransaction) As SqlCommand
-        Dim struSql As String
+        Dim strSql As String
 
         ' Uses the same NULL-pairing key test as the merge. A source row with a NULL ID deletes
         ' every table row whose ID is NULL.
-        struSql = "DELETE d" & vbCrLf &
+        strSql = "DELETE d" & vbCrLf &
                   "FROM [LogSalesProducts] d" & vbCrLf &
                   "INNER JOIN [#Source] s ON (((d.[LogSalesProductsID] IS NOT NULL AND s.[LogSalesProductsID] IS NOT NULL AND d.[LogSalesProductsID] = s.[LogSalesProductsID]) OR (d.[LogSalesProductsID] IS NULL AND s.[LogSalesProductsID] IS NULL)))"
 
-        CreateBulkDelete = New SqlCommand(struSql, scConnection, stTransaction)
+        CreateBulkDelete = New SqlCommand(strSql, scConnection, stTransaction)
         CreateBulkDelete.CommandTimeout = SQLTIMEOUT
     End Function
 

@@ -722,23 +722,23 @@ Public Class DbPcsPosButtonActions
 			Public FieldPosButtonActionHighlightBackColor As Integer
 
 			Public Sub New(ByVal drReader As SqlDataReader, Optional ByVal strFieldPrefix As String = Nothing)
-				Dim strFields As List(Of String) = New List(Of String)()
+				Dim lstFields As List(Of String) = New List(Of String)()
 
 				For I As Integer = 0 To drReader.FieldCount - 1
 					' Names are lowered so that the lookup below ignores case. With duplicate
 					' names, IndexOf returns the first one.
-					strFields.Add(drReader.GetName(I).ToLower())
+					lstFields.Add(drReader.GetName(I).ToLower())
 				Next I
 
 				' The prefix lets the same record be read from a joined query with prefixed
 				' column names, e.g. "a_" finds "a_PosButtonActionID".
-				FieldPosButtonActionID = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionID").ToLower())
-				FieldPosButtonAction = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonAction").ToLower())
-				FieldPosButtonActionText = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionText").ToLower())
-				FieldPosButtonActionForeColor = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionForeColor").ToLower())
-				FieldPosButtonActionBackColor = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionBackColor").ToLower())
-				FieldPosButtonActionHighlightForeColor = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionHighlightForeColor").ToLower())
-				FieldPosButtonActionHighlightBackColor = strFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionHighlightBackColor").ToLower())
+				FieldPosButtonActionID = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionID").ToLower())
+				FieldPosButtonAction = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonAction").ToLower())
+				FieldPosButtonActionText = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionText").ToLower())
+				FieldPosButtonActionForeColor = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionForeColor").ToLower())
+				FieldPosButtonActionBackColor = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionBackColor").ToLower())
+				FieldPosButtonActionHighlightForeColor = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionHighlightForeColor").ToLower())
+				FieldPosButtonActionHighlightBackColor = lstFields.IndexOf(((If(strFieldPrefix, String.Empty)) & "PosButtonActionHighlightBackColor").ToLower())
 			End Sub 'New
 		End Class 'Ordinals
 

@@ -494,13 +494,13 @@ Public Class DbPcsPosPrinter
 
     Protected Shared Function LoadFromCommandList(ByVal scCommand As SqlCommand) As List(Of DbPcsPosPrinter)
         ' Collect records
-        Dim klsRecords As New List(Of DbPcsPosPrinter)()
+        Dim lstRecords As New List(Of DbPcsPosPrinter)()
 
         ' Do the command
         Using drReader As SqlDataReader = scCommand.ExecuteReader()
             Try
                 While drReader.Read()
-                    klsRecords.Add(New DbPcsPosPrinter(drReader))
+                    lstRecords.Add(New DbPcsPosPrinter(drReader))
                 End While
             Finally
                 drReader.Close()
@@ -508,7 +508,7 @@ Public Class DbPcsPosPrinter
         End Using
 
         ' Return List
-        Return klsRecords
+        Return lstRecords
     End Function
 
     Protected Shared Function CreateParam(ByVal strName As String, ByVal sdtType As SqlDbType, ByVal objValue As Object) As SqlParameter
@@ -1067,13 +1067,13 @@ Public Class DbPcsPosPrinter
 
     Protected Shared Async Function LoadFromCommandListAsync(ByVal scCommand As SqlCommand) As Task(Of List(Of DbPcsPosPrinter))
         ' Collect records
-        Dim klsRecords As New List(Of DbPcsPosPrinter)()
+        Dim lstRecords As New List(Of DbPcsPosPrinter)()
 
         ' Do the command
         Using drReader As SqlDataReader = Await scCommand.ExecuteReaderAsync()
             Try
                 While Await drReader.ReadAsync()
-                    klsRecords.Add(New DbPcsPosPrinter(drReader))
+                    lstRecords.Add(New DbPcsPosPrinter(drReader))
                 End While
             Finally
                 drReader.Close()
@@ -1081,7 +1081,7 @@ Public Class DbPcsPosPrinter
         End Using
 
         ' Return List
-        Return klsRecords
+        Return lstRecords
     End Function
 
 #End Region
@@ -1111,19 +1111,19 @@ Public Class DbPcsPosPrinter
         ''' </summary>
         Public Sub New(ByVal drReader As SqlDataReader, Optional ByVal strFieldPrefix As String = Nothing)
             ' Get ordinals
-            Dim strFields As List(Of String) = New List(Of String)()
+            Dim lstFields As List(Of String) = New List(Of String)()
             For intOrdinal As Integer = 0 To drReader.FieldCount - 1
-                strFields.Add(drReader.GetName(intOrdinal).ToLower())
+                lstFields.Add(drReader.GetName(intOrdinal).ToLower())
             Next
-            FieldPosPrinterID = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "PosPrinterID").ToLower())
-            FieldName = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "Name").ToLower())
-            FieldReceiptName = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "ReceiptName").ToLower())
-            FieldDevice = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "Device").ToLower())
-            FieldPrinterType = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "PrinterType").ToLower())
-            FieldWidthChars = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "WidthChars").ToLower())
-            FieldFontSize = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "FontSize").ToLower())
-            FieldCutDots = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "CutDots").ToLower())
-            FieldActive = strFields.IndexOf((If(strFieldPrefix, String.Empty) & "Active").ToLower())
+            FieldPosPrinterID = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "PosPrinterID").ToLower())
+            FieldName = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "Name").ToLower())
+            FieldReceiptName = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "ReceiptName").ToLower())
+            FieldDevice = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "Device").ToLower())
+            FieldPrinterType = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "PrinterType").ToLower())
+            FieldWidthChars = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "WidthChars").ToLower())
+            FieldFontSize = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "FontSize").ToLower())
+            FieldCutDots = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "CutDots").ToLower())
+            FieldActive = lstFields.IndexOf((If(strFieldPrefix, String.Empty) & "Active").ToLower())
         End Sub
     End Class
 

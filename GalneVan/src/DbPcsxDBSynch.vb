@@ -969,25 +969,25 @@ Public Class DbPcsxDBSynch
         Public FieldDBSynchIsRemote As Integer
 
         Public Sub New(ByVal drReader As SqlClient.SqlDataReader, Optional ByVal strFieldPrefix As String = Nothing)
-            Dim strFieldNames As New List(Of String)()
+            Dim lstFieldNames As New List(Of String)()
             For intIndex As Integer = 0 To drReader.FieldCount - 1
                 ' Both the result names and the searched names are lower-cased, so the lookup
                 ' ignores case. With duplicate column names, the first one wins.
-                strFieldNames.Add(drReader.GetName(intIndex).ToLower())
+                lstFieldNames.Add(drReader.GetName(intIndex).ToLower())
             Next intIndex
 
             ' The optional prefix goes in front of each name, e.g. prefix "s_" looks for
             ' "s_dbsynchid". Nothing means no prefix.
-            FieldDBSynchID = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchID").ToLower())
-            FieldDBSynchSiteName = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchSiteName").ToLower())
-            FieldDBSynchURL = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchURL").ToLower())
-            FieldDBSynchIsClient = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsClient").ToLower())
-            FieldDBSynchIsActive = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsActive").ToLower())
-            FieldDBSynchPassword = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchPassword").ToLower())
-            FieldDBSynchIsPallet = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsPallet").ToLower())
-            FieldDBSynchSupplierCode = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchSupplierCode").ToLower())
-            FieldDBSynchLastPalletRowVersion = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchLastPalletRowVersion").ToLower())
-            FieldDBSynchIsRemote = strFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsRemote").ToLower())
+            FieldDBSynchID = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchID").ToLower())
+            FieldDBSynchSiteName = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchSiteName").ToLower())
+            FieldDBSynchURL = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchURL").ToLower())
+            FieldDBSynchIsClient = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsClient").ToLower())
+            FieldDBSynchIsActive = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsActive").ToLower())
+            FieldDBSynchPassword = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchPassword").ToLower())
+            FieldDBSynchIsPallet = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsPallet").ToLower())
+            FieldDBSynchSupplierCode = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchSupplierCode").ToLower())
+            FieldDBSynchLastPalletRowVersion = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchLastPalletRowVersion").ToLower())
+            FieldDBSynchIsRemote = lstFieldNames.IndexOf(((If(strFieldPrefix, String.Empty)) & "DBSynchIsRemote").ToLower())
         End Sub
     End Class
 #End Region

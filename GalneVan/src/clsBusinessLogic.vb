@@ -341,21 +341,21 @@ Public Class clsBusinessLogic
 
                 Dim lstShiftPayments As List(Of DbPcsSalesShiftPayment) = DbPcsSalesShiftPayment.LoadBySalesShiftID(lngShiftID, scConnection, stTransaction)
 
-                Dim dicPaymentTransaction As Decimal
-                Dim dicShiftTotal As Decimal
-                Dim dicSafeDropTotal As Decimal
-                Dim dicCashAdjTotal As Decimal
-                Dim dicReceiptTotal As Decimal
-                Dim dicExpected As Decimal
-                Dim dicOpenFloat As Decimal
+                Dim decPaymentTransaction As Decimal
+                Dim decShiftTotal As Decimal
+                Dim decSafeDropTotal As Decimal
+                Dim decCashAdjTotal As Decimal
+                Dim decReceiptTotal As Decimal
+                Dim decExpected As Decimal
+                Dim decOpenFloat As Decimal
 
                 For Each dboPayment As DbPcsSalesShiftPayment In lstShiftPayments
 
                     ' A payment method with no transactions in the shift counts as 0 collected.
                     If dictPaymentsTotal.ContainsKey(CInt(dboPayment.fldPaymentID)) Then
-                        dicPaymentTransaction = dictPaymentsTotal(CInt(dboPayment.fldPaymentID))
+                        decPaymentTransaction = dictPaymentsTotal(CInt(dboPayment.fldPaymentID))
                     Else
-                        dicPaymentTransaction = 0
+                        decPaymentTransaction = 0
                     End If
 
                     ' For cash, receipt total = opening float + cash taken − GetShiftTotal2 − safe
@@ -364,23 +364,23 @@ Public Class clsBusinessLogic
                     ' counting 385 records −5.
                     If dictPayment.ContainsKey(dboPayment.fldPaymentID) _
                         AndAlso dictPayment(dboPayment.fldPaymentID).ToUpper = "CASH" Then
-                        dicShiftTotal = clsDbPosPaymentsTransaction.GetShiftTotal2(scConnection, stTransaction, lngShiftID)
-                        dicSafeDropTotal = DbPcsPosSafeDrop.GetShiftSafeDropTotal(lngShiftID, scConnection, stTransaction)
-                        dicCashAdjTotal = DbPcsPosCashAdjustment.GetShiftCashAdjustmentTotal(lngShiftID, scConnection, stTransaction)
+                        decShiftTotal = clsDbPosPaymentsTransaction.GetShiftTotal2(scConnection, stTransaction, lngShiftID)
+                        decSafeDropTotal = DbPcsPosSafeDrop.GetShiftSafeDropTotal(lngShiftID, scConnection, stTransaction)
+                        decCashAdjTotal = DbPcsPosCashAdjustment.GetShiftCashAdjustmentTotal(lngShiftID, scConnection, stTransaction)
 
-                        dicOpenFloat = decCashFloat
-                        dicReceiptTotal = dboPayment.fldSalesShiftPaymentAmount + dicPaymentTransaction - dicShiftTotal - dicSafeDropTotal - dicCashAdjTotal
-                        dicExpected = dicOpenFloat - dicReceiptTotal
+                        decOpenFloat = decCashFloat
+                        decReceiptTotal = dboPayment.fldSalesShiftPaymentAmount + decPaymentTransaction - decShiftTotal - decSafeDropTotal - decCashAdjTotal
+                        decExpected = decOpenFloat - decReceiptTotal
                     Else
                         ' Non-cash rows record the collected amount as counted, with no
                         ' difference.
-                        dicOpenFloat = dicPaymentTransaction
-                        dicExpected = 0
+                        decOpenFloat = decPaymentTransaction
+                        decExpected = 0
                     End If
 
-                    dboPayment.fldSalesShiftCountedAmount = dicOpenFloat
-                    dboPayment.fldSalesShiftPaymentDiffrence = dicExpected
-                    dboPayment.fldSalesShiftPaymentCollected = dicPaymentTransaction
+                    dboPayment.fldSalesShiftCountedAmount = decOpenFloat
+                    dboPayment.fldSalesShiftPaymentDiffrence = decExpected
+                    dboPayment.fldSalesShiftPaymentCollected = decPaymentTransaction
 
                     dboPayment.Save(scConnection, stTransaction)
 
