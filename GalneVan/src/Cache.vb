@@ -716,17 +716,17 @@ Friend Class Cache
         Using scConnection As New SqlConnection(g_strConnectionString)
             scConnection.Open()
 
-            For Each pcpb In DbPcsPosOnSpecial.LoadAvailable(scConnection)
+            For Each ppos In DbPcsPosOnSpecial.LoadAvailable(scConnection)
 
                 ' A special is live from DateStart inclusive to DateEnd exclusive. A missing date
                 ' leaves that side open.
-                If pcpb.DateEnd IsNot Nothing AndAlso (pcpb.DateEnd <= dtNow) Then
+                If ppos.DateEnd IsNot Nothing AndAlso (ppos.DateEnd <= dtNow) Then
                     Continue For
                 End If
-                If pcpb.DateStart IsNot Nothing AndAlso (pcpb.DateStart > dtNow) Then
+                If ppos.DateStart IsNot Nothing AndAlso (ppos.DateStart > dtNow) Then
                     Continue For
                 End If
-                lstSpecials.Add(New Special(pcpb))
+                lstSpecials.Add(New Special(ppos))
             Next
 
             scConnection.Close()

@@ -332,29 +332,29 @@ Public Class DbPcsPosSpecial
         ' If creating #Source fails, the exception propagates directly and no drop is attempted.
         CreateDeleteSourceTempTable(scConnection, stTransaction)
         Try
-            Dim tiSource As System.Data.DataTable
-            Dim tiRow As System.Data.DataRow
-            tiSource = CreateBulkDeleteTable()
+            Dim dtSource As System.Data.DataTable
+            Dim drRow As System.Data.DataRow
+            dtSource = CreateBulkDeleteTable()
             Try
 
                 For Each tRecord In atRecords
-                    tiRow = tiSource.NewRow
-                    tRecord.SetRowDelete(tiRow)
-                    tiSource.Rows.Add(tiRow)
+                    drRow = dtSource.NewRow
+                    tRecord.SetRowDelete(drRow)
+                    dtSource.Rows.Add(drRow)
                 Next
                 Using sbcUpload As New System.Data.SqlClient.SqlBulkCopy(scConnection, Data.SqlClient.SqlBulkCopyOptions.Default, stTransaction)
                     ' #Source exists only in this connection's session, so the bulk copy must use
                     ' the same connection and transaction that created it. Columns are mapped by
                     ' name.
                     sbcUpload.DestinationTableName = "#Source"
-                    For Each aColumn As System.Data.DataColumn In tiSource.Columns
+                    For Each aColumn As System.Data.DataColumn In dtSource.Columns
                         sbcUpload.ColumnMappings.Add(New SqlClient.SqlBulkCopyColumnMapping(aColumn.ColumnName, aColumn.ColumnName))
                     Next
-                    sbcUpload.WriteToServer(tiSource)
+                    sbcUpload.WriteToServer(dtSource)
                 End Using
             Finally
-                If tiSource IsNot Nothing Then
-                    CType(tiSource, IDisposable).Dispose()
+                If dtSource IsNot Nothing Then
+                    CType(dtSource, IDisposable).Dispose()
                 End If
             End Try
             Using scDelete = CreateBulkDelete(scConnection, stTransaction)
@@ -401,27 +401,27 @@ Public Class DbPcsPosSpecial
     End Function
 
     Protected Shared Sub UploadMergeRecordsToTemp(atRecords As DbPcsPosSpecial(), scConnection As System.Data.SqlClient.SqlConnection, stTransaction As System.Data.SqlClient.SqlTransaction)
-        Dim tiSource As System.Data.DataTable
-        Dim tiRow As System.Data.DataRow
-        tiSource = CreateBulkMergeTable()
+        Dim dtSource As System.Data.DataTable
+        Dim drRow As System.Data.DataRow
+        dtSource = CreateBulkMergeTable()
         Try
 
             For Each tRecord In atRecords
-                tiRow = tiSource.NewRow
-                tRecord.SetRowMerge(tiRow)
-                tiSource.Rows.Add(tiRow)
+                drRow = dtSource.NewRow
+                tRecord.SetRowMerge(drRow)
+                dtSource.Rows.Add(drRow)
             Next
             Using sbcUpload As New System.Data.SqlClient.SqlBulkCopy(scConnection, Data.SqlClient.SqlBulkCopyOptions.Default, stTransaction)
                 sbcUpload.DestinationTableName = "#Source"
-                For Each aColumn As System.Data.DataColumn In tiSource.Columns
+                For Each aColumn As System.Data.DataColumn In dtSource.Columns
                     sbcUpload.ColumnMappings.Add(New SqlClient.SqlBulkCopyColumnMapping(aColumn.ColumnName, aColumn.ColumnName))
                 Next
 
-                sbcUpload.WriteToServer(tiSource)
+                sbcUpload.WriteToServer(dtSource)
             End Using
         Finally
-            If tiSource IsNot Nothing Then
-                CType(tiSource, IDisposable).Dispose()
+            If dtSource IsNot Nothing Then
+                CType(dtSource, IDisposable).Dispose()
             End If
         End Try
     End Sub
@@ -773,29 +773,29 @@ INNER JOIN [#Source] s ON (((d.[SpecialID] IS NOT NULL AND s.[SpecialID] IS NOT 
         Dim ceExcp As Exception = Nothing
         Await CreateDeleteSourceTempTableAsync(scConnection, stTransaction)
         Try
-            Dim tiSource As System.Data.DataTable
-            Dim tiRow As System.Data.DataRow
+            Dim dtSource As System.Data.DataTable
+            Dim drRow As System.Data.DataRow
 
-            tiSource = CreateBulkDeleteTable()
+            dtSource = CreateBulkDeleteTable()
             Try
 
                 For Each tRecord In atRecords
-                    tiRow = tiSource.NewRow
-                    tRecord.SetRowDelete(tiRow)
-                    tiSource.Rows.Add(tiRow)
+                    drRow = dtSource.NewRow
+                    tRecord.SetRowDelete(drRow)
+                    dtSource.Rows.Add(drRow)
                 Next
 
                 Using sbcUpload As New System.Data.SqlClient.SqlBulkCopy(scConnection, Data.SqlClient.SqlBulkCopyOptions.Default, stTransaction)
                     sbcUpload.DestinationTableName = "#Source"
 
-                    For Each aColumn As System.Data.DataColumn In tiSource.Columns
+                    For Each aColumn As System.Data.DataColumn In dtSource.Columns
                         sbcUpload.ColumnMappings.Add(New SqlClient.SqlBulkCopyColumnMapping(aColumn.ColumnName, aColumn.ColumnName))
                     Next
-                    Await sbcUpload.WriteToServerAsync(tiSource)
+                    Await sbcUpload.WriteToServerAsync(dtSource)
                 End Using
             Finally
-                If tiSource IsNot Nothing Then
-                    CType(tiSource, IDisposable).Dispose()
+                If dtSource IsNot Nothing Then
+                    CType(dtSource, IDisposable).Dispose()
                 End If
             End Try
             Using scDelete = CreateBulkDelete(scConnection, stTransaction)
@@ -840,27 +840,27 @@ INNER JOIN [#Source] s ON (((d.[SpecialID] IS NOT NULL AND s.[SpecialID] IS NOT 
     End Function
 
     Protected Shared Async Function UploadMergeRecordsToTempAsync(atRecords As DbPcsPosSpecial(), scConnection As System.Data.SqlClient.SqlConnection, stTransaction As System.Data.SqlClient.SqlTransaction) As Threading.Tasks.Task
-        Dim tiSource As System.Data.DataTable
-        Dim tiRow As System.Data.DataRow
-        tiSource = CreateBulkMergeTable()
+        Dim dtSource As System.Data.DataTable
+        Dim drRow As System.Data.DataRow
+        dtSource = CreateBulkMergeTable()
         Try
 
             For Each tRecord In atRecords
-                tiRow = tiSource.NewRow
-                tRecord.SetRowMerge(tiRow)
-                tiSource.Rows.Add(tiRow)
+                drRow = dtSource.NewRow
+                tRecord.SetRowMerge(drRow)
+                dtSource.Rows.Add(drRow)
             Next
             Using sbcUpload As New System.Data.SqlClient.SqlBulkCopy(scConnection, Data.SqlClient.SqlBulkCopyOptions.Default, stTransaction)
                 sbcUpload.DestinationTableName = "#Source"
-                For Each aColumn As System.Data.DataColumn In tiSource.Columns
+                For Each aColumn As System.Data.DataColumn In dtSource.Columns
                     sbcUpload.ColumnMappings.Add(New SqlClient.SqlBulkCopyColumnMapping(aColumn.ColumnName, aColumn.ColumnName))
                 Next
 
-                Await sbcUpload.WriteToServerAsync(tiSource)
+                Await sbcUpload.WriteToServerAsync(dtSource)
             End Using
         Finally
-            If tiSource IsNot Nothing Then
-                CType(tiSource, IDisposable).Dispose()
+            If dtSource IsNot Nothing Then
+                CType(dtSource, IDisposable).Dispose()
             End If
         End Try
     End Function

@@ -464,20 +464,20 @@ Public Class DbPcsPosSpecialProduct
 	End Function
 	
 	Protected Shared Function LoadFromCommand(scCommand As SqlCommand) As DbPcsPosSpecialProduct
-		Dim om_PosSpecialProduct As DbPcsPosSpecialProduct = Nothing
+		Dim oRecord As DbPcsPosSpecialProduct = Nothing
 		
 		' Execute the reader and iterate through the returned rows
 		Using drReader As SqlDataReader = scCommand.ExecuteReader()
 			Try
 				If drReader.Read() Then
-					om_PosSpecialProduct = New DbPcsPosSpecialProduct(drReader)
+					oRecord = New DbPcsPosSpecialProduct(drReader)
 				End If
 			Finally
 				drReader.Close()
 			End Try
 		End Using
 		
-		Return om_PosSpecialProduct
+		Return oRecord
 	End Function
 	
 	Protected Shared Function LoadFromCommandList(scCommand As SqlCommand) As List(Of DbPcsPosSpecialProduct)
@@ -918,20 +918,20 @@ Public Class DbPcsPosSpecialProduct
 	End Function
 	
 	Protected Shared Async Function LoadFromCommandAsync(scCommand As SqlCommand) As Task(Of DbPcsPosSpecialProduct)
-		Dim om_PosSpecialProduct As DbPcsPosSpecialProduct = Nothing
+		Dim oRecord As DbPcsPosSpecialProduct = Nothing
 		
 		' Execute the reader and iterate through the returned rows
 		Using drReader As SqlDataReader = Await scCommand.ExecuteReaderAsync()
 			Try
 				If Await drReader.ReadAsync() Then
-					om_PosSpecialProduct = New DbPcsPosSpecialProduct(drReader)
+					oRecord = New DbPcsPosSpecialProduct(drReader)
 				End If
 			Finally
 				drReader.Close()
 			End Try
 		End Using
 		
-		Return om_PosSpecialProduct
+		Return oRecord
 	End Function
 	
 	Protected Shared Async Function LoadFromCommandListAsync(scCommand As SqlCommand) As Task(Of List(Of DbPcsPosSpecialProduct))

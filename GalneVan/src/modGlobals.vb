@@ -121,7 +121,7 @@ Module modGlobals
 
         Log.LogDebug($"PrintReceipt({e.Type}) in POS")
 
-        Using itl As New TraceObject
+        Using toTrace As New TraceObject
             Try
                 Dim aReceiptToPrint As New List(Of String)
 
@@ -146,7 +146,7 @@ Module modGlobals
                         PosHardware.ReceiptPrint1(aReceiptToPrint, Nothing, g_objDisplayManager.PrimaryForm)
                 End Select
             Catch ex As Exception
-                itl.Exception(ex)
+                toTrace.Exception(ex)
             End Try
         End Using
     End Sub

@@ -38,7 +38,7 @@ Module modMain
     <STAThread>
     Public Sub Main()
 
-        Using itl As New TraceObject
+        Using toTrace As New TraceObject
             Try
                 Application.EnableVisualStyles()
 
@@ -97,7 +97,7 @@ Module modMain
                         Settings = clsSettings.LoadSettings()
                     Catch ex As Exception
                         Log.LogError("Error loading settings", ex)
-                        itl.Exception(ex)
+                        toTrace.Exception(ex)
 
                         If MsgBox("Settings failed to load." & vbCrLf & vbCrLf &
                                 "Do you want to reconfigure application?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "Configuration Error") = MsgBoxResult.Yes Then
@@ -247,7 +247,7 @@ Module modMain
 
             Catch ex As Exception
                 Log.LogError("Error in main routine", ex)
-                itl.Exception(ex)
+                toTrace.Exception(ex)
             Finally
                 ' Also runs on every early Exit Sub, so the file log listener is removed and
                 ' disposed whenever it was created.
@@ -291,7 +291,7 @@ Module modMain
     '''Start up POS front end
     ''' </summary>
     Private Sub StartupFrontEnd()
-        Using itl As New TraceObject
+        Using toTrace As New TraceObject
             ' Devices open in this order after PosHardware.Initialize. The watchdog starts only
             ' after every device has been opened, and EFTPOS after that.
             m_objSplash.SetLoadingState("Initializing Driver System...", 10)
@@ -352,7 +352,7 @@ Module modMain
                         g_objEFTPOS = New EftposProviderLinklyTCP
                 End Select
             Catch ex As Exception
-                itl.Exception(ex)
+                toTrace.Exception(ex)
                 Log.LogError("Error loading EFTPOS module.", ex)
                 MsgBox($"Failed to load EFTPOS module: {ex.GetType.Name} - {ex.Message}", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "EFTPOS Error")
             End Try
@@ -389,7 +389,7 @@ Module modMain
                     ' the hardware.
                     Application.Run(PCSContext)
                 Catch ex As Exception
-                    itl.Exception(ex)
+                    toTrace.Exception(ex)
                     Log.LogFatal("Fatal error in application.", ex)
                     ApplicationMessager.OnApplicationError(ex)
 
@@ -462,7 +462,7 @@ Module modMain
     ''' from scratch, so new levels and tags take effect.
     ''' </summary>
     Private Sub EventHandlerAppConfigChanged()
-        Using itl As New TraceObject
+        Using toTrace As New TraceObject
             '=== LOAD CONFIG ===
             g_strConnectionString = Settings.ConnectionString
             Config.LoadConfig(g_strConnectionString)
@@ -542,7 +542,7 @@ Module modMain
                         g_objEFTPOS = New EftposProviderLinklyTCP
                 End Select
             Catch ex As Exception
-                itl.Exception(ex)
+                toTrace.Exception(ex)
                 Log.LogError("Error loading EFTPOS module.", ex)
                 MsgBox($"Failed to load EFTPOS module: {ex.GetType.Name} - {ex.Message}", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "EFTPOS Error")
             End Try
@@ -551,7 +551,7 @@ Module modMain
 
     Private Function TestDatabaseConnection(intTimeoutSec As Integer) As Boolean
 
-        Using itl As New TraceObject
+        Using toTrace As New TraceObject
             Try
                 ' The builder overrides only ConnectTimeout. An unparseable string falls back to
                 ' the raw one, so the failure surfaces below and returns False.
@@ -618,7 +618,7 @@ Module modMain
         End Sub
 
         Public Sub Unload()
-            Using itl As New TraceObject
+            Using toTrace As New TraceObject
                 PosHardware.Unload()
             End Using
         End Sub
@@ -629,7 +629,7 @@ Module modMain
         ''' </summary>
         Protected Overrides Sub ExitThreadCore()
 
-            Using itl As New TraceObject
+            Using toTrace As New TraceObject
                 Unload()
 
                 MyBase.ExitThreadCore()
