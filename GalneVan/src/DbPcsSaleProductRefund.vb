@@ -199,11 +199,11 @@ Public Class DbPcsSaleProductRefund
     Protected Sub SetParamsInsert(scCommand As SqlCommand)
         ' Positions follow the Add order in CreateInsert. The key is not inserted; it is read
         ' back through OUTPUT INSERTED.
-        scCommand.Parameters(0).Value = CInt(m_intSaleID)
-        scCommand.Parameters(1).Value = CInt(m_intSaleProductID)
-        ' RefundReason must not be Nothing when saved. CStr(Nothing) stays Nothing, and a
-        ' parameter whose Value is Nothing is sent as not supplied, so the command fails.
-        scCommand.Parameters(2).Value = CStr(m_strRefundReason)
+        scCommand.Parameters(0).Value = m_intSaleID
+        scCommand.Parameters(1).Value = m_intSaleProductID
+        ' RefundReason must not be Nothing when saved. A parameter whose Value is Nothing is
+        ' sent as not supplied, so the command fails.
+        scCommand.Parameters(2).Value = m_strRefundReason
     End Sub
     ''' <summary>
     ''' Sets the UPDATE command parameters
@@ -211,17 +211,17 @@ Public Class DbPcsSaleProductRefund
     ''' <param name="scCommand">Command</param>
     Protected Sub SetParamsUpdate(scCommand As SqlCommand)
         ' Positions follow CreateUpdate, where the key parameter is added first.
-        scCommand.Parameters(0).Value = CInt(m_intSaleProductRefundID)
-        scCommand.Parameters(1).Value = CInt(m_intSaleID)
-        scCommand.Parameters(2).Value = CInt(m_intSaleProductID)
-        scCommand.Parameters(3).Value = CStr(m_strRefundReason)
+        scCommand.Parameters(0).Value = m_intSaleProductRefundID
+        scCommand.Parameters(1).Value = m_intSaleID
+        scCommand.Parameters(2).Value = m_intSaleProductID
+        scCommand.Parameters(3).Value = m_strRefundReason
     End Sub
     ''' <summary>
     ''' Sets the DELETE command parameters
     ''' </summary>
     ''' <param name="scCommand">Command</param>
     Protected Sub SetParamsDelete(scCommand As SqlCommand)
-        scCommand.Parameters(0).Value = CInt(m_intSaleProductRefundID)
+        scCommand.Parameters(0).Value = m_intSaleProductRefundID
     End Sub
 
     ''' <summary>
@@ -232,11 +232,11 @@ Public Class DbPcsSaleProductRefund
         ' Positions follow CreateBulkMergeTable. The dirty flag fills __MODIFIED__, which
         ' decides whether a matched row is updated. A new record that was never changed
         ' uploads 0 but is still inserted.
-        drRow(0) = CInt(m_intSaleProductRefundID)
-        drRow(1) = CInt(m_intSaleID)
-        drRow(2) = CInt(m_intSaleProductID)
-        drRow(3) = CStr(m_strRefundReason)
-        drRow(4) = CBool(m_blnIsDirty)
+        drRow(0) = m_intSaleProductRefundID
+        drRow(1) = m_intSaleID
+        drRow(2) = m_intSaleProductID
+        drRow(3) = m_strRefundReason
+        drRow(4) = m_blnIsDirty
     End Sub
 
     ''' <summary>
@@ -244,7 +244,7 @@ Public Class DbPcsSaleProductRefund
     ''' </summary>
     ''' <param name="drRow">Row to set</param>
     Protected Sub SetRowDelete(drRow As DataRow)
-        drRow(0) = CInt(m_intSaleProductRefundID)
+        drRow(0) = m_intSaleProductRefundID
     End Sub
 
     ''' <summary>
