@@ -841,8 +841,7 @@ Public Class DbPcsCalendar
                 End Using
             End Using
             Using scDelete As SqlCommand = CreateBulkDelete(scConnection, stTransaction)
-                Dim intRowsEffected As Integer = Await scDelete.ExecuteNonQueryAsync()
-                Return intRowsEffected
+                Return Await scDelete.ExecuteNonQueryAsync()
             End Using
         Catch oEx As Exception
             oException = oEx

@@ -495,8 +495,7 @@ Public Class DbPcsOperator
         ByVal scConnection As SqlConnection,
         Optional ByVal stTransaction As SqlTransaction = Nothing
     ) As Integer
-        Dim intResult As Integer = BulkDelete(lstRecords.ToArray(), scConnection, stTransaction)
-        Return intResult
+        Return BulkDelete(lstRecords.ToArray(), scConnection, stTransaction)
     End Function
 
 #End Region
@@ -1218,8 +1217,7 @@ Public Class DbPcsOperator
         ByVal scConnection As SqlConnection,
         Optional ByVal stTransaction As SqlTransaction = Nothing
     ) As Task(Of Integer)
-        Dim intResult As Integer = Await BulkDeleteAsync(lstRecords.ToArray(), scConnection, stTransaction)
-        Return intResult
+        Return Await BulkDeleteAsync(lstRecords.ToArray(), scConnection, stTransaction)
     End Function
 
     ''' <summary>

@@ -1011,8 +1011,7 @@ Public Class DbPcsPosButtons
             End Using
 
             Using scMerge As SqlCommand = CreateBulkDelete(scConnection, stTransaction)
-                Dim result As Integer = Await scMerge.ExecuteNonQueryAsync()
-                Return result
+                Return Await scMerge.ExecuteNonQueryAsync()
             End Using
         Catch ex As Exception
             exError = ex

@@ -89,8 +89,7 @@ Partial Public Class DbPcsSaleProduct
       Using cmdToExecute As SqlCommand = CreateCount(Nothing, Nothing, scConnection, stTransaction)
          ' The scalar result is converted with CInt, so a value beyond the Integer range raises an
          ' OverflowException.
-         Dim intCount As Integer = CInt(Await LoadFromScalarAsync(cmdToExecute))
-         Return intCount
+         Return CInt(Await LoadFromScalarAsync(cmdToExecute))
       End Using
    End Function
 #End Region
