@@ -473,24 +473,24 @@ Public Class DbPcsPosLoyaltyCard
 		' Only one #Source can exist per connection, so a bulk call fails while an earlier
 		' #Source is still there. __RecordIndex__ sits between Notes and __MODIFIED__ and is
 		' filled by the server, counting from 0. It has no column in the upload table.
-		Dim sbCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER, [CardNumber] VARCHAR(MAX), [CardActive] BIT, [CardBalance] BIGINT, [CardCreatedDate] DATETIME, [CardIssuedDate] DATETIME, [CustomerID] INT, [Notes] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER, [CardNumber] VARCHAR(MAX), [CardActive] BIT, [CardBalance] BIGINT, [CardCreatedDate] DATETIME, [CardIssuedDate] DATETIME, [CustomerID] INT, [Notes] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			scCommand.ExecuteNonQuery()
 		End Using
 	End Sub
 
 	Protected Shared Sub CreateDeleteSourceTempTable(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction)
-		Dim sbCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER)"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER)"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			scCommand.ExecuteNonQuery()
 		End Using
 	End Sub
 
 	Protected Shared Sub DropSourceTempTable(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction)
-		Dim sbCommand As String = "DROP TABLE [#Source]"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "DROP TABLE [#Source]"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			scCommand.ExecuteNonQuery()
 		End Using
@@ -560,15 +560,15 @@ Public Class DbPcsPosLoyaltyCard
 	End Function
 
 	Protected Shared Function CreateCount(astrWhere As String(), aspParams As SqlClient.SqlParameter(), scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "SELECT COUNT(*)" & vbCrLf &
+		Dim strCommand As String = "SELECT COUNT(*)" & vbCrLf &
 			"FROM [PosLoyaltyCards]"
 
 		' Each condition is wrapped in parentheses and joined with AND, so {"A = 1", "B = 2"}
 		' gives WHERE (A = 1) AND (B = 2) on two lines. Conditions are inserted as SQL text,
 		' so values belong in aspParams.
-		If astrWhere IsNot Nothing AndAlso astrWhere.Length > 0 Then sbCommand &= vbCrLf & "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
+		If astrWhere IsNot Nothing AndAlso astrWhere.Length > 0 Then strCommand &= vbCrLf & "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
 
-		Dim scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 		scCommand.CommandTimeout = SQLTIMEOUT
 		If aspParams IsNot Nothing AndAlso aspParams.Length > 0 Then scCommand.Parameters.AddRange(aspParams)
 		Return scCommand
@@ -579,27 +579,27 @@ Public Class DbPcsPosLoyaltyCard
 	End Function
 
 	Protected Shared Function CreateSelect(astrWhere As String(), aspParams As SqlClient.SqlParameter(), astrSort As String(), intLimit As Integer, scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String
+		Dim strCommand As String
 		' A negative limit means no TOP clause. A limit of 0 gives TOP (0), which returns no
 		' rows.
-		If intLimit < 0 Then sbCommand = "SELECT " Else sbCommand = "SELECT TOP (" & intLimit & ") "
-		sbCommand &= "[CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes]" & vbCrLf &
+		If intLimit < 0 Then strCommand = "SELECT " Else strCommand = "SELECT TOP (" & intLimit & ") "
+		strCommand &= "[CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes]" & vbCrLf &
 			"FROM [PosLoyaltyCards]"
 
-		If astrWhere IsNot Nothing AndAlso astrWhere.Length > 0 Then sbCommand &= vbCrLf & "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
-		If astrSort IsNot Nothing AndAlso astrSort.Length > 0 Then sbCommand &= vbCrLf & "ORDER BY " & String.Join(", ", astrSort)
+		If astrWhere IsNot Nothing AndAlso astrWhere.Length > 0 Then strCommand &= vbCrLf & "WHERE (" & String.Join(")" & vbCrLf & "AND (", astrWhere) & ")"
+		If astrSort IsNot Nothing AndAlso astrSort.Length > 0 Then strCommand &= vbCrLf & "ORDER BY " & String.Join(", ", astrSort)
 
-		Dim scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 		scCommand.CommandTimeout = SQLTIMEOUT
 		If aspParams IsNot Nothing AndAlso aspParams.Length > 0 Then scCommand.Parameters.AddRange(aspParams)
 		Return scCommand
 	End Function
 
 	Protected Shared Function CreateInsert(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "INSERT INTO [PosLoyaltyCards] ([CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes])" & vbCrLf &
+		Dim strCommand As String = "INSERT INTO [PosLoyaltyCards] ([CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes])" & vbCrLf &
 			"VALUES (@CardID, @CardNumber, @CardActive, @CardBalance, @CardCreatedDate, @CardIssuedDate, @CustomerID, @Notes)"
 
-		Dim scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+		Dim scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
 		With scCommand.Parameters
 			.Add("@CardID", SqlDbType.UniqueIdentifier)
 			' CardNumber is sent as non-Unicode VarChar, while Notes is sent as NVarChar.
@@ -618,11 +618,11 @@ Public Class DbPcsPosLoyaltyCard
 	End Function
 
 	Protected Shared Function CreateUpdate(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "UPDATE [PosLoyaltyCards]" & vbCrLf &
+		Dim strCommand As String = "UPDATE [PosLoyaltyCards]" & vbCrLf &
 			"SET [CardNumber] = @CardNumber, [CardActive] = @CardActive, [CardBalance] = @CardBalance, [CardCreatedDate] = @CardCreatedDate, [CardIssuedDate] = @CardIssuedDate, [CustomerID] = @CustomerID, [Notes] = @Notes" & vbCrLf &
 			"WHERE ([CardID] = @CardID)"
 
-		Dim scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+		Dim scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
 		With scCommand.Parameters
 			.Add("@CardID", SqlDbType.UniqueIdentifier)
 			.Add("@CardNumber", SqlDbType.VarChar)
@@ -637,27 +637,27 @@ Public Class DbPcsPosLoyaltyCard
 	End Function
 
 	Protected Shared Function CreateDelete(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "DELETE FROM [PosLoyaltyCards]" & vbCrLf &
+		Dim strCommand As String = "DELETE FROM [PosLoyaltyCards]" & vbCrLf &
 			"WHERE [CardID] = @CardID"
-		Dim scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+		Dim scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
 		scCommand.Parameters.Add("@CardID", SqlDbType.UniqueIdentifier)
 		Return scCommand
 	End Function
 
 	Protected Shared Function CreateBulkMerge(blnInsert As Boolean, blnUpdate As Boolean, blnDelete As Boolean, astrPartitionFields As String(), scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf &
+		Dim strCommand As String = "DECLARE @Output TABLE([__Action__] NVARCHAR(10), [__RecordIndex__] BIGINT);" & vbCrLf &
 			"MERGE INTO [PosLoyaltyCards] AS d" & vbCrLf &
 			"USING [#Source] AS s" & vbCrLf &
 			"ON (((d.[CardID] IS NOT NULL AND s.[CardID] IS NOT NULL AND d.[CardID] = s.[CardID]) OR (d.[CardID] IS NULL AND s.[CardID] IS NULL)))" & vbCrLf
 
 		' When partition fields are given, each one adds an equality between target and
 		' source. Names are bracket-escaped. The calls in this class pass Nothing.
-		If astrPartitionFields IsNot Nothing AndAlso astrPartitionFields.Length > 0 Then sbCommand &= "AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField As String) ("d." & EscapeSqlName(strField) & " = s." & EscapeSqlName(strField))).ToArray()) & ")" & vbCrLf
+		If astrPartitionFields IsNot Nothing AndAlso astrPartitionFields.Length > 0 Then strCommand &= "AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField As String) ("d." & EscapeSqlName(strField) & " = s." & EscapeSqlName(strField))).ToArray()) & ")" & vbCrLf
 
 		If blnInsert Then
-			sbCommand &= "WHEN NOT MATCHED BY TARGET" & vbCrLf
-			sbCommand &= "    THEN INSERT ([CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes])" & vbCrLf
-			sbCommand &= "    VALUES (s.[CardID], s.[CardNumber], s.[CardActive], s.[CardBalance], s.[CardCreatedDate], s.[CardIssuedDate], s.[CustomerID], s.[Notes])" & vbCrLf
+			strCommand &= "WHEN NOT MATCHED BY TARGET" & vbCrLf
+			strCommand &= "    THEN INSERT ([CardID], [CardNumber], [CardActive], [CardBalance], [CardCreatedDate], [CardIssuedDate], [CustomerID], [Notes])" & vbCrLf
+			strCommand &= "    VALUES (s.[CardID], s.[CardNumber], s.[CardActive], s.[CardBalance], s.[CardCreatedDate], s.[CardIssuedDate], s.[CustomerID], s.[Notes])" & vbCrLf
 		End If
 
 		If blnDelete Then
@@ -665,36 +665,36 @@ Public Class DbPcsPosLoyaltyCard
 				' This limits deletion to target rows whose field equals a parameter named @
 				' followed by the raw field name. Those parameters must be added to the
 				' command before it runs.
-				sbCommand &= "WHEN NOT MATCHED BY SOURCE AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField As String) ("d." & EscapeSqlName(strField) & " = @" & strField)).ToArray()) & ")" & vbCrLf
+				strCommand &= "WHEN NOT MATCHED BY SOURCE AND (" & String.Join(") AND (", astrPartitionFields.Select(Function(strField As String) ("d." & EscapeSqlName(strField) & " = @" & strField)).ToArray()) & ")" & vbCrLf
 			Else
-				sbCommand &= "WHEN NOT MATCHED BY SOURCE" & vbCrLf
+				strCommand &= "WHEN NOT MATCHED BY SOURCE" & vbCrLf
 			End If
-			sbCommand &= "    THEN DELETE" & vbCrLf
+			strCommand &= "    THEN DELETE" & vbCrLf
 		End If
 
 		If blnUpdate Then
 			' Matched rows are updated only when the uploaded __MODIFIED__ flag, taken from
 			' the record's dirty state, is 1. Clean records in a Sync are neither updated nor
 			' counted.
-			sbCommand &= "WHEN MATCHED AND " & EscapeSqlName(BULK_MERGE_MODIFIED_FLAG_FIELD) & " = 1" & vbCrLf
-			sbCommand &= "    THEN UPDATE SET d.[CardNumber] = s.[CardNumber], d.[CardActive] = s.[CardActive], d.[CardBalance] = s.[CardBalance], d.[CardCreatedDate] = s.[CardCreatedDate], d.[CardIssuedDate] = s.[CardIssuedDate], d.[CustomerID] = s.[CustomerID], d.[Notes] = s.[Notes]" & vbCrLf
+			strCommand &= "WHEN MATCHED AND " & EscapeSqlName(BULK_MERGE_MODIFIED_FLAG_FIELD) & " = 1" & vbCrLf
+			strCommand &= "    THEN UPDATE SET d.[CardNumber] = s.[CardNumber], d.[CardActive] = s.[CardActive], d.[CardBalance] = s.[CardBalance], d.[CardCreatedDate] = s.[CardCreatedDate], d.[CardIssuedDate] = s.[CardIssuedDate], d.[CustomerID] = s.[CustomerID], d.[Notes] = s.[Notes]" & vbCrLf
 		End If
 
 		' $action yields INSERT, UPDATE or DELETE, and ProcessMerge lowercases it before
 		' counting. For deleted rows s.[__RecordIndex__] is NULL because there is no source
 		' row. The output is collected in the table variable and returned by the final SELECT.
-		sbCommand &= "OUTPUT $action, s.[__RecordIndex__] INTO @Output;" & vbCrLf
-		sbCommand &= "SELECT * FROM @Output"
+		strCommand &= "OUTPUT $action, s.[__RecordIndex__] INTO @Output;" & vbCrLf
+		strCommand &= "SELECT * FROM @Output"
 
-		Return New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+		Return New SqlClient.SqlCommand(strCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
 	End Function
 
 	Protected Shared Function CreateBulkDelete(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
-		Dim sbCommand As String = "DELETE d" & vbCrLf &
+		Dim strCommand As String = "DELETE d" & vbCrLf &
 			"FROM [PosLoyaltyCards] d" & vbCrLf &
 			"INNER JOIN [#Source] s ON (((d.[CardID] IS NOT NULL AND s.[CardID] IS NOT NULL AND d.[CardID] = s.[CardID]) OR (d.[CardID] IS NULL AND s.[CardID] IS NULL)))"
 
-		Return New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
+		Return New SqlClient.SqlCommand(strCommand, scConnection, stTransaction) With {.CommandTimeout = SQLTIMEOUT}
 	End Function
 
 	''' <summary>
@@ -948,24 +948,24 @@ Public Class DbPcsPosLoyaltyCard
 	End Function
 
 	Protected Shared Async Function CreateMergeSourceTempTableAsync(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As Task
-		Dim sbCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER, [CardNumber] VARCHAR(MAX), [CardActive] BIT, [CardBalance] BIGINT, [CardCreatedDate] DATETIME, [CardIssuedDate] DATETIME, [CustomerID] INT, [Notes] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER, [CardNumber] VARCHAR(MAX), [CardActive] BIT, [CardBalance] BIGINT, [CardCreatedDate] DATETIME, [CardIssuedDate] DATETIME, [CustomerID] INT, [Notes] NVARCHAR(MAX), [__RecordIndex__] BIGINT IDENTITY(0, 1), [__MODIFIED__] BIT NOT NULL)"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			Await scCommand.ExecuteNonQueryAsync()
 		End Using
 	End Function
 
 	Protected Shared Async Function CreateDeleteSourceTempTableAsync(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As Task
-		Dim sbCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER)"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "CREATE TABLE [#Source] ([CardID] UNIQUEIDENTIFIER)"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			Await scCommand.ExecuteNonQueryAsync()
 		End Using
 	End Function
 
 	Protected Shared Async Function DropSourceTempTableAsync(scConnection As SqlClient.SqlConnection, stTransaction As SqlClient.SqlTransaction) As Task
-		Dim sbCommand As String = "DROP TABLE [#Source]"
-		Using scCommand As New SqlClient.SqlCommand(sbCommand, scConnection, stTransaction)
+		Dim strCommand As String = "DROP TABLE [#Source]"
+		Using scCommand As New SqlClient.SqlCommand(strCommand, scConnection, stTransaction)
 			scCommand.CommandTimeout = SQLTIMEOUT
 			Await scCommand.ExecuteNonQueryAsync()
 		End Using
