@@ -23,9 +23,9 @@ Public Class frmConfigPrinterEvvazoRM5800
             End Get
         End Property
 
-        Public Sub New(ByVal scmValue As FontSize, ByVal strText As String)
+        Public Sub New(ByVal fsValue As FontSize, ByVal strText As String)
 
-            _Value = scmValue
+            _Value = fsValue
             _Text = strText
 
         End Sub

@@ -222,7 +222,7 @@ Public Class frmPopupProcessInvoice
 
                 Using frmTender As New frmPopupTender(m_decAmount, objSale.fldSaleID)
                     If (frmTender.ShowDialog(g_objDisplayManager.PrimaryForm) = Windows.Forms.DialogResult.OK) Then
-                        Dim aryPayments As Dictionary(Of Long, Decimal) = frmTender.GetPaymentList()
+                        Dim dicPayments As Dictionary(Of Long, Decimal) = frmTender.GetPaymentList()
                         Dim aryFees() As frmPopupTender.Surcharge = frmTender.GetSurcharges()
                         Dim decTotalSurcharges As Decimal
                         Using objConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -242,7 +242,7 @@ Public Class frmPopupProcessInvoice
                                 objSale.Save(objConnection, Nothing)
                             End If
 
-                            SavePaymentInfo(objSale.fldSaleID, aryPayments, objConnection)
+                            SavePaymentInfo(objSale.fldSaleID, dicPayments, objConnection)
                             CompleteSale(objSale.fldSaleID, objConnection)
                             MarkItemsAsSoldAndReduceStock(objSale.fldSaleID, objConnection, Nothing)
                             objConnection.Close()

@@ -36,15 +36,15 @@ Public Class frmPopupProductSearch
         Dim strColumns() As String
         Dim pdfColumn As ProductDisplayColumn
 
-        Dim lstColumns As Dictionary(Of String, ProductDisplayColumn) = GenerateColumnDictionary()
+        Dim dicColumns As Dictionary(Of String, ProductDisplayColumn) = GenerateColumnDictionary()
         Me.pdceProducts.Columns.Clear()
         ' Each config entry is "DataMember" or "DataMember|flag". For example, "Description|1"
         ' adds an editable description column and "Grade" keeps the default editability. Names not
         ' in the dictionary are skipped, and column order follows the config.
         For Each strEachColumn As String In modGlobals.Config.ProductQueryFields
             strColumns = strEachColumn.Split("|"c)
-            If lstColumns.ContainsKey(strColumns(0)) Then
-                pdfColumn = lstColumns(strColumns(0))
+            If dicColumns.ContainsKey(strColumns(0)) Then
+                pdfColumn = dicColumns(strColumns(0))
                 If strColumns.Length > 1 Then
                     ' Any flag other than "1" makes the column read-only.
                     pdfColumn.Editable = (strColumns(1) = "1")

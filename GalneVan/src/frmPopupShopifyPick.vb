@@ -350,7 +350,7 @@ Public Class frmPopupShopifyPick
           ' OK is the only result that takes payment; every other result cancels the sale.
           Case Windows.Forms.DialogResult.OK
             'Get payment list and surcharge list
-            Dim lstPayments As Dictionary(Of Long, Decimal) = ftTender.GetPaymentList()
+            Dim dicPayments As Dictionary(Of Long, Decimal) = ftTender.GetPaymentList()
             Dim surcharge As frmPopupTender.Surcharge() = ftTender.GetSurcharges()
 
             Using scConnection As New SqlConnection(g_strConnectionString)
@@ -383,7 +383,7 @@ Public Class frmPopupShopifyPick
 
               ' Payments are saved before the sale is completed and stock is reduced, all on this
               ' one connection.
-              SavePaymentInfo(salSale.SaleID, lstPayments, scConnection)
+              SavePaymentInfo(salSale.SaleID, dicPayments, scConnection)
               CompleteSale(salSale.SaleID, scConnection)
               MarkItemsAsSoldAndReduceStock(salSale.SaleID, scConnection, Nothing)
               blnSaleCompleted = True

@@ -639,21 +639,21 @@ Public Class frmSaleSalesScreenMenu
                         ' ***************************
                         ' * Prepare an empty payment list.
                         ' ***************************
-                        Dim lstPayments As New Dictionary(Of Long, Decimal)
+                        Dim dicPayments As New Dictionary(Of Long, Decimal)
                         ' Every payment type is recorded with 0, so the sale has an entry for each
                         ' type even though nothing was taken.
                         Using objDBCon As New SqlConnection(g_strConnectionString)
                             objDBCon.Open()
 
                             For Each kvpPayment As KeyValuePair(Of Long, String) In DbPcsPayment.GetPaymentsDictionary(True, objDBCon)
-                                lstPayments.Add(kvpPayment.Key, 0D)
+                                dicPayments.Add(kvpPayment.Key, 0D)
                             Next
 
                             objDBCon.Close()
                         End Using
 
                         ' save all the payments
-                        BusinessLogic.SavePaymentInfo(SaleID, lstPayments)
+                        BusinessLogic.SavePaymentInfo(SaleID, dicPayments)
 
                         ' Hande the giftcard programs
                         For Each dr As dtSaleLinesRow In m_dtSaleLines
@@ -758,10 +758,10 @@ Public Class frmSaleSalesScreenMenu
                         ' *********************
                         ' * Fetch all the completed payments.
                         ' *********************
-                        Dim lstPayments As Dictionary(Of Long, Decimal) = frmPopup.GetPaymentList()
+                        Dim dicPayments As Dictionary(Of Long, Decimal) = frmPopup.GetPaymentList()
 
                         ' save all the payments
-                        BusinessLogic.SavePaymentInfo(SaleID, lstPayments)
+                        BusinessLogic.SavePaymentInfo(SaleID, dicPayments)
 
                         ' Handle the giftcard programs
                         For Each dr As dtSaleLinesRow In m_dtSaleLines
