@@ -121,9 +121,9 @@ Public Class frmPopupSelectPaymentsTransaction
             ' Remove the non-EFTPOS paymets from the list
             lstPpt.RemoveAll(Function(ppt As DbPcsPosPaymentsTransaction) Not dicEftposTypes.ContainsKey(ppt.TransactionPaymentID))
 
-            For Each TPPT As DbPcsPosPaymentsTransaction In lstPpt
-                If dicEftposTypes.ContainsKey(TPPT.TransactionPaymentID) Then
-                    lstDisplay.Add(New DisplayModel(TPPT, dicEftposTypes(TPPT.TransactionPaymentID)))
+            For Each pptTransaction As DbPcsPosPaymentsTransaction In lstPpt
+                If dicEftposTypes.ContainsKey(pptTransaction.TransactionPaymentID) Then
+                    lstDisplay.Add(New DisplayModel(pptTransaction, dicEftposTypes(pptTransaction.TransactionPaymentID)))
                 End If
             Next
 
