@@ -162,9 +162,7 @@ Public Class frmPopupPaymentLoyaltyApp
             Log.LogDebug("Loyaltyapp form: Checking for transaction complete")
             ' Any status other than Completed returns to the QR page so the cashier can check
             ' again.
-            Dim tsTransactionStatus As TransactionStatusEnum = Await GetTransactionStatus()
-
-            If tsTransactionStatus = TransactionStatusEnum.Complete Then
+            If Await GetTransactionStatus() = TransactionStatusEnum.Complete Then
                 Log.LogDebug("Loyaltyapp form: Transaction is complete!")
                 DialogResult = DialogResult.OK
             Else

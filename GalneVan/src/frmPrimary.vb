@@ -1391,9 +1391,8 @@ Public Class frmPrimary
                     saleReceiptLines = ReceiptProcessor.Process(New ShiftEndReceiptData(cnnConnection, lngID, g_intOperatorCode, "Shift Receipt"), cnnConnection, "Shift Receipt", PosHardware.PrinterWidthChars1, Config.WeightDecimalPlaces, False)
 
                     'Ask to print
-                    Dim result As MsgBoxResult = MsgBox("Print to printer (yes) or bitmap (no)?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, "Shift Print")
                     ' Cancel falls through the Select without printing or saving.
-                    Select Case result
+                    Select Case MsgBox("Print to printer (yes) or bitmap (no)?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, "Shift Print")
 
                         Case MsgBoxResult.Yes
 

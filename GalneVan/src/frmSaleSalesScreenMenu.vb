@@ -1331,9 +1331,8 @@ Public Class frmSaleSalesScreenMenu
             UsesScanner = False
 
             ' * Cancel the current sale.
-            Dim nResult = MsgBox("Are you sure you want to cancel this sale?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Cancel Sale")
             ' The sale is cancelled only after Yes.
-            If nResult = vbYes Then
+            If MsgBox("Are you sure you want to cancel this sale?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Cancel Sale") = vbYes Then
                 AbortSale()
                 g_objDisplayManager.ShowPrimaryForm(New frmSaleSalesScreenMenuBegin() With {.IgnoreIncompleteSales = True})
 

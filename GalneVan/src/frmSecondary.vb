@@ -268,9 +268,7 @@ Public Class frmSecondary
                     ' Index 0 is the tick signal and index 1 is the exit request. When both are
                     ' set, WaitAny returns the lowest index, so a pending tick is handled before
                     ' exiting.
-                    Dim i = WaitHandle.WaitAny(New WaitHandle() {areSignal, mreExit})
-
-                    If i = 0 Then
+                    If WaitHandle.WaitAny(New WaitHandle() {areSignal, mreExit}) = 0 Then
                         'display next advert
                         NextAdvert()
                     Else
