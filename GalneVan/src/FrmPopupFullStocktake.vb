@@ -318,14 +318,14 @@ Public Class frmPopupFullStocktake
                 Else
                     ' If product is not traceable, add quantity # of entries.
                     ' If product quantity isn't specified, add one entry.
-                    Dim dPricePerUnit = m_decWeight.GetValueOrDefault() / CDec(m_intQuantity.GetValueOrDefault(1))
+                    Dim decWeightPerUnit = m_decWeight.GetValueOrDefault() / CDec(m_intQuantity.GetValueOrDefault(1))
                     Dim strSerial = If(m_lngSerialNumber?.ToString(),
                                        DateTime.Now.ToString("yyddMMHHmmssfffff"))
 
                     ' Each unit is saved as its own record with quantity 1 and its share of the
                     ' weight.
                     For i As Integer = 1 To m_intQuantity.GetValueOrDefault(1)
-                        AddStocktakeRecord(m_lngLocationID, m_strScannedBarcode, m_pSelectedProduct, 1, dPricePerUnit, strSerial & i)
+                        AddStocktakeRecord(m_lngLocationID, m_strScannedBarcode, m_pSelectedProduct, 1, decWeightPerUnit, strSerial & i)
                     Next
                 End If
 
@@ -430,7 +430,7 @@ Public Class frmPopupFullStocktake
                 Else
                     ' If product is not traceable, add quantity # of entries.
                     ' If product quantity isn't specified, add one entry.
-                    Dim dPricePerUnit = m_decWeight.GetValueOrDefault() / CDec(m_intQuantity.GetValueOrDefault(1))
+                    Dim decWeightPerUnit = m_decWeight.GetValueOrDefault() / CDec(m_intQuantity.GetValueOrDefault(1))
                     ' With no serial, a 17-character timestamp is the base. Appending the loop
                     ' index keeps serials in one batch distinct: serial 500 with quantity 3 gives
                     ' 5001, 5002 and 5003.
@@ -438,7 +438,7 @@ Public Class frmPopupFullStocktake
                                        DateTime.Now.ToString("yyddMMHHmmssfffff"))
 
                     For i As Integer = 1 To m_intQuantity.GetValueOrDefault(1)
-                        AddStocktakeRecord(m_lngLocationID, m_strScannedBarcode, m_pSelectedProduct, 1, dPricePerUnit, strSerial & i)
+                        AddStocktakeRecord(m_lngLocationID, m_strScannedBarcode, m_pSelectedProduct, 1, decWeightPerUnit, strSerial & i)
                     Next
                 End If
 
