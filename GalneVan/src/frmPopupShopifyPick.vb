@@ -228,10 +228,10 @@ Public Class frmPopupShopifyPick
       If psopOrder Is Nothing Then Exit Sub
 
       'Kick off the tender process
-      Dim sucSuccess As Boolean = Await TenderOrder(psopOrder)
+      Dim blnSuccess As Boolean = Await TenderOrder(psopOrder)
 
       'Mark the order picked
-      If sucSuccess Then
+      If blnSuccess Then
         ' Only set after payment succeeded; TenderOrder has already stored the SaleID on this
         ' record, and this save adds the completion flag.
         psopOrder.OrderPickComplete = True
