@@ -286,7 +286,7 @@ Public Class frmPopupShopifyPick
     Dim blnTenderedSuccessfully As Boolean
     Dim objTrace As New modPerformance.TraceObject()
     Dim salSale As Sale = Nothing
-    Dim pidSurchargeProduct As Product = Nothing
+    Dim objSurchargeProduct As Product = Nothing
     Dim blnSaleCompleted As Boolean
     Try
       'Clear cache and refresh - this is a significant time where this has failed in the past
@@ -361,16 +361,16 @@ Public Class frmPopupShopifyPick
                 ' If the surcharge PLU is unset or not cached, surcharges are not added as lines,
                 ' but payments are still saved.
                 If Not String.IsNullOrEmpty(Config.SurchargeProductPLU) AndAlso Cache.ProductsByCode.ContainsKey(Config.SurchargeProductPLU) Then
-                  pidSurchargeProduct = Cache.ProductsByCode.Item(Config.SurchargeProductPLU)
+                  objSurchargeProduct = Cache.ProductsByCode.Item(Config.SurchargeProductPLU)
                 End If
 
                 ' Only create row and save if we have a product to represent the surcharge amount
-                If pidSurchargeProduct IsNot Nothing Then
+                If objSurchargeProduct IsNot Nothing Then
 
                   For Each srChargeItem As frmPopupTender.Surcharge In surcharge
                     ' Surcharge lines have zero cost, are not taxable, and are flagged so they can
                     ' be told apart from goods.
-                    Dim slSurchargeRow As New SaleLine(liCounter, pidSurchargeProduct.ProductCode, pidSurchargeProduct.Barcode, 0, 1, srChargeItem.Description, False, 0, srChargeItem.Amount, False, False)
+                    Dim slSurchargeRow As New SaleLine(liCounter, objSurchargeProduct.ProductCode, objSurchargeProduct.Barcode, 0, 1, srChargeItem.Description, False, 0, srChargeItem.Amount, False, False)
                     slSurchargeRow.IsSurchargeRow = True
                     salSale.SaleLines.Add(slSurchargeRow)
                     liCounter += 1
