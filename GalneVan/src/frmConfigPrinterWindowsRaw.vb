@@ -50,14 +50,14 @@ Public Class frmConfigPrinterWindowsRaw
                 cmbPrinterName.Text = Settings.WindowsPrinterRaw1Name
                 ' NumericUpDown throws if the stored value is outside its range: width 30 to 100,
                 ' cut feed 0 to 300.
-                nudPrinterWidth.Value = CInt(Settings.WindowsPrinterRaw1Width)
-                nudPrinterCutDots.Value = CInt(Settings.WindowsPrinterRaw1CutDots)
+                nudPrinterWidth.Value = Settings.WindowsPrinterRaw1Width
+                nudPrinterCutDots.Value = Settings.WindowsPrinterRaw1CutDots
                 cmbLanguage.SelectedValue = Settings.WindowsPrinterRaw1Language
                 chkPrintAsBitmap.Checked = Settings.WindowsPrinterRaw1PrintAsBitmap
             Case 1
                 cmbPrinterName.Text = Settings.WindowsPrinterRaw2Name
-                nudPrinterWidth.Value = CInt(Settings.WindowsPrinterRaw2Width)
-                nudPrinterCutDots.Value = CInt(Settings.WindowsPrinterRaw2CutDots)
+                nudPrinterWidth.Value = Settings.WindowsPrinterRaw2Width
+                nudPrinterCutDots.Value = Settings.WindowsPrinterRaw2CutDots
                 cmbLanguage.SelectedValue = Settings.WindowsPrinterRaw2Language
                 chkPrintAsBitmap.Checked = Settings.WindowsPrinterRaw2PrintAsBitmap
             Case Else
