@@ -4,7 +4,7 @@ Imports Valtatia.Logging
 Public Class BusinessLogic
     Public Shared Function ValidateSupervisorPassword(ByVal strPassword As String) As Boolean
         Using objTrace As New modPerformance.TraceObject
-            Return strPassword = "SUPERVISOR_PASSWORD"
+            Return strPassword = Settings.SupervisorPassword
         End Using
     End Function
 

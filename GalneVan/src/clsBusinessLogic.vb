@@ -12,7 +12,7 @@ Public Class clsBusinessLogic
 
     Public Shared Function ValidateSupervisorPassword(ByVal strPassword As String) As Boolean
         Using New TraceObject()
-            Return (strPassword = "<SUPERVISOR_PASSWORD>")
+            Return (strPassword = Settings.SupervisorPassword)
         End Using
     End Function
 

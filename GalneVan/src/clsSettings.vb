@@ -90,6 +90,7 @@ Public Class clsSettings
     Public DeviceLineDisplay As String = String.Empty
 
     Public ConfigMagicPassword As String = "<CONFIG_PASSWORD>"
+    Public SupervisorPassword As String = "SUPERVISOR_PASSWORD"
     Public DisablePosCloseButton As Boolean = True
 
     Public ExtraLinesBeforeReceiptCut As Integer = 3

@@ -53,6 +53,13 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub TheLockScreenTakesTheSupervisorPasswordThatTheSettingsHold()
+        modGlobals.Settings.SupervisorPassword = "Site-Own"
+        Assert.True(BusinessLogic.ValidateSupervisorPassword("Site-Own"))
+        Assert.False(BusinessLogic.ValidateSupervisorPassword(New clsSettings().SupervisorPassword))
+    End Sub
+
+    <Fact>
     Public Sub OperatorLogsInByBarcode()
         Assert.True(BusinessLogic.OperatorLogin("OP0001"))
         Assert.Equal(1, g_intOperatorCode)
