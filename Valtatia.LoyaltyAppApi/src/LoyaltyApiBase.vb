@@ -388,10 +388,10 @@ Public MustInherit Class LoyaltyApiBase
                 colParameters.Add("order_type", "loyalty")
         End Select
         Select Case fFilter.TransactionStatus
-            Case TransactionFilterTypeEnum.PayWithCash
+            Case TransactionFilterStatusEnum.Pending
                 colParameters.Add("state", "pending")
 
-            Case TransactionFilterTypeEnum.PayWithPoints
+            Case TransactionFilterStatusEnum.Complete
                 colParameters.Add("state", "accepted")
         End Select
         ' A StartTimestamp of Date.MinValue, which is also the default, sends no start_at, so the
