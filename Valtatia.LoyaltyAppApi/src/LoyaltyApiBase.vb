@@ -797,10 +797,10 @@ Public MustInherit Class LoyaltyApiBase
                 colParameters.Add("order_type", "loyalty")
         End Select
         Select Case fFilter.TransactionStatus
-            Case TransactionFilterTypeEnum.PayWithCash
+            Case TransactionFilterStatusEnum.Pending
                 colParameters.Add("state", "pending")
 
-            Case TransactionFilterTypeEnum.PayWithPoints
+            Case TransactionFilterStatusEnum.Complete
                 colParameters.Add("state", "accepted")
         End Select
         ' Date.MinValue for the start sends no start_at, as in the blocking overload.
