@@ -319,9 +319,9 @@ Public MustInherit Class LoyaltyApiBase
         End Select
 
         Select Case fFilter.TransactionStatus
-            Case TransactionFilterTypeEnum.PayWithCash
+            Case TransactionFilterStatusEnum.Pending
                 dicParameters.Add("state", "pending")
-            Case TransactionFilterTypeEnum.PayWithPoints
+            Case TransactionFilterStatusEnum.Complete
                 dicParameters.Add("state", "accepted")
         End Select
 
