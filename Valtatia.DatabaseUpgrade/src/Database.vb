@@ -353,7 +353,6 @@ Public Class Table
     Friend Function Save(ByVal xdDocument As Xml.XmlDocument) As Xml.XmlElement
         Dim xeTable = xdDocument.CreateElement("Table")
 
-        ' PrimaryKeyConstraint is not written, so it is Nothing after Load.
         Dim xaAttribute = xdDocument.CreateAttribute("name")
         xaAttribute.Value = Me.TableName
         xeTable.Attributes.Append(xaAttribute)
@@ -366,6 +365,8 @@ Public Class Table
 
         If Me.PrimaryKeys IsNot Nothing AndAlso Me.PrimaryKeys.Count > 0 Then
             Dim xePKeys = xdDocument.CreateElement("PrimaryKeys")
+            ' The key's constraint name, which only a schema read from a database has.
+            If Me.PrimaryKeyConstraint IsNot Nothing Then xePKeys.SetAttribute("name", Me.PrimaryKeyConstraint)
 
             For Each strKey In Me.PrimaryKeys
                 Dim xeKey = xdDocument.CreateElement("Key")
@@ -421,6 +422,7 @@ Public Class Table
                         End If
                     Next
                 ElseIf xnNode.Name.ToLower = "primarykeys" Then
+                    tResult.PrimaryKeyConstraint = xnNode.Attributes("name")?.Value
                     For Each xnPKeyNode As Xml.XmlNode In xnNode.ChildNodes
                         If TypeOf xnPKeyNode Is Xml.XmlElement AndAlso xnPKeyNode.Name.ToLower = "key" Then
                             tResult.PrimaryKeys.Add(xnPKeyNode.InnerText)

@@ -271,7 +271,8 @@ Public MustInherit Class Sql
     End Function
 
     ''' <summary>
-    ''' This relies on PrimaryKeyConstraint, which BuildTable fills only from a live database.
+    ''' This relies on PrimaryKeyConstraint, which BuildTable reads from a live database and which a
+    ''' schema file carries only when it was saved from one.
     ''' </summary>
     Public Shared Function GenerateDropPrimareKeyConstraint(ByVal tTable As Table) As String
         Return "ALTER TABLE [" & EscapeTableName(tTable.TableName) & "] DROP CONSTRAINT [" & tTable.PrimaryKeyConstraint & "];"

@@ -46,6 +46,8 @@ Public Class SchemaTests
         Assert.Equal(CascadeAction.Cascade, fkKey.UpdateAction)
         Assert.Equal("CustomerID->CustomerID", fkKey.References.Single().ToString())
 
+        ' A schema read from a database names its key constraint, and Table.Equals compares it.
+        tSales.PrimaryKeyConstraint = "PK__Sales__1A2B3C4D"
         Dim dReloaded = Schema.LoadSchemaFromString(Schema.SaveSchemaXmlString(dLoaded))
         Assert.Equal(dLoaded, dReloaded)
         ' Table.Equals leaves the foreign keys out, so they are checked on their own.
