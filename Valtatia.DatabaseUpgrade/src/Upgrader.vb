@@ -588,6 +588,10 @@ Public Class Upgrader
                     cReturn.FieldTypeParam1 = cRequired.FieldTypeParam1
                 End If
 
+            ElseIf cReturn.FieldType <> cRequired.FieldType Then
+                ' The wider local type was kept (decimal over money), so its own length or
+                ' precision stays with it.
+                cReturn.FieldTypeParam1 = cLocal.FieldTypeParam1
             End If
 
             If cRequired.FieldTypeParam2.HasValue = True Then
@@ -606,6 +610,8 @@ Public Class Upgrader
                     cReturn.FieldTypeParam2 = cRequired.FieldTypeParam2
                 End If
 
+            ElseIf cReturn.FieldType <> cRequired.FieldType Then
+                cReturn.FieldTypeParam2 = cLocal.FieldTypeParam2
             End If
 
         Else

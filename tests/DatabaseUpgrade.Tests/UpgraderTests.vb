@@ -56,6 +56,9 @@ Public Class UpgraderTests
         Dim dRequired = Load(OldSalesXml)
         Dim lstScripts = Scripts(Load(SchemaTests.SalesXml), dRequired)
         Assert.DoesNotContain(lstScripts, Function(s) s.Contains("ALTER COLUMN"))
+        ' A local decimal(29,9) kept over a required money keeps its precision and scale.
+        dRequired = Load(SchemaTests.SalesXml.Replace("type=""decimal"" param1=""29"" param2=""9""", "type=""money"""))
+        Assert.DoesNotContain(Scripts(Load(SchemaTests.SalesXml), dRequired), Function(s) s.Contains("ALTER COLUMN"))
     End Sub
 
     <Fact>
