@@ -353,14 +353,14 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
                                         ByVal stTransaction As SqlClient.SqlTransaction) As Changes
         Dim udtChanges As Changes
         ' The error is held rather than thrown from Catch so the Finally block can tell a failed
-        ' run from a good one. It is rethrown only after the temp table has been dropped.
+        ' run from a good one. It is rethrown only after the Finally block has run.
         Dim oError As Exception = Nothing
 
         ' #Source is local to this connection's session, so the create, the bulk copy, the MERGE
         ' and the drop must all run on scConnection. It is created before the Try, so if CREATE
         ' TABLE fails there is nothing to drop and the exception goes straight to the caller. The
         ' CREATE also fails if a #Source is still on the connection, which is the case after a
-        ' successful run inside a transaction until the caller drops it.
+        ' failed run inside a transaction until the caller rolls it back.
         CreateMergeSourceTempTable(scConnection:=scConnection, stTransaction:=stTransaction)
 
         Try
@@ -377,12 +377,11 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
         Catch ex As Exception
             oError = ex
         Finally
-            'If a transaction was specified, then don't drop the table for performance.
-            'The transaction most likely consists of a series of multiple bulk insert/updates/deletes.
-            'So the table will be dropped when the transaction is committed in the calling code.
-            'HOWEVER, if an error occurred, then definitely drop the temp table because the transaction,
-            'if any, will be rolled back. There's no need to keep the table.
-            If oError IsNot Nothing OrElse stTransaction Is Nothing Then
+            'After an error inside a transaction, don't drop the table: the transaction may no
+            'longer accept commands, and rolling it back also undoes the CREATE TABLE made in it.
+            'Otherwise drop it, because a temp table outlives a commit and the next bulk call on
+            'this connection creates it again.
+            If oError Is Nothing OrElse stTransaction Is Nothing Then
                 Call DropSourceTempTable(scConnection:=scConnection, stTransaction:=stTransaction)
             End If
         End Try
@@ -440,12 +439,11 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
         Catch ex As Exception
             oError = ex
         Finally
-            'If a transaction was specified, then don't drop the table for performance.
-            'The transaction most likely consists of a series of multiple bulk insert/updates/deletes.
-            'So the table will be dropped when the transaction is committed in the calling code.
-            'HOWEVER, if an error occurred, then definitely drop the temp table because the transaction,
-            'if any, will be rolled back. There's no need to keep the table.
-            If oError IsNot Nothing OrElse stTransaction Is Nothing Then
+            'After an error inside a transaction, don't drop the table: the transaction may no
+            'longer accept commands, and rolling it back also undoes the CREATE TABLE made in it.
+            'Otherwise drop it, because a temp table outlives a commit and the next bulk call on
+            'this connection creates it again.
+            If oError Is Nothing OrElse stTransaction Is Nothing Then
                 Call DropSourceTempTable(scConnection:=scConnection, stTransaction:=stTransaction)
             End If
         End Try
@@ -965,8 +963,8 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
         Catch ex As Exception
             oError = ex
         Finally
-            'Drop the temp table unless a transaction is used and no error occurred.
-            If oError IsNot Nothing OrElse stTransaction Is Nothing Then
+            'Drop the temp table unless a transaction is used and an error occurred.
+            If oError Is Nothing OrElse stTransaction Is Nothing Then
                 ' VB does not allow Await inside a Finally block, so the synchronous drop is used
                 ' here and blocks on the database call.
                 Call DropSourceTempTable(scConnection:=scConnection, stTransaction:=stTransaction)
@@ -1023,8 +1021,8 @@ Public Class DbPcsEmailTemplate : Implements INotifyPropertyChanged
         Catch ex As Exception
             oError = ex
         Finally
-            'Drop the temp table unless a transaction is used and no error occurred.
-            If oError IsNot Nothing OrElse stTransaction Is Nothing Then
+            'Drop the temp table unless a transaction is used and an error occurred.
+            If oError Is Nothing OrElse stTransaction Is Nothing Then
                 Call DropSourceTempTable(scConnection:=scConnection, stTransaction:=stTransaction)
             End If
         End Try

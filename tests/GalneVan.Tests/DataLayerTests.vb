@@ -262,6 +262,23 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub TwoBulkSavesAndADeleteRunInOneTransaction()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim etFirst As New DbPcsEmailTemplate() With {.EmailTemplateID = Guid.NewGuid(), .EmailTemplateName = "Receipt", .EmailTemplateXslt = "", .EmailTemplateActive = True}
+            Dim etSecond As New DbPcsEmailTemplate() With {.EmailTemplateID = Guid.NewGuid(), .EmailTemplateName = "Invoice", .EmailTemplateXslt = "", .EmailTemplateActive = True}
+            Using stTransaction = scConnection.BeginTransaction()
+                DbPcsEmailTemplate.Save(New List(Of DbPcsEmailTemplate) From {etFirst}, scConnection, stTransaction)
+                DbPcsEmailTemplate.Save(New List(Of DbPcsEmailTemplate) From {etSecond}, scConnection, stTransaction)
+                Assert.Equal(1, DbPcsEmailTemplate.Delete(New List(Of DbPcsEmailTemplate) From {etFirst}, scConnection, stTransaction))
+                stTransaction.Commit()
+            End Using
+            Assert.Equal({"Invoice"}, DbPcsEmailTemplate.LoadAll(scConnection).Select(Function(et) et.EmailTemplateName).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NewPaymentTypesGetTheKeysTheServerGives()
         Dim strConnection = TillDatabase.Create()
         Using scConnection As New SqlConnection(strConnection)
