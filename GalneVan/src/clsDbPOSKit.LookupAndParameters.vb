@@ -229,7 +229,7 @@ Partial Public NotInheritable Class clsDbPOSKit
                     ' Order matters: String is tested before IsNumeric because IsNumeric also
                     ' accepts numeric-looking text, so a code such as 00123 keeps its quotes.
                     ' Embedded quotes are doubled, so a'b becomes 'a''b'. Dates use the invariant
-                    ' general pattern MM/dd/yyyy HH:mm:ss. Numbers use the invariant '.'
+                    ' pattern MM/dd/yyyy HH:mm:ss.fffffff. Numbers use the invariant '.'
                     ' separator, so a cost of 12.5 gives POSKitCost = 12.5 under any UI culture
                     ' instead of 12,5. Guids are quoted in their default hyphenated form.
                     If TypeOf (spParam.Value) Is String Then
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class clsDbPOSKit
                     ElseIf TypeOf (spParam.Value) Is Date Then
                         'datetime values in the filter must be enclosed in # 
                         'date format must be American date style of mm/dd/yyyy 
-                        strFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        strFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         'numeric fields must not be quoted in SQL (we shouldn't have any auto increment values in the class, 
                         ' and if it's a foreign key reference the related's PK is Long... ergo there should be no auto-increment Integer values here).
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class clsDbPOSKit
                     ElseIf TypeOf (spParam.Value) Is Date Then
                         'datetime values in the filter must be enclosed in # 
                         'date format must be American date style of mm/dd/yyyy 
-                        strFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        strFilter.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         'numeric fields must not be quoted in SQL (we shouldn't have any auto increment values in the class, 
                         ' and if it's a foreign key reference the related's PK is Long... ergo there should be no auto-increment Integer values here).
