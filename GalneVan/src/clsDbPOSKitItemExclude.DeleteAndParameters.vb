@@ -356,7 +356,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                         astrWhere.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is Date Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                        spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant culture keeps "." as the decimal separator, so 2.5 is
                         ' written "2.5" on any machine.
@@ -412,7 +412,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                         astrWhere.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is Date Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.DateTimeFormat, _
-                        spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         astrWhere.Add(String.Format(System.Globalization.CultureInfo.InvariantCulture.NumberFormat, _
                         spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))

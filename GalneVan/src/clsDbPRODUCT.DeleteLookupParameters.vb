@@ -295,7 +295,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
                         ' which the filter syntax accepts.
                         lstCriteria.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        lstCriteria.Add(String.Format(DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstCriteria.Add(String.Format(DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         ' The invariant culture keeps '.' as the decimal separator, so 1.5 is
                         ' written "1.5" and not "1,5" on machines with a comma locale.
@@ -341,7 +341,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
                     ElseIf TypeOf spParam.Value Is Boolean Then
                         lstCriteria.Add(spParam.ParameterName.Substring(1) & " = " & CBool(spParam.Value))
                     ElseIf TypeOf spParam.Value Is DateTime Then
-                        lstCriteria.Add(String.Format(DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0}#", spParam.Value))
+                        lstCriteria.Add(String.Format(DateTimeFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", spParam.Value))
                     ElseIf IsNumeric(spParam.Value) Then
                         lstCriteria.Add(String.Format(NumberFormatInfo.InvariantInfo, spParam.ParameterName.Substring(1) & " = {0}", spParam.Value))
                     ElseIf TypeOf spParam.Value Is Guid Then

@@ -583,7 +583,7 @@ Partial Public NotInheritable Class clsDbTRANSACTION
                         ElseIf TypeOf lspParam.Value Is Boolean Then
                             lstrWhereParams.Add(lspParam.ParameterName.Substring(1) & " = " & CStr(CBool(lspParam.Value)))
                         ElseIf TypeOf lspParam.Value Is DateTime Then
-                            lstrWhereParams.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, lspParam.ParameterName.Substring(1) & " = #{0}#", lspParam.Value))
+                            lstrWhereParams.Add(String.Format(CultureInfo.InvariantCulture.DateTimeFormat, lspParam.ParameterName.Substring(1) & " = #{0:MM/dd/yyyy HH:mm:ss.fffffff}#", lspParam.Value))
                         ElseIf IsNumeric(lspParam.Value) Then
                             ' The number is formatted with the invariant culture so the decimal
                             ' separator is always '.'. For example, 12.5 becomes
