@@ -201,14 +201,14 @@ Partial Public NotInheritable Class clsDbTransaction
 
     ''' <summary>
     ''' Inserts the key the caller set in drRow. Nothing is read back and nothing here checks that
-    ''' the key is unused. If fldTransactionID is an identity column, SQL Server rejects an explicit
-    ''' value unless IDENTITY_INSERT is ON for this table in this session.
+    ''' the key is unused. fldTransactionID is an identity column, so the batch turns IDENTITY_INSERT
+    ''' on for the insert and off after it.
     ''' </summary>
     Friend Shared Sub InsertManualKeys(ByVal drRow As clsDrTransaction)
         Using trace As TraceObject = New TraceObject()
             Try
                 Dim strSQL As String = _
-                    "INSERT INTO [Transaction] " & _
+                    "SET IDENTITY_INSERT [Transaction] ON; INSERT INTO [Transaction] " & _
                     "([fldTransactionID], " & _
                     "[fldProductCode], " & _
                     "[fldGradeCode], " & _
@@ -263,7 +263,7 @@ Partial Public NotInheritable Class clsDbTransaction
                     "@fldTransactionTareWeight, " & _
                     "@fldExternalSerial, " & _
                     "@fldIsProcessed, " & _
-                    "@fldTransactionActualWeight)"
+                    "@fldTransactionActualWeight); SET IDENTITY_INSERT [Transaction] OFF"
 
                 ' A new connection is opened per call and disposed by the Using block, even when
                 ' the insert throws.

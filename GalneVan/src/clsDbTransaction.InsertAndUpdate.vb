@@ -14,7 +14,7 @@ Partial Public NotInheritable Class clsDbTransaction
             ' Nothing here rolls back on failure; that is left to the owner of stTransaction.
             Try
                 Dim strQuery As String = _
-                    "INSERT INTO [Transaction] (" & _
+                    "SET IDENTITY_INSERT [Transaction] ON; INSERT INTO [Transaction] (" & _
                         "[fldTransactionID], " & _
                         "[fldProductCode], " & _
                         "[fldGradeCode], " & _
@@ -69,7 +69,7 @@ Partial Public NotInheritable Class clsDbTransaction
                         "@fldTransactionTareWeight, " & _
                         "@fldExternalSerial, " & _
                         "@fldIsProcessed, " & _
-                        "@fldTransactionActualWeight)"
+                        "@fldTransactionActualWeight); SET IDENTITY_INSERT [Transaction] OFF"
                 ' The transaction must be given to the command. SqlCommand refuses to run on a
                 ' connection with a pending local transaction unless its Transaction property is
                 ' set to that transaction.

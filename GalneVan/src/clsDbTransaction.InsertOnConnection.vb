@@ -21,8 +21,8 @@ Partial Public NotInheritable Class clsDbTransaction
 				Dim strSQL As String
 
 				'Insert command
-				strSQL = "INSERT INTO [Transaction] ([fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight]) " _
-							 & "VALUES (@fldTransactionID, @fldProductCode, @fldGradeCode, @fldTransactionFresh, @fldPackageCode, @fldTransactionDateTime, @fldTransactionExpiryOffset, @fldTransactionExpiryDate, @fldTransactionPieces, @fldTransactionNetWeight, @fldTransactionExport, @fldOperatorCode, @fldTransactionCarton, @fldProductEAN, @fldTransactionStateID, @fldTransactionSold, @fldTransactionPC, @fldBatchID, @fldTrasnactionMark, @fldTrasnactionNote, @fldTransactionSupplier, @fldTransactionPrice, @fldTransactionCustomer, @fldTransactionTareWeight, @fldExternalSerial, @fldIsProcessed, @fldTransactionActualWeight)"
+				strSQL = "SET IDENTITY_INSERT [Transaction] ON; INSERT INTO [Transaction] ([fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight]) " _
+							 & "VALUES (@fldTransactionID, @fldProductCode, @fldGradeCode, @fldTransactionFresh, @fldPackageCode, @fldTransactionDateTime, @fldTransactionExpiryOffset, @fldTransactionExpiryDate, @fldTransactionPieces, @fldTransactionNetWeight, @fldTransactionExport, @fldOperatorCode, @fldTransactionCarton, @fldProductEAN, @fldTransactionStateID, @fldTransactionSold, @fldTransactionPC, @fldBatchID, @fldTrasnactionMark, @fldTrasnactionNote, @fldTransactionSupplier, @fldTransactionPrice, @fldTransactionCustomer, @fldTransactionTareWeight, @fldExternalSerial, @fldIsProcessed, @fldTransactionActualWeight); SET IDENTITY_INSERT [Transaction] OFF"
 				' No command here is given a Transaction, so on a connection with a pending local
 				' SqlTransaction the execute call throws instead of joining it.
 				Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection)
@@ -30,9 +30,8 @@ Partial Public NotInheritable Class clsDbTransaction
 					' failure through the wrapping catch below.
 					cmdToExecute.CommandTimeout = 60
 
-					' The caller supplies the key. If fldTransactionID is an identity column, SQL
-					' Server accepts an explicit value only while IDENTITY_INSERT is on for this
-					' table in this session.
+					' The caller supplies the key. fldTransactionID is an identity column, so the
+					' batch turns IDENTITY_INSERT on for the insert and off after it.
 					cmdToExecute.Parameters.Add("@fldTransactionID", SqlDbType.BigInt).Value = lngfldTransactionID
 
 					' Product, grade and package codes get no Nothing check, so callers must pass
@@ -288,8 +287,8 @@ Partial Public NotInheritable Class clsDbTransaction
 				Dim strSQL As String
 
 				'Insert command
-				strSQL = "INSERT INTO [Transaction] ([fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight]) " _
-							 & "VALUES (@fldTransactionID, @fldProductCode, @fldGradeCode, @fldTransactionFresh, @fldPackageCode, @fldTransactionDateTime, @fldTransactionExpiryOffset, @fldTransactionExpiryDate, @fldTransactionPieces, @fldTransactionNetWeight, @fldTransactionExport, @fldOperatorCode, @fldTransactionCarton, @fldProductEAN, @fldTransactionStateID, @fldTransactionSold, @fldTransactionPC, @fldBatchID, @fldTrasnactionMark, @fldTrasnactionNote, @fldTransactionSupplier, @fldTransactionPrice, @fldTransactionCustomer, @fldTransactionTareWeight, @fldExternalSerial, @fldIsProcessed, @fldTransactionActualWeight)"
+				strSQL = "SET IDENTITY_INSERT [Transaction] ON; INSERT INTO [Transaction] ([fldTransactionID], [fldProductCode], [fldGradeCode], [fldTransactionFresh], [fldPackageCode], [fldTransactionDateTime], [fldTransactionExpiryOffset], [fldTransactionExpiryDate], [fldTransactionPieces], [fldTransactionNetWeight], [fldTransactionExport], [fldOperatorCode], [fldTransactionCarton], [fldProductEAN], [fldTransactionStateID], [fldTransactionSold], [fldTransactionPC], [fldBatchID], [fldTrasnactionMark], [fldTrasnactionNote], [fldTransactionSupplier], [fldTransactionPrice], [fldTransactionCustomer], [fldTransactionTareWeight], [fldExternalSerial], [fldIsProcessed], [fldTransactionActualWeight]) " _
+							 & "VALUES (@fldTransactionID, @fldProductCode, @fldGradeCode, @fldTransactionFresh, @fldPackageCode, @fldTransactionDateTime, @fldTransactionExpiryOffset, @fldTransactionExpiryDate, @fldTransactionPieces, @fldTransactionNetWeight, @fldTransactionExport, @fldOperatorCode, @fldTransactionCarton, @fldProductEAN, @fldTransactionStateID, @fldTransactionSold, @fldTransactionPC, @fldBatchID, @fldTrasnactionMark, @fldTrasnactionNote, @fldTransactionSupplier, @fldTransactionPrice, @fldTransactionCustomer, @fldTransactionTareWeight, @fldExternalSerial, @fldIsProcessed, @fldTransactionActualWeight); SET IDENTITY_INSERT [Transaction] OFF"
 				Using cmdToExecute As SqlCommand = New SqlCommand(strSQL, scConnection)
 					cmdToExecute.CommandTimeout = 60
 

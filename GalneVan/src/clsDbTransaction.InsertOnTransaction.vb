@@ -345,7 +345,7 @@ Partial Public NotInheritable Class clsDbTransaction
       Try
         ' Here fldTransactionID is the first entry in both the column list and the value list, and
         ' the two lists must stay aligned.
-        Dim strSql As String = "INSERT INTO [Transaction] (" & _
+        Dim strSql As String = "SET IDENTITY_INSERT [Transaction] ON; INSERT INTO [Transaction] (" & _
           "[fldTransactionID]" & _
           ", [fldProductCode]" & _
           ", [fldGradeCode]" & _
@@ -401,7 +401,7 @@ Partial Public NotInheritable Class clsDbTransaction
           ", @fldExternalSerial" & _
           ", @fldIsProcessed" & _
           ", @fldTransactionActualWeight" & _
-          ")"
+          "); SET IDENTITY_INSERT [Transaction] OFF"
 
         ' The same transaction and open-connection rules apply as in the Function overload.
         Using cmdToExecute As SqlCommand = New SqlCommand(strSql, scConnection, stTransaction)
