@@ -102,13 +102,14 @@ Partial Public NotInheritable Class clsDbPOSKit
             Dim dsDataSet As clsDsPOSKit
 
             Try
-                ' A sort expression cannot be passed as a parameter, so it is limited to letters,
-                ' digits, underscore, whitespace, square brackets, commas and dots.
-                ' "[PosKitSortOrder] DESC, ProductCode" passes, while a quote, semicolon,
-                ' parenthesis or hyphen is rejected. strOrderBy must name at least one column: an
+                ' A sort expression cannot be passed as a parameter, so it is limited to a
+                ' comma-separated list of column names, each plain or bracketed, optionally dotted
+                ' and followed by ASC or DESC. "[PosKitSortOrder] DESC, ProductCode" passes, while
+                ' anything else, such as a quote, a semicolon, a parenthesis or a further word after
+                ' a column, is rejected. strOrderBy must name at least one column: an
                 ' empty string passes this check but leaves a bare ORDER BY, which the server
                 ' rejects. Nothing makes IsMatch throw. Both cases end up as ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' This is thrown inside the Try, so callers receive it wrapped in
                     ' ApplicationException, not as an ArgumentException.
                     Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
@@ -805,7 +806,7 @@ Partial Public NotInheritable Class clsDbPOSKit
                 ' The same restriction applies as in GetDataSetSort. An empty string passes here
                 ' but leaves a bare ORDER BY, and Nothing makes IsMatch throw. Both end up as
                 ' ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -983,7 +984,7 @@ Partial Public NotInheritable Class clsDbPOSKit
                 ' The sort is validated after the WHERE is built but before any command is
                 ' created, so a rejected sort expression sends nothing to the server. The
                 ' rejection still reaches the caller wrapped in ApplicationException.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 End If
                 strSQL &= " ORDER BY " & strOrderBy
