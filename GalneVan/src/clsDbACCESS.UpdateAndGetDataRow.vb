@@ -560,12 +560,13 @@ Partial Public NotInheritable Class clsDbACCESS
             Try
                 Dim strSQL As String
 
-                ' Only letters, digits, underscores, whitespace, square brackets, commas and dots
-                ' pass this check. For example, "[fldAccessDescription] DESC, fldAccessID" is
-                ' accepted, while any text with a semicolon, quote, dash or parenthesis throws
-                ' before any SQL is built. strOrderBy is joined straight into the statement, so
+                ' Only a comma-separated list of column names, each plain or bracketed, optionally
+                ' dotted and followed by ASC or DESC, passes this check. For example,
+                ' "[fldAccessDescription] DESC, fldAccessID" is accepted, while any other text, such
+                ' as a semicolon, quote, dash, parenthesis or further word, throws before any SQL is
+                ' built. strOrderBy is joined straight into the statement, so
                 ' this check is all that limits it.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
 
                 strSQL = "SELECT " & _
                          "[fldAccessID], " & _
@@ -683,7 +684,7 @@ Partial Public NotInheritable Class clsDbACCESS
                 ' This is the same sort-order check as in the unfiltered overload. It runs after
                 ' the criteria are built but before a connection is opened. ORDER BY must follow
                 ' the WHERE clause, so it is appended last.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 strSQL &= " ORDER BY " & strOrderBy
 
                 Using cn As New SqlConnection(g_strConnectionString)

@@ -223,13 +223,14 @@ Partial Public Class clsDbCONFIG
         Using objTrace As New modPerformance.TraceObject
             Dim dtCONFIG As clsDtCONFIG
             Try
-                ' Allowed characters are letters, digits, underscore, '[', ']', whitespace, commas
-                ' and dots. For example, "[fldConfigKey] DESC, fldConfigValue" passes, while
-                ' quotes, semicolons, parentheses, '-' and an empty string fail. Nothing makes
-                ' Regex.IsMatch throw ArgumentNullException. Both cases arise inside the Try, so
+                ' Only a comma-separated list of column names, each plain or bracketed, optionally
+                ' dotted and followed by ASC or DESC, is allowed. For example, "[fldConfigKey] DESC,
+                ' fldConfigValue" passes, while quotes, semicolons, parentheses, '-', further words
+                ' and an empty string fail. Nothing makes Regex.IsMatch throw
+                ' ArgumentNullException. Both cases arise inside the Try, so
                 ' callers get an ApplicationException with that exception inside. Column names are
                 ' not checked here, so an unknown name fails at the server.
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()
@@ -313,8 +314,8 @@ Partial Public Class clsDbCONFIG
                 If strWhere.Count > 0 Then strSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
 
                 '   Order by clause
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
-                ' The character check above runs before the connection opens, so a rejected clause
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                ' The check above runs before the connection opens, so a rejected clause
                 ' never reaches the server.
                 strSQL &= " ORDER BY " & strOrderBy
 
@@ -409,7 +410,7 @@ Partial Public Class clsDbCONFIG
                 If strWhere.Count > 0 Then strSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
 
                 '   Order by clause
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 strSQL &= " ORDER BY " & strOrderBy
 
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
@@ -468,14 +469,13 @@ Partial Public Class clsDbCONFIG
     End Function
     
     ''' <summary>
-    ''' The key stays a parameter; only strOrderBy is pasted into the text, after the same character
-    ''' check.
+    ''' The key stays a parameter; only strOrderBy is pasted into the text, after the same check.
     ''' </summary>
     Friend Shared Function GetDataTableSort(strOrderBy As String, strfldConfigKey As String) As clsDtCONFIG
         Using objTrace As New modPerformance.TraceObject
             Dim dtCONFIG As clsDtCONFIG
             Try
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()
@@ -535,14 +535,14 @@ Partial Public Class clsDbCONFIG
     End Function
 
     ''' <summary>
-    ''' Returns a sorted data set. strOrderBy passes the same character check as in the table
+    ''' Returns a sorted data set. strOrderBy passes the same check as in the table
     ''' methods before it is pasted into the SQL text.
     ''' </summary>
     Friend Shared Function GetDataSetSort(strOrderBy As String) As clsDsCONFIG
         Using objTrace As New modPerformance.TraceObject
             Dim dsCONFIG As clsDsCONFIG
             Try
-                If Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()

@@ -70,11 +70,12 @@ Partial Public NotInheritable Class clsDbCUSTOMER
 
         Using trcPerf As New modPerformance.TraceObject()
             Try
-                ' This pattern allows only word characters, whitespace, square brackets, commas
-                ' and dots. For example, "[fldCustomerName] DESC, fldCustomerCode" passes, while
-                ' any text with a quote, semicolon, dash or parenthesis is rejected. Nothing skips
+                ' This pattern allows only a comma-separated list of column names, each plain or
+                ' bracketed, optionally dotted and followed by ASC or DESC. For example,
+                ' "[fldCustomerName] DESC, fldCustomerCode" passes, while any other text, such as a
+                ' quote, semicolon, dash, parenthesis or further word, is rejected. Nothing skips
                 ' this check.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 
@@ -521,7 +522,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
     End Function
 
     ''' <summary>
-    ''' Whole-table read ordered by strOrderBy. The sort text must pass the same character check as
+    ''' Whole-table read ordered by strOrderBy. The sort text must pass the same check as
     ''' in GetDataSetSort before it is added to the SQL.
     ''' </summary>
     Friend Shared Function GetDataTableSort( _
@@ -531,7 +532,7 @@ Partial Public NotInheritable Class clsDbCUSTOMER
 
         Using trcPerf As New modPerformance.TraceObject()
             Try
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\s\[\],.]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

@@ -469,13 +469,13 @@ Partial Public NotInheritable Class clsDbCUSTOMER
             Dim dtTable As clsDbCUSTOMER.clsDtCUSTOMER
             Try
 
-                ' strOrderBy is concatenated straight into the SQL, so only word characters,
-                ' whitespace, square brackets, dots and commas are allowed. Quotes, semicolons,
-                ' hyphens and parentheses are rejected. For example, "[fldCustomerName] DESC,
-                ' [fldCustomerID]" passes, while "fldCustomerName -- x" fails on the hyphens.
+                ' strOrderBy is concatenated straight into the SQL, so only a comma-separated list
+                ' of column names, each plain or bracketed, optionally dotted and followed by ASC or
+                ' DESC, is allowed. For example, "[fldCustomerName] DESC, [fldCustomerID]" passes,
+                ' while "fldCustomerName -- x" fails.
                 ' Nothing or an empty string also gets through, leaving ORDER BY with no
                 ' expression, which the server rejects.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' This exception is caught by the general Catch below and wrapped again, so
                     ' callers receive it as the InnerException of the GetDataTable error.
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)

@@ -11,11 +11,12 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
     ''' </summary>
     Private Shared Function CheckedDiscountReasonOrderBy(ByVal strOrderBy As String) As String
         ' The ORDER BY text is pasted straight into the SQL, so this pattern is the only thing
-        ' keeping other syntax out. Only letters, digits, underscores, brackets, dots, commas and
-        ' spaces pass. "[fldDiscountResonDescription] DESC, fldDiscountResonID" is accepted, but
-        ' anything with a quote, semicolon, dash or parenthesis is rejected. Nothing skips the
-        ' check and is returned unchanged.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]*$") Then
+        ' keeping other syntax out. Only a comma-separated list of column names, each plain or
+        ' bracketed, optionally dotted and followed by ASC or DESC, passes.
+        ' "[fldDiscountResonDescription] DESC, fldDiscountResonID" is accepted, but anything
+        ' else, such as a quote, semicolon, dash, parenthesis or further word, is rejected.
+        ' Nothing skips the check and is returned unchanged.
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -2,15 +2,16 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
 
     ''' <summary>
     ''' Screens caller-supplied ORDER BY text, which goes into the SQL as text rather than as a
-    ''' parameter. Only letters, digits, underscores, square brackets, whitespace, commas and dots
-    ''' pass. So "[fldDiscountResonDescription] DESC, fldDiscountResonID" is accepted, while
-    ''' anything with a semicolon, quote, parenthesis or dash throws before any SQL is run.
+    ''' parameter. Only a comma-separated list of column names, each plain or bracketed, optionally
+    ''' dotted and followed by ASC or DESC, passes. So "[fldDiscountResonDescription] DESC,
+    ''' fldDiscountResonID" is accepted, while anything else, such as a semicolon, quote,
+    ''' parenthesis, dash or further word, throws before any SQL is run.
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         ' Nothing and the empty string both pass unchanged. Callers of the Sort methods must still
         ' name at least one column, because otherwise the statement ends in a bare ORDER BY that
         ' the server will not parse.
-        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

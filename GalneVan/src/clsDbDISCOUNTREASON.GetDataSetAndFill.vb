@@ -138,10 +138,11 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
                 End If
 
                 ' Only column names, commas and sort directions may form the sort.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
-                    ' The pattern allows only letters, digits, underscores, brackets, dots, commas
-                    ' and whitespace. So "[fldDiscountResonDescription] DESC, fldDiscountResonID"
-                    ' passes, and anything containing quotes, semicolons, parentheses or dashes is
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
+                    ' The pattern allows only a comma-separated list of column names, each plain or
+                    ' bracketed, optionally dotted and followed by ASC or DESC. So
+                    ' "[fldDiscountResonDescription] DESC, fldDiscountResonID" passes, and anything
+                    ' else, such as quotes, semicolons, parentheses, dashes or further words, is
                     ' rejected. An empty string passes the check, and Nothing is not checked at
                     ' all.
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
@@ -323,9 +324,9 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
                 End If
 
                 ' Only column names, commas and sort directions may form the sort.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
-                    ' Same character check as the other sorted reads; a clause with any other
-                    ' character fails before the command is built.
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
+                    ' Same check as the other sorted reads; any other clause fails before the
+                    ' command is built.
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
 
@@ -675,7 +676,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
         Using objTrace As New TraceObject
             Try
                 ' Only column names, commas and sort directions may form the sort.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
 
@@ -842,7 +843,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
                 End If
 
                 ' Only column names, commas and sort directions may form the sort.
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
                 End If
 

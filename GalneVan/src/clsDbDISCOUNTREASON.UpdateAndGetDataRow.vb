@@ -478,12 +478,13 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
       Try
         Dim strSql As String
 
-        ' The ORDER BY text is concatenated into the SQL, so it may contain only word characters,
-        ' brackets, dots, commas and whitespace. "[fldDiscountResonDescription] DESC,
-        ' fldDiscountResonID" passes; quotes, semicolons, hyphens and parentheses are rejected.
-        ' Nothing or an empty string also fails, because the pattern requires at least one
-        ' character. This throw is inside the Try, so the catch below wraps it again.
-        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then
+        ' The ORDER BY text is concatenated into the SQL, so it may only be a comma-separated list
+        ' of column names, each plain or bracketed, optionally dotted and followed by ASC or DESC.
+        ' "[fldDiscountResonDescription] DESC, fldDiscountResonID" passes; quotes, semicolons,
+        ' hyphens, parentheses and further words are rejected. Nothing or an empty string also
+        ' fails, because the pattern requires at least one column name. This throw is inside the
+        ' Try, so the catch below wraps it again.
+        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         strSql = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive]" & " FROM [DISCOUNTREASON]" & " ORDER BY " & strOrderBy

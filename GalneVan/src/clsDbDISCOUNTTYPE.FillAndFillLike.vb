@@ -708,11 +708,12 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
         ' Nothing or an empty string is returned as it is, without the pattern check. A string of
         ' only spaces matches the pattern and is also returned unchanged.
         If String.IsNullOrEmpty(strOrderBy) Then Return strOrderBy
-        ' Only letters, digits, underscores, whitespace, square brackets, commas and periods pass.
-        ' So "[fldDiscountTypeDescription] DESC, fldDiscountTypeID" is accepted, while quotes,
-        ' semicolons, dashes and parentheses cause a throw. Column names are not checked against
+        ' Only a comma-separated list of column names, each plain or bracketed, optionally dotted
+        ' and followed by ASC or DESC, passes. So "[fldDiscountTypeDescription] DESC,
+        ' fldDiscountTypeID" is accepted, while quotes, semicolons, dashes, parentheses and
+        ' further words cause a throw. Column names are not checked against
         ' the table, so an unknown name is reported by SQL Server instead.
-        If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+        If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
         Return strOrderBy
     End Function
 

@@ -32,14 +32,14 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 Dim strSQL As String                               ' SQL string
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
-                    ' strOrderBy is pasted into the SQL text, so only word characters, square
-                    ' brackets, whitespace, commas and dots get through.
-                    ' "[fldDiscountTypeDescription] DESC, [fldDiscountTypeID]" passes, while
-                    ' anything with a quote, semicolon, dash or parenthesis fails. An empty string
-                    ' also fails because the pattern needs at least one character, and Nothing
-                    ' makes IsMatch throw. Both cases end up as the wrapped ApplicationException
-                    ' below, not as this ArgumentException.
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+                    ' strOrderBy is pasted into the SQL text, so only a comma-separated list of
+                    ' column names, each plain or bracketed, optionally dotted and followed by ASC
+                    ' or DESC, gets through. "[fldDiscountTypeDescription] DESC, [fldDiscountTypeID]"
+                    ' passes, while anything else, such as a quote, semicolon, dash, parenthesis or
+                    ' further word, fails. An empty string also fails because the pattern needs at
+                    ' least one column name, and Nothing makes IsMatch throw. Both cases end up as
+                    ' the wrapped ApplicationException below, not as this ArgumentException.
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)
                 End If
 
@@ -745,7 +745,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
     ' DataTable.
     ' *******************************************************************************************************************
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) As clsDbDISCOUNTTYPE.clsDtDISCOUNTTYPE
-        ' Every row, sorted by strOrderBy, inside stTransaction. The same character check as
+        ' Every row, sorted by strOrderBy, inside stTransaction. The same check as
         ' GetDataSetSort applies to the sort text.
         Using objTrace As New TraceObject
             Dim dtDISCOUNTTYPE As clsDbDISCOUNTTYPE.clsDtDISCOUNTTYPE     ' DataTable that will hold the resultant data
@@ -755,7 +755,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 Dim strSQL As String                                ' SQL string
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' This runs before any SQL is built or sent, so a rejected sort never touches
                     ' the database.
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)
@@ -944,7 +944,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 End If
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     ' A rejected sort is thrown after the filter is built but before any SQL is
                     ' sent, and it is wrapped as ApplicationException below.
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)

@@ -415,13 +415,14 @@ Partial Public NotInheritable Class clsDbOPERATOR
             Dim stOPERATOR As clsDtOPERATOR     ' Result table to return
             Dim strSqlSelect As String          ' Select statement
             Try
-                ' The pattern allows only word characters, square brackets, whitespace, commas and
-                ' dots. For example, "[fldOperatorName] DESC, fldOperatorCode" passes, while text
-                ' with quotes, semicolons, hyphens or parentheses is rejected. An empty string
+                ' The pattern allows only a comma-separated list of column names, each plain or
+                ' bracketed, optionally dotted and followed by ASC or DESC. For example,
+                ' "[fldOperatorName] DESC, fldOperatorCode" passes, while text with quotes,
+                ' semicolons, hyphens, parentheses or further words is rejected. An empty string
                 ' also passes, but it leaves "ORDER BY" with nothing after it, which SQL Server
                 ' rejects. Nothing makes IsMatch throw. Both cases come back as an
                 ' ApplicationException.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSqlSelect = _
@@ -567,7 +568,7 @@ Partial Public NotInheritable Class clsDbOPERATOR
 
                 ' The sort text is checked after the WHERE clause is built but before any
                 ' connection is opened. Rejected text therefore never reaches the server.
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSqlSelect &= " ORDER BY " & strOrderBy
@@ -706,7 +707,7 @@ Partial Public NotInheritable Class clsDbOPERATOR
                     strSqlSelect &= " WHERE " & Join(lstrFieldList.ToArray, " AND ")
                 End If
 
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 strSqlSelect &= " ORDER BY " & strOrderBy

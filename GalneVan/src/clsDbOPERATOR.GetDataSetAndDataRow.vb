@@ -81,11 +81,11 @@ Next
 If alsArgs.Count > 0 Then
 strSelect = strSelect & " WHERE " & Join(alsArgs.ToArray, " AND ")
 End If
-' ORDER BY cannot be parameterised, so the text is spliced in and may hold only letters, digits,
-' underscores, brackets, dots, commas and whitespace, e.g. "[fldOperatorName] DESC,
-' fldOperatorCode". An empty or null value also fails here and, being inside the Try, reaches the
-' caller wrapped in an ApplicationException.
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+' ORDER BY cannot be parameterised, so the text is spliced in and may hold only a comma-separated
+' list of column names, each plain or bracketed, optionally dotted and followed by ASC or DESC,
+' e.g. "[fldOperatorName] DESC, fldOperatorCode". An empty or null value also fails here and,
+' being inside the Try, reaches the caller wrapped in an ApplicationException.
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 strSelect = strSelect & " ORDER BY " & strOrderBy
@@ -180,7 +180,7 @@ Next
 If alsArgs.Count > 0 Then
 strSelect = strSelect & " WHERE " & Join(alsArgs.ToArray, " AND ")
 End If
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 strSelect = strSelect & " ORDER BY " & strOrderBy
@@ -242,9 +242,9 @@ End Function
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As System.Data.SqlClient.SqlConnection, ByVal shtfldOperatorCode As Short) As clsDsOPERATOR
         Using mthTrace As modPerformance.TraceObject = New modPerformance.TraceObject()
 Try
-' The order text is checked before the query is built, with the same character rule as the
+' The order text is checked before the query is built, with the same rule as the
 ' parameter overloads.
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]+$") Then
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 Dim strSelect As String

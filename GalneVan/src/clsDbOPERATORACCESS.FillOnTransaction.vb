@@ -30,11 +30,11 @@ Partial Public NotInheritable Class clsDbOPERATORACCESS
     ''' </summary>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
         ' ORDER BY text cannot be passed as a SqlParameter, so it is joined into the statement and
-        ' this check is the only gate on it. Letters, digits, underscore, square brackets,
-        ' whitespace, commas and dots pass, and Nothing is rejected. For example "[fldAccessID]
-        ' DESC, fldOperatorCode" passes, but any text containing a semicolon, quote, dash or
-        ' parenthesis throws.
-        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,.]*$") Then
+        ' this check is the only gate on it. Only a comma-separated list of column names, each
+        ' plain or bracketed, optionally dotted and followed by ASC or DESC, passes, and Nothing is
+        ' rejected. For example "[fldAccessID] DESC, fldOperatorCode" passes, but any other text,
+        ' such as a semicolon, quote, dash, parenthesis or further word, throws.
+        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         ' The input is returned unchanged so a caller can check it and append it in one

@@ -5,14 +5,14 @@ Partial Public NotInheritable Class clsDbPOSKit
 
 
   ''' <summary>
-  ''' Accepts only word characters, whitespace, square brackets, dots and commas, so
-  ''' "[PosKitSortOrder] DESC, [ProductCode]" passes, while quotes, parentheses, semicolons and
-  ''' hyphens fail. Nothing and the empty string fail too, because the pattern needs at least one
-  ''' character.
+  ''' Accepts only a comma-separated list of column names, each plain or bracketed, optionally
+  ''' dotted and followed by ASC or DESC, so "[PosKitSortOrder] DESC, [ProductCode]" passes, while
+  ''' quotes, parentheses, semicolons, hyphens and further words fail. Nothing and the empty string
+  ''' fail too, because the pattern needs at least one column name.
   ''' </summary>
   Private Shared Function IsSafeOrderBy(ByVal strOrderBy As String) As Boolean
     ' Column names, brackets, dots, commas, spaces and ASC/DESC only
-    Return strOrderBy IsNot Nothing AndAlso Regex.IsMatch(strOrderBy, "^[\w\s\[\]\.,]+$")
+    Return strOrderBy IsNot Nothing AndAlso Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")
   End Function
 
   ''' <summary>

@@ -462,11 +462,11 @@ Partial Public NotInheritable Class clsDbPOSKit
 
     '  only column names, brackets, dots, commas, spaces and ASC/DESC may form a sort expression
     Private Shared Sub EnsureSafeOrderBy(ByVal strOrderBy As String)
-        ' The pattern rejects Nothing and the empty string, since it needs at least one character.
-        ' \w admits letters, digits and underscore, and \s admits any whitespace.
-        ' "[PosKitSortOrder] DESC, POSKitDescription" passes, while anything with a semicolon,
-        ' quote, parenthesis or hyphen fails.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+        ' The pattern rejects Nothing and the empty string, since it needs at least one column
+        ' name. Each name is plain or bracketed, optionally dotted and followed by ASC or DESC.
+        ' "[PosKitSortOrder] DESC, POSKitDescription" passes, while anything else, such as a
+        ' semicolon, quote, parenthesis, hyphen or further word, fails.
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
         End If
     End Sub

@@ -567,7 +567,7 @@ Partial Public NotInheritable Class clsDbPOSKit
         ' selected column. Any semicolon, quote, parenthesis or hyphen fails the match. Null or
         ' empty input falls back to sorting by POSKitID.
         If String.IsNullOrEmpty(strOrderBy) Then Return "[POSKitID]"
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\].,]+$") Then
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             Throw New ApplicationException("Invalid sort clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -604,11 +604,12 @@ Partial Public NotInheritable Class clsDbPOSKit
     Using objTrace As New modPerformance.TraceObject
       Dim dtReturn As clsDtPOSKit
       Try
-        ' Only letters, digits, '_', '[', ']', '.', ',' and spaces pass, so "[PosKitSortOrder],
-        ' POSKitDescription DESC" is accepted and quotes, semicolons, dashes and parentheses are
-        ' not. Nothing or "" also passes but leaves ORDER BY with no column, which the server
+        ' Only a comma-separated list of column names, each plain or bracketed, optionally dotted
+        ' and followed by ASC or DESC, passes, so "[PosKitSortOrder], POSKitDescription DESC" is
+        ' accepted and quotes, semicolons, dashes, parentheses and further words are not. Nothing
+        ' or "" also passes but leaves ORDER BY with no column, which the server
         ' rejects.
-        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[A-Za-z0-9_\[\]\., ]*$") Then
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
           Throw New ApplicationException("Invalid sort order: " & strOrderBy)
         End If
         Dim strSQL As String

@@ -82,10 +82,11 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
                 If astrWhere.Count > 0 Then
                     strSql = strSql & " WHERE " & Join(astrWhere.ToArray, " AND ")
                 End If
-                ' Only word characters, brackets, whitespace, commas and dots pass. "[ProductCode]
-                ' DESC, POSKitItemExcludeCreated" is accepted, and any quote, semicolon or
-                ' parenthesis is rejected. Nothing skips the check.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                ' Only a comma-separated list of column names, each plain or bracketed, optionally
+                ' dotted and followed by ASC or DESC, passes. "[ProductCode] DESC,
+                ' POSKitItemExcludeCreated" is accepted, and any quote, semicolon, parenthesis or
+                ' further word is rejected. Nothing skips the check.
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then

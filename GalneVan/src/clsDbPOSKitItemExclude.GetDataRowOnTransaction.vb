@@ -203,7 +203,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
 
 	''' <summary>
 	''' Reads the whole table sorted by strOrderBy, which is appended to the SQL text as given once
-	''' it passes the character check.
+	''' it passes the sort check.
 	''' </summary>
 	Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) _
 	 As clsDtPOSKitItemExclude
@@ -503,7 +503,7 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
 	End Function
 
 	''' <summary>
-	''' Same as GetDataSet, sorted by strOrderBy after the character check.
+	''' Same as GetDataSet, sorted by strOrderBy after the sort check.
 	''' </summary>
 	Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlClient.SqlTransaction) _
 	 As clsDsPOSKitItemExclude
@@ -536,10 +536,10 @@ Partial Public NotInheritable Class clsDbPOSKitItemExclude
 	Private Shared Sub EnsureSafeOrderByClause(ByVal strOrderBy As String)
 		' A Nothing clause passes unchecked.
 		If strOrderBy Is Nothing Then Return
-		' The pattern has no quotes, semicolons, dashes or parentheses, so the clause cannot close
-		' the statement, start a comment or call a function. Letters still allow ASC and DESC. The
-		' '*' also lets an empty string through.
-		If Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+		' The pattern takes only a comma-separated list of column names, each optionally followed
+		' by ASC or DESC, so the clause cannot close the statement, start a comment, call a
+		' function or run on into another statement. An empty string also passes.
+		If Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 			Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 		End If
 	End Sub

@@ -72,15 +72,15 @@ Partial Public NotInheritable Class clsDbPRODUCT
             ' table error text.
             Try
                 ' only allow column names, brackets, commas and sort directions in the sort order
-                If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 'Pass SQL query, SQL connection object and SQL transaction object
                 Dim strSQLQuery As String = "SELECT [fldProductCode], [fldProductEANBarcode], [fldProductGeneralStatement], [fldProductDescription], [fldProductFixWeight], [fldProductMinWeight], [fldProductMaxWeight], [fldProductMSAGrade], [fldProductHungStyle], [fldMSAGrillGradeID], [fldMSACornGradeID], [fldMSARoastGradeID], [fldMSAStirFryGradeID], [fldMSASlowCookGradeID], [fldMSAThinSliceGradeID], [fldProductActive], [fldProductEnterPieces], [fldProductPrice], [fldProductUseExpiry], [fldProductTareWeight], [fldProductTypeID], [fldProductTax], [fldProductWeightBase], [fldSpecieCode], [fldProductPackage], [fldProductGrade], [fldProductAccountingCode], [fldProductMinLevel], [fldProductValue], [fldProductLevel], [fldProductPieces], [fldProductLevelWeight], [fldProductMaxLevel2], [fldProductLastWarning], [fldProductTriger], [fldProductNonInventory], [fldProductLastPrint], [fldProductLevelDays2], [fldProductLevelDays], [fldProductMaxLevel], [fldProductMinLevel2], [fldProductCounter], [fldProductShelfSize], [fldProductPicked], [fldProductLocationID], [fldProductCustCode], [fldProductPackets], [fldProductPacked], [fldProductNutritionAllergens], [fldProductNutritionIngredients], [fldProductNutritionPotassium], [fldProductNutritionSodium], [fldProductNutritionSugars], [fldProductNutritionCarbTotal], [fldProductNutritionFat], [fldProductNutritionProtein], [fldProductNutritionEnergy], [fldProductNutritionSize], [fldProductNutritionServes], [fldProductCategoryID], [fldProductNutritionFatTotal], [fldProductCustom3], [fldProductCustom2], [fldProductCustom1], [fldProductCustomText2], [fldProductCustomText1], [fldProductPackedWeight], [fldPriceRetailCost], [fldPriceRetailPrice1], [fldPriceRetailPrice2], [fldPriceRetailPrice3], [fldPriceRetailPrice4], [fldPriceRetailPrice5], [fldPriceRetailPrice6], [fldProductRetailReadyDescription], [fldProductRetailReadyPackage], [fldProductPickedTarget], [fldProductPickedTargetWeight], [fldProductRetailReadyFixWeight], [fldProductPiecesDependent], [fldPriceRetailPrice7], [fldPriceRetailPrice8], [fldPriceRetailPrice9], [fldPriceRetailPrice10], [fldProductHideReplenishment], [fldProductWarningDays], [fldProductFrozen], [fldProductExport], [fldMSAShabuShabuGradeID], [fldMSAYakinikuGradeID], [ProductIsSynch], [ProductLabel], [ProductMinPrice], [ProductPrice2], [fldProductCustom4], [fldProductCustom5], [ProductPosForeColor], [ProductPosBackColor], [ProductPosSortOrder] " & _
                                                       "FROM [PRODUCT] " & _
                                                       "ORDER BY " & strOrderBy
                 ' strOrderBy is spliced into the SQL text rather than bound as a parameter, so the
-                ' pattern check is all that limits it. Letters, digits, underscores, spaces,
-                ' brackets, commas and dots pass, e.g. "[fldProductDescription] DESC,
-                ' fldProductCode".
+                ' pattern check is all that limits it. Only a comma-separated list of column names,
+                ' each plain or bracketed, optionally dotted and followed by ASC or DESC, passes,
+                ' e.g. "[fldProductDescription] DESC, fldProductCode".
                 Using scCommand As New SqlCommand(strSQLQuery, scConnection, stTransaction)
                     ' Same 5 second limit as Fill; sorting the whole table has to fit inside it
                     ' too.
@@ -215,7 +215,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
                     ' first.
                     If alsFilters.Count > 0 Then strSQLQuery &= " WHERE " & Join(alsFilters.ToArray(), " AND ")
                     ' only allow column names, brackets, commas and sort directions in the sort order
-                    If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                    If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                     ' With filter @fldProductActive and sort "fldProductDescription" the query
                     ' ends " WHERE [fldProductActive] = @fldProductActive ORDER BY
                     ' fldProductDescription".
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
                     ' The WHERE clause must be complete before ORDER BY is appended.
                     If alsFilters.Count > 0 Then strSQLQuery &= " WHERE " & Join(alsFilters.ToArray(), " AND ")
                     ' only allow column names, brackets, commas and sort directions in the sort order
-                    If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
+                    If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                     ' With "@fldProductDescription" = "Bob%" and sort "fldProductCode" the query
                     ' ends " WHERE [fldProductDescription] LIKE @fldProductDescription ORDER BY
                     ' fldProductCode".

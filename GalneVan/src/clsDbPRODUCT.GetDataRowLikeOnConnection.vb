@@ -232,13 +232,13 @@ Partial Public NotInheritable Class clsDbPRODUCT
     ' Data Provider: Sort string
     Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlClient.SqlConnection) As clsDtPRODUCT
         ' Loads every product ordered by strOrderBy. The expression is appended to the SQL text as
-        ' given once it passes the character check below, so it must be a valid ORDER BY list.
+        ' given once it passes the check below, so it must be a valid ORDER BY list.
         Using Trace As New modPerformance.TraceObject
             ' Default method
             Dim dtTable As clsDtPRODUCT
             Try
-                ' Allow only column names, brackets, commas, dots and spaces in the sort expression
-                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\., ]*$") Then
+                ' Allow only column names, each with an optional ASC or DESC, in the sort expression
+                If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
 

@@ -183,10 +183,11 @@ Partial Public NotInheritable Class clsDbPRODUCT
 			Dim dtData As clsDbPRODUCT.clsDtPRODUCT
 
 			Try
-				' Only word characters, square brackets, whitespace, commas and dots pass this
-				' check. For example, "[fldProductDescription] DESC, fldProductCode" is accepted,
-				' while "fldProductPrice-1" and any expression with parentheses are rejected.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+				' Only a comma-separated list of column names, each plain or bracketed, optionally
+				' dotted and followed by ASC or DESC, passes this check. For example,
+				' "[fldProductDescription] DESC, fldProductCode" is accepted, while
+				' "fldProductPrice-1", any expression with parentheses and further words are rejected.
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 
 				' The check above must stay before this concatenation, because strOrderBy is not
 				' sent as a parameter.
@@ -283,7 +284,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 				If liWhereClauses.Count > 0 Then strSQL &= " WHERE " & Join(liWhereClauses.ToArray, " AND ")
 				' The sort text is checked only after the parameter names, so a bad parameter name
 				' is reported first.
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
 				strSQL &= " ORDER BY " & strOrderBy
 
 				Using sdaAdapter As New SqlClient.SqlCommand(strSQL, scConnection, stTransaction)

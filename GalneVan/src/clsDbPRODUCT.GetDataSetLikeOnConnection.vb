@@ -1063,15 +1063,15 @@ Partial Public NotInheritable Class clsDbPRODUCT
 
     End Function
 
-    ' Accepts only column names, brackets, dots, commas, whitespace and ASC/DESC words in an ORDER BY list
+    ' Accepts only column names, brackets, dots, commas and ASC/DESC words in an ORDER BY list
     Private Shared Sub CheckOrderByClause(ByVal strOrderBy As String)
-        ' Nothing and the empty string are both rejected, the empty string because '+' needs at
-        ' least one character. The pattern allows word characters, square brackets, dots, commas
-        ' and whitespace, so any word passes, not only ASC or DESC. "[fldProductCode] DESC,
-        ' fldProductDescription" passes, while "fldProductCode;" or "LEN(fldProductCode)" fail on
-        ' ';' and the parentheses. Column names are not checked against the table here, so an
-        ' unknown column still fails on the server.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then
+        ' Nothing and the empty string are both rejected, the empty string because the pattern
+        ' needs at least one column name. Each name is plain or bracketed, optionally dotted and
+        ' followed by ASC or DESC, and no other word passes. "[fldProductCode] DESC,
+        ' fldProductDescription" passes, while "fldProductCode;" or "LEN(fldProductCode)" fail.
+        ' Column names are not checked against the table here, so an unknown column still fails
+        ' on the server.
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
             ' Concatenating Nothing in VB yields an empty string, so a null argument produces the
             ' message with nothing after the colon.
             Throw New System.ArgumentException("Invalid ORDER BY clause: " + strOrderBy)

@@ -54,14 +54,14 @@ Partial Public NotInheritable Class clsDbPRODUCT
 
 				' do order by.
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
 				End If
 				' The sort text is pasted into the SQL rather than passed as a parameter, which is
-				' why the check above runs first. Only letters, digits, underscores, whitespace,
-				' square brackets, commas and dots get through. "[fldProductDescription] DESC,
-				' fldProductCode" passes, and anything with a quote, semicolon, hyphen or
-				' parenthesis is rejected.
+				' why the check above runs first. Only a comma-separated list of column names, each
+				' plain or bracketed, optionally dotted and followed by ASC or DESC, gets through.
+				' "[fldProductDescription] DESC, fldProductCode" passes, and anything with a quote,
+				' semicolon, hyphen, parenthesis or further word is rejected.
 				strSQL = strSQL & " ORDER BY " & strOrderBy
 
 				' create command.
@@ -207,7 +207,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 
 				' do order by.
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
 				End If
 				' Same splice as in GetDataTableSort; only text that passed the check above
@@ -301,7 +301,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
 
 			Try
 
-				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+				If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
 					Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
 				End If
 				' strOrderBy is appended after the WHERE clause as plain text, relying on the

@@ -84,7 +84,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
     '----------------------------------------------------------------------------------------------------
     Friend Shared Function GetDataSetSort(ByVal strOrderBy As String, ParamArray aspParams() As SqlParameter) As clsDsPRODUCTTYPE
         ' Same exact-match filter as GetDataSet, with strOrderBy appended as the ORDER BY clause
-        ' once it passes the character check.
+        ' once it passes the check.
         Using tdbTrace As New TraceObject()
             Dim dsPRODUCTTYPE As clsDsPRODUCTTYPE
             Try
@@ -102,12 +102,13 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 If astrWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
                 End If
-                ' The sort text is spliced into the SQL rather than bound, so only word
-                ' characters, spaces, brackets, commas and periods pass. For example,
+                ' The sort text is spliced into the SQL rather than bound, so only a
+                ' comma-separated list of column names, each plain or bracketed, optionally dotted
+                ' and followed by ASC or DESC, passes. For example,
                 ' "[fldProductTypeOrder] DESC, fldProductTypeDescription" is accepted, while text
-                ' with quotes, semicolons, dashes or parentheses is rejected. The Nothing test
+                ' with quotes, semicolons, dashes, parentheses or further words is rejected. The Nothing test
                 ' keeps Regex.IsMatch from receiving a null input.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 If Not String.IsNullOrEmpty(strOrderBy) Then
@@ -220,8 +221,8 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 If astrWhere.Count > 0 Then
                     strSQL &= " WHERE " & Join(astrWhere.ToArray(), " AND ")
                 End If
-                ' Same character check as in GetDataSetSort; the sort text is spliced, not bound.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+                ' Same check as in GetDataSetSort; the sort text is spliced, not bound.
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 If Not String.IsNullOrEmpty(strOrderBy) Then
@@ -299,7 +300,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
             Try
                 ' The sort check runs before the SQL is built, so a rejected expression never
                 ' reaches the server.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 End If
                 Dim strSQL As String = _

@@ -5,14 +5,15 @@ Imports System.Text.RegularExpressions
 Partial Public NotInheritable Class clsDbSALES
 
     ''' <summary>
-    ''' Accepts only word characters, square brackets, dots, commas and whitespace, for example
-    ''' "[fldSaleDateTime] DESC, fldSaleID". Anything else, including an empty string or Nothing,
-    ''' throws before any SQL is built. The accepted text goes into the query as it stands, so an
-    ''' unknown column fails only when the command runs.
+    ''' Accepts only a comma-separated list of column names, each plain or bracketed, optionally
+    ''' dotted and followed by ASC or DESC, for example "[fldSaleDateTime] DESC, fldSaleID".
+    ''' Anything else, including further words, an empty string or Nothing, throws before any SQL
+    ''' is built. The accepted text goes into the query as it stands, so an unknown column fails
+    ''' only when the command runs.
     ''' </summary>
     Private Shared Function ValidateSalesOrderBy(ByVal strOrderBy As String) As String
         'Only column names, brackets, commas, dots and sort keywords are allowed
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

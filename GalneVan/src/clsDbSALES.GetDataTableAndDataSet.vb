@@ -10,14 +10,14 @@ Partial Public NotInheritable Class clsDbSALES
 #Region "CRUD"
 
     ''' <summary>
-    ''' Accepts only word characters, square brackets, dots, commas and whitespace. So
-    ''' "[fldSaleDateTime] DESC, fldSaleID" passes, and anything with quotes, semicolons, dashes or
-    ''' parentheses is rejected. Nothing and the empty string both throw, since the pattern needs at
-    ''' least one character. Column names are not checked here, so an unknown column fails later at
+    ''' Accepts only a comma-separated list of column names, each plain or bracketed, optionally
+    ''' dotted and followed by ASC or DESC. So "[fldSaleDateTime] DESC, fldSaleID" passes, and
+    ''' anything with quotes, semicolons, dashes, parentheses or further words is rejected. Nothing
+    ''' and the empty string both throw, since the pattern needs at least one column name. Column names are not checked here, so an unknown column fails later at
     ''' the server.
     ''' </summary>
     Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.,\s]+$") Then _
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then _
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         Return strOrderBy
     End Function

@@ -638,12 +638,12 @@ Partial Public NotInheritable Class clsDbSALES
 
   'Only column names, brackets, dots, commas and spaces (with ASC/DESC) may be used to sort.
   Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-    ' Only letters, digits, underscores, brackets, dots, commas and whitespace pass. So
-    ' "[fldSaleDateTime] DESC, fldSaleID" is accepted, and any text with a quote, semicolon,
-    ' hyphen or parenthesis is rejected. Column names are not checked against the table, so an
+    ' Only a comma-separated list of column names, each plain or bracketed, optionally dotted and
+    ' followed by ASC or DESC, passes. So "[fldSaleDateTime] DESC, fldSaleID" is accepted, and
+    ' any text with a quote, semicolon, hyphen, parenthesis or further word is rejected. Column names are not checked against the table, so an
     ' unknown one fails in SQL Server. Nothing and an empty string also pass, but they leave ORDER
     ' BY with no column and the query fails.
-    If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then
+    If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
       Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
     End If
     Return strOrderBy

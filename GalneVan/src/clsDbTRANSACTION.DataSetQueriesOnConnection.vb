@@ -175,12 +175,13 @@ Partial Public NotInheritable Class clsDbTRANSACTION
                 End If
 
                 ' Only allow column names, brackets, commas and sort keywords in the sort list
-                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
+                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     ' The sort list is pasted into the SQL text rather than passed as a parameter,
-                    ' so it is limited to word characters, brackets, whitespace, commas and dots.
-                    ' "[fldTransactionDateTime] DESC, [fldTransactionID]" passes, since ASC and
-                    ' DESC are plain words. A list containing a quote, semicolon, dash or
-                    ' parenthesis is refused. Only a list that is not Nothing is checked.
+                    ' so it is limited to a comma-separated list of column names, each plain or
+                    ' bracketed, optionally dotted and followed by ASC or DESC.
+                    ' "[fldTransactionDateTime] DESC, [fldTransactionID]" passes. A list containing
+                    ' a quote, semicolon, dash, parenthesis or further word is refused. Only a list
+                    ' that is not Nothing is checked.
                     Throw New System.ApplicationException("Invalid sort column list: " + strOrderBy)
                 End If
 
@@ -287,10 +288,10 @@ Partial Public NotInheritable Class clsDbTRANSACTION
             ' Unlike GetDataSetLikeSort, this method checks the sort list before any SQL is built.
             Try
                 ' Only allow column names, brackets, commas and sort keywords in the sort list
-                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then
-                    ' The sort list is concatenated into the SQL text, so only word characters,
-                    ' brackets, whitespace, commas and dots are allowed. This exception is wrapped
-                    ' by the catch below.
+                If strOrderBy IsNot Nothing AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
+                    ' The sort list is concatenated into the SQL text, so only column names, each
+                    ' with an optional ASC or DESC, are allowed. This exception is wrapped by the
+                    ' catch below.
                     Throw New System.ApplicationException("Invalid sort column list: " + strOrderBy)
                 End If
 

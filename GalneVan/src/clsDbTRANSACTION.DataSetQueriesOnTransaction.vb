@@ -923,18 +923,18 @@ Partial Public NotInheritable Class clsDbTRANSACTION
     End Sub
 
     ''' <summary>
-    ''' Rejects an ORDER BY clause that contains anything but field names, brackets, dots, commas and spaces
+    ''' Rejects an ORDER BY clause that is anything but a list of field names, each with an optional ASC or DESC
     ''' </summary>
     ''' <param name="strOrderBy">The ORDER BY clause to check</param>
     ''' <returns>The unchanged clause</returns>
     ''' <remarks></remarks>
     Private Shared Function CheckOrderBy(ByVal strOrderBy As String) As String
-        ' Only word characters, square brackets, dots, whitespace and commas pass. For example,
-        ' "fldTransactionDateTime DESC, [fldTransactionID]" is accepted, while anything holding a
-        ' semicolon, quote, parenthesis or "--" is rejected. ASC and DESC pass as ordinary words.
-        ' The pattern checks characters only, not that the names are real columns, so an unknown
-        ' name fails later when the query runs.
-        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]+$") Then
+        ' Only a comma-separated list of column names, each plain or bracketed, optionally dotted
+        ' and followed by ASC or DESC, passes. For example, "fldTransactionDateTime DESC,
+        ' [fldTransactionID]" is accepted, while anything holding a semicolon, quote, parenthesis,
+        ' "--" or a further word is rejected. The pattern does not check that the names are real
+        ' columns, so an unknown name fails later when the query runs.
+        If Not String.IsNullOrEmpty(strOrderBy) AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
             ' This is thrown before any command exists. The calling method's general catch then
             ' wraps it in a second ApplicationException.
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)

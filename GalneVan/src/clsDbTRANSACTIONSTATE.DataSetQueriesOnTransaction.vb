@@ -20,13 +20,13 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 		Friend Shared Function GetDataTableSort(ByVal strOrderBy As String, ByVal scConnection As SqlConnection, ByVal stTransaction As SqlTransaction, ByVal lngfldTransactionStateID As Int64) As clsDtTRANSACTIONSTATE
 			Using tlTraceLogger As New modPerformance.TraceObject
 				Try
-					' The pattern admits only letters, digits, underscore, whitespace, square
-					' brackets, commas and dots. A sort text such as
+					' The pattern admits only a comma-separated list of column names, each plain or
+					' bracketed, optionally dotted and followed by ASC or DESC. A sort text such as
 					' "[fldTransactionStateDescription] DESC, fldTransactionStateID" passes, while
-					' quotes, semicolons, dashes and parentheses are rejected. The check must run
+					' quotes, semicolons, dashes, parentheses and further words are rejected. The check must run
 					' before the text is joined into the statement, because a column list cannot
 					' be sent as a SQL parameter.
-					If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then
+					If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 						' Nothing is turned into "" and passes the check, which leaves "ORDER BY"
 						' with nothing after it, so the server refuses the statement. This throw
 						' sits inside the Try, so callers receive it wrapped in an
@@ -144,7 +144,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				Try
 					' Nothing and "" pass this check but leave an empty ORDER BY, which the server
 					' refuses. The error reaches the caller wrapped in an ApplicationException.
-					If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then
+					If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 						Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 					End If
 
@@ -285,7 +285,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 
 					' Both this check and the '@' check run before any command is created. A
 					' rejected call never reaches the database.
-					If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then
+					If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 						Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 					End If
 					' T-SQL requires ORDER BY after WHERE, so this append has to stay after the
@@ -431,7 +431,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 
 					' The order text is checked the same way as in the other sorted methods. It is
 					' appended only after the LIKE and "=" conditions.
-					If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then
+					If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 						Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 					End If
 					strSQLStatement &= " ORDER BY " & strOrderBy
@@ -754,7 +754,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				Try
 					' This uses the same check and the same empty-text outcome as the other sorted
 					' methods.
-					If Not Regex.IsMatch(If(strOrderBy, ""), "^[\w\s\[\],\.]*$") Then
+					If Not Regex.IsMatch(If(strOrderBy, ""), g_strOrderByListPattern) Then
 						Throw New ArgumentException("Invalid sort order: " & strOrderBy)
 					End If
 

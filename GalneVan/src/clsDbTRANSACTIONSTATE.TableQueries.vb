@@ -108,10 +108,10 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				If aryParams.Count > 0 Then strSelect &= " WHERE " & Join(aryParams.ToArray, " AND ")
 
 				' ORDER BY clause
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
-				' The check above restricts strOrderBy to word characters, brackets, whitespace,
-				' commas and dots. A rejected value is caught below and reaches the caller wrapped
-				' in a second ApplicationException.
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				' The check above restricts strOrderBy to a comma-separated list of column names,
+				' each with an optional ASC or DESC. A rejected value is caught below and reaches
+				' the caller wrapped in a second ApplicationException.
 				If strOrderBy IsNot Nothing AndAlso strOrderBy.Trim().Length > 0 Then strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				If aryParams.Count > 0 Then strSelect &= " WHERE " & Join(aryParams.ToArray, " AND ")
 
 				' ORDER BY clause
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
@@ -325,11 +325,12 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 			Try
 				Dim strSelect As String
 
-				' Only word characters, square brackets, whitespace, commas and dots pass.
+				' Only a comma-separated list of column names, each plain or bracketed, optionally
+				' dotted and followed by ASC or DESC, passes.
 				' "[fldTransactionStateDescription] DESC, fldTransactionStateID" is accepted,
-				' while text with a quote, semicolon, hyphen or parenthesis throws before the
-				' query is built.
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				' while text with a quote, semicolon, hyphen, parenthesis or further word throws
+				' before the query is built.
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 				' build SELECT section
 				strSelect =
@@ -426,9 +427,9 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 			Try
 				Dim strSelect As String
 
-				' Same ORDER BY character rule as the other sorted queries, checked before the
+				' Same ORDER BY rule as the other sorted queries, checked before the
 				' connection opens.
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 
 				' build SELECT section
 				strSelect =
@@ -540,7 +541,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				If aryParams.Count > 0 Then strSelect &= " WHERE " & Join(aryParams.ToArray, " AND ")
 
 				' ORDER BY clause
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.
@@ -656,7 +657,7 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
 				If aryParams.Count > 0 Then strSelect &= " WHERE " & Join(aryParams.ToArray, " AND ")
 
 				' ORDER BY clause
-				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^[\w\[\]\s,\.]*$") Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+				If strOrderBy IsNot Nothing AndAlso Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
 				strSelect &= " ORDER BY " & strOrderBy
 
 				' Open Connection.

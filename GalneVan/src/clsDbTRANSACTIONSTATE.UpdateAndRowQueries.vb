@@ -474,11 +474,12 @@ Partial Public NotInheritable Class clsDbTRANSACTIONSTATE
         Using t As New TraceObject
             Try
                 Dim strSQL As String
-                ' strOrderBy is pasted into the SQL text, so only word characters, brackets, dots,
-                ' whitespace and commas are allowed. "[fldTransactionStateDescription] DESC,
-                ' fldTransactionStateID" passes. Anything with a quote, semicolon or dash is
-                ' rejected before a connection is opened.
-                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, "^[\w\[\]\.\s,]*$") Then
+                ' strOrderBy is pasted into the SQL text, so only a comma-separated list of column
+                ' names, each plain or bracketed, optionally dotted and followed by ASC or DESC, is
+                ' allowed. "[fldTransactionStateDescription] DESC, fldTransactionStateID" passes.
+                ' Anything with a quote, semicolon, dash or further word is rejected before a
+                ' connection is opened.
+                If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 End If
                 ' Nothing or an empty string passes the check but leaves ORDER BY with no column
