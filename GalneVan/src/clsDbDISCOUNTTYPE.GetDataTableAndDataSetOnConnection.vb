@@ -4,12 +4,13 @@ Imports System.Text.RegularExpressions
 Partial Public NotInheritable Class clsDbDISCOUNTTYPE
 
     ''' <summary>
-    ''' Rejects an ORDER BY clause that holds statement separators, quotes or comments.
+    ''' Rejects an ORDER BY clause that is not a list of column names, each with an optional ASC or
+    ''' DESC.
     ''' </summary>
     ''' <param name="strOrderBy">The field(s) to order the data by.</param>
     ''' <returns>The unchanged ORDER BY clause.</returns>
     Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
-        If strOrderBy IsNot Nothing AndAlso Regex.IsMatch(strOrderBy, "[;'""]|--|/\*") Then Throw New Global.System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
+        If strOrderBy IsNot Nothing AndAlso Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then Throw New Global.System.ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         Return strOrderBy
     End Function
 

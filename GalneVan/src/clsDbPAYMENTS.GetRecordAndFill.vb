@@ -36,7 +36,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
                 '   Add order by component
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
                 ' This must follow the WHERE, because SQL requires WHERE before ORDER BY. The
-                ' expression is concatenated rather than bound, so the character check just
+                ' expression is concatenated rather than bound, so the sort check just
                 ' above is all that stands between the caller's text and the query.
                 strQuery &= " ORDER BY " & strOrderBy
 
@@ -151,7 +151,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
 
                 '   Add order by component
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
-                ' The sort text is concatenated, not bound, and the character check above runs
+                ' The sort text is concatenated, not bound, and the sort check above runs
                 ' first.
                 strQuery &= " ORDER BY " & strOrderBy
 
@@ -454,7 +454,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
 
                 '   Add order by component
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
-                ' The sort text is concatenated, and only the character check above screens
+                ' The sort text is concatenated, and only the sort check above screens
                 ' it.
                 strQuery &= " ORDER BY " & strOrderBy
 
@@ -554,7 +554,7 @@ Partial Public NotInheritable Class clsDbPAYMENTS
 
                 '   Add order by component
                 If Not IsSafeOrderBy(strOrderBy) Then Throw New ArgumentException("Invalid sort expression: " & strOrderBy)
-                ' Appended only after the character check above has passed.
+                ' Appended only after the sort check above has passed.
                 strQuery &= " ORDER BY " & strOrderBy
 
                 Using scnConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -615,13 +615,9 @@ Partial Public NotInheritable Class clsDbPAYMENTS
     Private Shared Function IsSafeOrderBy(ByVal strOrderBy As String) As Boolean
         ' Nothing, an empty string or only whitespace is rejected, as it would leave an empty ORDER BY.
         If String.IsNullOrWhiteSpace(strOrderBy) Then Return False
-        For Each chrChar As Char In strOrderBy
-            ' Only letters, digits, whitespace, "_", ",", "." and square brackets get through.
-            ' So "[fldPaymentDescription] DESC, fldPaymentID" passes, while quotes,
-            ' semicolons, parentheses and "-" fail. IsLetterOrDigit is Unicode-aware, so
-            ' letters outside Latin pass as well.
-            If Not (Char.IsLetterOrDigit(chrChar) OrElse Char.IsWhiteSpace(chrChar) OrElse "_,.[]".IndexOf(chrChar) >= 0) Then Return False
-        Next
-        Return True
+        ' Only a comma-separated list of column names, each plain or bracketed, optionally dotted
+        ' and followed by ASC or DESC, gets through. So "[fldPaymentDescription] DESC,
+        ' fldPaymentID" passes, while quotes, semicolons, parentheses, "-" and further words fail.
+        Return Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern)
     End Function
 End Class

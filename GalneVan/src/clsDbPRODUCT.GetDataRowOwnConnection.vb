@@ -857,12 +857,12 @@ Partial Public NotInheritable Class clsDbPRODUCT
             Try
 
                 ' strOrderBy goes into the statement as raw SQL text, so it may hold only column
-                ' names and sort directions. Text containing a quote, a semicolon or a comment
-                ' opener is refused here. The ArgumentException is raised inside the Try, so it
-                ' reaches the caller wrapped in the ApplicationException below.
+                ' names and sort directions. Any other text, such as a quote, a semicolon, a
+                ' comment opener or a further word, is refused here. The ArgumentException is
+                ' raised inside the Try, so it reaches the caller wrapped in the
+                ' ApplicationException below.
                 If strOrderBy IsNot Nothing AndAlso _
-                   (strOrderBy.Contains("'") OrElse strOrderBy.Contains(";") OrElse _
-                    strOrderBy.Contains("--") OrElse strOrderBy.Contains("/*")) Then _
+                   Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then _
                     Throw New ArgumentException("Invalid sort expression.", "strOrderBy")
 
                 ' Example: "[fldProductDescription], [fldProductCode] DESC" gives "... FROM
