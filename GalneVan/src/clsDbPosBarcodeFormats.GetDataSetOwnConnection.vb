@@ -11,15 +11,15 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
   ''' <summary>
   ''' Checks that a sort expression holds only column names, brackets,
-  ''' commas, dots, parentheses and words such as ASC / DESC.
+  ''' commas, dots and the words ASC / DESC.
   ''' </summary>
   Private Shared Function SafeOrderBy(ByVal strOrderBy As String) As String
     If String.IsNullOrEmpty(strOrderBy) Then Return "(SELECT NULL)"
-    ' The pattern admits only word characters, whitespace, square brackets, commas, dots and
-    ' parentheses. Quotes, semicolons and hyphens are refused, so "[PrefixMatch] DESC, [ID]"
-    ' passes and "ID; SELECT 1" fails on the semicolon.
+    ' The pattern admits only a comma-separated list of column names, each plain or bracketed,
+    ' optionally dotted and followed by ASC or DESC. So "[PrefixMatch] DESC, [ID]" passes and
+    ' "ID; SELECT 1" or "ID DELETE FROM PosBarcodeFormats" fails.
     If strOrderBy IsNot Nothing AndAlso _
-          Not Regex.IsMatch(strOrderBy, "^[\w\s\[\],\.\(\)]*$") Then
+          Not Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
       ' This is thrown inside the callers' Try blocks, before any connection is opened. The
       ' general handler there catches it and wraps it in a second ApplicationException that keeps
       ' this one as InnerException.

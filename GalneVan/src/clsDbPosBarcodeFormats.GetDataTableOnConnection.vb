@@ -330,7 +330,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 ' In Visual Basic, Nothing compares equal to "", so a Nothing sort clause also
                 ' means no ORDER BY.
                 If strOrderBy <> "" Then
-                    If strOrderBy Like "*[;']*" OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                         Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                     End If
                     strSQL &= " ORDER BY " & strOrderBy
@@ -461,7 +461,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                 ' ORDER BY must follow the WHERE clause built above, so this step has to stay
                 ' after the filter.
                 If strOrderBy <> "" Then
-                    If strOrderBy Like "*[;']*" OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                         Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                     End If
                     strSQL &= " ORDER BY " & strOrderBy
@@ -604,7 +604,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
 
                 ' As above, this stays after the WHERE clause because ORDER BY must come last.
                 If strOrderBy <> "" Then
-                    If strOrderBy Like "*[;']*" OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                         Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                     End If
                     strSQL &= " ORDER BY " & strOrderBy
@@ -703,7 +703,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                   "WHERE [ID] = @ID"
 
                 If strOrderBy <> "" Then
-                    If strOrderBy Like "*[;']*" OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                         Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                     End If
                     strSQL &= " ORDER BY " & strOrderBy
@@ -800,7 +800,7 @@ Partial Public NotInheritable Class clsDbPosBarcodeFormats
                   "FROM [PosBarcodeFormats]"
 
                 If strOrderBy <> "" Then
-                    If strOrderBy Like "*[;']*" OrElse InStr(strOrderBy, "--") > 0 OrElse InStr(strOrderBy, "/*") > 0 Then
+                    If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByListPattern) Then
                         Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                     End If
                     strSQL &= " ORDER BY " & strOrderBy

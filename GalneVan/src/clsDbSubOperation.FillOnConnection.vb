@@ -518,14 +518,13 @@ Partial Public NotInheritable Class clsDbSubOperation
 
 #End Region
 
-    ' Column lists, sort clauses and parameter names are pasted into the SQL text, so only
-    ' names, brackets, dots, commas, spaces and "@" are let through.
+    ' Sort clauses and parameter names are pasted into the SQL text, so only a list of column
+    ' names (each with an optional ASC or DESC) or an "@" and a name are let through.
     Private Shared Sub CheckSqlFragment(ByVal strFragment As String)
-        ' Nothing skips the check and "" matches the pattern, which allows zero characters, so
-        ' both pass. The allowed set is word characters, brackets, dots, whitespace, commas and
-        ' "@". So "[fldSubOperationDate] DESC, fldSubOperationID" passes, while a quote,
-        ' semicolon, dash or parenthesis is rejected.
-        If strFragment IsNot Nothing AndAlso Not Regex.IsMatch(strFragment, "^[\w\[\]\.\s,@]*$") Then
+        ' Nothing skips the check and "" matches the sort pattern, which allows an empty list, so
+        ' both pass. So "[fldSubOperationDate] DESC, fldSubOperationID" and "@fldOperatorCode"
+        ' pass, while a quote, semicolon, dash, parenthesis or further word is rejected.
+        If strFragment IsNot Nothing AndAlso Not Regex.IsMatch(strFragment, g_strOrderByListPattern) AndAlso Not Regex.IsMatch(strFragment, "^@\w+$") Then
             Throw New ApplicationException("Invalid characters in SQL fragment: " & strFragment)
         End If
     End Sub

@@ -251,11 +251,11 @@ Partial Public NotInheritable Class clsDbSubOperation
             Dim dt As clsDtSubOperation
             Try
                 ' ORDER BY text cannot be sent as a SQL parameter, so it is concatenated into the
-                ' SQL and must pass this pattern first. Only word characters, whitespace, commas,
-                ' square brackets and dots are accepted. So "[fldSubOperationDate] DESC,
-                ' fldSubOperationID" passes, while anything with parentheses, quotes, semicolons
-                ' or hyphens is rejected. An empty string fails because the pattern needs at least
-                ' one character.
+                ' SQL and must pass this pattern first. Only a comma-separated list of column
+                ' names, each plain or bracketed, optionally dotted and followed by ASC or DESC, is
+                ' accepted. So "[fldSubOperationDate] DESC, fldSubOperationID" passes, while
+                ' anything with parentheses, quotes, semicolons, hyphens or further words is
+                ' rejected. An empty string fails because the pattern needs at least one column.
                 If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
                     Throw New ApplicationException("Invalid order by clause: " & strOrderBy)
                 End If
