@@ -162,6 +162,25 @@ Public Class DataLayerTests
     End Sub
 
     <Fact>
+    Public Sub BarcodeFormatAndSubOperationSortsRefuseAnAppendedStatementWhileAColumnListSorts()
+        Dim strConnection = TillDatabase.Create()
+        Using scConnection As New SqlConnection(strConnection)
+            scConnection.Open()
+            Dim intID = clsDbPosBarcodeFormats.Insert(scConnection, "01", "01PPPPPPWWWWWC")
+            clsDbPosBarcodeFormats.Insert(scConnection, "02", "02PPPPPPWWWWWC")
+            Assert.Equal({"02", "01"}, clsDbPosBarcodeFormats.GetDataTableSort("[PrefixMatch] DESC", scConnection).Select(Function(dr) dr.PrefixMatch).ToArray())
+            Dim exTable = Assert.Throws(Of ApplicationException)(Function() clsDbPosBarcodeFormats.GetDataTableSort("PrefixMatch DELETE FROM PosBarcodeFormats", scConnection))
+            Assert.Contains("Invalid ORDER BY", exTable.InnerException.Message)
+            Dim exRow = Assert.Throws(Of ApplicationException)(Function() clsDbPosBarcodeFormats.GetDataTableSort("ID DELETE FROM PosBarcodeFormats", intID))
+            Assert.Contains("Invalid sort expression", exRow.InnerException.Message)
+            Assert.Equal(2, clsDbPosBarcodeFormats.GetDataTable(scConnection).Count)
+            clsDbSubOperation.FillSort(New clsDsSubOperation(), "fldSubOperationID DESC", scConnection, clsDbSubOperation.ParamfldOperatorCode(1))
+            Dim exFill = Assert.Throws(Of ApplicationException)(Sub() clsDbSubOperation.FillSort(New clsDsSubOperation(), "fldSubOperationID DELETE FROM SubOperation", scConnection))
+            Assert.Contains("Invalid characters", exFill.InnerException.Message)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LikeParametersMatchAnEscapedWildcardLiterally()
         TillDatabase.Create()
         InsertCustomer("C1", "50% Club")
