@@ -14,7 +14,8 @@ Public Class LabelPrinterExLabel
 
     Public Sub New()
         ' This shares the path setting with LabelPrinterBartender. Whichever class last had to
-        ' search saves its path over the other's.
+        ' search saves its path over the other's. A saved BarTender program is not ExLabel, so
+        ' ExLabel is searched for again.
         Dim strPath = Settings.LabelPrintingBarTenderPath
         Dim blnFileExists As Boolean
 
@@ -24,7 +25,7 @@ Public Class LabelPrinterExLabel
             'An exception is thrown when access is denied
         End Try
 
-        If strPath Is Nothing OrElse strPath.Length = 0 OrElse Not blnFileExists Then
+        If strPath Is Nothing OrElse strPath.Length = 0 OrElse Not blnFileExists OrElse IO.Path.GetFileName(strPath).Equals("bartend.exe", StringComparison.OrdinalIgnoreCase) Then
             strPath = FindExLabelPath()
             If strPath IsNot Nothing Then
                 Settings.LabelPrintingBarTenderPath = strPath

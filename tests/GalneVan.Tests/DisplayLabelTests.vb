@@ -121,6 +121,26 @@ Public Class DisplayLabelTests
     End Sub
 
     <Fact>
+    Public Sub ExLabelPrintDoesNotStartTheBarTenderProgramLeftInTheSharedPathSetting()
+        ' The executable path setting still names BarTender's program, as after the software is switched to ExLabel.
+        Dim strFolder = Path.Combine(Path.GetTempPath(), "galnevan-bartender-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strFolder)
+        Dim strStarted = Path.Combine(strFolder, "started")
+        Dim strBarTender = Path.Combine(strFolder, "bartend.exe")
+        File.WriteAllText(strBarTender, "#!/bin/sh" & vbLf & "touch '" & strStarted & "'" & vbLf)
+        Process.Start("chmod", "+x """ & strBarTender & """").WaitForExit()
+        Settings = New clsSettings With {.TerminalName = "TILL1", .LabelPrintingBarTenderPath = strBarTender}
+        Using dtLabel As New DataTable("label")
+            dtLabel.Columns.Add("Product", GetType(String))
+            dtLabel.Rows.Add("Apple")
+            ' ExLabel is not installed here, so the print fails rather than start the other program.
+            Record.Exception(Sub() Call New LabelPrinterExLabel().PrintLabelName("ProductLabelQuantity", dtLabel))
+        End Using
+        Threading.Thread.Sleep(1000)
+        Assert.False(File.Exists(strStarted))
+    End Sub
+
+    <Fact>
     Public Sub AdvertBackgroundBlurKeepsAPlainWhiteImageWhite()
         Using bmpWhite As New Drawing.Bitmap(20, 20)
             Using gWhite = Drawing.Graphics.FromImage(bmpWhite)
