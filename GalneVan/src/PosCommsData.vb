@@ -280,12 +280,12 @@ Friend Class PosCommsData
     ''' Reads the data of the specified type from the underlying raw data.
     ''' </summary>
     ''' <returns>The data.</returns>
-    Public Function ReadBooleanNullable() As Boolean
+    Public Function ReadBooleanNullable() As Boolean?
         If CBool(m_msStream.ReadByte) Then
             Return CBool(m_msStream.ReadByte)
         Else
             Dim blnResult As Boolean? = Nothing
-            Return blnResult.Value
+            Return blnResult
         End If
     End Function
 
