@@ -111,7 +111,7 @@ Partial Public Class ReceiptPrinterEmulator
                         For Each chrCharacter As Char In strText
                             ' The wrap check counts every character as one cell of intCharWidth.
                             ' E.g. with 576 dots and 12-dot cells, 48 fit and the 49th starts a
-                            ' new line.
+                            ' new line, in its first cell.
                             Dim intNewX As Integer = intCurrentX + intCharWidth
 
                             If (intNewX > intWidthDots) Then
@@ -119,7 +119,7 @@ Partial Public Class ReceiptPrinterEmulator
 
                                 lstCharacters = New List(Of Character)()
 
-                                intNewX = 0
+                                intNewX = intCharWidth
                             End If
 
                             intCurrentX = intNewX

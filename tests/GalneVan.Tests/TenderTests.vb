@@ -1,6 +1,7 @@
 Imports System.Data.SqlClient
 Imports GalneVan
 Imports Valtatia.POS.ReceiptEntities
+Imports Valtatia.POS.ReceiptRendering
 
 ''' <summary>
 ''' Tender, change, receipts and shift totals through the classes that the tender screen, the sale
@@ -173,6 +174,14 @@ Public Class TenderTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = ciCulture
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptImageHoldsAFullLineARow()
+        ' 97 characters at 576 dots in 12-dot cells: 48 a row, so three rows of 24 dots.
+        Using bmpReceipt = ReceiptPrinterEmulator.ProcessStream(Text.Encoding.ASCII.GetBytes(New String("M"c, 97)), 576, ReceiptFont.Font12x24)
+            Assert.Equal(72, bmpReceipt.Height)
+        End Using
     End Sub
 
     <Fact>
