@@ -20,7 +20,7 @@ Partial Public Class ReceiptPrinterEmulator
             ' paper.
             gCanvas.Clear(Color.White)
 
-            DrawReceipt(gCanvas, lstDraw, rfFont.CharWidth, rfFont.CharHeight)
+            DrawReceipt(gCanvas, lstDraw, rfFont.CharWidth, rfFont.CharHeight, rfFont)
 
             gCanvas.Flush()
         End Using
@@ -50,7 +50,7 @@ Partial Public Class ReceiptPrinterEmulator
         Return intHeight
     End Function
 
-    Private Shared Sub DrawReceipt(ByVal gCanvas As Graphics, ByVal lstDraw As List(Of ReceiptPrinterDrawing), ByVal intCharWidth As Integer, ByVal intCharHeight As Integer)
+    Private Shared Sub DrawReceipt(ByVal gCanvas As Graphics, ByVal lstDraw As List(Of ReceiptPrinterDrawing), ByVal intCharWidth As Integer, ByVal intCharHeight As Integer, ByVal rfFont As ReceiptFont)
         Dim intXPos As Integer
 
         Dim intYPos As Integer = 0
@@ -66,7 +66,7 @@ Partial Public Class ReceiptPrinterEmulator
                     Dim intRowHeight As Integer = intCharHeight
 
                     For Each [cChar] As Character In rptlLine.Characters
-                        DrawCharacter(gCanvas, [cChar], intXPos, intYPos)
+                        DrawCharacter(gCanvas, [cChar], intXPos, intYPos, rfFont)
 
                         ' Wide characters take two cells, so 12-dot text advances 24.
                         If ([cChar].Wide) Then
@@ -92,8 +92,8 @@ Partial Public Class ReceiptPrinterEmulator
         Next
     End Sub
 
-    Private Shared Sub DrawCharacter(ByVal gCanvas As Graphics, ByVal cCharacter As Character, ByVal intXPos As Integer, ByVal intYPos As Integer)
-        ReceiptFont.Font12x24.DrawCharacter(gCanvas, cCharacter.Character, intXPos, intYPos, cCharacter.Bold, cCharacter.Underline, cCharacter.Wide, cCharacter.High)
+    Private Shared Sub DrawCharacter(ByVal gCanvas As Graphics, ByVal cCharacter As Character, ByVal intXPos As Integer, ByVal intYPos As Integer, ByVal rfFont As ReceiptFont)
+        rfFont.DrawCharacter(gCanvas, cCharacter.Character, intXPos, intYPos, cCharacter.Bold, cCharacter.Underline, cCharacter.Wide, cCharacter.High)
     End Sub
 
     Private Shared Sub DrawBitmap(ByVal gCanvas As Graphics, ByVal blLine As ReceiptPrinterDrawingBitmapLine, ByVal intYPos As Integer)

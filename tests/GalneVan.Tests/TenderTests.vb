@@ -177,10 +177,16 @@ Public Class TenderTests
     End Sub
 
     <Fact>
-    Public Sub ReceiptImageHoldsAFullLineARow()
+    Public Sub ReceiptImageHoldsAFullLineARowAndDrawsInTheChosenFont()
         ' 97 characters at 576 dots in 12-dot cells: 48 a row, so three rows of 24 dots.
         Using bmpReceipt = ReceiptPrinterEmulator.ProcessStream(Text.Encoding.ASCII.GetBytes(New String("M"c, 97)), 576, ReceiptFont.Font12x24)
             Assert.Equal(72, bmpReceipt.Height)
+        End Using
+        ' One character in the 8 x 16 font stays inside its 8-dot cell.
+        Using bmpReceipt = ReceiptPrinterEmulator.ProcessStream(Text.Encoding.ASCII.GetBytes("M"), 32, New ReceiptFont(FontSize.Small))
+            Dim lstBlack = Enumerable.Range(0, bmpReceipt.Width * bmpReceipt.Height).Where(Function(i) bmpReceipt.GetPixel(i Mod bmpReceipt.Width, i \ bmpReceipt.Width).R < 128).ToList()
+            Assert.NotEmpty(lstBlack)
+            Assert.All(lstBlack, Sub(i) Assert.InRange(i Mod bmpReceipt.Width, 0, 7))
         End Using
     End Sub
 
