@@ -186,9 +186,9 @@ Public Class clsEAN128
         End Get
     End Property
 
-    Public ReadOnly Property ValueLotNumber0() As DateTime
+    Public ReadOnly Property ValueLotNumber0() As String
         Get
-            Return CDate(m_strPropValueLotNumber0)
+            Return m_strPropValueLotNumber0
         End Get
     End Property
 

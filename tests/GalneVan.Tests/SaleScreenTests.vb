@@ -417,6 +417,14 @@ Public Class SaleScreenTests
     End Sub
 
     <Fact>
+    Public Sub Gs1LabelGivesItsLotNumberAsScanned()
+        ' A GTIN and an ordinary lot number under AI 23 with indicator 0.
+        Dim eLabel As New clsEAN128("0109300000000065" & "230CT173556")
+        Assert.True(eLabel.HasLotNumber0)
+        Assert.Equal("CT173556", eLabel.ValueLotNumber0)
+    End Sub
+
+    <Fact>
     Public Sub SimulatorOffersTheGs1ScanForADigitCodeOnly()
         Using frmSim As New frmSimulator With {.ScannerOpen = True}
             frmSim.Show()
