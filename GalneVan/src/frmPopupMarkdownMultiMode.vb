@@ -24,11 +24,11 @@ Public Class frmPopupMarkdownMultiMode
 
             ElseIf IsItemPrice Then
                 If WeightBased Then
-                    ' The per-kilo price is rounded to cents before multiplying, and the product
-                    ' is not rounded again, e.g. 3.33 × 0.375 = 1.24875.
-                    decPriceIncTax = DiscountItemPrice.RoundMoneyToWholeCents * Weight
+                    ' The product is rounded to cents, as in the other modes, e.g. 3.00 × 0.375 =
+                    ' 1.125 gives 1.13.
+                    decPriceIncTax = (DiscountItemPrice * Weight).RoundMoneyToWholeCents
                 Else
-                    decPriceIncTax = DiscountItemPrice.RoundMoneyToWholeCents * Quantity
+                    decPriceIncTax = (DiscountItemPrice * Quantity).RoundMoneyToWholeCents
                 End If
 
             ElseIf IsPercentage Then
@@ -207,7 +207,8 @@ Public Class frmPopupMarkdownMultiMode
             End If
         ElseIf IsItemPrice Then
             If TryParsePrice(txtAmount.Text, decParsedValue) Then
-                DiscountItemPrice = Math.Round(decParsedValue, 2)
+                ' The price accepted as shown keeps its unrounded value.
+                If txtAmount.Text <> DiscountItemPrice.ToString("N2") Then DiscountItemPrice = Math.Round(decParsedValue, 2)
                 atmManager.SetErrorState(txtAmount, False)
                 Return True
             Else
@@ -247,9 +248,9 @@ Public Class frmPopupMarkdownMultiMode
         If WeightBased Then
             rbItemPrice.Text = "Price Kilo"
             If Weight <> 0 Then
-                ' The result is kept unrounded. Because the output rounds to cents before
-                ' multiplying, 10.00 / 3 gives 3.33 × 3 = 9.99. A zero weight or quantity gives 0
-                ' instead of dividing by zero.
+                ' The result is kept unrounded, so that accepted as shown it gives the line price
+                ' back: 10.00 / 3 shows 3.33 and gives 10.00, not 9.99. A zero weight or quantity
+                ' gives 0 instead of dividing by zero.
                 DiscountItemPrice = (OriginalPricePerLineIncTax / Weight)
             Else
                 DiscountItemPrice = 0

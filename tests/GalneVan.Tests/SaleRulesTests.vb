@@ -277,6 +277,24 @@ Public Class SaleRulesTests
     End Sub
 
     <Fact>
+    Public Sub MarkdownPerItemOrPerKiloAcceptedAsShownKeepsTheLinePrice()
+        ' 3 items at 10.00 a line show 3.33 each; 0.375 kg at 5.00 shows 13.33 a kilo.
+        For Each frmMarkdown In {New frmPopupMarkdownMultiMode With {.OriginalPricePerLineIncTax = 10D, .Quantity = 3D},
+                                 New frmPopupMarkdownMultiMode With {.OriginalPricePerLineIncTax = 5D, .Weight = 0.375D, .WeightBased = True}}
+            Using frmMarkdown
+                frmMarkdown.Show()
+                frmMarkdown.rbItemPrice.Checked = True
+                frmMarkdown.butAccept.PerformClick()
+                Assert.Equal(frmMarkdown.OriginalPricePerLineIncTax, frmMarkdown.PricePerLineIncTax)
+                ' A price keyed in is charged as keyed, the line rounded to the cent.
+                frmMarkdown.txtAmount.Text = "3.00"
+                frmMarkdown.butAccept.PerformClick()
+                Assert.Equal(If(frmMarkdown.WeightBased, 1.13D, 9D), frmMarkdown.PricePerLineIncTax)
+            End Using
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SaleDiscountTakesItsRateOffTheDiscountableLines()
         Dim smSale = OpenTillWithShelf()
         Using scConnection As New SqlConnection(g_strConnectionString)
