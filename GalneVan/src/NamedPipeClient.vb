@@ -103,10 +103,15 @@ Public Class NamedPipeClient
     Public Function ReadByte(ByVal intTimeoutMs As Integer) As Byte
         Dim abytReadResult(0) As Byte
 
-        ' A single byte is requested, so fewer than one means the wait timed out.
-        If m_ctbReceiveBuffer.Read(abytReadResult, 0, abytReadResult.Length, intTimeoutMs) < abytReadResult.Length Then
+        ' A single byte is requested, so fewer than one means the wait timed out. Disconnect drops
+        ' the receive buffer, before the read or during its wait, and that failure times out too.
+        Try
+            If m_ctbReceiveBuffer.Read(abytReadResult, 0, abytReadResult.Length, intTimeoutMs) < abytReadResult.Length Then
+                Throw New TimeoutException("Timeout reading data")
+            End If
+        Catch When Not m_blnConnected
             Throw New TimeoutException("Timeout reading data")
-        End If
+        End Try
 
         Return abytReadResult(0)
     End Function
