@@ -107,7 +107,7 @@ Partial Public NotInheritable Class clsDbACCESS
                 ' "[fldAccessDescription] DESC, fldAccessID" passes, while text containing quotes,
                 ' parentheses, semicolons, hyphens or further words is refused. A Nothing argument
                 ' makes IsMatch throw ArgumentNullException, which the general handler wraps.
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 ' ORDER BY is appended after any WHERE clause, since SQL requires that order.
                 strSql &= " ORDER BY " & strOrderBy
 
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class clsDbACCESS
                 Dim strSql As String
                 ' The sort text is checked before any connection is opened, so a rejected
                 ' expression costs no database round trip.
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [ACCESS] WHERE [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
 
                 Using oDbConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -250,7 +250,7 @@ Partial Public NotInheritable Class clsDbACCESS
             Try
                 Dim strSql As String
                 ' A rejected or Nothing sort expression ends the call before any query runs.
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [ACCESS] ORDER BY " & strOrderBy
 
                 Using oDbConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -342,7 +342,7 @@ Partial Public NotInheritable Class clsDbACCESS
 
                 ' Validation happens after the WHERE text is built, so a bad parameter name is
                 ' reported before a bad sort expression.
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 strSql &= " ORDER BY " & strOrderBy
 
                 Using oDbConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -437,7 +437,7 @@ Partial Public NotInheritable Class clsDbACCESS
                     strSql &= " WHERE " & Join(lstWhere.ToArray, " AND ")
                 End If
 
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 strSql &= " ORDER BY " & strOrderBy
 
                 Using oDbConnection As New SqlClient.SqlConnection(g_strConnectionString)
@@ -506,7 +506,7 @@ Partial Public NotInheritable Class clsDbACCESS
         Using objTraceObject As New modPerformance.TraceObject
             Try
                 Dim strSql As String
-                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
+                If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
                 strSql = "SELECT [fldAccessID], [fldAccessDescription], [fldAccessActive] FROM [ACCESS] WHERE [fldAccessID] = @fldAccessID ORDER BY " & strOrderBy
 
                 Using oDbConnection As New SqlClient.SqlConnection(g_strConnectionString)

@@ -230,7 +230,7 @@ Partial Public Class clsDbCONFIG
                 ' ArgumentNullException. Both cases arise inside the Try, so
                 ' callers get an ApplicationException with that exception inside. Column names are
                 ' not checked here, so an unknown name fails at the server.
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()
@@ -314,7 +314,7 @@ Partial Public Class clsDbCONFIG
                 If strWhere.Count > 0 Then strSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
 
                 '   Order by clause
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 ' The check above runs before the connection opens, so a rejected clause
                 ' never reaches the server.
                 strSQL &= " ORDER BY " & strOrderBy
@@ -410,7 +410,7 @@ Partial Public Class clsDbCONFIG
                 If strWhere.Count > 0 Then strSQL &= " WHERE " & Join(strWhere.ToArray, " AND ")
 
                 '   Order by clause
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 strSQL &= " ORDER BY " & strOrderBy
 
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
@@ -475,7 +475,7 @@ Partial Public Class clsDbCONFIG
         Using objTrace As New modPerformance.TraceObject
             Dim dtCONFIG As clsDtCONFIG
             Try
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] WHERE [fldConfigKey] = @fldConfigKey ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()
@@ -542,7 +542,7 @@ Partial Public Class clsDbCONFIG
         Using objTrace As New modPerformance.TraceObject
             Dim dsCONFIG As clsDsCONFIG
             Try
-                If Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
+                If Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then Throw New ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
                 Dim strSQL As String = "SELECT [fldConfigKey], [fldConfigValue], [ConfigDescription] FROM [CONFIG] ORDER BY " & strOrderBy
                 Using cnCONFIG As New Data.SqlClient.SqlConnection(g_strConnectionString)
                     cnCONFIG.Open()

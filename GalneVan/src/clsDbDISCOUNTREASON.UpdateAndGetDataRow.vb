@@ -484,7 +484,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTREASON
         ' hyphens, parentheses and further words are rejected. Nothing or an empty string also
         ' fails, because the pattern requires at least one column name. This throw is inside the
         ' Try, so the catch below wraps it again.
-        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+        If strOrderBy Is Nothing OrElse Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
           Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         strSql = "SELECT [fldDiscountResonID], [fldDiscountResonDescription], [fldDiscountResonActive]" & " FROM [DISCOUNTREASON]" & " ORDER BY " & strOrderBy

@@ -32,7 +32,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 Dim strSQL As String                               ' SQL string
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
                     ' strOrderBy is pasted into the SQL text, so only a comma-separated list of
                     ' column names, each plain or bracketed, optionally dotted and followed by ASC
                     ' or DESC, gets through. "[fldDiscountTypeDescription] DESC, [fldDiscountTypeID]"
@@ -755,7 +755,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 Dim strSQL As String                                ' SQL string
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
                     ' This runs before any SQL is built or sent, so a rejected sort never touches
                     ' the database.
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)
@@ -944,7 +944,7 @@ Partial Public NotInheritable Class clsDbDISCOUNTTYPE
                 End If
 
                 ' Only allow column names, brackets, sort modifiers and commas in the sort clause
-                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+                If Not Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
                     ' A rejected sort is thrown after the filter is built but before any SQL is
                     ' sent, and it is wrapped as ApplicationException below.
                     Throw New ArgumentException("Invalid sort order: " & strOrderBy)

@@ -85,7 +85,7 @@ End If
 ' list of column names, each plain or bracketed, optionally dotted and followed by ASC or DESC,
 ' e.g. "[fldOperatorName] DESC, fldOperatorCode". An empty or null value also fails here and,
 ' being inside the Try, reaches the caller wrapped in an ApplicationException.
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 strSelect = strSelect & " ORDER BY " & strOrderBy
@@ -180,7 +180,7 @@ Next
 If alsArgs.Count > 0 Then
 strSelect = strSelect & " WHERE " & Join(alsArgs.ToArray, " AND ")
 End If
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 strSelect = strSelect & " ORDER BY " & strOrderBy
@@ -244,7 +244,7 @@ End Function
 Try
 ' The order text is checked before the query is built, with the same rule as the
 ' parameter overloads.
-If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+If Not System.Text.RegularExpressions.Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
 Throw New System.ArgumentException("Invalid ORDER BY clause: " & strOrderBy)
 End If
 Dim strSelect As String

@@ -12,7 +12,7 @@ Partial Public NotInheritable Class clsDbPOSKit
   ''' </summary>
   Private Shared Function IsSafeOrderBy(ByVal strOrderBy As String) As Boolean
     ' Column names, brackets, dots, commas, spaces and ASC/DESC only
-    Return strOrderBy IsNot Nothing AndAlso Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$")
+    Return strOrderBy IsNot Nothing AndAlso Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern)
   End Function
 
   ''' <summary>

@@ -466,7 +466,7 @@ Partial Public NotInheritable Class clsDbPOSKit
         ' name. Each name is plain or bracketed, optionally dotted and followed by ASC or DESC.
         ' "[PosKitSortOrder] DESC, POSKitDescription" passes, while anything else, such as a
         ' semicolon, quote, parenthesis, hyphen or further word, fails.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
             Throw New ApplicationException("Invalid sort expression: " & strOrderBy)
         End If
     End Sub

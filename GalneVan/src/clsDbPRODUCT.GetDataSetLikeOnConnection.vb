@@ -1071,7 +1071,7 @@ Partial Public NotInheritable Class clsDbPRODUCT
         ' fldProductDescription" passes, while "fldProductCode;" or "LEN(fldProductCode)" fail.
         ' Column names are not checked against the table here, so an unknown column still fails
         ' on the server.
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
             ' Concatenating Nothing in VB yields an empty string, so a null argument produces the
             ' message with nothing after the colon.
             Throw New System.ArgumentException("Invalid ORDER BY clause: " + strOrderBy)

@@ -62,7 +62,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
                 ' optionally dotted and followed by ASC or DESC. "[fldProductTypeOrder] DESC,
                 ' fldProductTypeID" passes, while Nothing, an empty string, or text containing
                 ' quotes, semicolons, hyphens, parentheses or further words is rejected.
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then _
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then _
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 strSelectCommandText &= " ORDER BY " & strOrderBy
 
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
 
                 ' The sort text is checked before the statement is built, so an invalid order
                 ' fails without touching the database.
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then _
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then _
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 strSelectCommandText = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp]" & _
                                                 " FROM [PRODUCTTYPE] WHERE [fldProductTypeID] = @fldProductTypeID" & _
@@ -615,7 +615,7 @@ Partial Public NotInheritable Class clsDbPRODUCTTYPE
 
                 ' The sort text must pass the same check as the other sorted queries
                 ' before it is appended.
-                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then _
+                If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then _
                     Throw New ApplicationException("Invalid sort order: " & strOrderBy)
                 strSelectCommandText = "SELECT [fldProductTypeID], [fldProductTypeDescription], [fldProductTypeActive], [fldProductTypeOrder], [fldProductTypeIsSubOp]" & _
                 " FROM [PRODUCTTYPE] ORDER BY " & strOrderBy

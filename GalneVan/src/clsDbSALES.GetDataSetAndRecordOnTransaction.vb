@@ -13,7 +13,7 @@ Partial Public NotInheritable Class clsDbSALES
     ''' </summary>
     Private Shared Function ValidateSalesOrderBy(ByVal strOrderBy As String) As String
         'Only column names, brackets, commas, dots and sort keywords are allowed
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         End If
         Return strOrderBy

@@ -17,7 +17,7 @@ Partial Public NotInheritable Class clsDbSALES
     ''' the server.
     ''' </summary>
     Private Shared Function CheckOrderByClause(ByVal strOrderBy As String) As String
-        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$") Then _
+        If strOrderBy Is Nothing OrElse Not Regex.IsMatch(strOrderBy, g_strOrderByColumnListPattern) Then _
             Throw New ApplicationException("Invalid ORDER BY clause: " & strOrderBy)
         Return strOrderBy
     End Function

@@ -15,6 +15,8 @@ Module modGlobals
     ' A sort clause that the data classes accept: a comma-separated list of column names, each plain or
     ' in square brackets, optionally dotted, each optionally followed by ASC or DESC; an empty text matches.
     Public Const g_strOrderByListPattern As String = "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$"
+    ' The same list with at least one column: an empty or blank text does not match.
+    Public Const g_strOrderByColumnListPattern As String = "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$"
 
 	' User permissions for the current operator
 	Public g_psOperatorPermissions As New PermissionSet				'Current operator permissions
