@@ -1248,7 +1248,7 @@ Retry:
                     g_lpLabelPrinter.PrintLabelFileModel(strLabelPath, lpModel, Settings.LabelPrintingPrinter)
                 Next
             Else
-                g_lpLabelPrinter.PrintLabelNameModel("ProductLabelQuantity", lpModel, Settings.LabelPrintingPrinter)
+                g_lpLabelPrinter.PrintLabelNameModel("ProductLabelWeight", lpModel, Settings.LabelPrintingPrinter)
             End If
         Else
             If Settings.LabelPrintingWeightLabelNIList.Count > 0 Then
@@ -1256,7 +1256,7 @@ Retry:
                     g_lpLabelPrinter.PrintLabelFileModel(strLabelPath, lpModel, Settings.LabelPrintingPrinter)
                 Next
             Else
-                g_lpLabelPrinter.PrintLabelNameModel("ProductLabelQuantityNI", lpModel, Settings.LabelPrintingPrinter)
+                g_lpLabelPrinter.PrintLabelNameModel("ProductLabelWeightNI", lpModel, Settings.LabelPrintingPrinter)
             End If
         End If
     End Sub

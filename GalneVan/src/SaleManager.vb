@@ -343,7 +343,7 @@ Public Class SaleManager
                     g_lpLabelPrinter.PrintLabelFile(strFile, dt, Settings.LabelPrintingPrinter)
                 Next
             Else
-                g_lpLabelPrinter.PrintLabelName(If(blnNI, "ProductLabelQuantityNI", "ProductLabelQuantity"), dt, Settings.LabelPrintingPrinter)
+                g_lpLabelPrinter.PrintLabelName("ProductLabel" & If(dr.WeightBased, "Weight", "Quantity") & If(blnNI, "NI", ""), dt, Settings.LabelPrintingPrinter)
             End If
         End Using
     End Sub

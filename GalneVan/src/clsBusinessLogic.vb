@@ -1665,7 +1665,7 @@ Public Class clsBusinessLogic
                             g_lpLabelPrinter.PrintLabelFile(strLabelPath, dtLabel, Settings.LabelPrintingPrinter, -1)
                         Next
                     Else
-                        g_lpLabelPrinter.PrintLabelName("ProductLabelQuantity", dtLabel, Settings.LabelPrintingPrinter, -1)
+                        g_lpLabelPrinter.PrintLabelName("ProductLabelWeight", dtLabel, Settings.LabelPrintingPrinter, -1)
                     End If
                 Else
                     If Settings.LabelPrintingWeightLabelNIList.Count > 0 Then
@@ -1673,7 +1673,7 @@ Public Class clsBusinessLogic
                             g_lpLabelPrinter.PrintLabelFile(strLabelPath, dtLabel, Settings.LabelPrintingPrinter, -1)
                         Next
                     Else
-                        g_lpLabelPrinter.PrintLabelName("ProductLabelQuantityNI", dtLabel, Settings.LabelPrintingPrinter, -1)
+                        g_lpLabelPrinter.PrintLabelName("ProductLabelWeightNI", dtLabel, Settings.LabelPrintingPrinter, -1)
                     End If
                 End If
             End Using

@@ -2629,7 +2629,7 @@ Public Class frmSaleSalesScreenMenu
                                 g_lpLabelPrinter.PrintLabelFile(strPrinter, dt, Settings.LabelPrintingPrinter)
                             Next
                         Else
-                            g_lpLabelPrinter.PrintLabelName("ProductLabelQuantity", dt, Settings.LabelPrintingPrinter)
+                            g_lpLabelPrinter.PrintLabelName("ProductLabelWeight", dt, Settings.LabelPrintingPrinter)
                         End If
 
                     Else
@@ -2638,7 +2638,7 @@ Public Class frmSaleSalesScreenMenu
                                 g_lpLabelPrinter.PrintLabelFile(strPrinter, dt, Settings.LabelPrintingPrinter)
                             Next
                         Else
-                            g_lpLabelPrinter.PrintLabelName("ProductLabelQuantityNI", dt, Settings.LabelPrintingPrinter)
+                            g_lpLabelPrinter.PrintLabelName("ProductLabelWeightNI", dt, Settings.LabelPrintingPrinter)
                         End If
                     End If
 

@@ -173,4 +173,24 @@ Public Class DisplayLabelTests
         End Using
         RemoveHandler ApplicationMessager.SaleScaleUpdate, ehUpdate
     End Sub
+
+    <Fact>
+    Public Sub WeightLabelWithNoConfiguredLabelFilesPrintsTheBuiltInWeightLayout()
+        Settings = New clsSettings With {.TerminalName = "TILL1"}
+        Dim lpPrinter As New NameRecordingLabelPrinter()
+        g_lpLabelPrinter = lpPrinter
+        BusinessLogic.PrintLabelWeight(New Product With {.Description = "Apples", .Barcode = "2100001"}, 2D, 4D, 4.4D, 8.8D, Today, Today.AddDays(3))
+        ' The built-in layout with the weight and price-per-kilo fields that the weight label data holds.
+        Assert.Equal("ProductLabelWeight", lpPrinter.Name)
+    End Sub
+
+    Private Class NameRecordingLabelPrinter
+        Inherits LabelPrinter
+        Public Name As String
+        Public Overrides Sub PrintLabelFile(strFile As String, dtTable As DataTable, Optional strPrinter As String = Nothing, Optional intQuantity As Integer = -1)
+        End Sub
+        Public Overrides Sub PrintLabelName(strName As String, dtTable As DataTable, Optional strPrinter As String = Nothing, Optional intQuantity As Integer = -1)
+            Name = strName
+        End Sub
+    End Class
 End Class
