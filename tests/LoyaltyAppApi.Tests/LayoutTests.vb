@@ -45,7 +45,8 @@ Public Class LayoutTests
             Assert.Equal(384, bmpVoucher.Width)
             Assert.True(bmpVoucher.Height > 384)
             Assert.Contains("logo.png", lstRequested)
-            Assert.Equal(tTransaction.Token, New ZXing.BarcodeReader().Decode(bmpVoucher).Text)
+            ' The reader also tries the code turned, as a phone does: upright, its finder search misses a few valid codes.
+            Assert.Equal(tTransaction.Token, New ZXing.BarcodeReader With {.AutoRotate = True}.Decode(bmpVoucher).Text)
         End Using
     End Sub
 
