@@ -20,7 +20,7 @@ Partial Public Class ReceiptPrinterEmulator
             ' paper.
             gCanvas.Clear(Color.White)
 
-            DrawReceipt(gCanvas, lstDraw, rfFont.CharWidth, rfFont.CharHeight, rfFont)
+            DrawReceipt(gCanvas, lstDraw, rfFont)
 
             gCanvas.Flush()
         End Using
@@ -50,7 +50,9 @@ Partial Public Class ReceiptPrinterEmulator
         Return intHeight
     End Function
 
-    Private Shared Sub DrawReceipt(ByVal gCanvas As Graphics, ByVal lstDraw As List(Of ReceiptPrinterDrawing), ByVal intCharWidth As Integer, ByVal intCharHeight As Integer, ByVal rfFont As ReceiptFont)
+    Private Shared Sub DrawReceipt(ByVal gCanvas As Graphics, ByVal lstDraw As List(Of ReceiptPrinterDrawing), ByVal rfFont As ReceiptFont)
+        Dim intCharWidth As Integer = rfFont.CharWidth
+        Dim intCharHeight As Integer = rfFont.CharHeight
         Dim intXPos As Integer
 
         Dim intYPos As Integer = 0

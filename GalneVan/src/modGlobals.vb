@@ -12,11 +12,13 @@ Module modGlobals
     Public g_strConnectionString As String			    'Connection String for database
     Public g_strSmsConnectionString As String           'Connection string for external sms database
 
+    ' One or more sort columns, as the two patterns below use them.
+    Private Const ms_strOrderByColumns As String = "(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*"
     ' A sort clause that the data classes accept: a comma-separated list of column names, each plain or
     ' in square brackets, optionally dotted, each optionally followed by ASC or DESC; an empty text matches.
-    Public Const g_strOrderByListPattern As String = "^\s*(?:(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*)?$"
+    Public Const g_strOrderByListPattern As String = "^\s*(?:" & ms_strOrderByColumns & ")?$"
     ' The same list with at least one column: an empty or blank text does not match.
-    Public Const g_strOrderByColumnListPattern As String = "^\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*(?:,\s*(?:\[[\w\s]+\]|\w+)(?:\.(?:\[[\w\s]+\]|\w+))*(?:\s+(?i:ASC|DESC))?\s*)*$"
+    Public Const g_strOrderByColumnListPattern As String = "^\s*" & ms_strOrderByColumns & "$"
 
 	' User permissions for the current operator
 	Public g_psOperatorPermissions As New PermissionSet				'Current operator permissions
